@@ -1,0 +1,21 @@
+Imports System.ComponentModel
+
+Public Class DataGridViewPasswordCell
+    Inherits DataGridViewTextBoxCell
+
+    ''' <summary>
+    ''' While editing, the cell uses a masked text box, so the value is hidden both on screen and in
+    ''' edit mode.
+    ''' </summary>
+    Public Overrides ReadOnly Property EditType As Type
+        Get
+            Return GetType(DataGridViewPasswordEditingControl)
+        End Get
+    End Property
+
+    Protected Overrides Function GetFormattedValue(ByVal value As Object, ByVal rowIndex As Integer, ByRef cellStyle As DataGridViewCellStyle, ByVal valueTypeConverter As TypeConverter, ByVal formattedValueTypeConverter As TypeConverter, ByVal context As DataGridViewDataErrorContexts) As Object
+        ' One asterisk is shown per character of the value, and Nothing shows as empty. The real
+        ' value never reaches the base formatter.
+        Return MyBase.GetFormattedValue(New String("*"c, If(value, String.Empty).ToString().Length), rowIndex, cellStyle, valueTypeConverter, formattedValueTypeConverter, context)
+    End Function
+End Class
