@@ -212,7 +212,7 @@ namespace VALSATRA.EZPosSDK
 
             var transactionData = new CardTransactionRequest
             {
-                PaymentType = TransactionPaymentType.Card,
+                PaymentType = TransactionPaymentType.CardPresentPayment,
                 TransactionId = transactionId,
                 BaseAmount = amount,
                 SurchargeAmount = surchargeRate,
@@ -294,7 +294,7 @@ namespace VALSATRA.EZPosSDK
 
                     // An aborted payment is reported as success with Result Aborted, without tips
                     // or receipts.
-                    if (transactionProcessDetails.TransactionState == TransactionState.Aborted)
+                    if (transactionProcessDetails.TransactionState == Payworks.PayClient.Transactions.Process.TransactionState.Aborted)
                     {
                         trn.Result = TransactionResult.Aborted;
                         completedCallback(ValueResult<Transaction>.CreateSuccess(trn));
