@@ -14,6 +14,8 @@ Public Enum PaymentResult
 	OK = 0
 	Cancelled = 1
 	Declined = 2
+	Approved = OK
+	Aborted = Cancelled
 End Enum
 
    ''' <summary>

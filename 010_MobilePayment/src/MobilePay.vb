@@ -7,7 +7,7 @@ Imports System.Drawing
 
 Partial Public Class MobilePay
     Implements iMobilePaymentService
-    Const uri As String = "https://mobilepaypos-extest.cloudapp.net/API/V08"
+    Private ReadOnly Property uri As String = My.Settings.MobilePayUrl
     Private Class MobilePayAuthenticator
         Implements Authenticators.IAuthenticator
 
@@ -29,7 +29,7 @@ Partial Public Class MobilePay
             Dim postString As String = String.Empty
             For Each parameter In request.Parameters
                 If parameter.Type = ParameterType.RequestBody Then
-                    postString = CStr(parameter.Value)
+                    postString = If(TypeOf parameter.Value Is String, CStr(parameter.Value), New Serialization.Json.JsonSerializer().Serialize(parameter.Value))
                 End If
             Next
 
@@ -315,13 +315,13 @@ Partial Public Class MobilePay
         Dim myResponse = Client.Execute(Of PaymentStartResponse)(myRequest)
 
         If myResponse.StatusCode = HttpStatusCode.OK Then
-            Return False
+            Return True
         ElseIf myResponse.StatusCode = HttpStatusCode.Unauthorized Then
             Status = "Unauthorized (Correct key?)"
-            Return True
+            Return False
         Else
             Status = myResponse.Data.StatusText
-            Return 0 <> myResponse.Data.StatusCode
+            Return 0 = myResponse.Data.StatusCode
         End If
     End Function
 
@@ -390,6 +390,7 @@ Partial Public Class MobilePay
 
         If myResponse.StatusCode = HttpStatusCode.OK Then
             My.Settings.MobilePay_PosId = myResponse.Data.PoSId
+            My.Settings.Save()
             Return True
         ElseIf myResponse.StatusCode = HttpStatusCode.Unauthorized Then
             Status = "Unauthorized (Correct key?)"

@@ -159,9 +159,9 @@ Public Class Vipps
     End Class
 
     ''' <summary>
-    ''' All request paths below are relative to this base address.
+    ''' All request paths below are relative to this base address (setting VippsUrl).
     ''' </summary>
-    Const uri As String = "https://api.vipps.no"
+    Private ReadOnly Property uri As String = My.Settings.VippsUrl
     Private mMerchantSerialNumber As String
     Private mCanShowQr As Boolean
     Private mMachineId As String
@@ -681,7 +681,7 @@ Public Class Vipps
         ' Any failure, including an exception, returns the input unchanged, so callers always get
         ' a link they can show.
         Try
-            Dim Client As New RestClient("https://short.example")
+            Dim Client As New RestClient(My.Settings.VippsShortUrl)
             Dim request As New RestRequest(Method.POST)
             request.AddJsonBody(url)
             Dim response = Client.Execute(request)

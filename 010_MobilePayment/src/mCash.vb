@@ -160,7 +160,7 @@ Public Class mCash
                     ' such as a GET or the shortlink POST, hashes the empty string.
                     Dim body As String = String.Empty
                     For Each par As Parameter In request.Parameters
-                        If par.Type = ParameterType.RequestBody Then body = par.Value
+                        If par.Type = ParameterType.RequestBody Then body = If(TypeOf par.Value Is String, par.Value, New Serialization.Json.JsonSerializer().Serialize(par.Value))
                     Next
 
                     Dim byteArray() As Byte = System.Text.Encoding.UTF8.GetBytes(body)
@@ -200,7 +200,7 @@ Public Class mCash
 #End Region
 
 #Region "Class Fields/Properties"
-    Const uri = "https://api.mca.sh/merchant/v1"
+    Private ReadOnly Property uri As String = My.Settings.mCashUrl
 
     Private Client As RestClient
     Private mAuthenticator As IAuthenticator

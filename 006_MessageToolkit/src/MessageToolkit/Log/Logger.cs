@@ -114,7 +114,7 @@ namespace MessageToolkit.Log
         /*********************************************************************************************************
          */
 
-        private readonly Task _writeTask = Task.Factory.StartNew(WriteToLog);
+        private readonly Task _writeTask;
         private readonly BlockingCollection<LogMessage> bc = new BlockingCollection<LogMessage>();
 
         private class LogMessage
@@ -127,6 +127,7 @@ namespace MessageToolkit.Log
 
         private Logger()
         {
+            _writeTask = Task.Factory.StartNew(WriteToLog);
         }
 
         /// <summary>
@@ -195,9 +196,9 @@ namespace MessageToolkit.Log
         /// Single consumer that blocks until messages arrive and ends only after CompleteAdding; a
         /// failure to create the log directory returns and stops all further writing.
         /// </summary>
-        private static void WriteToLog()
+        private void WriteToLog()
         {
-            foreach (LogMessage lm in Instance.bc.GetConsumingEnumerable())
+            foreach (LogMessage lm in bc.GetConsumingEnumerable())
             {
                 // Determine output filename
                 string output;

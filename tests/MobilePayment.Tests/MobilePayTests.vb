@@ -1,0 +1,38 @@
+Imports MobilePayment
+Imports Xunit
+
+<Collection("StandIn")>
+Public Class MobilePayTests
+
+    Private ReadOnly fx As StandInFixture
+
+    Public Sub New(fixture As StandInFixture)
+        fx = fixture
+    End Sub
+
+    ''' <summary>Starts a payment of 10.50 at till unit UNIT1, and the customer pays it there.</summary>
+    Private Function Pay() As Boolean
+        Dim mobilePay As New MobilePay("POS123456789", "LOC1", "UNIT1", "mobilepay-key", "Kasse 1")
+        Dim started = mobilePay.StartPayment(10.5D)
+        If started Then Customer(fx.Server.Url & "mobilepay/unit/UNIT1", "approve")
+        Return started
+    End Function
+
+    <Fact>
+    Public Sub Pay_RegistersTheTillAndStartsASignedPayment()
+        Assert.True(Pay())
+
+        Dim paid = fx.Server.MobilePayPayments.Last()
+        Assert.Equal("10.50", paid.Amount)
+        Assert.Equal(100, paid.PaymentStatus)
+    End Sub
+
+    <Fact>
+    Public Sub Refund_OfAPaidOrder()
+        Assert.True(Pay())
+        Dim mobilePay As New MobilePay("POS123456789", "LOC1", "UNIT1", "mobilepay-key", "Kasse 1")
+
+        Assert.True(mobilePay.StartRefund(fx.Server.MobilePayPayments.Last().OrderId))
+        Assert.Equal(110, fx.Server.MobilePayPayments.Last().PaymentStatus)
+    End Sub
+End Class
