@@ -110,6 +110,48 @@ Partial Public Class ButtonSelectForm(Of T)
         End If
     End Sub
 
+    ''' <summary>
+    ''' Makes one button per item (Tag = the item's index) and, when a no-item name is given, a
+    ''' first button for no item (Tag -1). The current item's button gets the focus. The panel is
+    ''' sized to a near-square grid of buttons that fits on the screen.
+    ''' </summary>
+    Private Sub ButtonSelectForm_Load(sender As Object, e As System.EventArgs) Handles Me.Load
+        Me.FlowLayoutPanel1.SuspendLayout()
+        Me.FlowLayoutPanel1.Controls.Clear()
+        If Not String.IsNullOrEmpty(AlternateNameProperty) AndAlso mItems IsNot Nothing Then
+            mAlternateNameProperty = mItems.GetItemProperties(Nothing).Find(AlternateNameProperty, True)
+        End If
+        Dim Focused As Button = Nothing
+        If Not String.IsNullOrEmpty(mNoItemName) Then
+            Focused = AddButton(mNoItemName, -1)
+        End If
+        If mItems IsNot Nothing Then
+            For i As Integer = 0 To mItems.Count - 1
+                Dim Item As T = mItems(i)
+                Dim b As Button = AddButton(If(Item Is Nothing, String.Empty, Item.ToString), i)
+                If ItemBackColor IsNot Nothing AndAlso Item IsNot Nothing AndAlso ItemBackColor.ContainsKey(Item) Then b.BackColor = ItemBackColor(Item)
+                If ItemForeColor IsNot Nothing AndAlso Item IsNot Nothing AndAlso ItemForeColor.ContainsKey(Item) Then b.ForeColor = ItemForeColor(Item)
+                If mCurrentItem IsNot Nothing AndAlso Object.Equals(Item, mCurrentItem) Then Focused = b
+            Next
+        End If
+        Dim Count As Integer = Math.Max(1, Me.FlowLayoutPanel1.Controls.Count)
+        Dim CellWidth As Integer = mWidth + 6, CellHeight As Integer = mHeight + 6
+        Dim MaxColumns As Integer = Math.Max(1, (Screen.FromControl(Me).WorkingArea.Width - 40) \ CellWidth)
+        Dim Columns As Integer = Math.Min(MaxColumns, CInt(Math.Ceiling(Math.Sqrt(Count))))
+        Dim Rows As Integer = CInt(Math.Ceiling(Count / Columns))
+        Me.FlowLayoutPanel1.Size = New Size(Columns * CellWidth, Math.Min(Rows * CellHeight, Screen.FromControl(Me).WorkingArea.Height - 60))
+        Me.FlowLayoutPanel1.AutoScroll = Rows * CellHeight > Me.FlowLayoutPanel1.Height
+        Me.FlowLayoutPanel1.ResumeLayout()
+        If Focused IsNot Nothing Then Me.ActiveControl = Focused
+    End Sub
+
+    Private Function AddButton(Text As String, Index As Integer) As Button
+        Dim b As New Button With {.Text = Text, .Tag = Index, .Size = New Size(mWidth, mHeight), .Margin = New Padding(3), .UseVisualStyleBackColor = True}
+        AddHandler b.Click, AddressOf Button_Click
+        Me.FlowLayoutPanel1.Controls.Add(b)
+        Return b
+    End Function
+
     Private Sub Button_Click(sender As Object, e As System.EventArgs)
         Dim b As Button
 
@@ -120,7 +162,8 @@ Partial Public Class ButtonSelectForm(Of T)
         Else
             mSelectedItem = mItems(b.Tag)
         End If
-        ' Callers read SelectedItem after the form closes.
+        ' Callers check for OK and read SelectedItem after the form closes.
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
 

@@ -371,7 +371,7 @@ Public Class DataGridViewMaker
         ' Only button columns over an ITypedList source open the child-list editor.
         If Not TypeOf dgv.Columns(e.ColumnIndex) Is DataGridViewButtonColumn OrElse Not TypeOf (dgv.DataSource) Is ITypedList Then Exit Sub
 
-        Dim property1 As PropertyDescriptor = System.Windows.Forms.ListBindingHelper.GetListItemProperties(dgv.DataSource, dgv.DataMember, Nothing).Find(dgv.Columns(e.ColumnIndex).Name, True)
+        Dim property1 As PropertyDescriptor = ListBindingHelper.GetListItemProperties(dgv.DataSource, dgv.DataMember, Nothing).Find(dgv.Columns(e.ColumnIndex).Name, True)
 
         Using f As New GenericDataGridForm
             ' The child grid gets its own Tag, so its saved layout key differs from the parent
@@ -408,7 +408,7 @@ Public Class DataGridViewMaker
     ''' given becomes the display order. Names are matched ignoring case.
     ''' </summary>
     Public Shared Sub GenerateColumns(ByVal DataGridView As DataGridView, ByVal DataPropertyNames As String)
-        Dim Columns As System.ComponentModel.PropertyDescriptorCollection = System.Windows.Forms.ListBindingHelper.GetListItemProperties(DataGridView.DataSource, DataGridView.DataMember, Nothing)
+        Dim Columns As System.ComponentModel.PropertyDescriptorCollection = ListBindingHelper.GetListItemProperties(DataGridView.DataSource, DataGridView.DataMember, Nothing)
         Dim newColumns As New List(Of PropertyDescriptor)
         For Each name As String In Split(DataPropertyNames, ",")
             If name <> String.Empty Then

@@ -188,8 +188,8 @@ Public Class GenericDataGridForm
         ElseIf e.Data.GetDataPresent("HTML Format") Then
             ' Unlike the other branches, this one has no Try; an image that can't be fetched is
             ' ignored.
-            Dim url As String = Tools.GetImgUrlFromHtmlFragment(CStr(e.Data.GetData("HTML Format")))
-            Dim img As Drawing.Image = Tools.GetImageFromUrl(url)
+            Dim url As String = PELLANOR.Tools.GetImgUrlFromHtmlFragment(CStr(e.Data.GetData("HTML Format")))
+            Dim img As Drawing.Image = PELLANOR.Tools.GetImageFromUrl(url)
             If (img IsNot Nothing) Then
                 Me.mImageProperty.SetValue(Me.mItems(rowIdx),
                                                img)

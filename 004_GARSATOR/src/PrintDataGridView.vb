@@ -174,7 +174,7 @@ Public Class PrintDataGridView
         If TypeOf c Is DataGridViewButtonColumn AndAlso TypeOf mDataGridView.DataSource Is ITypedList Then
             mSubLevels.Add(c, New List(Of PropertyDescriptor))
             Dim S As ITypedList = DataGridView.DataSource
-            Dim ListItemProperties As ComponentModel.PropertyDescriptorCollection = ListBindingHelper.GetListItemProperties(mDataGridView.DataSource, mDataGridView.DataMember, Nothing)
+            Dim ListItemProperties As System.ComponentModel.PropertyDescriptorCollection = ListBindingHelper.GetListItemProperties(mDataGridView.DataSource, mDataGridView.DataMember, Nothing)
             Dim Property_ As PropertyDescriptor = ListItemProperties.Find(DataGridView.Columns(c.Index).Name, True)
             mSubLevels(c).Add(Property_)
             ' This key must match the part before ";" in a FieldDef entry, written as
@@ -184,7 +184,7 @@ Public Class PrintDataGridView
             If My.Settings.FieldDef Is Nothing Then My.Settings.FieldDef = New Specialized.StringCollection
             ' The item properties are read from the collection on the row being printed when the
             ' column is first met.
-            Dim ItemProperties As ComponentModel.PropertyDescriptorCollection = DirectCast(Property_.GetValue(mDataGridView.Rows(CurrentLine).DataBoundItem), System.ComponentModel.ITypedList).GetItemProperties(Nothing)
+            Dim ItemProperties As System.ComponentModel.PropertyDescriptorCollection = DirectCast(Property_.GetValue(mDataGridView.Rows(CurrentLine).DataBoundItem), System.ComponentModel.ITypedList).GetItemProperties(Nothing)
             Dim Parts() As String
             Dim PCKClassAttr As PCKClassAttribute()
             For Each FieldDef As String In My.Settings.FieldDef

@@ -90,7 +90,7 @@ Public Class Status
                                                                 End Sub))
     End Sub
 
-    Public Sub DisplayText(ByVal text As String)
+    Public Sub DisplayText(ByVal text As String) Implements PELLANOR.iStatus.DisplayText
         ' No need to initialize...
         mStatusText = text
         If mDialogStatus = DialogStatus.Shown Then

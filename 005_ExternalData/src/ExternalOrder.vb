@@ -85,6 +85,24 @@ Public Class ExternalOrder
     Public Class Order
         Inherits ObjectBase
 
+        ' External orders come as JSON and are shown in grids; they are not stored in the database,
+        ' so the ObjectBase storage hooks do nothing.
+        Protected Overrides Sub InitMe()
+        End Sub
+
+        Protected Overrides Sub ClearMe()
+        End Sub
+
+        Protected Overrides Sub DeleteMe()
+        End Sub
+
+        Protected Overrides Sub SaveMe()
+        End Sub
+
+        Protected Overrides Function FetchMe(ByRef SqlReader As SqlClient.SqlDataReader, ByVal filter As String, ByVal closeReader As Boolean) As Boolean
+            Return False
+        End Function
+
         Public Sub New()
             ' An order whose JSON has no OrderLines keeps an empty list instead of Nothing.
             OrderLines = New SmartList(Of OrderLine)
@@ -157,6 +175,24 @@ Public Class ExternalOrder
         Public Class OrderLine
             Inherits ObjectBase
 
+            ' External orders come as JSON and are shown in grids; they are not stored in the database,
+            ' so the ObjectBase storage hooks do nothing.
+            Protected Overrides Sub InitMe()
+            End Sub
+
+            Protected Overrides Sub ClearMe()
+            End Sub
+
+            Protected Overrides Sub DeleteMe()
+            End Sub
+
+            Protected Overrides Sub SaveMe()
+            End Sub
+
+            Protected Overrides Function FetchMe(ByRef SqlReader As SqlClient.SqlDataReader, ByVal filter As String, ByVal closeReader As Boolean) As Boolean
+                Return False
+            End Function
+
             <PCK(PropertyType.String, , 90, "Ekstern ref.")>
             Public Property ExternalRef As String
 
@@ -212,9 +248,9 @@ Public Class ExternalOrder
             .NullValueHandling = NullValueHandling.Ignore
         }
 
-        Public Property RootElement As String Implements IDeserializer.RootElement, ISerializer.RootElement
-        Public Property [Namespace] As String Implements IDeserializer.[Namespace], ISerializer.[Namespace]
-        Public Property DateFormat As String Implements IDeserializer.DateFormat, ISerializer.DateFormat
+        Public Property RootElement As String
+        Public Property [Namespace] As String
+        Public Property DateFormat As String
         Public Property ContentType As String = "application/json" Implements ISerializer.ContentType
 
         ''' <summary>

@@ -14,7 +14,7 @@ Public Class PckBooking
     Public Sub New(baseUrl As String, username As String, password As String)
         Me.Client = New RestClient(baseUrl)
         ' Responses labelled text/html are still parsed as JSON.
-        Me.Client.AddHandler("text/html", New RestSharp.Deserializers.JsonDeserializer)
+        Me.Client.AddHandler("text/html", New RestSharp.Serialization.Json.JsonSerializer)
         ' Basic authentication is sent on every request. A 401 becomes a WarningException.
         Me.Client.Authenticator = New RestSharp.Authenticators.HttpBasicAuthenticator(username, password)
     End Sub

@@ -105,7 +105,7 @@ Public Class Lock
 
 			Dim oSqlCommand = New SqlCommand("Update locking set LockedUntil=DATEADD(ss,@NoOfSeconds,getdate()) where LockId=@LockId", oSqlConnection)
 			oSqlCommand.Parameters.AddWithValue("LockId", Me.mLockId)
-			oSqlCommand.Parameters.AddWithValue("NoOfSeconds", Me.mValidSeconds + Lock.BufferInSeconds)
+			oSqlCommand.Parameters.AddWithValue("NoOfSeconds", Me.mValidSeconds + BufferInSeconds)
 			' No row updated means this lock's row is gone, so the object may now be held by
 			' someone else.
 			If oSqlCommand.ExecuteNonQuery() = 0 Then
@@ -144,7 +144,7 @@ Public Class Lock
 				' concurrent callers.
 				oSqlCmd.CommandText = "Insert into Locking (OT, OID, Identifier, LockedUntil) output inserted.LockId select @OT, @OID, @Identifier, DATEADD(ss,@NoOfSeconds,getdate()) where not exists (select * from Locking with (xlock, holdlock) where OT=@OT and OID=@OID)"
 				oSqlCmd.Parameters.AddWithValue("Identifier", Me.mIdentifier)
-				oSqlCmd.Parameters.AddWithValue("NoOfSeconds", Me.mValidSeconds + Lock.BufferInSeconds)
+				oSqlCmd.Parameters.AddWithValue("NoOfSeconds", Me.mValidSeconds + BufferInSeconds)
 				Dim newRecs = CInt(oSqlCmd.ExecuteScalar())
 				' When nothing is inserted, ExecuteScalar gives Nothing and CInt makes it 0.
 				If newRecs = 0 Then

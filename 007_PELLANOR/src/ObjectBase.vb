@@ -352,6 +352,18 @@ Public MustInherit Class ObjectBase
         Return True
     End Function
 
+    ''' <summary>
+    ''' Setter-hjelper: setter feltet om verdien er ny, og merker objektet som endret.
+    ''' Returnerer True når verdien ble endret (kalleren sender da PropertyChanged).
+    ''' </summary>
+    Protected Function ChangeProperty(Of T)(ByRef field As T, ByVal value As T) As Boolean
+        If EqualityComparer(Of T).Default.Equals(field, value) Then Return False
+        field = value
+        SetObjectState(IObjectBase.ObjectStateEnum.Modified)
+        SetIsChanged(True)
+        Return True
+    End Function
+
     Protected Function SetObjectState(ByVal state As IObjectBase.ObjectStateEnum) As Boolean
         If state = mObjectState Then Return False
         If state = IObjectBase.ObjectStateEnum.Modified Then

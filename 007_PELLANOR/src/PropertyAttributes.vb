@@ -96,7 +96,7 @@ Public Class PCKAttribute
   ''' <summary>
   ''' Saveable defaults to True, so only callers passing it explicitly mark a property as not saved.
   ''' </summary>
-  Public Sub New(ByVal PropertyType As PropertyType, ByVal Format As String, ByVal Width As Integer, ByVal Name As String, ByVal [Readonly] As Boolean, ByVal Editable As Boolean, Optional ByVal Saveable As Boolean = True)
+  Public Sub New(ByVal PropertyType As PropertyType, Optional ByVal Format As String = "", Optional ByVal Width As Integer = 0, Optional ByVal Name As String = "", Optional ByVal [Readonly] As Boolean = False, Optional ByVal Editable As Boolean = False, Optional ByVal Saveable As Boolean = True)
     mPropertyType = PropertyType
     mFormat = Format
     mWidth = Width

@@ -10,7 +10,7 @@ Imports PELLANOR.ALTALIO
 ''' <seealso cref="System.ComponentModel.ITypedList" />
 ''' <seealso cref="iFiltered" />
 ''' <seealso cref="iSmartList" />
-Partial Public Class SmartList(Of T As New)
+Partial Public Class SmartList(Of T)
     Inherits ALTALIO.BindingList(Of T)
     Implements System.ComponentModel.IBindingListView, IChangeTracking, ITypedList, iFiltered, iSmartList
 
@@ -175,12 +175,12 @@ Partial Public Class SmartList(Of T As New)
                 Next
             Else
                 Dim dat As System.Data.SqlClient.SqlDataReader = Nothing
-                Dim NewObject As IObjectBase = DirectCast(New T, IObjectBase)
+                Dim NewObject As IObjectBase = DirectCast(Activator.CreateInstance(Of T)(), IObjectBase)
                 ' Each True from Fill adds the object just filled, and a fresh T is created for
                 ' the next row. The object for which Fill returned False is discarded.
                 Do While NewObject.Fill(dat, String.Empty)
                     MyBase.Add(DirectCast(NewObject, T))
-                    NewObject = DirectCast(New T, IObjectBase)
+                    NewObject = DirectCast(Activator.CreateInstance(Of T)(), IObjectBase)
                 Loop
             End If
         Catch ex As Exception
@@ -283,10 +283,10 @@ Partial Public Class SmartList(Of T As New)
                 Next
             Else
                 Dim dat As System.Data.SqlClient.SqlDataReader = Nothing
-                Dim NewObject As IObjectBase = DirectCast(New T, IObjectBase)
+                Dim NewObject As IObjectBase = DirectCast(Activator.CreateInstance(Of T)(), IObjectBase)
                 Do While NewObject.Fill(dat, Filter)
                     MyBase.Add(DirectCast(NewObject, T))
-                    NewObject = DirectCast(New T, IObjectBase)
+                    NewObject = DirectCast(Activator.CreateInstance(Of T)(), IObjectBase)
                 Loop
             End If
         Catch ex As Exception
@@ -1034,7 +1034,7 @@ NextSort:
             Return mCurrentFilters
         End Get
     End Property
-    Public Sub SetFilter(Expression() As FilterExpression) Implements iFiltered.SetFilter
+    Public Sub SetFilter(ParamArray Expression() As FilterExpression) Implements iFiltered.SetFilter
         ' An empty array adds nothing and raises no event.
         If Expression.Length = 0 Then Exit Sub
         CurrentFilters.AddRange(Expression)
@@ -1075,7 +1075,7 @@ NextSort:
                 ' C means (A Or B) And C. The first rule's Operation is never read.
                 Dim Valid As Boolean = ruleList(0).Valid(IList(mCounter))
                 For ruleIndex As Integer = 1 To ruleList.Count - 1
-                    If ruleList(ruleIndex).Operation = FilterRule.FilterOperations.Or Then
+                    If ruleList(ruleIndex).Operation = FilterOperation.Or Then
                         Valid = Valid Or ruleList(ruleIndex).Valid(IList(mCounter))
                     Else
                         Valid = Valid And ruleList(ruleIndex).Valid(IList(mCounter))
@@ -1127,7 +1127,7 @@ NextSort:
             ResetBindings()
         End If
     End Sub
-    Public Sub RemoveFilter() Implements IBindingListView.RemoveFilter
+    Public Sub RemoveFilter() Implements IBindingListView.RemoveFilter, iFiltered.RemoveFilter
         If mOriginal Is Nothing Then Exit Sub
         Dim OldRaiseListChangedEvents As Boolean = RaiseListChangedEvents
         RaiseListChangedEvents = False
@@ -1186,7 +1186,7 @@ NextSort:
         For Each obj In Items
             IDs.Add(CStr(DirectCast(obj, IObjectBase).ID))
         Next
-        Return Join(IDs.ToArray, ",")
+        Return Strings.Join(IDs.ToArray, ",")
     End Function
 
 

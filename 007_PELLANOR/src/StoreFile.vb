@@ -24,7 +24,7 @@ Public Class StoreFile
                     ' UploadFile reads from the current position. A stream just written to
                     ' would otherwise upload nothing.
                     data.Position = 0 'Reset posisjonen til starten
-                    c.UploadFile(data, u.AbsolutePath & "/" & fileName, Nothing)
+                    c.UploadFile(data, u.AbsolutePath & "/" & fileName)
                 End Using
             Case Else
                 ' Unsupported schemes raise WarningException.

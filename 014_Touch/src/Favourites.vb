@@ -134,7 +134,7 @@ Public Class Favourites
         ' own CommandToExecute event. An empty command still gives one event with an empty string,
         ' since Split returns a single empty element.
         Dim allCommands = Split(CType(sender, Button).Tag, ";;")
-        For Each Command In allCommands
+        For Each Command As String In allCommands
             RaiseEvent CommandToExecute(Me, New CommandToExecuteEventArgs(Command))
         Next
 
@@ -566,12 +566,12 @@ Public Class Favourites
             ' Both directions are checked. The dragged button must fit at the target cell, and the
             ' target's button must fit back at the source cell.
             If Not CheckValidSize(TargetFavourite, SourceFavourite.Width, SourceFavourite.Height) Then
-                MessageBox.Show("Det er ikke plass til knappen her", "Kan ikke flytte", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                System.Windows.Forms.MessageBox.Show("Det er ikke plass til knappen her", "Kan ikke flytte", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return
             End If
 
             If Not CheckValidSize(SourceFavourite, TargetFavourite.Width, TargetFavourite.Height) Then
-                MessageBox.Show("Knappen du bytter med har ikke plass der du flyttet fra", "Kan ikke flytte", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                System.Windows.Forms.MessageBox.Show("Knappen du bytter med har ikke plass der du flyttet fra", "Kan ikke flytte", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return
             End If
             ' Stores pending edits of the selected button before SwapButton moves rows, so those
@@ -625,7 +625,7 @@ Public Class Favourites
                 favouriteBtn.Picture = CType(imageObj, Image)
                 UpdateButton(favouriteBtn)
             Catch ex As Exception
-                MessageBox.Show(ex.Message, "Kunne ikke lese bildefilen", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                System.Windows.Forms.MessageBox.Show(ex.Message, "Kunne ikke lese bildefilen", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         ElseIf e.Data.GetDataPresent("FileDrop") Then
             Try
@@ -637,7 +637,7 @@ Public Class Favourites
 
                 UpdateButton(favouriteBtn)
             Catch ex As Exception
-                MessageBox.Show(ex.Message, "Kunne ikke lese bildefilen", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                System.Windows.Forms.MessageBox.Show(ex.Message, "Kunne ikke lese bildefilen", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         ElseIf e.Data.GetDataPresent("FileGroupDescriptor") Then
             ' File contents arrive as a stream, not as a path.
@@ -648,7 +648,7 @@ Public Class Favourites
                 favouriteBtn.Picture = Image.FromStream(imageObj, True)
                 UpdateButton(favouriteBtn)
             Catch ex As Exception
-                MessageBox.Show(ex.Message, "Kunne ikke lese bildefilen", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                System.Windows.Forms.MessageBox.Show(ex.Message, "Kunne ikke lese bildefilen", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
     End Sub

@@ -449,11 +449,11 @@ Public Class ShortCuts
             ' Both size checks run before anything is swapped, so a rejected drop changes nothing
             ' in memory or in the database.
             If Not Favourites.CheckValidSize(targetFavBtn, SourceFavBtn.Width, SourceFavBtn.Height) Then
-                MessageBox.Show("Det er ikke plass til knappen her", "Kan ikke flytte", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                System.Windows.Forms.MessageBox.Show("Det er ikke plass til knappen her", "Kan ikke flytte", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return
             End If
             If Not Favourites.CheckValidSize(SourceFavBtn, targetFavBtn.Width, targetFavBtn.Height) Then
-                MessageBox.Show("Knappen du bytter med har ikke plass der du flyttet fra", "Kan ikke flytte", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                System.Windows.Forms.MessageBox.Show("Knappen du bytter med har ikke plass der du flyttet fra", "Kan ikke flytte", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return
             End If
 

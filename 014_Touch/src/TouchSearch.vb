@@ -12,7 +12,7 @@ Imports PELLANOR.PCK.Extensions
 Public Class TouchSearch(Of T)
     Private _FilterString As String
     Private mSortProperty As String
-    Private mSortDirection As ComponentModel.ListSortDirection
+    Private mSortDirection As System.ComponentModel.ListSortDirection
     Private mStandardColumns As String
     Private mNewItemForm As Type
     Private mSelectedItem As T
@@ -144,11 +144,11 @@ Public Class TouchSearch(Of T)
         End Set
     End Property
 
-    Public Property SortDirection() As ComponentModel.ListSortDirection
+    Public Property SortDirection() As System.ComponentModel.ListSortDirection
         Get
             Return mSortDirection
         End Get
-        Set(ByVal value As ComponentModel.ListSortDirection)
+        Set(ByVal value As System.ComponentModel.ListSortDirection)
             mSortDirection = value
         End Set
     End Property
@@ -398,7 +398,7 @@ Public Class TouchSearch(Of T)
         If Not hasSort AndAlso mItemList.GetDefaultSort <> String.Empty Then
             For Each column As DataGridViewColumn In DataGridView1.Columns
                 If column.DataPropertyName = mItemList.GetDefaultSort Then
-                    DataGridView1.Sort(column, ComponentModel.ListSortDirection.Ascending)
+                    DataGridView1.Sort(column, System.ComponentModel.ListSortDirection.Ascending)
                     hasSort = True
                     Exit For
                 End If
@@ -406,7 +406,7 @@ Public Class TouchSearch(Of T)
         End If
 
         If Not hasSort Then
-            DataGridView1.Sort(DataGridView1.Columns(0), ComponentModel.ListSortDirection.Ascending)
+            DataGridView1.Sort(DataGridView1.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
         End If
 
         ' Only widens, never narrows, so each header fits. WidthChanged then resizes the matching

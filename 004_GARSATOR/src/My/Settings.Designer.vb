@@ -140,17 +140,27 @@ Namespace My
             End If
         End Sub
         
+        ' Upgrade reloads the settings, and the next read or write loads them again and raises
+        ' SettingsLoaded inside this handler (Mono does so on every load): the nested call returns.
+        Private mInSettingsLoaded As Boolean
+
         Private Sub MySettings_SettingsLoaded(ByVal sender As Object, ByVal e As System.Configuration.SettingsLoadedEventArgs) Handles Me.SettingsLoaded
-            mColumnWidths = Nothing
-            If MySettings.Default.CallUpgrade Then
-                MySettings.Default.Upgrade()
-                MySettings.Default.CallUpgrade = False
-                MySettings.Default.Save()
-            End If
-            If MySettings.Default.FieldDef Is Nothing Then MySettings.Default.FieldDef = New Specialized.StringCollection
-            If MySettings.Default.ColumnWidthsStore Is Nothing Then
-                MySettings.Default.ColumnWidthsStore = New Specialized.StringCollection
-            End If
+            If mInSettingsLoaded Then Return
+            mInSettingsLoaded = True
+            Try
+                mColumnWidths = Nothing
+                If MySettings.Default.CallUpgrade Then
+                    MySettings.Default.Upgrade()
+                    MySettings.Default.CallUpgrade = False
+                    MySettings.Default.Save()
+                End If
+                If MySettings.Default.FieldDef Is Nothing Then MySettings.Default.FieldDef = New Specialized.StringCollection
+                If MySettings.Default.ColumnWidthsStore Is Nothing Then
+                    MySettings.Default.ColumnWidthsStore = New Specialized.StringCollection
+                End If
+            Finally
+                mInSettingsLoaded = False
+            End Try
         End Sub
         
         Private Sub MySettings_SettingsSaving(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.SettingsSaving

@@ -1,0 +1,82 @@
+Imports System.IO
+Imports System.Net
+
+''' <summary>
+''' Enkel FTP-klient (FtpWebRequest) for opplasting av backup i blokker som kan gjenopptas:
+''' UploadFile/AppendFile gir en strøm å skrive til, CloseStream avslutter overføringen.
+''' Server kan inneholde en katalog ("vert/katalog").
+''' </summary>
+Public Class Ftp
+    Public Property Server As String
+    Public Property User As String
+    Public Property Password As String
+    Public Property Port As Integer = 21
+
+    Private mStream As Stream
+    Private mRequest As FtpWebRequest
+
+    Private Function MakeRequest(ByVal FileName As String, ByVal Method As String) As FtpWebRequest
+        Dim host As String = Server
+        If host.StartsWith("ftp://", StringComparison.OrdinalIgnoreCase) Then host = host.Substring(6)
+        Dim slash As Integer = host.IndexOf("/"c)
+        Dim path As String = String.Empty
+        If slash >= 0 Then
+            path = host.Substring(slash).TrimEnd("/"c)
+            host = host.Substring(0, slash)
+        End If
+        Dim r = CType(WebRequest.Create(New Uri("ftp://" & host & ":" & If(Port > 0, Port, 21) & path & "/" & FileName)), FtpWebRequest)
+        r.Method = Method
+        r.Credentials = New NetworkCredential(User, Password)
+        r.UseBinary = True
+        r.KeepAlive = False
+        Return r
+    End Function
+
+    ''' <summary>Størrelsen på filen på serveren.</summary>
+    Public Function FileSize(ByVal FileName As String) As Long
+        Using resp = CType(MakeRequest(FileName, WebRequestMethods.Ftp.GetFileSize).GetResponse, FtpWebResponse)
+            Return resp.ContentLength
+        End Using
+    End Function
+
+    ''' <summary>Starter opplasting av filen (overskriver); skriv til strømmen og kall CloseStream.</summary>
+    Public Function UploadFile(ByVal FileName As String) As Stream
+        Return OpenStream(FileName, WebRequestMethods.Ftp.UploadFile)
+    End Function
+
+    ''' <summary>Starter opplasting på slutten av en eksisterende fil.</summary>
+    Public Function AppendFile(ByVal FileName As String) As Stream
+        Return OpenStream(FileName, WebRequestMethods.Ftp.AppendFile)
+    End Function
+
+    Private Function OpenStream(ByVal FileName As String, ByVal Method As String) As Stream
+        CloseStream()
+        mRequest = MakeRequest(FileName, Method)
+        mStream = mRequest.GetRequestStream
+        Return mStream
+    End Function
+
+    ''' <summary>Avslutter en pågående opplasting og venter på svaret fra serveren.</summary>
+    Public Sub CloseStream()
+        If mStream IsNot Nothing Then
+            Dim s = mStream
+            mStream = Nothing
+            s.Close()
+            Using mRequest.GetResponse
+            End Using
+            mRequest = Nothing
+        End If
+    End Sub
+
+    Public Sub DeleteFile(ByVal FileName As String)
+        Using MakeRequest(FileName, WebRequestMethods.Ftp.DeleteFile).GetResponse
+        End Using
+    End Sub
+
+    Public Sub RenameFile(ByVal OldName As String, ByVal NewName As String)
+        Dim r = MakeRequest(OldName, WebRequestMethods.Ftp.Rename)
+        r.RenameTo = NewName
+        Using r.GetResponse
+        End Using
+    End Sub
+End Class
