@@ -14,7 +14,7 @@ namespace BAXILib
     [TypeLibType(TypeLibTypeFlags.FCanCreate)]
     [ClassInterface(ClassInterfaceType.None)]
     [ComSourceInterfaces("BAXILib._IBaxiCtrlEvents\0\0")]
-    public class BaxiCtrlClass : BaxiCtrl, IBaxiCtrl, _IBaxiCtrlEvents_Event, _IBaxiInternal
+    public partial class BaxiCtrlClass : BaxiCtrl, IBaxiCtrl, _IBaxiCtrlEvents_Event, _IBaxiInternal
     {
         /// <summary>
         /// Each member is implemented by the runtime and forwarded to the COM object, so no managed
