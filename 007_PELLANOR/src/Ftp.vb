@@ -68,9 +68,14 @@ Public Class Ftp
         End If
     End Sub
 
+    ''' <summary>Sletter filen på serveren; finnes den ikke, er det ingenting å slette.</summary>
     Public Sub DeleteFile(ByVal FileName As String)
-        Using MakeRequest(FileName, WebRequestMethods.Ftp.DeleteFile).GetResponse
-        End Using
+        Try
+            Using MakeRequest(FileName, WebRequestMethods.Ftp.DeleteFile).GetResponse
+            End Using
+        Catch ex As WebException When TypeOf ex.Response Is FtpWebResponse AndAlso
+            CType(ex.Response, FtpWebResponse).StatusCode = FtpStatusCode.ActionNotTakenFileUnavailable
+        End Try
     End Sub
 
     Public Sub RenameFile(ByVal OldName As String, ByVal NewName As String)

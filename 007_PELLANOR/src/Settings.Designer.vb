@@ -29,4 +29,18 @@ Partial Friend NotInheritable Class Settings
             Return CType(Me("PELLANOR_no_galderel_webservices_EmailTracking"),String)
         End Get
     End Property
+
+    ''' <summary>
+    ''' Address of the currency rate list (XML: currency/rate with code, description, unit, transfer/buy) that
+    ''' Tools.ReadCurrencies reads. The code named DNB's list at
+    ''' https://www.dnb.no/portalfront/datafiles/miscellaneous/csv/kursliste_over_NOK.xml.
+    ''' </summary>
+    <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:18732/portalfront/datafiles/miscellaneous/csv/kursliste_over_NOK.xml")>  _
+    Public ReadOnly Property PELLANOR_CurrencyRatesUrl() As String
+        Get
+            Return CType(Me("PELLANOR_CurrencyRatesUrl"),String)
+        End Get
+    End Property
 End Class

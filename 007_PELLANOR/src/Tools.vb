@@ -497,7 +497,7 @@ Public Class Tools
         ' External DTDs and entities are not fetched while loading.
         xDoc.XmlResolver = Nothing
         Try
-            xDoc.Load("https://www.dnb.no/portalfront/datafiles/miscellaneous/csv/kursliste_over_NOK.xml")
+            xDoc.Load(My.Settings.PELLANOR_CurrencyRatesUrl)
         Catch ex As Exception
             ' A failed load returns Nothing rather than an empty dictionary, and any earlier cache
             ' is left in place.
