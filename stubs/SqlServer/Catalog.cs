@@ -20,6 +20,9 @@ public static class Catalog
         using (var lk = new NpgsqlCommand("SELECT pg_advisory_lock(4711)", c)) lk.ExecuteNonQuery();
         using (var cmd = new NpgsqlCommand(sql, c)) cmd.ExecuteNonQuery();
         using (var lk = new NpgsqlCommand("SELECT pg_advisory_unlock(4711)", c)) lk.ExecuteNonQuery();
+        // a new cluster gets citext only now: let every connection learn its type
+        c.ReloadTypes();
+        NpgsqlConnection.ClearAllPools();
     }
 
     public static void ClearCache() => colMeta.Clear();
@@ -96,6 +99,7 @@ public static class Catalog
             else if (tr != null && tr.NameCase.TryGetValue(col.Name, out var orig)) col.Name = orig;
             rs.Cols.Add(col);
         }
+        bool pgTypeIsNumeric(int k) => pgType[k].StartsWith("numeric");
         while (rd.Read())
         {
             var row = new object[n];
@@ -103,6 +107,7 @@ public static class Catalog
             {
                 if (rd.IsDBNull(i)) { row[i] = DBNull.Value; continue; }
                 try { row[i] = rd.GetValue(i); }
+                catch (OverflowException) when (pgTypeIsNumeric(i)) { throw new TdsError(8115, "Arithmetic overflow error converting numeric to data type numeric."); }
                 catch (Exception) { row[i] = rd.GetFieldValue<string>(i); }
             }
             rs.Rows.Add(row);
@@ -148,7 +153,9 @@ public static class Catalog
             case "image": c.Kind = TKind.VarBinary; c.Max = true; return;
             case "binary": case "varbinary": c.Kind = TKind.VarBinary; c.Max = arg == "max" || !int.TryParse(arg, out var bl) || bl > 8000; return;
             case "char": case "nchar": case "varchar": case "nvarchar": case "text": case "ntext": case "xml": case "sysname":
-                c.Kind = TKind.NVarChar; c.Max = b is "text" or "ntext" or "xml" || arg == "max" || (int.TryParse(arg, out var sl) && sl > 4000) || Longest(rows, i) > 4000; return;
+                c.Kind = TKind.NVarChar; c.Max = b is "text" or "ntext" or "xml" || arg == "max" || (int.TryParse(arg, out var sl) && sl > 4000) || Longest(rows, i) > 4000;
+                if (!c.Max && int.TryParse(arg, out var dl) && dl >= Longest(rows, i)) c.Size = dl;
+                return;
         }
         switch (pg)
         {

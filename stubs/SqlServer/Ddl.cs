@@ -66,6 +66,7 @@ public sealed partial class Session
         cd.Decl = tm.Decl; cd.Pg = tm.Pg;
         var sb = new StringBuilder();
         sb.Append(Translator.Ident(cd.Name)).Append(' ').Append(tm.Pg);
+        if (LengthOf(tm) is int len) sb.Append($" CONSTRAINT {Translator.Ident("tsql_len_" + cd.Name)} CHECK (char_length({Translator.Ident(cd.Name)}) <= {len})");
         if (tm.Base == "timestamp") sb.Append(" NOT NULL DEFAULT nextval('sys.tsql_rowversion')");
         string pendingConstraint = null;
         while (i < d.Count)
@@ -115,6 +116,10 @@ public sealed partial class Session
         defs.Add(cd);
         return sb.ToString();
     }
+
+    /// <summary>The declared length of a char/varchar/nchar/nvarchar(n) column, which SQL Server enforces (error 8152).</summary>
+    static int? LengthOf(TypeMap tm) =>
+        tm.Pg == "citext" && tm.Base is "char" or "nchar" or "varchar" or "nvarchar" && int.TryParse(System.Text.RegularExpressions.Regex.Match(tm.Decl, @"\((\d+)\)").Groups[1].Value, out var n) ? n : null;
 
     static int MatchParen(List<Token> d, int open)
     {
@@ -331,7 +336,9 @@ public sealed partial class Session
                     bool? notNull = null;
                     if (k < rest.Count && rest[k].Is("not")) notNull = true; else if (k < rest.Count && rest[k].Is("null")) notNull = false;
                     string c = Translator.Ident(col);
-                    var sql = $"ALTER TABLE {pg} ALTER COLUMN {c} TYPE {tm.Pg} USING {c}::{tm.Pg}";
+                    string lc = Translator.Ident("tsql_len_" + col);
+                    var sql = $"ALTER TABLE {pg} DROP CONSTRAINT IF EXISTS {lc}, ALTER COLUMN {c} TYPE {tm.Pg} USING {c}::{tm.Pg}";
+                    if (LengthOf(tm) is int len) sql += $", ADD CONSTRAINT {lc} CHECK (char_length({c}) <= {len})";
                     sql += notNull == true ? $", ALTER COLUMN {c} SET NOT NULL" : $", ALTER COLUMN {c} DROP NOT NULL";
                     RunPg(sql, null, 0xC6, true);
                     SetColMeta(pg, col, 0, tm.Decl);
@@ -417,18 +424,6 @@ public sealed partial class Session
                 if (btr.NameCase.TryGetValue(n, out var o) && o != n) Comment($"COLUMN {pg}.{Translator.Ident(n)}", "|" + o);
         }
         Catalog.ClearCache();
-    }
-
-    /// <summary>The statement's text as the client wrote it (from the batch), for sys.sql_modules.</summary>
-    string OriginalText(List<Token> toks)
-    {
-        var sb = new StringBuilder();
-        foreach (var x in toks)
-        {
-            if (sb.Length > 0 && !(x.IsOp(",") || x.IsOp(")") || x.IsOp(".") || sb[^1] == '(' || sb[^1] == '.' || (x.IsOp("(") && false))) sb.Append(' ');
-            sb.Append(x.Text);
-        }
-        return sb.ToString();
     }
 
     // ---------- BACKUP / RESTORE ----------

@@ -97,6 +97,10 @@ public sealed partial class Session
             case "time": p.NpgsqlDbType = NpgsqlDbType.Time; break;
             case "uniqueidentifier": p.NpgsqlDbType = NpgsqlDbType.Uuid; if (val is string sg) val = Guid.Parse(sg); break;
             case "varbinary": case "binary": case "image": p.NpgsqlDbType = NpgsqlDbType.Bytea; break;
+            case "timestamp": case "rowversion":
+                p.NpgsqlDbType = NpgsqlDbType.Bigint;
+                if (val is byte[] rvb) { var b8 = new byte[8]; Array.Copy(rvb, 0, b8, 8 - Math.Min(8, rvb.Length), Math.Min(8, rvb.Length)); val = System.Buffers.Binary.BinaryPrimitives.ReadInt64BigEndian(b8); }
+                break;
             default:
                 p.DataTypeName = "citext";
                 if (val is not DBNull && val is not string) val = ResultSet.ToText(val);
@@ -172,7 +176,7 @@ public sealed partial class Session
             case "create": case "alter": case "drop":
                 if (Ddl(toks)) return;
                 break;
-            case "truncate": break;
+            case "truncate": toks.Add(W("restart")); toks.Add(W("identity")); break; // SQL Server starts the identity again
             case "select":
                 if (T(1)?.Kind == Tk.Var && T(2) != null && (T(2).IsOp("=") || T(2).IsOp("+="))) { SelectAssign(toks); return; }
                 break;
@@ -252,7 +256,7 @@ public sealed partial class Session
                     var rs = Catalog.ReadResult(this, rd, tr);
                     rs.Write(w);
                     RowCount = rs.Rows.Count;
-                    DoneCount(rs.Rows.Count, 0xC1, true);
+                    DoneCount(rs.Rows.Count, cur == 0xC3 || cur == 0xC4 || cur == 0xC5 ? cur : (ushort)0xC1, true); // INSERT … OUTPUT counts as an insert
                 }
                 else
                 {

@@ -49,6 +49,9 @@ public static class Program
             else if (args[i] == "--pg") PgConnectionString = args[i + 1];
         }
         AppContext.SetSwitch("Npgsql.EnableLegacyTimestampBehavior", false);
+        // GETDATE() is the local time of this machine, as for a SQL Server on it
+        if (!PgConnectionString.Contains("Timezone", StringComparison.OrdinalIgnoreCase))
+            PgConnectionString += ";Timezone=" + TimeZoneInfo.Local.Id;
         Catalog.Setup();
         StartBrowser();
         var listener = new TcpListener(IPAddress.Loopback, Port);

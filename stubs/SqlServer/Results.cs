@@ -41,7 +41,7 @@ public sealed class ResultSet
                 case TKind.Date: w.U8(0x28); break;
                 case TKind.Guid: w.U8(0x24); w.U8(16); break;
                 case TKind.RowVersion: w.U8(0xAD); w.U16(8); break;
-                case TKind.NVarChar: w.U8(0xE7); w.U16(c.Max ? 0xFFFF : 8000); w.Bytes(TokenWriter.Collation); break;
+                case TKind.NVarChar: w.U8(0xE7); w.U16(c.Max ? 0xFFFF : c.Size > 0 ? Math.Max(2, c.Size * 2) : 8000); w.Bytes(TokenWriter.Collation); break;
                 case TKind.VarBinary: w.U8(0xA5); w.U16(c.Max ? 0xFFFF : 8000); break;
             }
             w.BVarChar(c.Name ?? "");

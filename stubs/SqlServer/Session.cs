@@ -336,6 +336,9 @@ public sealed partial class Session
                     }
                 case "22012": return (8134, 16, "Divide by zero error encountered.");
                 case "22001": return (8152, 16, "String or binary data would be truncated.");
+                case "23514":
+                    if ((pe.ConstraintName ?? "").StartsWith("tsql_len_")) return (8152, 16, "String or binary data would be truncated.");
+                    return (547, 16, $"The INSERT statement conflicted with the CHECK constraint \"{pe.ConstraintName}\". The conflict occurred in database \"{Db}\", table \"dbo.{Catalog.OrigTableName(Pg, pe.TableName ?? "")}\".");
                 case "22003": return (8115, 16, "Arithmetic overflow error converting expression to data type.");
                 case "22P02": case "22007": case "22008": return (245, 16, $"Conversion failed: {pe.MessageText}");
                 case "40P01": return (1205, 13, $"Transaction (Process ID {Spid}) was deadlocked on lock resources with another process and has been chosen as the deadlock victim. Rerun the transaction.");

@@ -263,6 +263,21 @@ BEGIN
   RETURN NEW;
 END $$;
 
+-- rowversion columns are bigint here; the client sends and compares them as binary(8)
+CREATE OR REPLACE FUNCTION sys.tsql_rv(bytea) RETURNS bigint LANGUAGE sql IMMUTABLE STRICT AS $$ SELECT CASE WHEN length($1) = 0 THEN 0 ELSE ('x' || lpad(encode($1, 'hex'), 16, '0'))::bit(64)::bigint END $$;
+CREATE OR REPLACE FUNCTION sys.tsql_rv_eq(bigint, bytea) RETURNS boolean LANGUAGE sql IMMUTABLE AS $$ SELECT $1 = sys.tsql_rv($2) $$;
+CREATE OR REPLACE FUNCTION sys.tsql_rv_ne(bigint, bytea) RETURNS boolean LANGUAGE sql IMMUTABLE AS $$ SELECT $1 <> sys.tsql_rv($2) $$;
+CREATE OR REPLACE FUNCTION sys.tsql_rv_eq2(bytea, bigint) RETURNS boolean LANGUAGE sql IMMUTABLE AS $$ SELECT sys.tsql_rv($1) = $2 $$;
+CREATE OR REPLACE FUNCTION sys.tsql_rv_ne2(bytea, bigint) RETURNS boolean LANGUAGE sql IMMUTABLE AS $$ SELECT sys.tsql_rv($1) <> $2 $$;
+DO $$ BEGIN
+  IF NOT EXISTS (SELECT 1 FROM pg_operator WHERE oprname = '=' AND oprnamespace = 'sys'::regnamespace AND oprleft = 'bigint'::regtype AND oprright = 'bytea'::regtype) THEN
+    CREATE OPERATOR sys.= (LEFTARG = bigint, RIGHTARG = bytea, FUNCTION = sys.tsql_rv_eq);
+    CREATE OPERATOR sys.<> (LEFTARG = bigint, RIGHTARG = bytea, FUNCTION = sys.tsql_rv_ne);
+    CREATE OPERATOR sys.= (LEFTARG = bytea, RIGHTARG = bigint, FUNCTION = sys.tsql_rv_eq2);
+    CREATE OPERATOR sys.<> (LEFTARG = bytea, RIGHTARG = bigint, FUNCTION = sys.tsql_rv_ne2);
+  END IF;
+END $$;
+
 -- max/min of uniqueidentifier
 CREATE OR REPLACE FUNCTION sys.tsql_uuid_larger(uuid, uuid) RETURNS uuid LANGUAGE sql IMMUTABLE STRICT AS $$ SELECT CASE WHEN $1 >= $2 THEN $1 ELSE $2 END $$;
 CREATE OR REPLACE FUNCTION sys.tsql_uuid_smaller(uuid, uuid) RETURNS uuid LANGUAGE sql IMMUTABLE STRICT AS $$ SELECT CASE WHEN $1 <= $2 THEN $1 ELSE $2 END $$;
@@ -363,6 +378,12 @@ BEGIN
 END $$;
 
 -- ---------- catalog views ----------
+-- made anew at each start, so that a cluster made by an older stand-in gets the current columns
+DO $$ DECLARE r record; BEGIN
+  FOR r IN SELECT n.nspname AS s, c.relname AS v FROM pg_class c JOIN pg_namespace n ON n.oid = c.relnamespace WHERE c.relkind = 'v' AND n.nspname IN ('sys', 'tsql_is') LOOP
+    EXECUTE format('DROP VIEW IF EXISTS %I.%I CASCADE', r.s, r.v);
+  END LOOP;
+END $$;
 CREATE OR REPLACE FUNCTION sys.tsql_colmeta(rel oid, att integer, idx integer) RETURNS text LANGUAGE sql STABLE AS $$
   SELECT nullif(split_part(coalesce(col_description(rel, att), ''), '|', idx), '') $$;
 CREATE OR REPLACE FUNCTION sys.tsql_decltype(rel oid, att integer) RETURNS text LANGUAGE sql STABLE AS $$
@@ -486,6 +507,11 @@ SELECT 2::smallint, 0::smallint, 128, -1, 66, (sys.tsql_db_name() || '_log')::ci
 CREATE OR REPLACE VIEW sys.database_files AS
 SELECT fileid::int AS file_id, (CASE WHEN fileid = 1 THEN 0 ELSE 1 END)::smallint AS type, name, filename AS physical_name, size FROM sys.sysfiles;
 COMMENT ON COLUMN sys.database_files.type IS 'tinyint|type';
+
+CREATE OR REPLACE VIEW sys.schemas AS
+SELECT name::citext AS name, id AS schema_id, 1 AS principal_id FROM (VALUES ('dbo', 1), ('guest', 2), ('INFORMATION_SCHEMA', 3), ('sys', 4)) AS v(name, id);
+CREATE OR REPLACE VIEW sys.procedures AS SELECT object_id, name, schema_id, type, type_desc, create_date, modify_date FROM sys.objects WHERE false;
+CREATE OR REPLACE VIEW sys.triggers AS SELECT object_id, name, parent_object_id AS parent_id, create_date, modify_date FROM sys.objects WHERE false;
 
 CREATE OR REPLACE VIEW sys.configurations AS
 SELECT id AS configuration_id, name::citext AS name, v AS value, 0 AS minimum, 1 AS maximum, v AS value_in_use, d::citext AS description, false AS is_dynamic, a AS is_advanced

@@ -201,6 +201,7 @@ public sealed class Translator
         int depth = 0;
         var scopes = new List<SelScope>();
         string returning = null;
+        var unionDepths = new HashSet<int>();
         string first = t.Count > 0 ? t[0].Lower : "";
         for (int i = from; i < to; i++)
         {
@@ -219,6 +220,7 @@ public sealed class Translator
                 if (x.Text == ")")
                 {
                     CloseScopes(scopes, depth);
+                    unionDepths.Remove(depth);
                     depth--; Emit(")"); continue;
                 }
                 if (x.Text == ";") { continue; }
@@ -263,9 +265,15 @@ public sealed class Translator
                     else { lim = At(j).Kind == Tk.Var ? Param(At(j).Value) : At(j).Text; j++; }
                     if (At(j) != null && At(j).Is("percent") && lim == "100") { i = j; continue; }
                     if (At(j) != null && At(j).Is("percent")) throw new TdsError(102, "Incorrect syntax near 'percent'. (TOP PERCENT is not supported by this server.)", 15);
+                    if (unionDepths.Contains(depth)) throw TopInUnion();
                     scopes[^1].Limit = lim; i = j - 1; continue;
                 }
-                if (lw == "union" || lw == "except" || lw == "intersect") { CloseScopes(scopes, depth + 1); }
+                if (lw == "union" || lw == "except" || lw == "intersect")
+                {
+                    CloseScopes(scopes, depth + 1);
+                    if (scopes.Any(sc => sc.Depth == depth && sc.Limit != null)) throw TopInUnion();
+                    unionDepths.Add(depth);
+                }
                 if (lw == "output" && (first == "insert" || first == "update" || first == "delete"))
                 {
                     int j = i + 1; var parts = new StringBuilder(); int d = 0;
@@ -353,23 +361,30 @@ public sealed class Translator
                 string q = x.Value.ToLowerInvariant();
                 if (nx.IsOp("..") && At(i + 2) != null && At(i + 2).IsIdent)
                 {
-                    Emit(SchemaFor(q) + "." + ObjName(q, At(i + 2))); i += 2; continue;
+                    Emit(Qualified(q, At(i + 2))); i += 2; continue;
                 }
                 var third = At(i + 3);
                 if (At(i + 2) != null && At(i + 2).IsIdent && At(i + 3) != null && At(i + 3).IsOp(".") && At(i + 4) != null && At(i + 4).IsIdent
                     && (At(i + 2).Is("dbo") || At(i + 2).Lower == "dbo") && x.Kind != Tk.Var && !q.Equals("sys"))
                 {
-                    Emit(SchemaFor(q) + "." + ObjName(q, At(i + 4))); i += 4; continue;
+                    Emit(Qualified(q, At(i + 4))); i += 4; continue;
                 }
                 if (q == "dbo" && At(i + 2) != null && At(i + 2).IsIdent) { i++; continue; }
                 if (q == "information_schema") { Emit("tsql_is"); continue; }
             }
             if (x.Kind == Tk.Word && Keyword(lw)) { Emit(x.Value.ToUpperInvariant()); continue; }
+            // ORDER BY … OFFSET n ROWS FETCH NEXT m ROWS ONLY (same syntax in PostgreSQL)
+            if (x.Kind == Tk.Word && ((lw == "offset" && nx != null && (nx.Kind == Tk.Num || nx.Kind == Tk.Var || nx.IsOp("(")))
+                || (lw == "fetch" && nx != null && (nx.Is("next") || nx.Is("first")))
+                || (lw == "only" && At(i - 1) != null && (At(i - 1).Is("rows") || At(i - 1).Is("row")))))
+            { Emit(x.Value.ToUpperInvariant()); continue; }
             Emit(IdentTok(x));
         }
         CloseScopes(scopes, 0);
         if (returning != null) Emit("RETURNING " + returning);
     }
+
+    static TdsError TopInUnion() => new(50000, "TOP in one part of a UNION/EXCEPT/INTERSECT is not supported by this server; put that part in a derived table.");
 
     static readonly HashSet<string> Kw = new(StringComparer.OrdinalIgnoreCase)
     {
@@ -385,11 +400,12 @@ public sealed class Translator
         if (db == "master" || db == "msdb" || db == "tempdb") return db == "tempdb" ? "pg_temp" : db;
         return Ident(db);
     }
-    string ObjName(string db, Token obj)
+    /// <summary>db..obj / db.dbo.obj: the database's schema, or the server-wide catalog views (master..sysdatabases).</summary>
+    string Qualified(string db, Token obj)
     {
         string n = obj.Value.ToLowerInvariant();
-        if ((db == "master" || db == "msdb") && (n.StartsWith("sys") || n == "sp_configure")) return "sys_" + n; // not reached normally
-        return IdentTok(obj);
+        if ((db == "master" || db == "msdb" || db == "tempdb") && n.StartsWith("sys")) return "sys." + IdentTok(obj);
+        return SchemaFor(db) + "." + IdentTok(obj);
     }
 
     string FindFromTable(int i)
