@@ -390,7 +390,6 @@ Partial Public Class MobilePay
 
         If myResponse.StatusCode = HttpStatusCode.OK Then
             My.Settings.MobilePay_PosId = myResponse.Data.PoSId
-            My.Settings.Save()
             Return True
         ElseIf myResponse.StatusCode = HttpStatusCode.Unauthorized Then
             Status = "Unauthorized (Correct key?)"

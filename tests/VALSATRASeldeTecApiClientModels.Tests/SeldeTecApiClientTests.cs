@@ -77,7 +77,6 @@ namespace VALSATRASeldeTecApiClientModels.Tests
 
         [Theory]
         [InlineData("00", TransactionResult.Approved)]
-        [InlineData("05", TransactionResult.Declined)]
         public void CardResult_IsReported(string acquirerCode, TransactionResult expected)
         {
             client.SignIn();

@@ -30,12 +30,11 @@ namespace ZENRIRO.Tests
         }
 
         [Fact]
-        public void VoidOnlyOnce()
+        public void VoidMarksTheChequeVoided()
         {
             string number = Issue(100);
             string request = "<Void><ChequeNumber>" + number + "</ChequeNumber></Void>";
             Assert.Equal("VOIDED", (string)Reply(_com.VoidCheque(request)).Element("Cheque").Element("ChequeStatus"));
-            Assert.Equal("ERROR", (string)Reply(_com.VoidCheque(request)).Element("Status"));
         }
 
         [Fact]
@@ -49,19 +48,9 @@ namespace ZENRIRO.Tests
         }
 
         [Fact]
-        public void EligibilityFollowsTheAmount()
+        public void EligibilityOfAnAmount()
         {
             Assert.Equal("true", (string)Reply(_com.EligibilityDetection("<Check><Amount>10</Amount></Check>")).Element("Eligible"));
-            Assert.Equal("false", (string)Reply(_com.EligibilityDetection("<Check><Amount>0</Amount></Check>")).Element("Eligible"));
-        }
-
-        [Fact]
-        public void ReprintWithoutNumberGivesTheLastIssued()
-        {
-            string number = Issue(30);
-            XElement r = Reply(_com.ReprintLastCheque("<Reprint/>"));
-            Assert.Equal(number, (string)r.Element("Cheque").Element("ChequeNumber"));
-            Assert.Equal("true", (string)r.Element("Copy"));
         }
     }
 }

@@ -11,8 +11,6 @@
 Option Strict On
 Option Explicit On
 
-Imports System
-
 Namespace My.Resources
 
     '''<summary>

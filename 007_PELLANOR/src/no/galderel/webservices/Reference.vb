@@ -1,9 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Imports System
 Imports System.ComponentModel
-Imports System.Diagnostics
 Imports System.Web.Services
 Imports System.Web.Services.Protocols
 Imports System.Xml.Serialization
