@@ -9,7 +9,7 @@ Public Class CalendarCell
     End Sub
 
     Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
-        MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+        If Not IsMono Then MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
         Dim ctl As CalendarEditingControl = CType(DataGridView.EditingControl, CalendarEditingControl)
         If Me.Value Is Nothing OrElse IsDBNull(Me.Value) OrElse Not TypeOf Me.Value Is Date Then
             ctl.Value = If(TypeOf Me.DefaultNewRowValue Is Date, CDate(Me.DefaultNewRowValue), Date.Today)

@@ -430,10 +430,10 @@ Public Class DataGridViewMaker
     Public Shared Sub GenerateColumns(ByVal DataGridView As DataGridView)
         If DataGridView Is Nothing Then Exit Sub
         Dim newColumns As New System.Collections.Generic.List(Of String)
-        Dim c As DataGridViewColumn = DataGridView.Columns.GetFirstColumn(DataGridViewElementStates.Visible)
+        Dim c As DataGridViewColumn = DataGridView.Columns.FirstColumn(DataGridViewElementStates.Visible)
         Do Until c Is Nothing
             newColumns.Add(c.Name)
-            c = DataGridView.Columns.GetNextColumn(c, DataGridViewElementStates.Visible, DataGridViewElementStates.None)
+            c = DataGridView.Columns.NextColumn(c, DataGridViewElementStates.Visible, DataGridViewElementStates.None)
         Loop
         GenerateColumns(DataGridView, Join(newColumns.ToArray(), ","))
     End Sub

@@ -13,6 +13,12 @@ Public Class DataGridViewPasswordCell
         End Get
     End Property
 
+    Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
+        MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+        ' Mono's text box cell puts in its own text box as the editor (see MonoRuntime).
+        CType(DataGridView.EditingControl, TextBox).PasswordChar = "*"c
+    End Sub
+
     Protected Overrides Function GetFormattedValue(ByVal value As Object, ByVal rowIndex As Integer, ByRef cellStyle As DataGridViewCellStyle, ByVal valueTypeConverter As TypeConverter, ByVal formattedValueTypeConverter As TypeConverter, ByVal context As DataGridViewDataErrorContexts) As Object
         ' One asterisk is shown per character of the value, and Nothing shows as empty. The real
         ' value never reaches the base formatter.

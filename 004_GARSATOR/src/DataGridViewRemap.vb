@@ -314,7 +314,7 @@ Public Class DataGridViewRemap
         If mColumnStops IsNot Nothing AndAlso mColumnStops.Count > 0 Then
             Dim mRowIndex As Integer = CurrentCellAddress.Y
             Dim mFirstColumnStep As DataGridViewColumn = Nothing
-            Dim mNextColumnStep As DataGridViewColumn = Columns.GetNextColumn(Columns(CurrentCellAddress.X), DataGridViewElementStates.Visible, DataGridViewElementStates.None)
+            Dim mNextColumnStep As DataGridViewColumn = Columns.NextColumn(Columns(CurrentCellAddress.X), DataGridViewElementStates.Visible, DataGridViewElementStates.None)
             Dim mWrapped As Boolean = False
 
             Do
@@ -358,7 +358,7 @@ Public Class DataGridViewRemap
                         End If
                     End If
 
-                    mNextColumnStep = Columns.GetNextColumn(mNextColumnStep, DataGridViewElementStates.Visible, DataGridViewElementStates.None)
+                    mNextColumnStep = Columns.NextColumn(mNextColumnStep, DataGridViewElementStates.Visible, DataGridViewElementStates.None)
                 Loop
 
                 ' The second pass either ends on the column after the current one or, when the
@@ -367,8 +367,8 @@ Public Class DataGridViewRemap
                 If mFirstColumnStep IsNot Nothing OrElse mWrapped Then Exit Do
 
                 If (mRowIndex < Rows.GetLastRow(DataGridViewElementStates.Visible)) Then mRowIndex += 1
-                mNextColumnStep = Columns.GetFirstColumn(DataGridViewElementStates.Visible, DataGridViewElementStates.None)
-                mFirstColumnStep = Columns.GetNextColumn(Columns(CurrentCellAddress.X), DataGridViewElementStates.Visible, DataGridViewElementStates.None)
+                mNextColumnStep = Columns.FirstColumn(DataGridViewElementStates.Visible, DataGridViewElementStates.None)
+                mFirstColumnStep = Columns.NextColumn(Columns(CurrentCellAddress.X), DataGridViewElementStates.Visible, DataGridViewElementStates.None)
                 mWrapped = True
             Loop
         End If
@@ -555,7 +555,7 @@ Public Class DataGridViewRemap
                         End If
                     End If
 
-                    Dim mNextColumn As DataGridViewColumn = Columns.GetNextColumn(Columns(mColumnIndex), DataGridViewElementStates.Visible, DataGridViewElementStates.None)
+                    Dim mNextColumn As DataGridViewColumn = Columns.NextColumn(Columns(mColumnIndex), DataGridViewElementStates.Visible, DataGridViewElementStates.None)
 
                     If mNextColumn Is Nothing Then
                         Exit For

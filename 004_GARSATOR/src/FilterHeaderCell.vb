@@ -1,5 +1,9 @@
+''' <summary>
+''' The grid's top-left header cell: a filter mark and the row count. (A top-left header cell:
+''' Mono casts the grid's TopLeftHeaderCell to DataGridViewTopLeftHeaderCell on every mouse move.)
+''' </summary>
 Public Class FilterHeaderCell
-    Inherits DataGridViewColumnHeaderCell
+    Inherits DataGridViewTopLeftHeaderCell
 
     Private Shared mRightAlign As StringFormat
 

@@ -37,6 +37,21 @@ Public Class HelperButton
 
     Private NoPopupControls As New Dictionary(Of Control, Boolean)
 
+    ''' <summary>
+    ''' The handle of the innermost visible control of this form at a screen point, as WindowFromPoint
+    ''' gives it where user32 is there.
+    ''' </summary>
+    Private Function ControlFromPoint(ByVal ScreenPoint As Point) As IntPtr
+        Dim c As Control = Me.FindForm()
+        If c Is Nothing Then Return IntPtr.Zero
+        Do
+            Dim child As Control = c.GetChildAtPoint(c.PointToClient(ScreenPoint), GetChildAtPointSkip.Invisible)
+            If child Is Nothing Then Exit Do
+            c = child
+        Loop
+        Return c.Handle
+    End Function
+
     Public Sub New()
         MyBase.New()
         ' The button is not selectable, so clicking it leaves keyboard focus on the current field.
@@ -84,13 +99,23 @@ Public Class HelperButton
                 If Me.Capture Then
                     ' GetMessagePos packs screen x and y into one Integer, which this Point
                     ' constructor unpacks.
-                    Dim MousePos As New Point(GetMessagePos())
+                    Dim MousePos As Point
+                    Try
+                        MousePos = New Point(GetMessagePos())
+                    Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+                        ' No user32 (Mono): the pointer position is where the click is.
+                        MousePos = Control.MousePosition
+                    End Try
                     ' A click outside the parent's client area cancels help mode without a lookup.
                     If Not Me.Parent.ClientRectangle.Contains(Me.Parent.PointToClient(MousePos)) Then
                         Me.Capture = False
                         Exit Sub
                     End If
-                    LastHwnd = WindowFromPoint(MousePos)
+                    Try
+                        LastHwnd = WindowFromPoint(MousePos)
+                    Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+                        LastHwnd = ControlFromPoint(MousePos)
+                    End Try
                     If LastHwnd.ToInt64 > 0 Then
                         If LastHwnd = Me.Handle OrElse LastHwnd = Me.Parent.Handle Then 'Clicked this button or its parent, show help
                             Help.ShowHelp(Me.Parent, "http://help.example?formname=" & Me.Parent.Name)

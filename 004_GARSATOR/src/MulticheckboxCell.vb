@@ -9,7 +9,7 @@ Public Class MultiCheckboxCell
 
     Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
         ' Set the value of the editing control to the current cell value.
-        MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+        If Not IsMono Then MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
         ' The raw cell Value is passed, not the formatted text, because the editing control needs
         ' the enum type to list its members.
         CType(DataGridView.EditingControl, MultiCheckboxEditingControl).Value = Me.Value

@@ -79,10 +79,16 @@ Public Class NewItemCombobox
         MyBase.OnDataSourceChanged(e)
     End Sub
 
+    ' Mono's ComboBox raises SelectedIndexChanged again when ResetBindings below puts the same
+    ' index back, which would open the new-item form again and again: the nested call returns.
+    Private mInNewItem As Boolean
+
     Private Sub NewItemCombobox_SelectedIndexChanged(sender As Object, e As EventArgs)
+        If mInNewItem Then Return
         If mNewItem IsNot Nothing Then
             If mNewItem.Equals(Me.SelectedItem) Then
                 Dim form = Activator.CreateInstance(Me.NewItemForm)
+                mInNewItem = True
                 Try
                     If mIsiNewItemForm Then
                         form.GenerateNewID = True
@@ -121,6 +127,7 @@ Public Class NewItemCombobox
                 Catch ex As Exception
                     Throw
                 Finally
+                    mInNewItem = False
                     If form IsNot Nothing Then
                         form.Dispose()
                     End If

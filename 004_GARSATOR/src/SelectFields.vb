@@ -17,7 +17,7 @@ Public Class SelectFields
         TreeView1.Nodes.AddRange(wNodes)
 
         'Set from defined columns
-        Dim wColumn As DataGridViewColumn = mDataGridView.Columns.GetFirstColumn(DataGridViewElementStates.Visible)
+        Dim wColumn As DataGridViewColumn = mDataGridView.Columns.FirstColumn(DataGridViewElementStates.Visible)
         While wColumn IsNot Nothing
             Dim wSplit() As String = Split(wColumn.Name, ".")
             Dim wNodesC As TreeNodeCollection = TreeView1.Nodes
@@ -34,7 +34,7 @@ Public Class SelectFields
             ' wNodesF is the deepest node matched along the dotted name. A column whose first
             ' segment is not a top-level key adds nothing.
             If wNodesF IsNot Nothing Then mColumns.Add(wNodesF)
-            wColumn = mDataGridView.Columns.GetNextColumn(wColumn, DataGridViewElementStates.Visible, DataGridViewElementStates.None)
+            wColumn = mDataGridView.Columns.NextColumn(wColumn, DataGridViewElementStates.Visible, DataGridViewElementStates.None)
         End While
 
         ' Binding to the BindingList makes every add, remove and swap on mColumns show up in the

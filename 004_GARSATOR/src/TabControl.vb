@@ -132,7 +132,11 @@ Public Class TabControl
       If e = WM_Create Then
         ' "msctls_updown32" is 15 characters, so 16 leaves exactly enough room for the terminator.
         Dim win As New StringBuilder(16)
-        RealGetWindowClass(m.LParam, win, 16)
+        Try
+          RealGetWindowClass(m.LParam, win, 16)
+        Catch ex As EntryPointNotFoundException
+          ' Mono's user32 has no window classes: its tab control has no native up-down to replace.
+        End Try
         If win.ToString = "msctls_updown32" Then
           ' Release the previous subclass first, so only one NativeUpDown is attached at a time.
           If UPDown Is Nothing = False Then UPDown.ReleaseHandle()

@@ -139,7 +139,16 @@ Public Class webcam
         mt = Nothing
 
         ' Create a bitmap 'drawing area' for the frame to be displayed in
-        Dim bitmap As New Bitmap(CType(imgWidth, Integer), CType(imgHeight, Integer), CType(imgPixelLen, Integer), Imaging.PixelFormat.Format24bppRgb, buffer)
+        ' The rows are copied into the bitmap's own memory: a bitmap made on the buffer would point
+        ' into the buffer, which is freed below.
+        Dim bitmap As New Bitmap(CType(imgWidth, Integer), CType(imgHeight, Integer), Imaging.PixelFormat.Format24bppRgb)
+        Dim bits As Imaging.BitmapData = bitmap.LockBits(New Rectangle(0, 0, bitmap.Width, bitmap.Height), Imaging.ImageLockMode.WriteOnly, Imaging.PixelFormat.Format24bppRgb)
+        Dim row(CType(imgPixelLen, Integer) - 1) As Byte
+        For y As Integer = 0 To bitmap.Height - 1
+            Marshal.Copy(IntPtr.Add(buffer, y * row.Length), row, 0, row.Length)
+            Marshal.Copy(row, 0, IntPtr.Add(bits.Scan0, y * bits.Stride), row.Length)
+        Next
+        bitmap.UnlockBits(bits)
         ' Frames arrive bottom-up, so flipping Y puts the first row at the top.
         bitmap.RotateFlip(RotateFlipType.RotateNoneFlipY) ' Flip the buffer image
         Marshal.FreeCoTaskMem(buffer)
