@@ -27,6 +27,25 @@ namespace Belrirex.Connect2T
 		internal const byte MSGTYPE_PING = (byte)'1';
 		internal const byte MSGTYPE_ACK = (byte)'2';
 		internal const byte MSGTYPE_NAK = (byte)'3';
+
+		// Names the link layer uses for the values above. The substitutes for STX and ETX after a
+		// DLE are not given anywhere in the code: DC2 and DC1 are a chosen pair (see README).
+		internal const byte C2T_STX = STX, C2T_ETX = ETX, C2T_DLE = DLE;
+		internal const byte C2T_DLESTX = DC2, C2T_DLEETX = DC1, C2T_DLEDLE = DLE;
+		internal const byte APDUMessage = MSGTYPE_DATA, Ping = MSGTYPE_PING, ACK = MSGTYPE_ACK, NAK = MSGTYPE_NAK;
+		internal const string encoding = "Latin1";
+
+		/// <summary>
+		/// Wire data type codes, as in ECRDataTypes.
+		/// </summary>
+		internal static class DataTypes
+		{
+			internal const byte NONE = ECRDataTypes.DATATYPE_NA, INT = ECRDataTypes.DATATYPE_INT, STRING = ECRDataTypes.DATATYPE_STRING,
+				BOOL = ECRDataTypes.DATATYPE_BOOL, CHAR = ECRDataTypes.DATATYPE_CHAR, STRINGLIST = ECRDataTypes.DATATYPE_STRINGLIST,
+				STRINGMAP = ECRDataTypes.DATATYPE_STRINGMAP, BINARY = ECRDataTypes.DATATYPE_BINARY;
+		}
+		internal enum Types { ByteArray = ECRDataTypes.DATATYPE_BINARY }
+		internal enum Type { TypeString = ECRDataTypes.DATATYPE_STRING }
 		#endregion
 
 		#region LinkLayerConstants
@@ -41,6 +60,8 @@ namespace Belrirex.Connect2T
 		internal const int LMessageType = 1;
 		internal const int LContentLength = 6;
 		internal const int LLRC = 3;
+		internal const int lengthProtocolVersion = LProtocolVersion, lengthEndpoint = LTargetEndPoint, lengthSequenceNumber = LSequenceNumber,
+			lengthMessageLength = LContentLength, lengthCRC = LLRC;
 
 		/// <summary>
 		/// Six bytes, matching LProtocolVersion. readonly fixes only the array reference, so the

@@ -8,7 +8,7 @@ namespace Belrirex.Connect2T
     /// Base for the link-layer states; each subclass's Process() is called repeatedly by the link
     /// thread while CurrentState selects it.
     /// </summary>
-    internal abstract class LinkLayerState
+    internal abstract class LinkLayerState : DataElements
     {
         protected LinkLayerApp _LinkLayerApp;
 

@@ -799,7 +799,7 @@ namespace Belrirex.Connect2T
 			foreach (string Item in StrList)
 			{
 				Builder.Append(Item);
-				Builder.Append(US);
+				Builder.Append((char)US);
 			}
 			Builder.Remove(Builder.Length - 1, 1);
 			return Builder.ToString();
@@ -814,9 +814,9 @@ namespace Belrirex.Connect2T
 			foreach (StringMap Item in StringMapList)
 			{
 				Builder.Append(Item.key);
-				Builder.Append(US);
+				Builder.Append((char)US);
 				Builder.Append(Item.value);
-				Builder.Append(US);
+				Builder.Append((char)US);
 			}
 			Builder.Remove(Builder.Length - 1, 1);
 			return Builder.ToString();

@@ -6,6 +6,11 @@ namespace Talnedor.Connect2T
     /// <summary>
     /// Data element definitions for Host2T
     /// </summary>
+    internal enum ControlCharacters : byte { STX = DataElements.STX, ETX = DataElements.ETX, DLE = DataElements.DLE }
+    // The bytes that follow a DLE in place of STX and ETX are not given anywhere in the code: DC2 and DC1
+    // are a chosen pair, the same as in BelrirexConnect2T (see README).
+    internal enum DLESubstitution : byte { STX = DataElements.DC2, ETX = DataElements.DC1 }
+
     public class DataElements
     {
         /// <summary>
@@ -46,6 +51,8 @@ namespace Talnedor.Connect2T
         internal const int LMessageType=1;
         internal const int LContentLength=6;
         internal const int LLRC=3;
+        internal enum Length { ProtocolVersion = LProtocolVersion, TargetEndPoint = LTargetEndPoint, SequenceNumber = LSequenceNumber, ContentLength = LContentLength, MessageLRC = LLRC }
+        internal enum MessageType : byte { ECR = MSGTYPE_DATA, PING = MSGTYPE_PING, ACK = MSGTYPE_ACK, NAK = MSGTYPE_NAK }
 
         /// <summary>
         /// Field Definition

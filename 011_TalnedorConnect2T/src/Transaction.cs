@@ -94,6 +94,8 @@ namespace Talnedor.Connect2T
          * ---------------------------------------------------------------*/
         #endregion
 #region ENUM TYPE
+        // Result codes the network proxy answers with.
+        internal enum Result { OK = 0, ECR_TIMEOUT = 100, ECR_JOBFAILED = 105, ECR_WRONG_MESSAGE_FORMAT = 207, ECR_COMMUNICATION_ERROR = 300, ECR_CONNECTION_ERROR = 301, ECR_RECEIVE_ERROR = 301 }
         internal enum Types
         {
             SaleRequest = 0,

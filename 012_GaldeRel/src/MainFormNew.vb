@@ -308,9 +308,13 @@ Partial Public Class MainFormNew
 
   Private Sub MainFormNew_HandleCreated(sender As Object, e As EventArgs) Handles Me.HandleCreated
     ' Passing False returns the window's own system menu, so the appended items appear on it.
-    Dim systemMenuHandle As IntPtr = GetSystemMenu(Me.Handle, False)
-    AppendMenu(systemMenuHandle, MF_SEPARATOR, 0, String.Empty)
-    AppendMenu(systemMenuHandle, MF_STRING, SysmenuActivateMenu, "Aktiver menyvalg")
+    ' Without user32 (Mono on X11) the window has no system menu to extend.
+    Try
+      Dim systemMenuHandle As IntPtr = GetSystemMenu(Me.Handle, False)
+      AppendMenu(systemMenuHandle, MF_SEPARATOR, 0, String.Empty)
+      AppendMenu(systemMenuHandle, MF_STRING, SysmenuActivateMenu, "Aktiver menyvalg")
+    Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+    End Try
   End Sub
 
   Protected Overrides Sub WndProc(ByRef m As Message)
