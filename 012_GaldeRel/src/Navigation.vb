@@ -1,0 +1,184 @@
+Imports PELLANOR
+Imports PCKBO
+
+''' <summary>
+''' Startvinduet: velger database, oppretter/oppdaterer tabellene, logger maskinen inn på
+''' lisensen og åpner kassen og administrasjonsvinduet.
+''' </summary>
+Public Class Navigation
+
+    Private Shared mSharedItuForm As ITUForm
+    Private mAdminForm As MainFormNew
+    Private mLoading As Boolean
+
+    ''' <summary>
+    ''' Den felles dialogen mot integrert betalingsterminal.
+    ''' </summary>
+    Public Shared Property SharedItuForm As ITUForm
+        Get
+            If mSharedItuForm Is Nothing OrElse mSharedItuForm.IsDisposed Then mSharedItuForm = New ITUForm
+            Return mSharedItuForm
+        End Get
+        Set(value As ITUForm)
+            mSharedItuForm = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Sann når lisenstjeneren ikke godkjente innloggingen av denne maskinen og brukeren.
+    ''' </summary>
+    Public ReadOnly Property LicenceRefused As Boolean
+
+    Private Sub Navigation_Load(sender As Object, e As EventArgs) Handles Me.Load
+        ' Velgeren arbeider på brukerens egen liste, så nye databaser lagres med innstillingene.
+        GARSATOR.SelectDatabase.Databases = My.Settings.Databases
+        FillDatabases(Nothing)
+        If ComboBox1.Items.Count = 0 Then ChooseDatabase()
+    End Sub
+
+    ''' <summary>
+    ''' Fyller listen med brukerens databaser og åpner den gitte (eller den første).
+    ''' </summary>
+    Private Sub FillDatabases(ByVal ConnectionString As String)
+        mLoading = True
+        ComboBox1.Items.Clear()
+        For Each Item As DataBaseItem In DataBaseItem.GenerateDatabaseItems(My.Settings.Databases)
+            ComboBox1.Items.Add(Item)
+            If Item.ConnectionString = ConnectionString Then ComboBox1.SelectedItem = Item
+        Next
+        mLoading = False
+        If ComboBox1.SelectedIndex < 0 AndAlso ComboBox1.Items.Count > 0 Then
+            ComboBox1.SelectedIndex = 0
+        ElseIf ComboBox1.SelectedIndex >= 0 Then
+            OpenDatabase(CType(ComboBox1.SelectedItem, DataBaseItem).ConnectionString)
+        End If
+    End Sub
+
+    Private Sub Navigation_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        If String.IsNullOrEmpty(Database.CurrentDatabase) Then Return
+        Dim TheSetup As New Setup
+        Select Case TheSetup.AutoOpenForm
+            Case 1
+                OpenOrderForm()
+            Case 2
+                OpenAdminForm()
+            Case 3
+                OpenOrderForm()
+                OpenAdminForm()
+        End Select
+    End Sub
+
+    Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
+        If mLoading OrElse ComboBox1.SelectedIndex < 0 Then Return
+        OpenDatabase(CType(ComboBox1.SelectedItem, DataBaseItem).ConnectionString)
+    End Sub
+
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        ChooseDatabase()
+    End Sub
+
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+        OpenOrderForm()
+    End Sub
+
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
+        OpenAdminForm()
+    End Sub
+
+    ''' <summary>
+    ''' Lar brukeren velge (eller legge til) en database i GARSATOR sin velger.
+    ''' </summary>
+    Private Sub ChooseDatabase()
+        Using f As New GARSATOR.SelectDatabase
+            If f.ShowDialog = DialogResult.OK AndAlso Not String.IsNullOrEmpty(Database.CurrentDatabase) Then
+                FillDatabases(Database.CurrentDatabase)
+            End If
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Gjør databasen gjeldende: oppretter den om den mangler, oppdaterer tabellene (med
+    ''' bekreftelse når en eldre database må konverteres) og logger maskinen inn på lisensen.
+    ''' </summary>
+    Public Function OpenDatabase(ByVal ConnectionString As String) As Boolean
+        Button2.Enabled = False
+        Button3.Enabled = False
+        Try
+            Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(ConnectionString), Database.DataBaseName(ConnectionString), Database.UserName(ConnectionString), Database.Password(ConnectionString))
+            Setup.ResetShared()
+            If Convert.MustConvert() Then
+                Using f As New MustConvertForm
+                    If f.ShowDialog(Me) <> DialogResult.OK Then
+                        Label2.Text = "Databasen er ikke konvertert"
+                        Return False
+                    End If
+                End Using
+            End If
+            Dim Msg As String = Convert.CheckDatabase()
+            If Not String.IsNullOrWhiteSpace(Msg) Then
+                MessageBox.Show(Msg, "Meldinger ved sjekking av database", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            End If
+        Catch ex As Exception
+            Label2.Text = "Kunne ikke åpne databasen: " & ex.Message
+            Return False
+        End Try
+
+        Dim TheSetup As New Setup
+        _LicenceRefused = False
+        If Not Licence.VerifyLogin(Database.CurrentDatabase, My.Computer.Name, My.User.Name) Then
+            If Not (New Licence).Login(TheSetup) Then
+                _LicenceRefused = True
+            End If
+        End If
+        If LicenceRefused Then
+            Label2.Text = "Lisensen ble ikke godkjent. Kun programinnstillinger, statistikk, oppgjør og journaler er tilgjengelig."
+        Else
+            Label2.Text = TheSetup.Name
+        End If
+        For Each b As Button In {Button2, Button3}
+            b.ForeColor = TheSetup.LoginButtonForeColor
+            b.BackColor = TheSetup.LoginButtonBackColor
+            b.Enabled = True
+        Next
+        SharedItuForm = New ITUForm
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Åpner administrasjonsvinduet, eller henter det frem om det er åpent.
+    ''' </summary>
+    Public Function OpenAdminForm() As MainFormNew
+        If mAdminForm Is Nothing OrElse mAdminForm.IsDisposed Then
+            mAdminForm = New MainFormNew
+            mAdminForm.Show()
+        Else
+            If mAdminForm.WindowState = FormWindowState.Minimized Then mAdminForm.WindowState = FormWindowState.Normal
+            mAdminForm.Activate()
+        End If
+        Return mAdminForm
+    End Function
+
+    ''' <summary>
+    ''' Åpner kassen som oppsettet sier (selvbetjent kasse, webkasse eller vanlig kasse) i egen
+    ''' tråd, slik kredittordre- og fakturaskjermbildene også gjør.
+    ''' </summary>
+    Public Sub OpenOrderForm()
+        Dim TheSetup As New Setup
+        Dim FormName As String
+        If TheSetup.SelfServiceOrderForm Then
+            FormName = "SelfServiceOrderForm"
+        ElseIf TheSetup.WebRegisterUrl <> String.Empty Then
+            FormName = TheSetup.WebRegisterVersion.ToString
+        Else
+            FormName = "orderform"
+        End If
+        Dim FormType As Type = Type.GetType("GaldeRel." & FormName, False, True)
+        If FormType Is Nothing Then
+            MessageBox.Show("Kassen er ikke tilgjengelig i denne versjonen av programmet", "Ikke tilgjengelig", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Return
+        End If
+        Dim t As New Threading.Thread(Sub() Application.Run(CType(Activator.CreateInstance(FormType), Form)))
+        t.SetApartmentState(Threading.ApartmentState.STA)
+        t.Start()
+    End Sub
+End Class
