@@ -1,0 +1,57 @@
+using System.Linq;
+using Belrirex.Connect2T;
+using Connect2TTerminal;
+using Xunit;
+
+namespace BelrirexConnect2T.Tests
+{
+    /// <summary>The link-layer and validation faults the jobs rest on.</summary>
+    public class ErrorPathTests
+    {
+        [Theory]
+        [InlineData(true)]   // the terminal NAKs the request
+        [InlineData(false)]  // the terminal's ACK never comes
+        public void Unacknowledged_request_is_resent_with_the_same_sequence_number(bool nak)
+        {
+            using (var rig = new Rig())
+            {
+                rig.WaitLinkUp();
+                if (nak) rig.Terminal.NakNext = 1; else rig.Terminal.DropAcks = 1;
+                Assert.Equal(0, rig.Send(new SaleRequest { BaseAmount = 100, CurrencyCode = "0578" }).Result);
+                var seqs = rig.SeqsOf(0);
+                Assert.Equal(2, seqs.Length);
+                Assert.Equal(seqs[0], seqs[1]);
+            }
+        }
+
+        [Theory]
+        [InlineData(Terminal.Result, "0", "Content length is incorrect")]                 // an int field is 12 characters
+        [InlineData(Terminal.Result, "000000000099", "not one of the acceptable values")] // Result codes are a list
+        [InlineData(Terminal.TransactionResult, "000000000007", "not within the range")]  // 0..2
+        [InlineData(Terminal.InternalReference, "12AB56", "InternalReference")]           // a digit string
+        public void Wrong_field_in_an_answer_reaches_the_error_callback(int field, string content, string text)
+        {
+            using (var rig = new Rig())
+            {
+                rig.Terminal.BeforeSend = a => { if (a.Type == 1) a.SetStr(field, content); };
+                rig.Connection.SendRequest(new SaleRequest { BaseAmount = 100, CurrencyCode = "0578" });
+                Assert.Contains(text, rig.NextError());
+            }
+        }
+
+        [Fact]
+        public void Terminal_that_stops_answering_times_out_as_a_connection_failure()
+        {
+            using (var rig = new Rig())
+            {
+                rig.WaitLinkUp();
+                rig.Terminal.Mute = true;
+                rig.Connection.SendRequest(new SaleRequest { BaseAmount = 100, CurrencyCode = "0578" });
+                var errors = new[] { rig.NextError(), rig.NextError(), rig.NextError() };
+                Assert.Contains("Terminal Connection Failure", errors);
+                Assert.Contains("Failed to send message", errors);
+                Assert.Equal(6, rig.SeqsOf(0).Length);
+            }
+        }
+    }
+}
