@@ -3,7 +3,7 @@ Imports System.ComponentModel
 ''' <summary>
 ''' GetListItemProperties(dataSource, dataMember, listAccessors), which Mono's
 ''' System.Windows.Forms.ListBindingHelper lacks (it throws NotImplementedException there), made
-''' from the overloads Mono has. The other overloads pass straight on.
+''' from the overloads Mono has. The other overloads GARSATOR calls pass straight on.
 ''' </summary>
 Public NotInheritable Class ListBindingHelper
 
@@ -11,16 +11,11 @@ Public NotInheritable Class ListBindingHelper
         Return System.Windows.Forms.ListBindingHelper.GetListItemProperties(dataSource)
     End Function
 
-    Public Shared Function GetListItemProperties(ByVal list As Object, ByVal listAccessors() As PropertyDescriptor) As PropertyDescriptorCollection
-        Return System.Windows.Forms.ListBindingHelper.GetListItemProperties(list, listAccessors)
-    End Function
-
     Public Shared Function GetListItemProperties(ByVal dataSource As Object, ByVal dataMember As String, ByVal listAccessors() As PropertyDescriptor) As PropertyDescriptorCollection
         If String.IsNullOrEmpty(dataMember) Then
             Return System.Windows.Forms.ListBindingHelper.GetListItemProperties(dataSource, listAccessors)
         End If
         Dim Accessors As New List(Of PropertyDescriptor)
-        Dim Current As Object = dataSource
         For Each Part As String In dataMember.Split("."c)
             Dim Member As PropertyDescriptor = System.Windows.Forms.ListBindingHelper.GetListItemProperties(dataSource, Accessors.ToArray).Find(Part, True)
             If Member Is Nothing Then Throw New ArgumentException("DataMember property '" & dataMember & "' cannot be found on the DataSource.")
@@ -32,14 +27,6 @@ Public NotInheritable Class ListBindingHelper
 
     Public Shared Function GetList(ByVal dataSource As Object, ByVal dataMember As String) As Object
         Return System.Windows.Forms.ListBindingHelper.GetList(dataSource, dataMember)
-    End Function
-
-    Public Shared Function GetList(ByVal list As Object) As Object
-        Return System.Windows.Forms.ListBindingHelper.GetList(list)
-    End Function
-
-    Public Shared Function GetListItemType(ByVal list As Object) As Type
-        Return System.Windows.Forms.ListBindingHelper.GetListItemType(list)
     End Function
 
     Public Shared Function GetListItemType(ByVal dataSource As Object, ByVal dataMember As String) As Type

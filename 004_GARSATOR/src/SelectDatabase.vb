@@ -17,7 +17,6 @@ Public Class SelectDatabase
     Private WithEvents OkButton As New Button
     Private WithEvents CancelBtn As New Button
     Private WithEvents AddButton As New Button
-    Private WithEvents RemoveButton As New Button
     Private WithEvents AddPanel As New GroupBox
     Private ServerTextBox As New TextBox
     Private DatabaseTextBox As New TextBox
@@ -27,9 +26,6 @@ Public Class SelectDatabase
     Private WithEvents SaveButton As New Button
 
     Private mItems As SmartList(Of DataBaseItem)
-
-    ''' <summary>The chosen database after OK.</summary>
-    Public ReadOnly Property SelectedDatabase As DataBaseItem
 
     Public Sub New()
         Me.Text = "Velg database"
@@ -44,7 +40,6 @@ Public Class SelectDatabase
         OkButton.SetBounds(424, 12, 84, 28) : OkButton.Text = "OK"
         CancelBtn.SetBounds(424, 46, 84, 28) : CancelBtn.Text = "Avbryt" : CancelBtn.DialogResult = DialogResult.Cancel
         AddButton.SetBounds(424, 100, 84, 28) : AddButton.Text = "Legg til..."
-        RemoveButton.SetBounds(424, 134, 84, 28) : RemoveButton.Text = "Fjern"
         AddPanel.SetBounds(12, 12, 400, 306) : AddPanel.Text = "Ny database" : AddPanel.Visible = False
         Dim y As Integer = 24
         For Each pair In {Tuple.Create("Server", ServerTextBox), Tuple.Create("Database", DatabaseTextBox), Tuple.Create("Bruker", UserTextBox),
@@ -59,7 +54,7 @@ Public Class SelectDatabase
         PasswordTextBox.UseSystemPasswordChar = True
         SaveButton.SetBounds(288, y + 8, 100, 28) : SaveButton.Text = "Legg til"
         AddPanel.Controls.Add(SaveButton)
-        Me.Controls.AddRange(New Control() {AddPanel, ListBox1, OkButton, CancelBtn, AddButton, RemoveButton})
+        Me.Controls.AddRange(New Control() {AddPanel, ListBox1, OkButton, CancelBtn, AddButton})
         Me.AcceptButton = OkButton
         Me.CancelButton = CancelBtn
     End Sub
@@ -111,7 +106,6 @@ Public Class SelectDatabase
             MessageBox.Show("Velg en database", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
-        _SelectedDatabase = item
         Database.CurrentDatabase = item.ConnectionString
         Me.DialogResult = DialogResult.OK
     End Sub
@@ -120,15 +114,6 @@ Public Class SelectDatabase
         AddPanel.Visible = True
         AddPanel.BringToFront()
         ServerTextBox.Focus()
-    End Sub
-
-    Private Sub RemoveButton_Click(sender As Object, e As EventArgs) Handles RemoveButton.Click
-        Dim item As DataBaseItem = TryCast(ListBox1.SelectedItem, DataBaseItem)
-        If item Is Nothing Then Exit Sub
-        If MessageBox.Show("Fjerne " & item.Name & " fra listen?", Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-            Databases.Remove(item.DataBaseItemString)
-            FillList()
-        End If
     End Sub
 
     ''' <summary>

@@ -139,8 +139,7 @@ Public Class webcam
         mt = Nothing
 
         ' Create a bitmap 'drawing area' for the frame to be displayed in
-        ' The rows are copied into the bitmap's own memory: a bitmap made on the buffer would point
-        ' into the buffer, which is freed below.
+        ' The rows are copied into the bitmap's own memory, since the buffer is freed below.
         Dim bitmap As New Bitmap(CType(imgWidth, Integer), CType(imgHeight, Integer), Imaging.PixelFormat.Format24bppRgb)
         Dim bits As Imaging.BitmapData = bitmap.LockBits(New Rectangle(0, 0, bitmap.Width, bitmap.Height), Imaging.ImageLockMode.WriteOnly, Imaging.PixelFormat.Format24bppRgb)
         Dim row(CType(imgPixelLen, Integer) - 1) As Byte

@@ -3,14 +3,14 @@ using System.Collections.Generic;
 
 namespace Talnedor.Connect2T
 {
-    /// <summary>
-    /// Data element definitions for Host2T
-    /// </summary>
     internal enum ControlCharacters : byte { STX = DataElements.STX, ETX = DataElements.ETX, DLE = DataElements.DLE }
     // The bytes that follow a DLE in place of STX and ETX are not given anywhere in the code: DC2 and DC1
     // are a chosen pair, the same as in BelrirexConnect2T (see README).
     internal enum DLESubstitution : byte { STX = DataElements.DC2, ETX = DataElements.DC1 }
 
+    /// <summary>
+    /// Data element definitions for Host2T
+    /// </summary>
     public class DataElements
     {
         /// <summary>

@@ -3,7 +3,7 @@
 '   GET appointments/bydate/after_date={yyyy-MM-dd HH:mm:ss}&before_date={...}  -> appointments starting in the span
 '   GET customers/{id}                                                         -> one customer
 '   GET services/{id}                                                          -> one service
-' from the records the host puts in (or loads from a JSON file). Wrong user/password gives 401,
+' from the records the host puts in. Wrong user/password gives 401,
 ' an unknown id or path 404.
 Imports System.Net
 Imports Newtonsoft.Json
@@ -37,7 +37,7 @@ Public Class Service
     Public Property price As Decimal
 End Class
 
-''' <summary>The service's records; a JSON file of this shape can be loaded.</summary>
+''' <summary>The service's records.</summary>
 Public Class BookingData
     Public Property appointments As New List(Of Appointment)
     Public Property customers As New List(Of Customer)
@@ -51,7 +51,7 @@ Public Class BookingServer
     Private ReadOnly mUser As String
     Private ReadOnly mPassword As String
 
-    Public Property Data As New BookingData
+    Public ReadOnly Property Data As New BookingData
 
     ''' <summary>The base URL PckBooking is given, e.g. http://127.0.0.1:8731/api/</summary>
     Public ReadOnly Property BaseUrl As String
@@ -62,10 +62,6 @@ Public Class BookingServer
         mPassword = password
         mListener.Prefixes.Add(BaseUrl)
         mListener.AuthenticationSchemes = AuthenticationSchemes.Basic
-    End Sub
-
-    Public Sub LoadJson(fileName As String)
-        Data = JsonConvert.DeserializeObject(Of BookingData)(IO.File.ReadAllText(fileName))
     End Sub
 
     Public Sub Start()

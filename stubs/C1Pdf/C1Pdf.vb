@@ -32,10 +32,6 @@ Namespace C1.C1Pdf
             NewPage()
         End Sub
 
-        Public Sub New()
-            Me.New(PaperKind.A4, False)
-        End Sub
-
         Private Shared Function PaperSizeInPoints(ByVal kind As PaperKind) As SizeF
             Select Case kind
                 Case PaperKind.Letter : Return New SizeF(612, 792)
@@ -50,12 +46,6 @@ Namespace C1.C1Pdf
         Public ReadOnly Property PageRectangle As RectangleF
             Get
                 Return New RectangleF(0, 0, CSng(mWidth), CSng(mHeight))
-            End Get
-        End Property
-
-        Public ReadOnly Property Pages As Integer
-            Get
-                Return mDoc.PageCount
             End Get
         End Property
 

@@ -65,7 +65,6 @@ namespace Connect2TTerminal
         /// <summary>Int fields are 12 characters, zero-padded.</summary>
         public Apdu SetInt(int id, long v) => Set(id, Latin1.GetBytes(Math.Abs(v).ToString().PadLeft(v < 0 ? 11 : 12, '0').Insert(0, v < 0 ? "-" : "")));
         public Apdu SetStr(int id, string v) => Set(id, Latin1.GetBytes(v));
-        public Apdu SetBool(int id, bool v) => SetStr(id, v ? "1" : "0");
         public Apdu SetList(int id, IEnumerable<string> items) => SetStr(id, string.Join(US.ToString(), items));
         public Apdu SetMap(int id, IEnumerable<KeyValuePair<string, string>> pairs) => SetList(id, pairs.SelectMany(p => new[] { p.Key, p.Value }));
     }

@@ -75,7 +75,6 @@ namespace Connect2TTerminal
         }
 
         public int Port => ((IPEndPoint)_listener.LocalEndpoint).Port;
-        public bool Connected => _session != null && _session.Alive;
 
         /// <summary>For a register in server mode: the terminal dials in.</summary>
         public void Dial(string host, int port)

@@ -274,25 +274,10 @@ Namespace DirectShowLib
         End Function
     End Class
 
-    ''' <summary>The filter graph: holds the filters and the preview window's placement.</summary>
+    ''' <summary>The filter graph: holds the filters; the preview window calls are taken and do nothing.</summary>
     Public Class FilterGraph
         Implements IGraphBuilder, IMediaControl, IVideoWindow
         Private ReadOnly mFilters As New List(Of IBaseFilter)
-        Private mOwner As IntPtr
-        Private mBounds As Rectangle
-        Private mVisible As Boolean = True
-
-        Public ReadOnly Property Owner As IntPtr
-            Get
-                Return mOwner
-            End Get
-        End Property
-
-        Public ReadOnly Property Bounds As Rectangle
-            Get
-                Return mBounds
-            End Get
-        End Property
 
         Public Function AddFilter(ByVal filter As IBaseFilter, ByVal name As String) As Integer Implements IGraphBuilder.AddFilter
             If filter Is Nothing Then Return DsError.E_POINTER
@@ -330,7 +315,6 @@ Namespace DirectShowLib
         End Function
 
         Public Function put_Owner(ByVal owner As IntPtr) As Integer Implements IVideoWindow.put_Owner
-            mOwner = owner
             Return 0
         End Function
 
@@ -351,12 +335,10 @@ Namespace DirectShowLib
         End Function
 
         Public Function SetWindowPosition(ByVal left As Integer, ByVal top As Integer, ByVal width As Integer, ByVal height As Integer) As Integer Implements IVideoWindow.SetWindowPosition
-            mBounds = New Rectangle(left, top, width, height)
             Return 0
         End Function
 
         Public Function put_Visible(ByVal visible As OABool) As Integer Implements IVideoWindow.put_Visible
-            mVisible = (visible <> OABool.False)
             Return 0
         End Function
     End Class

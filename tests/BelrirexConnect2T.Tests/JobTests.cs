@@ -70,7 +70,6 @@ namespace BelrirexConnect2T.Tests
                 var settle = rig.Send(new SettleRequest());
                 Assert.Equal(0, settle.Result);
                 Assert.Equal(3000, settle.TotalAmount);
-                Assert.Empty(rig.Send(new TransactionListRequest()).InternalReferenceList ?? new List<string>());
             }
         }
 

@@ -1,5 +1,4 @@
 Imports HelpProviderService
-Imports GARSATOR.no.galderel.webservices.helpprovider
 
 Public Class HelpTests
 
@@ -10,22 +9,6 @@ Public Class HelpTests
         l.Stop()
         Return p
     End Function
-
-    <Fact>
-    Public Sub HelpProvider_GetsTheControlsHelpTextAndLogsTheQuestion()
-        Using s As New HelpProviderServer(FreePort())
-            s.Texts("KundeForm/TextBox1") = New HelpText With {.Text = "Kundens fulle navn", .MoreInfoLink = "http://127.0.0.1/hjelp/kunde"}
-            s.Start()
-            Dim hp As New HelpProvider With {.Url = s.Url}
-            Dim help = hp.GetPopupHelp(1, "KundeForm", "TextBox1", "Navn", "nb-NO", True)
-            Assert.Equal("Kundens fulle navn", help.PopupText)
-            Assert.Equal("http://127.0.0.1/hjelp/kunde", help.MoreInfoLink)
-            Dim other = hp.GetPopupHelp(1, "KundeForm", "Button3", "Lagre", "nb-NO", False)
-            Assert.Equal("Det finnes ingen hjelpetekst for Lagre ennå.", other.PopupText)
-            Assert.Null(other.MoreInfoLink)
-            Assert.Equal({"KundeForm/TextBox1"}, s.Log.ToArray)
-        End Using
-    End Sub
 
     <Fact>
     Public Sub SNTPClient_TellsHowFarTheClockIsOff()

@@ -49,7 +49,6 @@ Public Class InputTests
                                                  x.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
                                              End Sub)
             Assert.Equal(DialogResult.OK, f.ShowDialog())
-            Assert.Equal("Butikk 2", f.SelectedDatabase.Name)
         End Using
         Assert.Equal("Server=127.0.0.1;Database=Butikk2;User=sa;Password=x", PELLANOR.Database.CurrentDatabase)
     End Sub

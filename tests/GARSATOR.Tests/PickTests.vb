@@ -50,7 +50,7 @@ Public Class PickTests
                                                           End Sub)
             Assert.Equal(DialogResult.OK, f.ShowDialog())
             Assert.Equal("Lager B", f.SelectedItem)
-            ' the no-item button comes first and the form is as wide as two 128 px buttons at least
+            ' the no-item button comes first, then one button per item
             Dim panel = f.Controls.Find("FlowLayoutPanel1", True)(0)
             Assert.Equal("(Ingen)", panel.Controls(0).Text)
             Assert.Equal(3, panel.Controls.Count)
