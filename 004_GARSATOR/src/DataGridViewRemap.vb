@@ -171,6 +171,24 @@ Public Class DataGridViewRemap
         End If
     End Sub
 
+    Private mMonoNewRowCommitted As Boolean
+
+    ''' <summary>
+    ''' Mono takes the new row away while the current cell is still in it; the grid then leaves the
+    ''' row, cancels the new item and adds a second one. The cell is moved off the new row first.
+    ''' After an edit in the new item's row Mono moves into the next new row by itself: no row added.
+    ''' </summary>
+    Protected Overrides Sub OnUserAddedRow(e As DataGridViewRowEventArgs)
+        If mMonoNewRowCommitted Then mMonoNewRowCommitted = False : Return
+        If IsMono AndAlso DataSource IsNot Nothing AndAlso CurrentCell IsNot Nothing Then CurrentCell = If(e.Row.Index > 0, Rows(e.Row.Index - 1).Cells(CurrentCell.ColumnIndex), Nothing)
+        MyBase.OnUserAddedRow(e)
+    End Sub
+
+    Protected Overrides Sub OnCellEndEdit(e As DataGridViewCellEventArgs)
+        mMonoNewRowCommitted = IsMono AndAlso DataSource IsNot Nothing AndAlso e.RowIndex = NewRowIndex
+        MyBase.OnCellEndEdit(e)
+    End Sub
+
     Protected Overrides Sub OnDataBindingComplete(e As DataGridViewBindingCompleteEventArgs)
         MyBase.OnDataBindingComplete(e)
 
