@@ -7,51 +7,22 @@ Imports PCKBO
 ''' </summary>
 Public Class Navigation
 
-    Private Shared mSharedItuForm As ITUForm
     Private mAdminForm As MainFormNew
-    Private mLoading As Boolean
 
     ''' <summary>
     ''' Den felles dialogen mot integrert betalingsterminal.
     ''' </summary>
     Public Shared Property SharedItuForm As ITUForm
-        Get
-            If mSharedItuForm Is Nothing OrElse mSharedItuForm.IsDisposed Then mSharedItuForm = New ITUForm
-            Return mSharedItuForm
-        End Get
-        Set(value As ITUForm)
-            mSharedItuForm = value
-        End Set
-    End Property
 
     ''' <summary>
-    ''' Sann når lisenstjeneren ikke godkjente innloggingen av denne maskinen og brukeren.
+    ''' Sann når lisenstjeneren ikke godkjente lisensen eller innloggingen av denne maskinen og brukeren.
     ''' </summary>
     Public ReadOnly Property LicenceRefused As Boolean
 
     Private Sub Navigation_Load(sender As Object, e As EventArgs) Handles Me.Load
         ' Velgeren arbeider på brukerens egen liste, så nye databaser lagres med innstillingene.
         GARSATOR.SelectDatabase.Databases = My.Settings.Databases
-        FillDatabases(Nothing)
-        If ComboBox1.Items.Count = 0 Then ChooseDatabase()
-    End Sub
-
-    ''' <summary>
-    ''' Fyller listen med brukerens databaser og åpner den gitte (eller den første).
-    ''' </summary>
-    Private Sub FillDatabases(ByVal ConnectionString As String)
-        mLoading = True
-        ComboBox1.Items.Clear()
-        For Each Item As DataBaseItem In DataBaseItem.GenerateDatabaseItems(My.Settings.Databases)
-            ComboBox1.Items.Add(Item)
-            If Item.ConnectionString = ConnectionString Then ComboBox1.SelectedItem = Item
-        Next
-        mLoading = False
-        If ComboBox1.SelectedIndex < 0 AndAlso ComboBox1.Items.Count > 0 Then
-            ComboBox1.SelectedIndex = 0
-        ElseIf ComboBox1.SelectedIndex >= 0 Then
-            OpenDatabase(CType(ComboBox1.SelectedItem, DataBaseItem).ConnectionString)
-        End If
+        ChooseDatabase()
     End Sub
 
     Private Sub Navigation_Shown(sender As Object, e As EventArgs) Handles Me.Shown
@@ -66,11 +37,6 @@ Public Class Navigation
                 OpenOrderForm()
                 OpenAdminForm()
         End Select
-    End Sub
-
-    Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
-        If mLoading OrElse ComboBox1.SelectedIndex < 0 Then Return
-        OpenDatabase(CType(ComboBox1.SelectedItem, DataBaseItem).ConnectionString)
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
@@ -91,7 +57,7 @@ Public Class Navigation
     Private Sub ChooseDatabase()
         Using f As New GARSATOR.SelectDatabase
             If f.ShowDialog = DialogResult.OK AndAlso Not String.IsNullOrEmpty(Database.CurrentDatabase) Then
-                FillDatabases(Database.CurrentDatabase)
+                OpenDatabase(Database.CurrentDatabase)
             End If
         End Using
     End Sub
@@ -114,22 +80,15 @@ Public Class Navigation
                     End If
                 End Using
             End If
-            Dim Msg As String = Convert.CheckDatabase()
-            If Not String.IsNullOrWhiteSpace(Msg) Then
-                MessageBox.Show(Msg, "Meldinger ved sjekking av database", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            End If
+            Convert.CheckDatabase()
         Catch ex As Exception
             Label2.Text = "Kunne ikke åpne databasen: " & ex.Message
             Return False
         End Try
 
         Dim TheSetup As New Setup
-        _LicenceRefused = False
-        If Not Licence.VerifyLogin(Database.CurrentDatabase, My.Computer.Name, My.User.Name) Then
-            If Not (New Licence).Login(TheSetup) Then
-                _LicenceRefused = True
-            End If
-        End If
+        _LicenceRefused = (New Licence).CheckLicence(TheSetup) <> Licence.LicenceState.Valid OrElse
+            Not (Licence.VerifyLogin(Database.CurrentDatabase, My.Computer.Name, My.User.Name) OrElse (New Licence).Login(TheSetup))
         If LicenceRefused Then
             Label2.Text = "Lisensen ble ikke godkjent. Kun programinnstillinger, statistikk, oppgjør og journaler er tilgjengelig."
         Else
@@ -140,6 +99,7 @@ Public Class Navigation
             b.BackColor = TheSetup.LoginButtonBackColor
             b.Enabled = True
         Next
+        Button2.Enabled = Not LicenceRefused
         SharedItuForm = New ITUForm
         Return True
     End Function
@@ -163,6 +123,7 @@ Public Class Navigation
     ''' tråd, slik kredittordre- og fakturaskjermbildene også gjør.
     ''' </summary>
     Public Sub OpenOrderForm()
+        If LicenceRefused Then Return
         Dim TheSetup As New Setup
         Dim FormName As String
         If TheSetup.SelfServiceOrderForm Then

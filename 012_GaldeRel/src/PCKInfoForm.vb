@@ -8,7 +8,6 @@ Public Class PCKInfoForm
         Try
             Using wc As New System.Net.WebClient
                 wc.Encoding = System.Text.Encoding.UTF8
-                wc.QueryString.Add("licenceNo", PCKBO.Setup.SharedLicenceNo)
                 TextBox1.Text = wc.DownloadString(My.Settings.PCKInfoUrl).Replace(vbLf, vbCrLf).Replace(vbCr & vbCrLf, vbCrLf)
             End Using
         Catch ex As System.Net.WebException

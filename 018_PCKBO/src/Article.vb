@@ -2,15 +2,13 @@ Imports System.Data.SqlClient
 Imports PELLANOR
 
 ''' <summary>
-''' En vare (tabellen Articles). Her står varenummer, navn, priser og bokføringsgruppe; resten av
+''' En vare (tabellen Articles). Her står prisene og bokføringsgruppen som mva-skjermbildet bruker; resten av
 ''' varens egenskaper kommer med skjermbildene som bruker dem.
 ''' </summary>
-<PCKClass("ArticleNo,Name,SalesPrice", "ArticleNo", "Vare", "Varer")>
+<PCKClass("SalesPrice", "", "Vare", "Varer")>
 Public Class Article
     Inherits ObjectBase
 
-    Private mArticleNo As String
-    Private mName As String
     Private mNetPrice As Decimal
     Private mAlternativePrice2 As Decimal
     Private mPostingGroupID As Integer
@@ -20,32 +18,7 @@ Public Class Article
         Init()
     End Sub
 
-    Public Sub New(ByVal ID As Integer)
-        Me.New()
-        Me.ID = ID
-    End Sub
-
 #Region "Propertys"
-    <PCKAttribute(PropertyType.Text, "", 100, "Varenr")>
-    Public Property ArticleNo As String
-        Get
-            Return mArticleNo
-        End Get
-        Set(value As String)
-            If ChangeProperty(mArticleNo, value) Then OnPropertyChange("ArticleNo")
-        End Set
-    End Property
-
-    <PCKAttribute(PropertyType.Text, "", 200, "Navn")>
-    Public Property Name As String
-        Get
-            Return mName
-        End Get
-        Set(value As String)
-            If ChangeProperty(mName, value) Then OnPropertyChange("Name")
-        End Set
-    End Property
-
     ''' <summary>
     ''' Utsalgspris uten mva.
     ''' </summary>
@@ -123,8 +96,6 @@ Public Class Article
         Get
             Return New ColumnDef() {
                 New ColumnDef("ArticleID", "int", True, False, String.Empty),
-                New ColumnDef("ArticleNo", "nvarchar(50)", False),
-                New ColumnDef("Name", "nvarchar(200)", False),
                 New ColumnDef("NetPrice", "decimal(18,4)", False, False, "0"),
                 New ColumnDef("AlternativePrice2", "decimal(18,4)", False, False, "0"),
                 New ColumnDef("PostingGroupID", "int", False, "PostingGroups", "PostingGroupID")}
@@ -136,8 +107,6 @@ Public Class Article
     End Sub
 
     Protected Overrides Sub ClearMe()
-        mArticleNo = String.Empty
-        mName = String.Empty
         mNetPrice = 0
         mAlternativePrice2 = 0
         mPostingGroupID = 0
@@ -161,18 +130,16 @@ Public Class Article
         If SqlReader Is Nothing Then
             ResetSqlConnection()
             SqlCon.Open()
-            Dim cmd As New SqlCommand("select ArticleID, ArticleNo, Name, NetPrice, AlternativePrice2, PostingGroupID from Articles" & If(String.IsNullOrEmpty(filter), "", " where " & filter) & " order by ArticleID", SqlCon)
+            Dim cmd As New SqlCommand("select ArticleID, NetPrice, AlternativePrice2, PostingGroupID from Articles" & If(String.IsNullOrEmpty(filter), "", " where " & filter) & " order by ArticleID", SqlCon)
             SqlReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
         End If
         Dim found = SqlReader.Read()
         If found Then
             Dim oldID = mID
             mID = SqlReader.GetInt32(0)
-            mArticleNo = IsNull(SqlReader(1), String.Empty)
-            mName = IsNull(SqlReader(2), String.Empty)
-            mNetPrice = IsNull(SqlReader(3), 0D)
-            mAlternativePrice2 = IsNull(SqlReader(4), 0D)
-            mPostingGroupID = IsNull(SqlReader(5), 0)
+            mNetPrice = IsNull(SqlReader(1), 0D)
+            mAlternativePrice2 = IsNull(SqlReader(2), 0D)
+            mPostingGroupID = IsNull(SqlReader(3), 0)
             mPostingGroup = Nothing
             SetObjectState(IObjectBase.ObjectStateEnum.Unchanged)
             SetIsChanged(False)
@@ -187,13 +154,11 @@ Public Class Article
         ResetSqlConnection()
         Using cmd As SqlCommand = SqlCon.CreateCommand
             If mID = 0 Then
-                cmd.CommandText = "insert into Articles (ArticleNo, Name, NetPrice, AlternativePrice2, PostingGroupID) values (@ArticleNo, @Name, @NetPrice, @AlternativePrice2, @PostingGroupID); select cast(scope_identity() as int)"
+                cmd.CommandText = "insert into Articles (NetPrice, AlternativePrice2, PostingGroupID) values (@NetPrice, @AlternativePrice2, @PostingGroupID); select cast(scope_identity() as int)"
             Else
-                cmd.CommandText = "update Articles set ArticleNo=@ArticleNo, Name=@Name, NetPrice=@NetPrice, AlternativePrice2=@AlternativePrice2, PostingGroupID=@PostingGroupID where ArticleID=@ArticleID; select @ArticleID"
+                cmd.CommandText = "update Articles set NetPrice=@NetPrice, AlternativePrice2=@AlternativePrice2, PostingGroupID=@PostingGroupID where ArticleID=@ArticleID; select @ArticleID"
             End If
             cmd.Parameters.AddWithValue("ArticleID", mID)
-            cmd.Parameters.AddWithValue("ArticleNo", If(mArticleNo, String.Empty))
-            cmd.Parameters.AddWithValue("Name", If(mName, String.Empty))
             cmd.Parameters.AddWithValue("NetPrice", mNetPrice)
             cmd.Parameters.AddWithValue("AlternativePrice2", mAlternativePrice2)
             cmd.Parameters.AddWithValue("PostingGroupID", If(mPostingGroupID = 0, CObj(DBNull.Value), mPostingGroupID))

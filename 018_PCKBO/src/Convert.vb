@@ -2,8 +2,7 @@ Imports System.Data.SqlClient
 Imports PELLANOR
 
 ''' <summary>
-''' Oppretter og oppdaterer databasens tabeller, og videresender System.Convert sine
-''' hjelpefunksjoner for filer som importerer PCKBO.
+''' Oppretter og oppdaterer databasens tabeller.
 ''' </summary>
 Public Class Convert
 
@@ -11,8 +10,6 @@ Public Class Convert
     ''' Databaseversjonen denne utgaven av tabellene svarer til.
     ''' </summary>
     Public Shared ReadOnly DatabaseVersion As New Version(1, 0, 0, 0)
-
-    Public Shared Event StatusChanged(ByVal Text As String)
 
     Public Enum OpenDaysTakings
         None
@@ -38,25 +35,17 @@ Public Class Convert
     ''' greit).
     ''' </summary>
     Public Shared Function CheckDatabase() As String
-        Dim Messages As New Text.StringBuilder
-        RaiseEvent StatusChanged("Oppdaterer tabellen Setup")
         Database.UpdateTable("Setup", Setup.Columns)
-        RaiseEvent StatusChanged("Oppdaterer tabellen LicenceLogins")
         Database.UpdateTable("LicenceLogins", Licence.Columns)
-        RaiseEvent StatusChanged("Oppdaterer tabellen WebShops")
         Database.UpdateTable("WebShops", WebShop.Columns)
-        RaiseEvent StatusChanged("Oppdaterer tabellen Vats")
         Database.UpdateTable("Vats", Vat.Columns)
-        RaiseEvent StatusChanged("Oppdaterer tabellen PostingGroups")
         Database.UpdateTable("PostingGroups", PostingGroup.Columns)
-        RaiseEvent StatusChanged("Oppdaterer tabellen Articles")
         Database.UpdateTable("Articles", Article.Columns)
 
         Dim TheSetup As New Setup
         TheSetup.DbVersion = DatabaseVersion.ToString
         TheSetup.Save()
-        RaiseEvent StatusChanged("Databasen er oppdatert")
-        Return Messages.ToString.Trim
+        Return String.Empty
     End Function
 
     ''' <summary>
@@ -83,15 +72,4 @@ Public Class Convert
         End Using
     End Function
 
-#Region "System.Convert"
-    Public Shared Function FromBase64String(ByVal s As String) As Byte()
-        Return System.Convert.FromBase64String(s)
-    End Function
-    Public Shared Function ToBase64String(ByVal inArray As Byte()) As String
-        Return System.Convert.ToBase64String(inArray)
-    End Function
-    Public Shared Function ToInt32(ByVal value As String, ByVal fromBase As Integer) As Integer
-        Return System.Convert.ToInt32(value, fromBase)
-    End Function
-#End Region
 End Class

@@ -48,11 +48,11 @@ Public Class Licence
     ''' godtar det; da lagres innloggingen i databasen.
     ''' </summary>
     Public Function Login(ByVal Setup As Setup) As Boolean
-        If Ask("login", Setup, My.Computer.Name, Environment.UserName) <> "Valid" Then Return False
+        If Ask("login", Setup, My.Computer.Name, My.User.Name) <> "Valid" Then Return False
         Using dbc As New SqlConnection(Database.CurrentDatabase)
             Using cmd As New SqlCommand("insert into LicenceLogins (MachineName, UserName, LoginDate) values (@MachineName, @UserName, getdate())", dbc)
                 cmd.Parameters.AddWithValue("MachineName", My.Computer.Name)
-                cmd.Parameters.AddWithValue("UserName", Environment.UserName)
+                cmd.Parameters.AddWithValue("UserName", My.User.Name)
                 dbc.Open()
                 cmd.ExecuteNonQuery()
             End Using
@@ -77,19 +77,6 @@ Public Class Licence
             Return False
         End Try
     End Function
-
-    ''' <summary>
-    ''' Sender en feil til lisenstjeneren; feil under sendingen ignoreres.
-    ''' </summary>
-    Public Shared Sub ReportError(ByVal ex As Exception)
-        Try
-            Using wc As New WebClient
-                wc.Encoding = Text.Encoding.UTF8
-                wc.UploadString(Settings.Default.LicenceServerUrl & "error", ex.ToString)
-            End Using
-        Catch
-        End Try
-    End Sub
 
     Private Shared Function Ask(ByVal Command As String, ByVal Setup As Setup, ByVal MachineName As String, ByVal UserName As String) As String
         Try

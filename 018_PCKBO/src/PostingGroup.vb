@@ -2,14 +2,13 @@ Imports System.Data.SqlClient
 Imports PELLANOR
 
 ''' <summary>
-''' Bokføringsgruppe (tabellen PostingGroups): navn og mva-satsene for vanlig (Vat1) og
+''' Bokføringsgruppe (tabellen PostingGroups): mva-satsene for vanlig (Vat1) og
 ''' alternativ (Vat2) pris.
 ''' </summary>
-<PCKClass("Name,Vat1.Name,Vat2.Name", "Name", "Bokføringsgruppe", "Bokføringsgrupper")>
+<PCKClass("Vat1.Name,Vat2.Name", "", "Bokføringsgruppe", "Bokføringsgrupper")>
 Public Class PostingGroup
     Inherits ObjectBase
 
-    Private mName As String
     Private mVat1ID As Integer
     Private mVat1 As Vat
     Private mVat2ID As Integer
@@ -25,16 +24,6 @@ Public Class PostingGroup
     End Sub
 
 #Region "Propertys"
-    <PCKAttribute(PropertyType.Text, "", 150, "Navn")>
-    Public Property Name As String
-        Get
-            Return mName
-        End Get
-        Set(value As String)
-            If ChangeProperty(mName, value) Then OnPropertyChange("Name")
-        End Set
-    End Property
-
     <PCKAttribute(PropertyType.PCKObject, "", 100, "Mva")>
     Public ReadOnly Property Vat1 As Vat
         Get
@@ -73,7 +62,6 @@ Public Class PostingGroup
         Get
             Return New ColumnDef() {
                 New ColumnDef("PostingGroupID", "int", True, False, String.Empty),
-                New ColumnDef("Name", "nvarchar(50)", False),
                 New ColumnDef("Vat1ID", "int", False, "Vats", "VatID"),
                 New ColumnDef("Vat2ID", "int", False, "Vats", "VatID")}
         End Get
@@ -84,7 +72,6 @@ Public Class PostingGroup
     End Sub
 
     Protected Overrides Sub ClearMe()
-        mName = String.Empty
         mVat1ID = 0
         If mVat1 IsNot Nothing Then mVat1.Clear()
         mVat2ID = 0
@@ -108,16 +95,15 @@ Public Class PostingGroup
         If SqlReader Is Nothing Then
             ResetSqlConnection()
             SqlCon.Open()
-            Dim cmd As New SqlCommand("select PostingGroupID, Name, Vat1ID, Vat2ID from PostingGroups" & If(String.IsNullOrEmpty(filter), "", " where " & filter) & " order by PostingGroupID", SqlCon)
+            Dim cmd As New SqlCommand("select PostingGroupID, Vat1ID, Vat2ID from PostingGroups" & If(String.IsNullOrEmpty(filter), "", " where " & filter) & " order by PostingGroupID", SqlCon)
             SqlReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
         End If
         Dim found = SqlReader.Read()
         If found Then
             Dim oldID = mID
             mID = SqlReader.GetInt32(0)
-            mName = IsNull(SqlReader(1), String.Empty)
-            mVat1ID = IsNull(SqlReader(2), 0)
-            mVat2ID = IsNull(SqlReader(3), 0)
+            mVat1ID = IsNull(SqlReader(1), 0)
+            mVat2ID = IsNull(SqlReader(2), 0)
             ' Satsene hentes på nytt neste gang de brukes.
             mVat1 = Nothing
             mVat2 = Nothing
@@ -134,12 +120,11 @@ Public Class PostingGroup
         ResetSqlConnection()
         Using cmd As SqlCommand = SqlCon.CreateCommand
             If mID = 0 Then
-                cmd.CommandText = "insert into PostingGroups (Name, Vat1ID, Vat2ID) values (@Name, @Vat1ID, @Vat2ID); select cast(scope_identity() as int)"
+                cmd.CommandText = "insert into PostingGroups (Vat1ID, Vat2ID) values (@Vat1ID, @Vat2ID); select cast(scope_identity() as int)"
             Else
-                cmd.CommandText = "update PostingGroups set Name=@Name, Vat1ID=@Vat1ID, Vat2ID=@Vat2ID where PostingGroupID=@PostingGroupID; select @PostingGroupID"
+                cmd.CommandText = "update PostingGroups set Vat1ID=@Vat1ID, Vat2ID=@Vat2ID where PostingGroupID=@PostingGroupID; select @PostingGroupID"
             End If
             cmd.Parameters.AddWithValue("PostingGroupID", mID)
-            cmd.Parameters.AddWithValue("Name", If(mName, String.Empty))
             cmd.Parameters.AddWithValue("Vat1ID", If(mVat1ID = 0, CObj(DBNull.Value), mVat1ID))
             cmd.Parameters.AddWithValue("Vat2ID", If(mVat2ID = 0, CObj(DBNull.Value), mVat2ID))
             SqlCon.Open()

@@ -1,4 +1,3 @@
-Imports System.ComponentModel
 Imports System.Data.SqlClient
 Imports PELLANOR
 
@@ -14,16 +13,7 @@ Public Class Setup
 #Region "Mine variable"
     Private mDbVersion As String
     Private mName As String
-    Private mName2 As String
-    Private mMailingAddress As String
-    Private mMailingZip As String
     Private mMailingCity As String
-    Private mCompanyNo As String
-    Private mTelephone As String
-    Private mTelefax As String
-    Private mCompanyEmail As String
-    Private mCompanyWeb As String
-    Private mBankAccount As String
     Private mLicenceNo As String
     Private mLicenceCode As String
     Private mExpireDate As Date
@@ -31,7 +21,6 @@ Public Class Setup
     Private mLoginName As String
     Private mEmployeeID As Integer
     Private mAdminPassword As String
-    Private mOrderClearPassword As String
     Private mLoginButtonForeColor As Color
     Private mLoginButtonBackColor As Color
     Private mAutoOpenForm As Integer
@@ -71,33 +60,6 @@ Public Class Setup
             If ChangeProperty(mName, value) Then OnPropertyChange("Name")
         End Set
     End Property
-    <PCKAttribute(PropertyType.Text, "", 150, "Navn 2")>
-    Public Property Name2 As String
-        Get
-            Return mName2
-        End Get
-        Set(value As String)
-            If ChangeProperty(mName2, value) Then OnPropertyChange("Name2")
-        End Set
-    End Property
-    <PCKAttribute(PropertyType.Text, "", 150, "Adresse")>
-    Public Property MailingAddress As String
-        Get
-            Return mMailingAddress
-        End Get
-        Set(value As String)
-            If ChangeProperty(mMailingAddress, value) Then OnPropertyChange("MailingAddress")
-        End Set
-    End Property
-    <PCKAttribute(PropertyType.Text, "", 50, "Postnr")>
-    Public Property MailingZip As String
-        Get
-            Return mMailingZip
-        End Get
-        Set(value As String)
-            If ChangeProperty(mMailingZip, value) Then OnPropertyChange("MailingZip")
-        End Set
-    End Property
     <PCKAttribute(PropertyType.Text, "", 100, "Poststed")>
     Public Property MailingCity As String
         Get
@@ -105,60 +67,6 @@ Public Class Setup
         End Get
         Set(value As String)
             If ChangeProperty(mMailingCity, value) Then OnPropertyChange("MailingCity")
-        End Set
-    End Property
-    <PCKAttribute(PropertyType.Text, "", 100, "Org.nr")>
-    Public Property CompanyNo As String
-        Get
-            Return mCompanyNo
-        End Get
-        Set(value As String)
-            If ChangeProperty(mCompanyNo, value) Then OnPropertyChange("CompanyNo")
-        End Set
-    End Property
-    <PCKAttribute(PropertyType.Text, "", 100, "Telefon")>
-    Public Property Telephone As String
-        Get
-            Return mTelephone
-        End Get
-        Set(value As String)
-            If ChangeProperty(mTelephone, value) Then OnPropertyChange("Telephone")
-        End Set
-    End Property
-    <PCKAttribute(PropertyType.Text, "", 100, "Telefaks")>
-    Public Property Telefax As String
-        Get
-            Return mTelefax
-        End Get
-        Set(value As String)
-            If ChangeProperty(mTelefax, value) Then OnPropertyChange("Telefax")
-        End Set
-    End Property
-    <PCKAttribute(PropertyType.Text, "", 150, "E-post")>
-    Public Property CompanyEmail As String
-        Get
-            Return mCompanyEmail
-        End Get
-        Set(value As String)
-            If ChangeProperty(mCompanyEmail, value) Then OnPropertyChange("CompanyEmail")
-        End Set
-    End Property
-    <PCKAttribute(PropertyType.Text, "", 150, "Web")>
-    Public Property CompanyWeb As String
-        Get
-            Return mCompanyWeb
-        End Get
-        Set(value As String)
-            If ChangeProperty(mCompanyWeb, value) Then OnPropertyChange("CompanyWeb")
-        End Set
-    End Property
-    <PCKAttribute(PropertyType.Text, "", 100, "Bankkonto")>
-    Public Property BankAccount As String
-        Get
-            Return mBankAccount
-        End Get
-        Set(value As String)
-            If ChangeProperty(mBankAccount, value) Then OnPropertyChange("BankAccount")
         End Set
     End Property
     <PCKAttribute(PropertyType.Text, "", 80, "Lisensnr", True)>
@@ -222,15 +130,6 @@ Public Class Setup
         End Get
         Set(value As String)
             If ChangeProperty(mAdminPassword, value) Then OnPropertyChange("AdminPassword")
-        End Set
-    End Property
-    <PCKAttribute(PropertyType.Text, "", 80, "Passord for å tømme ordre")>
-    Public Property OrderClearPassword As String
-        Get
-            Return mOrderClearPassword
-        End Get
-        Set(value As String)
-            If ChangeProperty(mOrderClearPassword, value) Then OnPropertyChange("OrderClearPassword")
         End Set
     End Property
     <PCKAttribute(PropertyType.Native, "", 80, "Tekstfarge innlogging")>
@@ -379,12 +278,6 @@ Public Class Setup
             Return If(s Is Nothing, String.Empty, s.Name)
         End Get
     End Property
-    Public Shared ReadOnly Property SharedName2 As String
-        Get
-            Dim s = GetShared()
-            Return If(s Is Nothing, String.Empty, s.Name2)
-        End Get
-    End Property
     Public Shared ReadOnly Property SharedMailingCity As String
         Get
             Dim s = GetShared()
@@ -395,12 +288,6 @@ Public Class Setup
         Get
             Dim s = GetShared()
             Return If(s Is Nothing, String.Empty, s.LoginName)
-        End Get
-    End Property
-    Public Shared ReadOnly Property SharedLicenceNo As String
-        Get
-            Dim s = GetShared()
-            Return If(s Is Nothing, String.Empty, s.LicenceNo)
         End Get
     End Property
     Public Shared ReadOnly Property SharedLightVersion As Boolean
@@ -432,11 +319,7 @@ Public Class Setup
     ''' </summary>
     Public Shared ReadOnly Property SharedCultureSpecificLanguage As String
         Get
-            Dim s As Setup = Nothing
-            Try
-                s = GetShared()
-            Catch ex As Exception
-            End Try
+            Dim s = GetShared()
             Return IsNullOrEmpty(If(s Is Nothing, Nothing, s.CultureSpecificLanguage), "nb-NO")
         End Get
     End Property
@@ -462,16 +345,7 @@ Public Class Setup
                 New ColumnDef("SetupID", "int", True, False, String.Empty),
                 New ColumnDef("DbVersion", "varchar(20)", False),
                 New ColumnDef("Name", "nvarchar(100)", False),
-                New ColumnDef("Name2", "nvarchar(100)", False),
-                New ColumnDef("MailingAddress", "nvarchar(100)", False),
-                New ColumnDef("MailingZip", "nvarchar(20)", False),
                 New ColumnDef("MailingCity", "nvarchar(100)", False),
-                New ColumnDef("CompanyNo", "nvarchar(50)", False),
-                New ColumnDef("Telephone", "nvarchar(50)", False),
-                New ColumnDef("Telefax", "nvarchar(50)", False),
-                New ColumnDef("CompanyEmail", "nvarchar(100)", False),
-                New ColumnDef("CompanyWeb", "nvarchar(100)", False),
-                New ColumnDef("BankAccount", "nvarchar(50)", False),
                 New ColumnDef("LicenceNo", "nvarchar(50)", False),
                 New ColumnDef("LicenceCode", "nvarchar(200)", False),
                 New ColumnDef("ExpireDate", "datetime", False),
@@ -479,7 +353,6 @@ Public Class Setup
                 New ColumnDef("LoginName", "nvarchar(100)", False),
                 New ColumnDef("EmployeeID", "int", False, False, "0"),
                 New ColumnDef("AdminPassword", "nvarchar(50)", False),
-                New ColumnDef("OrderClearPassword", "nvarchar(50)", False),
                 New ColumnDef("LoginButtonForeColor", "int", False, False, "0"),
                 New ColumnDef("LoginButtonBackColor", "int", False, False, "0"),
                 New ColumnDef("AutoOpenForm", "int", False, False, "0"),
@@ -501,16 +374,7 @@ Public Class Setup
     Protected Overrides Sub ClearMe()
         mDbVersion = String.Empty
         mName = String.Empty
-        mName2 = String.Empty
-        mMailingAddress = String.Empty
-        mMailingZip = String.Empty
         mMailingCity = String.Empty
-        mCompanyNo = String.Empty
-        mTelephone = String.Empty
-        mTelefax = String.Empty
-        mCompanyEmail = String.Empty
-        mCompanyWeb = String.Empty
-        mBankAccount = String.Empty
         mLicenceNo = String.Empty
         mLicenceCode = String.Empty
         mExpireDate = Date.MinValue
@@ -518,7 +382,6 @@ Public Class Setup
         mLoginName = String.Empty
         mEmployeeID = 0
         mAdminPassword = String.Empty
-        mOrderClearPassword = String.Empty
         mLoginButtonForeColor = Color.Black
         mLoginButtonBackColor = SystemColors.Control
         mAutoOpenForm = 0
@@ -551,7 +414,7 @@ Public Class Setup
         If OwnConnection Then
             ResetSqlConnection()
             Dim cmd As SqlCommand = SqlCon.CreateCommand
-            cmd.CommandText = "select top 1 SetupID, DbVersion, Name, Name2, MailingAddress, MailingZip, MailingCity, CompanyNo, Telephone, Telefax, CompanyEmail, CompanyWeb, BankAccount, LicenceNo, LicenceCode, ExpireDate, Users, LoginName, EmployeeID, AdminPassword, OrderClearPassword, LoginButtonForeColor, LoginButtonBackColor, AutoOpenForm, SelfServiceOrderForm, WebRegisterUrl, WebRegisterVersion, LightVersion, ApproveDaystakings, CultureSpecificLanguage, SizeName, ColorName from Setup" & If(String.IsNullOrEmpty(filter), "", " where " & filter) & " order by SetupID"
+            cmd.CommandText = "select top 1 SetupID, DbVersion, Name, MailingCity, LicenceNo, LicenceCode, ExpireDate, Users, LoginName, EmployeeID, AdminPassword, LoginButtonForeColor, LoginButtonBackColor, AutoOpenForm, SelfServiceOrderForm, WebRegisterUrl, WebRegisterVersion, LightVersion, ApproveDaystakings, CultureSpecificLanguage, SizeName, ColorName from Setup" & If(String.IsNullOrEmpty(filter), "", " where " & filter) & " order by SetupID"
             Try
                 SqlCon.Open()
                 SqlReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
@@ -567,35 +430,25 @@ Public Class Setup
             mID = SqlReader.GetInt32(0)
             mDbVersion = IsNull(SqlReader(1), String.Empty)
             mName = IsNull(SqlReader(2), String.Empty)
-            mName2 = IsNull(SqlReader(3), String.Empty)
-            mMailingAddress = IsNull(SqlReader(4), String.Empty)
-            mMailingZip = IsNull(SqlReader(5), String.Empty)
-            mMailingCity = IsNull(SqlReader(6), String.Empty)
-            mCompanyNo = IsNull(SqlReader(7), String.Empty)
-            mTelephone = IsNull(SqlReader(8), String.Empty)
-            mTelefax = IsNull(SqlReader(9), String.Empty)
-            mCompanyEmail = IsNull(SqlReader(10), String.Empty)
-            mCompanyWeb = IsNull(SqlReader(11), String.Empty)
-            mBankAccount = IsNull(SqlReader(12), String.Empty)
-            mLicenceNo = IsNull(SqlReader(13), String.Empty)
-            mLicenceCode = IsNull(SqlReader(14), String.Empty)
-            mExpireDate = IsNull(SqlReader(15), Date.MinValue)
-            mUsers = IsNull(SqlReader(16), 0)
-            mLoginName = IsNull(SqlReader(17), String.Empty)
-            mEmployeeID = IsNull(SqlReader(18), 0)
-            mAdminPassword = IsNull(SqlReader(19), String.Empty)
-            mOrderClearPassword = IsNull(SqlReader(20), String.Empty)
-            mLoginButtonForeColor = Color.FromArgb(IsNull(SqlReader(21), Color.Black.ToArgb))
-            mLoginButtonBackColor = Color.FromArgb(IsNull(SqlReader(22), SystemColors.Control.ToArgb))
-            mAutoOpenForm = IsNull(SqlReader(23), 0)
-            mSelfServiceOrderForm = IsNull(SqlReader(24), False)
-            mWebRegisterUrl = IsNull(SqlReader(25), String.Empty)
-            mWebRegisterVersion = CType(IsNull(SqlReader(26), 0), WebRegisterVersionEnum)
-            mLightVersion = IsNull(SqlReader(27), False)
-            mApproveDaystakings = IsNull(SqlReader(28), False)
-            mCultureSpecificLanguage = IsNull(SqlReader(29), String.Empty)
-            mSizeName = IsNull(SqlReader(30), String.Empty)
-            mColorName = IsNull(SqlReader(31), String.Empty)
+            mMailingCity = IsNull(SqlReader(3), String.Empty)
+            mLicenceNo = IsNull(SqlReader(4), String.Empty)
+            mLicenceCode = IsNull(SqlReader(5), String.Empty)
+            mExpireDate = IsNull(SqlReader(6), Date.MinValue)
+            mUsers = IsNull(SqlReader(7), 0)
+            mLoginName = IsNull(SqlReader(8), String.Empty)
+            mEmployeeID = IsNull(SqlReader(9), 0)
+            mAdminPassword = IsNull(SqlReader(10), String.Empty)
+            mLoginButtonForeColor = Color.FromArgb(IsNull(SqlReader(11), Color.Black.ToArgb))
+            mLoginButtonBackColor = Color.FromArgb(IsNull(SqlReader(12), SystemColors.Control.ToArgb))
+            mAutoOpenForm = IsNull(SqlReader(13), 0)
+            mSelfServiceOrderForm = IsNull(SqlReader(14), False)
+            mWebRegisterUrl = IsNull(SqlReader(15), String.Empty)
+            mWebRegisterVersion = CType(IsNull(SqlReader(16), 0), WebRegisterVersionEnum)
+            mLightVersion = IsNull(SqlReader(17), False)
+            mApproveDaystakings = IsNull(SqlReader(18), False)
+            mCultureSpecificLanguage = IsNull(SqlReader(19), String.Empty)
+            mSizeName = IsNull(SqlReader(20), String.Empty)
+            mColorName = IsNull(SqlReader(21), String.Empty)
             If closeReader Then SqlReader.Close()
             SetObjectState(IObjectBase.ObjectStateEnum.Unchanged)
             SetIsChanged(False)
@@ -614,24 +467,15 @@ Public Class Setup
         ResetSqlConnection()
         Using cmd As SqlCommand = SqlCon.CreateCommand
             If mID = 0 Then
-                cmd.CommandText = "insert into Setup (DbVersion, Name, Name2, MailingAddress, MailingZip, MailingCity, CompanyNo, Telephone, Telefax, CompanyEmail, CompanyWeb, BankAccount, LicenceNo, LicenceCode, ExpireDate, Users, LoginName, EmployeeID, AdminPassword, OrderClearPassword, LoginButtonForeColor, LoginButtonBackColor, AutoOpenForm, SelfServiceOrderForm, WebRegisterUrl, WebRegisterVersion, LightVersion, ApproveDaystakings, CultureSpecificLanguage, SizeName, ColorName) " &
-                                  "values (@DbVersion, @Name, @Name2, @MailingAddress, @MailingZip, @MailingCity, @CompanyNo, @Telephone, @Telefax, @CompanyEmail, @CompanyWeb, @BankAccount, @LicenceNo, @LicenceCode, @ExpireDate, @Users, @LoginName, @EmployeeID, @AdminPassword, @OrderClearPassword, @LoginButtonForeColor, @LoginButtonBackColor, @AutoOpenForm, @SelfServiceOrderForm, @WebRegisterUrl, @WebRegisterVersion, @LightVersion, @ApproveDaystakings, @CultureSpecificLanguage, @SizeName, @ColorName); select cast(scope_identity() as int)"
+                cmd.CommandText = "insert into Setup (DbVersion, Name, MailingCity, LicenceNo, LicenceCode, ExpireDate, Users, LoginName, EmployeeID, AdminPassword, LoginButtonForeColor, LoginButtonBackColor, AutoOpenForm, SelfServiceOrderForm, WebRegisterUrl, WebRegisterVersion, LightVersion, ApproveDaystakings, CultureSpecificLanguage, SizeName, ColorName) " &
+                                  "values (@DbVersion, @Name, @MailingCity, @LicenceNo, @LicenceCode, @ExpireDate, @Users, @LoginName, @EmployeeID, @AdminPassword, @LoginButtonForeColor, @LoginButtonBackColor, @AutoOpenForm, @SelfServiceOrderForm, @WebRegisterUrl, @WebRegisterVersion, @LightVersion, @ApproveDaystakings, @CultureSpecificLanguage, @SizeName, @ColorName); select cast(scope_identity() as int)"
             Else
-                cmd.CommandText = "update Setup set DbVersion=@DbVersion, Name=@Name, Name2=@Name2, MailingAddress=@MailingAddress, MailingZip=@MailingZip, MailingCity=@MailingCity, CompanyNo=@CompanyNo, Telephone=@Telephone, Telefax=@Telefax, CompanyEmail=@CompanyEmail, CompanyWeb=@CompanyWeb, BankAccount=@BankAccount, LicenceNo=@LicenceNo, LicenceCode=@LicenceCode, ExpireDate=@ExpireDate, Users=@Users, LoginName=@LoginName, EmployeeID=@EmployeeID, AdminPassword=@AdminPassword, OrderClearPassword=@OrderClearPassword, LoginButtonForeColor=@LoginButtonForeColor, LoginButtonBackColor=@LoginButtonBackColor, AutoOpenForm=@AutoOpenForm, SelfServiceOrderForm=@SelfServiceOrderForm, WebRegisterUrl=@WebRegisterUrl, WebRegisterVersion=@WebRegisterVersion, LightVersion=@LightVersion, ApproveDaystakings=@ApproveDaystakings, CultureSpecificLanguage=@CultureSpecificLanguage, SizeName=@SizeName, ColorName=@ColorName where SetupID=@SetupID"
+                cmd.CommandText = "update Setup set DbVersion=@DbVersion, Name=@Name, MailingCity=@MailingCity, LicenceNo=@LicenceNo, LicenceCode=@LicenceCode, ExpireDate=@ExpireDate, Users=@Users, LoginName=@LoginName, EmployeeID=@EmployeeID, AdminPassword=@AdminPassword, LoginButtonForeColor=@LoginButtonForeColor, LoginButtonBackColor=@LoginButtonBackColor, AutoOpenForm=@AutoOpenForm, SelfServiceOrderForm=@SelfServiceOrderForm, WebRegisterUrl=@WebRegisterUrl, WebRegisterVersion=@WebRegisterVersion, LightVersion=@LightVersion, ApproveDaystakings=@ApproveDaystakings, CultureSpecificLanguage=@CultureSpecificLanguage, SizeName=@SizeName, ColorName=@ColorName where SetupID=@SetupID"
                 cmd.Parameters.AddWithValue("SetupID", mID)
             End If
             cmd.Parameters.AddWithValue("DbVersion", mDbVersion)
             cmd.Parameters.AddWithValue("Name", mName)
-            cmd.Parameters.AddWithValue("Name2", mName2)
-            cmd.Parameters.AddWithValue("MailingAddress", mMailingAddress)
-            cmd.Parameters.AddWithValue("MailingZip", mMailingZip)
             cmd.Parameters.AddWithValue("MailingCity", mMailingCity)
-            cmd.Parameters.AddWithValue("CompanyNo", mCompanyNo)
-            cmd.Parameters.AddWithValue("Telephone", mTelephone)
-            cmd.Parameters.AddWithValue("Telefax", mTelefax)
-            cmd.Parameters.AddWithValue("CompanyEmail", mCompanyEmail)
-            cmd.Parameters.AddWithValue("CompanyWeb", mCompanyWeb)
-            cmd.Parameters.AddWithValue("BankAccount", mBankAccount)
             cmd.Parameters.AddWithValue("LicenceNo", mLicenceNo)
             cmd.Parameters.AddWithValue("LicenceCode", mLicenceCode)
             cmd.Parameters.Add("ExpireDate", SqlDbType.DateTime).Value = If(mExpireDate = Date.MinValue, CObj(DBNull.Value), mExpireDate)
@@ -639,7 +483,6 @@ Public Class Setup
             cmd.Parameters.AddWithValue("LoginName", mLoginName)
             cmd.Parameters.AddWithValue("EmployeeID", mEmployeeID)
             cmd.Parameters.AddWithValue("AdminPassword", mAdminPassword)
-            cmd.Parameters.AddWithValue("OrderClearPassword", mOrderClearPassword)
             cmd.Parameters.AddWithValue("LoginButtonForeColor", mLoginButtonForeColor.ToArgb)
             cmd.Parameters.AddWithValue("LoginButtonBackColor", mLoginButtonBackColor.ToArgb)
             cmd.Parameters.AddWithValue("AutoOpenForm", mAutoOpenForm)

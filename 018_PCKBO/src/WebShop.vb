@@ -4,11 +4,10 @@ Imports PELLANOR
 ''' <summary>
 ''' Nettbutikken knyttet til denne databasen (tabellen WebShops, én rad når den er opprettet).
 ''' </summary>
-<PCKClass("WsUrl", "WsUrl", "Nettbutikk", "Nettbutikker")>
+<PCKClass("Activated", "", "Nettbutikk", "Nettbutikker")>
 Public Class WebShop
     Inherits ObjectBase
 
-    Private mWsUrl As String
     Private mActivated As Boolean
 
     Public Sub New()
@@ -16,16 +15,6 @@ Public Class WebShop
         Init()
         Fetch("1=1")
     End Sub
-
-    <PCKAttribute(PropertyType.Text, "", 200, "Adresse")>
-    Public Property WsUrl As String
-        Get
-            Return mWsUrl
-        End Get
-        Set(value As String)
-            If ChangeProperty(mWsUrl, value) Then OnPropertyChange("WsUrl")
-        End Set
-    End Property
 
     <PCKAttribute(PropertyType.Native, "", 50, "Aktivert", True)>
     Public ReadOnly Property Activated As Boolean
@@ -43,20 +32,10 @@ Public Class WebShop
         End Get
     End Property
 
-    ''' <summary>
-    ''' Markerer nettbutikken som aktivert (raden lages om den mangler).
-    ''' </summary>
-    Public Shared Sub Activate()
-        Dim w As New WebShop
-        w.mActivated = True
-        w.Save()
-    End Sub
-
     Friend Shared ReadOnly Property Columns As ColumnDef()
         Get
             Return New ColumnDef() {
                 New ColumnDef("WebShopID", "int", True, False, String.Empty),
-                New ColumnDef("WsUrl", "nvarchar(200)", False),
                 New ColumnDef("Activated", "bit", False, False, "0")}
         End Get
     End Property
@@ -66,7 +45,6 @@ Public Class WebShop
     End Sub
 
     Protected Overrides Sub ClearMe()
-        mWsUrl = String.Empty
         mActivated = False
     End Sub
 
@@ -87,7 +65,7 @@ Public Class WebShop
         If SqlReader Is Nothing Then
             ResetSqlConnection()
             Dim cmd As SqlCommand = SqlCon.CreateCommand
-            cmd.CommandText = "select top 1 WebShopID, WsUrl, Activated from WebShops" & If(String.IsNullOrEmpty(filter), "", " where " & filter) & " order by WebShopID"
+            cmd.CommandText = "select top 1 WebShopID, Activated from WebShops" & If(String.IsNullOrEmpty(filter), "", " where " & filter) & " order by WebShopID"
             Try
                 SqlCon.Open()
                 SqlReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
@@ -100,8 +78,7 @@ Public Class WebShop
         End If
         If SqlReader.Read Then
             mID = SqlReader.GetInt32(0)
-            mWsUrl = IsNull(SqlReader(1), String.Empty)
-            mActivated = IsNull(SqlReader(2), False)
+            mActivated = IsNull(SqlReader(1), False)
             If closeReader Then SqlReader.Close()
             SetObjectState(IObjectBase.ObjectStateEnum.Unchanged)
             SetIsChanged(False)
@@ -120,12 +97,11 @@ Public Class WebShop
         ResetSqlConnection()
         Using cmd As SqlCommand = SqlCon.CreateCommand
             If mID = 0 Then
-                cmd.CommandText = "insert into WebShops (WsUrl, Activated) values (@WsUrl, @Activated); select cast(scope_identity() as int)"
+                cmd.CommandText = "insert into WebShops (Activated) values (@Activated); select cast(scope_identity() as int)"
             Else
-                cmd.CommandText = "update WebShops set WsUrl=@WsUrl, Activated=@Activated where WebShopID=@WebShopID"
+                cmd.CommandText = "update WebShops set Activated=@Activated where WebShopID=@WebShopID"
                 cmd.Parameters.AddWithValue("WebShopID", mID)
             End If
-            cmd.Parameters.AddWithValue("WsUrl", mWsUrl)
             cmd.Parameters.AddWithValue("Activated", mActivated)
             SqlCon.Open()
             Try

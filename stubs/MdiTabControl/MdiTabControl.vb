@@ -94,12 +94,6 @@ Public Class TabControl
     Public Property TabCloseButtonImageDisabled As Image
     Public Property TabCloseButtonImageHot As Image
 
-    Public ReadOnly Property SelectedTab As TabPage
-        Get
-            Return mSelected
-        End Get
-    End Property
-
     Public Sub New()
         TabPages = New TabPageCollection(Me)
         mStrip.Dock = DockStyle.Fill

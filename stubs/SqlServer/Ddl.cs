@@ -39,8 +39,9 @@ public sealed partial class Session
 
     string ColMeta(string pgTable, string col)
     {
-        using var cmd = new NpgsqlCommand($"SELECT col_description('{pgTable.Replace("'", "''")}'::regclass, a.attnum) FROM pg_attribute a WHERE a.attrelid = '{pgTable.Replace("'", "''")}'::regclass AND a.attname = $1", Pg);
+        using var cmd = new NpgsqlCommand("SELECT col_description($2::regclass, a.attnum) FROM pg_attribute a WHERE a.attrelid = $2::regclass AND a.attname = $1", Pg);
         cmd.Parameters.Add(new NpgsqlParameter { Value = col.ToLowerInvariant() });
+        cmd.Parameters.Add(new NpgsqlParameter { Value = pgTable });
         return cmd.ExecuteScalar() as string;
     }
     void SetColMeta(string pgTable, string col, int idx, string val)
@@ -106,7 +107,7 @@ public sealed partial class Session
                 sb.Append(pendingConstraint != null ? $" CONSTRAINT {Translator.Ident(pendingConstraint)}" : "").Append(" REFERENCES ").Append(rpg);
                 pendingConstraint = null;
                 if (j < d.Count && d[j].IsOp("(")) { sb.Append(" (").Append(Translator.Ident(d[j + 1].Value)).Append(')'); j += 3; }
-                while (j < d.Count && d[j].Is("on")) { sb.Append(' ').Append(Text(d, j, j + 3).ToUpperInvariant().Replace("NO ACTION", "NO ACTION")); j += d[j + 2].Is("no") || d[j + 2].Is("set") ? 4 : 3; }
+                while (j < d.Count && d[j].Is("on")) { sb.Append(' ').Append(Text(d, j, j + 3).ToUpperInvariant()); j += d[j + 2].Is("no") || d[j + 2].Is("set") ? 4 : 3; }
                 if (j < d.Count && d[j].Is("not") && j + 2 < d.Count && d[j + 2].Is("replication")) j += 3;
                 i = j; continue;
             }
@@ -160,7 +161,9 @@ public sealed partial class Session
                     Comment($"SCHEMA {Translator.Ident(name)}", "tsqldb|" + name);
                     DoneCount(0, 0xC6, false); return true;
                 }
-            case "alter database": DoneCount(0, 0xC6, false); return true;
+            case "alter database":
+                if (!toks.Any(x => x.Is("auto_close"))) throw new TdsError(50000, "ALTER DATABASE is supported with SET AUTO_CLOSE only on this server.");
+                DoneCount(0, 0xC6, false); return true;
             case "drop database":
                 {
                     foreach (var part in SplitTop(toks.Skip(i).ToList()))
@@ -208,7 +211,8 @@ public sealed partial class Session
                     Quiet("INSERT INTO sys.tsql_users (db, name, login) VALUES ($1::citext, $2::citext, $3::citext)", Db, name, login);
                     DoneCount(0, 0xC6, false); return true;
                 }
-            case "alter user": case "alter role": case "create role": case "drop role": case "create schema": DoneCount(0, 0xC6, false); return true;
+            case "alter user": case "alter role": DoneCount(0, 0xC6, false); return true;
+            case "create role": case "drop role": case "create schema": throw new TdsError(50000, $"{verb.ToUpperInvariant()} {what.ToUpperInvariant()} is not supported by this server.");
             case "drop user": Quiet("DELETE FROM sys.tsql_users WHERE db = $1::citext AND name = $2::citext", Db, toks[i].Value); DoneCount(0, 0xC6, false); return true;
             case "create table": CreateTable(toks, i); return true;
             case "alter table": AlterTable(toks, i); return true;
@@ -237,8 +241,6 @@ public sealed partial class Session
             case "create procedure": case "create proc": case "alter procedure": case "alter proc": case "create function": case "alter function": case "create trigger": case "alter trigger":
                 {
                     var (name, _) = ObjName(toks, ref i);
-                    if (name.Equals("isoweek", StringComparison.OrdinalIgnoreCase))
-                        throw new TdsError(2714, "There is already an object named 'ISOWeek' in the database. (dbo.ISOWeek is built into this server.)");
                     throw new TdsError(50000, $"CREATE {what.ToUpperInvariant()} is not supported by this server ({name}).");
                 }
         }
@@ -366,7 +368,7 @@ public sealed partial class Session
                     }
                     break;
                 }
-            case "nocheck": case "check": case "enable": case "disable": case "set": DoneCount(0, 0xC6, false); break;
+            case "nocheck": case "check": case "enable": case "disable": case "set": throw new TdsError(50000, $"ALTER TABLE … {act.ToUpperInvariant()} is not supported by this server.");
             default: throw new TdsError(102, $"Incorrect syntax near '{act}'.", 15);
         }
         Catalog.ClearCache();
@@ -416,8 +418,9 @@ public sealed partial class Session
         var orig = Lexer.Original(toks);
         if (alter) orig = System.Text.RegularExpressions.Regex.Replace(orig, "^alter", "create", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
         Comment($"VIEW {pg}", name + "|" + orig);
-        using (var q = new NpgsqlCommand($"SELECT attname FROM pg_attribute WHERE attrelid = '{pg.Replace("'", "''")}'::regclass AND attnum > 0", Pg))
+        using (var q = new NpgsqlCommand("SELECT attname FROM pg_attribute WHERE attrelid = $1::regclass AND attnum > 0", Pg))
         {
+            q.Parameters.Add(new NpgsqlParameter { Value = pg });
             var names = new List<string>();
             using (var rd = q.ExecuteReader()) while (rd.Read()) names.Add(rd.GetString(0));
             foreach (var n in names)
@@ -492,7 +495,7 @@ public sealed partial class Session
 
     void Restore(List<Token> toks)
     {
-        if (toks[1].Is("filelistonly") || toks[1].Is("headeronly"))
+        if (toks[1].Is("filelistonly"))
         {
             int disk = toks.FindIndex(x => x.Is("disk"));
             var file = FilePath(ValueOf(toks[disk + 2]));
@@ -502,14 +505,13 @@ public sealed partial class Session
             rs.Cols.Add(new TCol { Name = "PhysicalName", Kind = TKind.NVarChar });
             rs.Cols.Add(new TCol { Name = "Type", Kind = TKind.NVarChar });
             rs.Cols.Add(new TCol { Name = "FileGroupName", Kind = TKind.NVarChar });
-            rs.Cols.Add(new TCol { Name = "Size", Kind = TKind.Decimal, Precision = 20, Scale = 0 });
-            rs.Rows.Add(new object[] { src, $"/var/opt/mssql/data/{src}.mdf", "D", "PRIMARY", 0m });
-            rs.Rows.Add(new object[] { src + "_log", $"/var/opt/mssql/data/{src}_log.ldf", "L", DBNull.Value, 0m });
+            rs.Rows.Add(new object[] { src, $"/var/opt/mssql/data/{src}.mdf", "D", "PRIMARY" });
+            rs.Rows.Add(new object[] { src + "_log", $"/var/opt/mssql/data/{src}_log.ldf", "L", DBNull.Value });
             rs.Write(w);
             DoneCount(2, 0xC1, true);
             return;
         }
-        if (!toks[1].Is("database")) throw new TdsError(3013, "RESTORE LOG is not supported by this server. RESTORE is terminating abnormally.");
+        if (!toks[1].Is("database")) throw new TdsError(3013, $"RESTORE {toks[1].Value.ToUpperInvariant()} is not supported by this server. RESTORE is terminating abnormally.");
         var target = ValueOf(toks[2]);
         int d2 = toks.FindIndex(x => x.Is("disk"));
         var f2 = FilePath(ValueOf(toks[d2 + 2]));

@@ -118,14 +118,12 @@ public sealed partial class Session
             case "rowcount": return RowCount.ToString();
             case "trancount": return InTran ? "1" : "0";
             case "spid": return Spid.ToString();
-            case "error": return "0";
             case "datefirst": return DateFirst.ToString();
             case "servername": return Translator.Lit(ServerName);
             case "servicename": return "'MSSQLSERVER'";
             case "language": return "'us_english'";
             case "version": return Translator.Lit("Microsoft SQL Server 2022 (RTM) - 16.0.1000.6 (X64)\n\tStand-in over PostgreSQL 15 (stubs/SqlServer)");
             case "max_precision": return "38";
-            case "fetch_status": return "-1";
         }
         throw new TdsError(137, $"Must declare the scalar variable \"@@{name}\".", 15);
     }
@@ -166,10 +164,8 @@ public sealed partial class Session
                 BeginTran(); DoneCount(0, 0xD4, false); return;
             case "commit": CommitTran(); DoneCount(0, 0xD5, false); return;
             case "rollback": RollbackTran(); DoneCount(0, 0xD6, false); return;
-            case "save": return;
-            case "grant": case "deny": case "revoke": return;
-            case "waitfor":
-                { var v = Eval(toks.Skip(2).ToList()); if (TimeSpan.TryParse(ResultSet.ToText(v), out var ts)) Thread.Sleep(ts); return; }
+            case "save": case "grant": case "deny": case "revoke": case "waitfor":
+                throw new TdsError(50000, $"{toks[0].Value.ToUpperInvariant()} is not supported by this server.");
             case "dbcc": Dbcc(toks); return;
             case "backup": Backup(toks); return;
             case "restore": Restore(toks); return;
@@ -226,7 +222,9 @@ public sealed partial class Session
         var tr = new Translator(toks, this);
         var sql = tr.Translate();
         RunPg(sql, tr, CurCmd(f));
-        if (f == "update" || f == "insert") { } // identity values come from the sequence itself
+        if (f == "insert")
+            Quiet("SELECT set_config('tsql.identseq', coalesce(sys.tsql_identity_seq($1), current_setting('tsql.identseq', true), ''), false)",
+                string.Concat(toks.Skip(2).TakeWhile((x, k) => k % 2 == 0 ? x.IsIdent : x.IsOp(".") || x.IsOp("..")).Select(x => x.IsIdent ? x.Value : x.Text)));
     }
 
     static ushort CurCmd(string f) => f switch { "select" => 0xC1, "insert" => 0xC3, "delete" => 0xC4, "update" => 0xC5, _ => 0xC6 };
@@ -243,7 +241,7 @@ public sealed partial class Session
         if (tr != null) lastNames = tr.NameCase;
         bool lockTx = tr != null && tr.LockHint && !InTran;
         bool sp = InTran;
-        if (lockTx) { Simple("BEGIN"); Simple($"SELECT pg_advisory_xact_lock(hashtext('{Db}.lock'))"); }
+        if (lockTx) { Simple("BEGIN"); Quiet("SELECT pg_advisory_xact_lock(hashtext($1))", Db + ".lock"); }
         if (sp) Simple("SAVEPOINT tsql_stmt");
         try
         {

@@ -169,7 +169,6 @@ public sealed class Reader
     public byte[] Bytes(int n) { var b = d.AsSpan(Pos, n).ToArray(); Pos += n; return b; }
     public string Chars(int n) { var s = Encoding.Unicode.GetString(d, Pos, n * 2); Pos += n * 2; return s; }
     public string BVarChar() => Chars(U8());
-    public string UsVarChar() => Chars(U16());
 
     public void SkipAllHeaders()
     {

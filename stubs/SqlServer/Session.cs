@@ -252,7 +252,7 @@ public sealed partial class Session
             case 5: BeginTran(); break;
             case 7: CommitTran(); break;
             case 8: RollbackTran(); break;
-            case 9: break; // save point: the per-statement savepoints already keep a failed statement's work apart
+            case 9: throw new TdsError(50000, "SAVE TRANSACTION is not supported by this server.");
             default: throw new TdsError(8509, "Distributed transactions are not supported by this server.");
         }
         w.Done(0, 0, 0);

@@ -83,7 +83,6 @@ public sealed class TokenWriter
     public void I64(long v) { Span<byte> b = stackalloc byte[8]; BinaryPrimitives.WriteInt64LittleEndian(b, v); Ms.Write(b); }
     public void Bytes(byte[] b) => Ms.Write(b);
     public void BVarChar(string s) { s ??= ""; U8(s.Length); Bytes(Encoding.Unicode.GetBytes(s)); }
-    public void UsVarChar(string s) { s ??= ""; U16(s.Length); Bytes(Encoding.Unicode.GetBytes(s)); }
 
     public void EnvChange(byte type, string newVal, string oldVal)
     {

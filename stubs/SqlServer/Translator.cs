@@ -44,7 +44,7 @@ public sealed class Translator
         ["rand"] = "random", ["ceiling"] = "ceiling", ["datalength"] = "sys.tsql_datalength", ["ascii"] = "ascii", ["char"] = "chr", ["nchar"] = "chr",
         ["left"] = "sys.tsql_left", ["right"] = "sys.tsql_right", ["ltrim"] = "sys.tsql_ltrim", ["rtrim"] = "sys.tsql_rtrim", ["replace"] = "sys.tsql_replace",
         ["upper"] = "upper", ["lower"] = "lower", ["substring"] = "sys.tsql_substring", ["eomonth"] = "sys.tsql_eomonth", ["host_name"] = "sys.tsql_host_name",
-        ["app_name"] = "sys.tsql_app_name", ["user_name"] = "sys.tsql_user_name", ["has_dbaccess"] = "sys.tsql_has_dbaccess"
+        ["app_name"] = "sys.tsql_app_name", ["has_dbaccess"] = "sys.tsql_has_dbaccess"
     };
 
     public Translator(List<Token> tokens, Session session)
@@ -121,7 +121,6 @@ public sealed class Translator
 
     public static string Ident(string name)
     {
-        if (name.StartsWith("#")) return "\"" + name.ToLowerInvariant().Replace("\"", "\"\"") + "\"";
         return "\"" + name.ToLowerInvariant().Replace("\"", "\"\"") + "\"";
     }
     string IdentTok(Token x)

@@ -103,7 +103,6 @@ Public Class XPPanel
     Inherits Panel
 
     Public Event Expanding As EventHandler
-    Public Event Collapsing As EventHandler
 
     Private mCaptionHeight As Integer
     Private mPanelState As XPPanelState = XPPanelState.Expanded
@@ -149,11 +148,7 @@ Public Class XPPanel
         End Get
         Set(value As XPPanelState)
             If value = mPanelState Then Return
-            If value = XPPanelState.Expanded Then
-                RaiseEvent Expanding(Me, EventArgs.Empty)
-            Else
-                RaiseEvent Collapsing(Me, EventArgs.Empty)
-            End If
+            If value = XPPanelState.Expanded Then RaiseEvent Expanding(Me, EventArgs.Empty)
             mPanelState = value
             UpdateHeight()
         End Set

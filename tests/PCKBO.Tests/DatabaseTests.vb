@@ -75,17 +75,17 @@ Public Class VatTests
         Convert.CheckDatabase()
         Dim high As New Vat With {.Name = "Høy", .Percentage = 25}
         high.Save()
-        Dim group As New PostingGroup With {.Name = "Varer"}
+        Dim group As New PostingGroup
         group.Vat1.ID = high.ID
         group.Vat2.ID = high.ID
         group.Save()
-        Dim a As New Article With {.ArticleNo = "1", .Name = "Kaffe"}
+        Dim a As New Article
         a.PostingGroup.ID = group.ID
         a.SalesPrice = 125
         a.AlternativePrice2 = 80
         a.Save()
 
-        Dim read As New Article(a.ID)
+        Dim read As New Article With {.ID = a.ID}
         Assert.Equal(100D, read.NetPrice)
         Assert.Equal(125D, read.SalesPrice)
         Assert.Equal(100D, read.AlternativePrice2WithVat)
@@ -96,6 +96,6 @@ Public Class VatTests
         vats(0).Percentage = 15
         vats.AcceptChanges()
         Assert.Equal({25D, 15D}, changes)
-        Assert.Equal(115D, (New Article(a.ID)).SalesPrice)
+        Assert.Equal(115D, (New Article With {.ID = a.ID}).SalesPrice)
     End Sub
 End Class
