@@ -10,4 +10,4 @@ mono stubs/PCKInfo/bin/Debug/net48/PCKInfo.exe & info=$!
 trap 'kill $licence $info 2>/dev/null || true' EXIT
 cd 012_GaldeRel/src/bin/Debug/net48
 export MONO_IOMAP=all MONO_WINFORMS_XIM_STYLE=disabled
-if [ -n "$DISPLAY" ]; then mono GaldeRel.exe "$@"; else xvfb-run -a -s "-screen 0 1280x1024x24" mono GaldeRel.exe "$@"; fi
+if [ -n "$DISPLAY" ]; then mono GaldeRel.exe "$@"; else xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" mono GaldeRel.exe "$@"; fi
