@@ -1,6 +1,8 @@
-// Part of the stand-in for the BAXI payment-terminal ActiveX control (BaxiCtrlClass): the COM
-// connection point through which a control hands its events to the advised sinks. BAXILib's own
-// _IBaxiCtrlEvents_EventProvider finds it by the event interface's Guid and advises its sink helpers.
+// Part of the stand-ins for the BAXI payment-terminal ActiveX control (BaxiCtrlClass) and, linked into
+// stubs/PayPointApi, the PayPoint terminal COM server (paypointClass): the COM connection point through
+// which a control hands its events to the advised sinks. The interop's own event provider
+// (_IBaxiCtrlEvents_EventProvider, IpaypointEvents_EventProvider) finds it by the event interface's Guid
+// and advises its sink helpers.
 using System;
 using System.Collections.Generic;
 using System.Runtime.InteropServices;

@@ -14,6 +14,7 @@ using System.Reflection;
 using System.Runtime.InteropServices;
 using System.Runtime.InteropServices.ComTypes;
 using System.Threading;
+using BaxiCtrlStandIn;
 using PAYPOINTAPILib;
 
 namespace PayPointApiStandIn
