@@ -81,12 +81,13 @@ Public Class ExternalOrder
         Return result
     End Function
 
-    <PCKClass("ExternalRef,OrderDate,ExternalEmployeeInfo,CustomerNo,ExternalCustomerInfo,DeliveryName,Reference,YourRef,OrderLines", "ExternalRef", "Ekstern ordre", "Eksterne ordre")>
-    Public Class Order
+    ''' <summary>
+    ''' External orders come as JSON and are shown in grids; they are not stored in the database,
+    ''' so the ObjectBase storage hooks do nothing.
+    ''' </summary>
+    Public MustInherit Class ExternalObject
         Inherits ObjectBase
 
-        ' External orders come as JSON and are shown in grids; they are not stored in the database,
-        ' so the ObjectBase storage hooks do nothing.
         Protected Overrides Sub InitMe()
         End Sub
 
@@ -102,6 +103,11 @@ Public Class ExternalOrder
         Protected Overrides Function FetchMe(ByRef SqlReader As SqlClient.SqlDataReader, ByVal filter As String, ByVal closeReader As Boolean) As Boolean
             Return False
         End Function
+    End Class
+
+    <PCKClass("ExternalRef,OrderDate,ExternalEmployeeInfo,CustomerNo,ExternalCustomerInfo,DeliveryName,Reference,YourRef,OrderLines", "ExternalRef", "Ekstern ordre", "Eksterne ordre")>
+    Public Class Order
+        Inherits ExternalObject
 
         Public Sub New()
             ' An order whose JSON has no OrderLines keeps an empty list instead of Nothing.
@@ -173,25 +179,7 @@ Public Class ExternalOrder
 
         <PCKClass("ArticleNo,Description,Quantity,Price,Discount", , "Ekstern ordrelinje", "Eksterne ordrelinjer")>
         Public Class OrderLine
-            Inherits ObjectBase
-
-            ' External orders come as JSON and are shown in grids; they are not stored in the database,
-            ' so the ObjectBase storage hooks do nothing.
-            Protected Overrides Sub InitMe()
-            End Sub
-
-            Protected Overrides Sub ClearMe()
-            End Sub
-
-            Protected Overrides Sub DeleteMe()
-            End Sub
-
-            Protected Overrides Sub SaveMe()
-            End Sub
-
-            Protected Overrides Function FetchMe(ByRef SqlReader As SqlClient.SqlDataReader, ByVal filter As String, ByVal closeReader As Boolean) As Boolean
-                Return False
-            End Function
+            Inherits ExternalObject
 
             <PCK(PropertyType.String, , 90, "Ekstern ref.")>
             Public Property ExternalRef As String
