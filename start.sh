@@ -1,13 +1,18 @@
 #!/usr/bin/env bash
-# Starts the program here: builds it, starts the SQL Server stand-in (over PostgreSQL) and the licence and news
-# stand-ins on 127.0.0.1, then runs GaldeRel.exe under Mono (inside xvfb-run where there is no display).
+# Starts the program here: builds it, starts the SQL Server stand-in (over PostgreSQL) and the licence, news,
+# phone-book, company-register, gift-card and web-shop stand-ins on 127.0.0.1, then runs GaldeRel.exe under Mono
+# (inside xvfb-run where there is no display).
 set -e
 cd "$(dirname "$0")"
 dotnet build GaldeRel.sln -v q -nologo
 stubs/SqlServer/sqlserver.sh start
 mono stubs/LicenceServer/bin/Debug/net48/LicenceServer.exe & licence=$!
 mono stubs/PCKInfo/bin/Debug/net48/PCKInfo.exe & info=$!
-trap 'kill $licence $info 2>/dev/null || true' EXIT
+mono stubs/Phonebook/bin/Debug/net48/Phonebook.exe & phonebook=$!
+mono stubs/Brreg/bin/Debug/net48/Brreg.exe & brreg=$!
+mono stubs/GiftCardService/bin/Debug/net48/GiftCardService.exe & giftcard=$!
+mono stubs/WebShopService/bin/Debug/net48/WebShopService.exe & webshop=$!
+trap 'kill $licence $info $phonebook $brreg $giftcard $webshop 2>/dev/null || true' EXIT
 cd 012_GaldeRel/src/bin/Debug/net48
 export MONO_IOMAP=all MONO_WINFORMS_XIM_STYLE=disabled
 if [ -n "$DISPLAY" ]; then mono GaldeRel.exe "$@"; else xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" mono GaldeRel.exe "$@"; fi

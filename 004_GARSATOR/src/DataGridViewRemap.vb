@@ -172,21 +172,85 @@ Public Class DataGridViewRemap
     End Sub
 
     Private mMonoNewRowCommitted As Boolean
+    Private mCellTarget As Integer?
+    Private mNewRowColumn As Integer?
 
     ''' <summary>
     ''' Mono takes the new row away while the current cell is still in it; the grid then leaves the
-    ''' row, cancels the new item and adds a second one. The cell is moved off the new row first.
-    ''' After an edit in the new item's row Mono moves into the next new row by itself: no row added.
+    ''' row, cancels the new item and adds a second one. The cell is moved off the new row first
+    ''' (out of the grid in an empty list, where Mono then puts it in the item's first column; the
+    ''' column the user chose is kept).
+    ''' Mono also moves into the new row by itself: after leaving an untouched new row (whose item it
+    ''' cancels) and when the row above it is deleted. Only a move the user aims at the new row (the
+    ''' outermost one, with a row for each item) adds an item.
     ''' </summary>
     Protected Overrides Sub OnUserAddedRow(e As DataGridViewRowEventArgs)
-        If mMonoNewRowCommitted Then mMonoNewRowCommitted = False : Return
-        If IsMono AndAlso DataSource IsNot Nothing AndAlso CurrentCell IsNot Nothing Then CurrentCell = If(e.Row.Index > 0, Rows(e.Row.Index - 1).Cells(CurrentCell.ColumnIndex), Nothing)
+        If IsMono AndAlso DataSource IsNot Nothing AndAlso (mCellTarget <> e.Row.Index OrElse RowCount - 1 <> mCurrencyManager.Count) Then Return
+        If IsMono AndAlso DataSource IsNot Nothing AndAlso CurrentCell IsNot Nothing Then mNewRowColumn = CurrentCell.ColumnIndex : CurrentCell = If(e.Row.Index > 0, Rows(e.Row.Index - 1).Cells(CurrentCell.ColumnIndex), Nothing)
         MyBase.OnUserAddedRow(e)
+        mNewRowColumn = Nothing
     End Sub
 
+    ''' <summary>
+    ''' After an edit in the new item's row Mono moves into the next new row; the cell stays in the
+    ''' item's row, so the next new row gets its own item when the user goes there.
+    ''' </summary>
+    Protected Overrides Function SetCurrentCellAddressCore(columnIndex As Integer, rowIndex As Integer, setAnchorCellAddress As Boolean, validateCurrentCell As Boolean, throughMouseClick As Boolean) As Boolean
+        If mMonoNewRowCommitted Then mMonoNewRowCommitted = False : Return False
+        Dim outer = mCellTarget
+        If Not outer.HasValue Then mCellTarget = rowIndex
+        If columnIndex >= 0 AndAlso mNewRowColumn.HasValue Then columnIndex = mNewRowColumn.Value : mNewRowColumn = Nothing
+        Try
+            Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
+        Finally
+            mCellTarget = outer
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Leaving the grid from an untouched new row (its item not yet typed into) drops the item, as
+    ''' leaving the row does; Mono keeps it, and a save would store it empty.
+    ''' </summary>
+    Protected Overrides Sub OnLeave(e As EventArgs)
+        MyBase.OnLeave(e)
+        If IsMono AndAlso DataSource IsNot Nothing AndAlso CurrentCell IsNot Nothing AndAlso CurrentCell.RowIndex = NewRowIndex AndAlso RowCount = mCurrencyManager.Count Then mCurrencyManager.CancelCurrentEdit()
+    End Sub
+
+    ''' <summary>
+    ''' Deleting the row above the new row takes Mono into the new row without an item for it; the
+    ''' cell goes in again, as the user does, and gets one.
+    ''' </summary>
+    Protected Overrides Sub OnRowsRemoved(e As DataGridViewRowsRemovedEventArgs)
+        MyBase.OnRowsRemoved(e)
+        If IsMono AndAlso DataSource IsNot Nothing AndAlso Not mCellTarget.HasValue AndAlso CurrentCell IsNot Nothing AndAlso CurrentCell.RowIndex = NewRowIndex AndAlso RowCount - 1 = mCurrencyManager.Count Then
+            Dim column = CurrentCell.ColumnIndex
+            CurrentCell = Nothing
+            CurrentCell = Rows(NewRowIndex).Cells(column)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Mono's Rows.Remove takes a bound row only out of the grid; as in .NET the item is removed
+    ''' from the list, and the list takes the row away.
+    ''' </summary>
+    Protected Overrides Function CreateRowsInstance() As DataGridViewRowCollection
+        Return If(IsMono, New MonoRows(Me), MyBase.CreateRowsInstance())
+    End Function
+
+    Private Class MonoRows
+        Inherits DataGridViewRowCollection
+        Sub New(grid As DataGridView)
+            MyBase.New(grid)
+        End Sub
+        Public Overrides Sub Remove(row As DataGridViewRow)
+            Dim cm = CType(DataGridView, DataGridViewRemap).mCurrencyManager
+            If cm IsNot Nothing AndAlso Not row.IsNewRow AndAlso row.Index < cm.Count Then cm.RemoveAt(row.Index) Else MyBase.Remove(row)
+        End Sub
+    End Class
+
     Protected Overrides Sub OnCellEndEdit(e As DataGridViewCellEventArgs)
-        mMonoNewRowCommitted = IsMono AndAlso DataSource IsNot Nothing AndAlso e.RowIndex = NewRowIndex
         MyBase.OnCellEndEdit(e)
+        mMonoNewRowCommitted = IsMono AndAlso DataSource IsNot Nothing AndAlso e.RowIndex = NewRowIndex
     End Sub
 
     Protected Overrides Sub OnDataBindingComplete(e As DataGridViewBindingCompleteEventArgs)

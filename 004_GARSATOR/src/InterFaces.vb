@@ -14,4 +14,10 @@ Public Enum SmartSearchRowSelectEnum
     SingleRow
     ''' <summary>Antall rader kan være flere men ber brukeren om en ekstra gang å bekrefte. Trengs ikke UanbelreaderForManyRows = TRUE og ingen annen kode.</summary>
     MultiRowWithConfirmation
+    ''' <summary>Antall rader kan være flere</summary>
+    Multi
+    ''' <summary>Antall rader kan være flere</summary>
+    MultiRowTick
+    ''' <summary>Antall rader kan være flere</summary>
+    MultiSelect
 End Enum

@@ -4,7 +4,8 @@ Imports System.Net
 ''' <summary>
 ''' Enkel FTP-klient (FtpWebRequest) for opplasting av backup i blokker som kan gjenopptas:
 ''' UploadFile/AppendFile gir en strøm å skrive til, CloseStream avslutter overføringen.
-''' Server kan inneholde en katalog ("vert/katalog").
+''' Server kan inneholde en katalog ("vert/katalog") og en port ("vert:port"). ListDirectory og
+''' DownloadFile leser filer fra serveren (PCKLink).
 ''' </summary>
 Public Class Ftp
     Public Property Server As String
@@ -24,7 +25,8 @@ Public Class Ftp
             path = host.Substring(slash).TrimEnd("/"c)
             host = host.Substring(0, slash)
         End If
-        Dim r = CType(WebRequest.Create(New Uri("ftp://" & host & ":" & If(Port > 0, Port, 21) & path & "/" & FileName)), FtpWebRequest)
+        If Not host.Contains(":") Then host &= ":" & If(Port > 0, Port, 21)
+        Dim r = CType(WebRequest.Create(New Uri("ftp://" & host & path & "/" & FileName)), FtpWebRequest)
         r.Method = Method
         r.Credentials = New NetworkCredential(User, Password)
         r.UseBinary = True
@@ -77,6 +79,23 @@ Public Class Ftp
             CType(ex.Response, FtpWebResponse).StatusCode = FtpStatusCode.ActionNotTakenFileUnavailable
         End Try
     End Sub
+
+    ''' <summary>Navnene i katalogen på serveren (Path tom = serverens katalog), ett per linje.</summary>
+    Public Function ListDirectory(ByVal Path As String) As String
+        Using resp = MakeRequest(Path, WebRequestMethods.Ftp.ListDirectory).GetResponse, r As New StreamReader(resp.GetResponseStream)
+            Return r.ReadToEnd
+        End Using
+    End Function
+
+    ''' <summary>Henter filen fra serveren; strømmen holder hele filen.</summary>
+    Public Function DownloadFile(ByVal FileName As String) As Stream
+        Dim ms As New MemoryStream
+        Using resp = MakeRequest(FileName, WebRequestMethods.Ftp.DownloadFile).GetResponse, s = resp.GetResponseStream
+            s.CopyTo(ms)
+        End Using
+        ms.Position = 0
+        Return ms
+    End Function
 
     Public Sub RenameFile(ByVal OldName As String, ByVal NewName As String)
         Dim r = MakeRequest(OldName, WebRequestMethods.Ftp.Rename)

@@ -49,6 +49,11 @@ Public MustInherit Class ObjectBase
 
     Private mClassName As String ' Sant navn på denne klassen eg Produkt
 
+    Shared Sub New()
+        ' Mono sin databinding følger bare <Egenskap>Changed-hendelser, ikke PropertyChanged
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then TypeDescriptor.AddProvider(New ObjectBaseChangedEvents, GetType(ObjectBase))
+    End Sub
+
 #Region " Abstract methods "
 
     ''' <summary>

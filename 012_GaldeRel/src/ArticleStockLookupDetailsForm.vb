@@ -32,7 +32,7 @@ Public Class ArticleStockLookupDetailsForm
             s.DisplayText("Slår opp saldo på " & sl.Name)
             ' The 5-second timeout limits how long each unreachable shop can hold up the form
             ' load.
-            Dim conn As New SqlClient.SqlConnection("Server=" & sl.Server & ";Database=" & sl.Database & ";User=PCKasl;Password=<password>;Connection Timeout=5")
+            Dim conn As New SqlClient.SqlConnection("Server=" & sl.Server & ";Database=" & sl.Database & ";User=PCKasl;Password=<DB_PASSWORD>;Connection Timeout=5")
             Try
                 conn.Open()
             Catch ex As Exception

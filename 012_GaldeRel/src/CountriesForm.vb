@@ -9,7 +9,7 @@ Public Class CountriesForm
         ' Off before binding, so GenerateColumns alone decides the five visible columns.
         DataGridView1.AutoGenerateColumns = False
         DataGridView1.DataSource = mCountries
-        GenerateColumns("Name,Alpha2,Alpha3,Numeric,AskGB", DataGridView1)
+        DataGridViewMaker.GenerateColumns("Name,Alpha2,Alpha3,Numeric,AskGB", DataGridView1)
     End Sub
     'Lagre og lukk
     Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click

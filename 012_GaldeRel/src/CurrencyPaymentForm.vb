@@ -31,7 +31,7 @@ Public Class CurrencyPaymentForm
             For i = 0 To Me.mCurrencies.Count - 1
 
                 Dim btn As New Button
-                btn.Size = New Size(64, 64)
+                btn.Size = New System.Drawing.Size(64, 64)
                 btn.Font = My.Settings.ExLargeInputFont
                 btn.Tag = Me.mCurrencies(i).ID
                 btn.Text = Me.mCurrencies(i).ISO
@@ -43,7 +43,7 @@ Public Class CurrencyPaymentForm
                 Me.Panel1.Controls.Add(btn)
 
                 Dim lbl As New Label
-                lbl.Size = New Size(64, 64)
+                lbl.Size = New System.Drawing.Size(64, 64)
                 lbl.Left = 76
                 lbl.Top = 6 + 70 * i
                 lbl.ForeColor = SystemColors.ControlText

@@ -15,6 +15,8 @@ Public Class CustomMessagesForm
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         ' Edits already sit in the shared list; this call persists them.
         PELLANOR.CustomMessages.Save()
+        ' Save deletes the rows of emptied texts; reloading drops them from the cache, so their captions fall back to the standard text.
+        PELLANOR.CustomMessages.Refresh()
         Me.Close()
     End Sub
 

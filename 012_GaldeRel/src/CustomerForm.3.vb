@@ -470,7 +470,7 @@ Partial Public Class CustomerForm
         ' default entry is "1", giving ";;%N1". Cancelling InputBox yields an empty string,
         ' leaving just ";;%N".
         If Me.ComboBox4.SelectedItem = CustomerLabelType.OrderInfoList Then
-            _AddText = _AddText + ";;%N" + InputBox("Angi ID på ordremalen", "Ordremal", "1")
+            _AddText = _AddText + ";;%N" + Interaction.InputBox("Angi ID på ordremalen", "Ordremal", "1")
         End If
 
         Using printDialog As New PrintDialog()

@@ -36,12 +36,8 @@ Partial Public Class CustomerForm
 #Region " Variable "
 
 	Private mSetup As Setup
+	Private mGenerateNewID As Boolean
 
 #End Region
 
-#Region " Property "
-
-	Public Overridable Property Customer As Customer
-
-#End Region
 End Class

@@ -87,9 +87,9 @@ Public Class EmployeeCashSalesOfTodayForm
         ' The button caption shows the active order type filter, or Alle when none is set.
         If mOrders.CurrentFilters.Count > 0 Then
             Dim Filters As New List(Of String)
-            For Each Filter In mOrders.CurrentFilters
+            For Each Filter As FilterExpression In mOrders.CurrentFilters
                 If Filter.PublicProperty.Name = "OrderType" Then
-                    For Each val In Filter.Expression.Split(";"c)
+                    For Each val As String In Filter.Expression.Split(";"c)
                         Select Case val.Trim
                             Case "1"
                                 Filters.Add("Kontant")
@@ -134,9 +134,9 @@ Public Class EmployeeCashSalesOfTodayForm
         SubFilter = String.Empty
         If mOrders.CurrentFilters.Count > 0 Then
             Dim Filters As New List(Of String)
-            For Each Filter In mOrders.CurrentFilters
+            For Each Filter As FilterExpression In mOrders.CurrentFilters
                 If Filter.PublicProperty.Name = "OrderType" Then
-                    For Each val In Filter.Expression.Split(";"c)
+                    For Each val As String In Filter.Expression.Split(";"c)
                         Select Case val.Trim
                             Case "1"
                                 Filters.Add("Kontant")
@@ -281,7 +281,7 @@ Public Class EmployeeCashSalesOfTodayForm
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
         If mOrders.CurrentFilters.Count > 0 Then
             Dim OrderFilters As New List(Of FilterExpression)
-            For Each Filter In mOrders.CurrentFilters
+            For Each Filter As FilterExpression In mOrders.CurrentFilters
                 If Filter.PublicProperty.Name = "OrderType" Then
                     OrderFilters.Add(Filter)
                 End If

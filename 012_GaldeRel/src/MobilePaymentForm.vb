@@ -126,7 +126,7 @@ Public Class MobilePaymentForm
         Else
             PictureBox2.Image = qr
             ' The form widens to fit the QR with a 12-pixel margin, and its height never shrinks.
-            Me.ClientSize = New Size(PictureBox2.Right + 12, Math.Max(PictureBox2.Bottom + 12, Me.ClientSize.Height))
+            Me.ClientSize = New System.Drawing.Size(PictureBox2.Right + 12, Math.Max(PictureBox2.Bottom + 12, Me.ClientSize.Height))
             Me.CenterToParent()
         End If
     End Sub

@@ -6,7 +6,7 @@ Imports PCKBO
 Public Class OrderCashWithdrawal
 
     Public Class CashWithdrawalPrintDocument
-        Inherits PrintDocument
+        Inherits System.Drawing.Printing.PrintDocument
 
         Private Setup As Setup
         Private CashWithdrawal As CashWithdrawal

@@ -11,6 +11,22 @@ Public Class OrderTemplatesForm
     GARSATOR.DataGridViewMaker.GenerateColumns("Name,AffectsAvailability,CanBeInvoiced,ExcludeTurnover,ChooseDocuments,PrintPickingList,PrintInvoice,Sortorder", DataGridView1)
 
 
+    ' Mono's related binding needs a current template; with none yet, the document bindings wait
+    ' for the first one.
+    If mOrderTemplate.Count > 0 Then BindDocuments() Else AddHandler BindingContext(mOrderTemplate).CurrentChanged, AddressOf FirstTemplate
+
+    ' The binding never writes back. The logo only changes through Button5 and Button6.
+    PictureBox1.DataBindings.Add("Image", DataGridView1.DataSource, "Logo", True, DataSourceUpdateMode.Never)
+
+  End Sub
+
+  Private Sub FirstTemplate(sender As Object, e As EventArgs)
+    If mOrderTemplate.Count = 0 Then Exit Sub
+    RemoveHandler CType(sender, BindingManagerBase).CurrentChanged, AddressOf FirstTemplate
+    BindDocuments()
+  End Sub
+
+  Private Sub BindDocuments()
     DataGridView2.AutoGenerateColumns = False
     ' Grid 2 shares grid 1's data source and uses OrderDocuments as its member, so it shows the
     ' documents of the template selected in grid 1.
@@ -22,10 +38,6 @@ Public Class OrderTemplatesForm
     ' grid 2.
     TextBox1.DataBindings.Add("Text", DataGridView1.DataSource, "OrderDocuments.DocumentText")
     TextBox2.DataBindings.Add("Text", DataGridView1.DataSource, "OrderDocuments.DocumentText2")
-
-    ' The binding never writes back. The logo only changes through Button5 and Button6.
-    PictureBox1.DataBindings.Add("Image", DataGridView1.DataSource, "Logo", True, DataSourceUpdateMode.Never)
-
   End Sub
   Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
     ' Nothing is accepted unless every template is valid. Button1 then closes the form; Button2

@@ -1071,7 +1071,7 @@ nr1NextEan:
                     ' and field 3 the count.
                     Case "3"
                         'Legg til komponent
-                        Dim comp As New Component(New Article(tegn(1)))
+                        Dim comp As New PCKBO.Component(New Article(tegn(1)))
                         comp.Article.ArticleNo = tegn(2)
                         Decimal.TryParse(tegn(3), Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, comp.Count)
                         Try

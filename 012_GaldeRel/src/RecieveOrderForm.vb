@@ -42,7 +42,7 @@ Partial Public Class RecieveOrderForm
         vLeftFormat = New StringFormat With {.Alignment = StringAlignment.Center}
         vLeftFormat.FormatFlags = StringFormatFlags.NoWrap
         vRightFormat = New StringFormat With {.Alignment = StringAlignment.Far}
-        vRightFormat.FormatFlags = StringFormatFlags.None
+        vRightFormat.FormatFlags = 0
 
         vFont = New Font("Arial", 10)
         vHdrFont = New Font("Arial", 15)
@@ -237,7 +237,7 @@ Partial Public Class RecieveOrderForm
         vLeftFormat = New StringFormat With {.Alignment = StringAlignment.Center}
         vLeftFormat.FormatFlags = StringFormatFlags.NoWrap
         vRightFormat = New StringFormat With {.Alignment = StringAlignment.Far}
-        vRightFormat.FormatFlags = StringFormatFlags.None
+        vRightFormat.FormatFlags = 0
 
         vFont = New Font("Arial", 10)
         vHdrFont = New Font("Arial", 15)
@@ -417,6 +417,145 @@ Partial Public Class RecieveOrderForm
                 End If
             End Using
         End If
+    End Sub
+
+    Private Sub RecieveOrderForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        mSetup = New Setup
+        mPurchaseOrder = New PurchaseOrder
+        mPurchaseOrder.LocationID = New Location(mSetup.LocationID).ID
+        mSupplierEdi = New SupplierEdi
+        mArticlesToChange = New PELLANOR.SmartList(Of Article)
+        mExternalDatabases = New PELLANOR.SmartList(Of ExternalDatabase)(True)
+        mCurrencies = New PELLANOR.SmartList(Of Currency)(True)
+        mCurrencies.Insert(0, New Currency("(Lokal)"))
+        AddHandler mPurchaseOrder.ChooseArticle, AddressOf mPurchaseOrder_ChooseArticle
+        AddHandler mPurchaseOrder.CreateArticle, AddressOf mPurchaseOrder_CreateArticle
+        AddHandler mPurchaseOrder.CreateArticleNotFound, AddressOf mPurchaseOrder_CreateArticleNotFound
+        AddHandler mPurchaseOrder.Cleared, AddressOf mPurchaseOrder_Cleared
+        mReceivedPrintDocument = New Printing.PrintDocument
+        AddHandler mReceivedPrintDocument.BeginPrint, AddressOf mReceivedPrintDocument_BeginPrint
+        AddHandler mReceivedPrintDocument.PrintPage, AddressOf mReceivedPrintDocument_PrintPage
+        DataGridView1.AutoGenerateColumns = False
+        DataGridView1.DataSource = mPurchaseOrder.OrderLines
+        GARSATOR.DataGridViewMaker.GenerateColumns("ArticleNo,Description,ToRecieveCount,RecieveCount,RecievePackingCount,RecievePrice,RecieveCurrencyPrice,Discount,RecieveFreight,RecieveCurrencyAmount,LabelCount", DataGridView1)
+        DataGridView1.Columns("LabelCount").Visible = False
+        DataGridView1.Columns("RecievePackingCount").Visible = False
+        ComboBox3.DisplayMember = "ISO"
+        ComboBox3.ValueMember = "ID"
+        ComboBox3.DataSource = mCurrencies
+        If SetupUI.GetUseLiveCurrencyRateForGoodsReceipt Then UpdateCurrencyRates()
+        ComboBox3_SelectedIndexChanged(ComboBox3, EventArgs.Empty)
+        AddHandler ComboBox3.SelectedIndexChanged, AddressOf ComboBox3_SelectedIndexChanged
+        AddHandler ShowPackingCount.CheckedChanged, AddressOf ShowPackingCount_CheckedChanged
+        AddHandler TextBoxStdLoc.KeyDown, AddressOf TextBoxStdLoc_KeyDown
+        AddHandler TextBoxStdLoc.Leave, AddressOf TextBoxStdLoc_Leave
+    End Sub
+
+    ''' <summary>
+    ''' Viser bestillingen som er hentet: leverandør, medarbeider, valuta og linjene.
+    ''' </summary>
+    Private Sub ShowOrder()
+        TextBox1.Text = If(mPurchaseOrder.ID = 0, String.Empty, mPurchaseOrder.ID.ToString)
+        TextBox5.Text = mPurchaseOrder.Supplier.Name
+        TextBox2.Text = mPurchaseOrder.Employee.Name
+        If Not mSupplierEdi.Fetch("SupplierID=" & mPurchaseOrder.Supplier.ID) Then mSupplierEdi.Clear()
+        Dim currency = mCurrencies.FirstOrDefault(Function(c) c.ID = mPurchaseOrder.Currency.ID)
+        ComboBox3.SelectedIndex = If(currency Is Nothing, 0, mCurrencies.IndexOf(currency))
+        DataGridView1.DataSource = mPurchaseOrder.OrderLines
+    End Sub
+
+    Private Sub SearchOrder()
+        Using search As New GARSATOR.SmartSearch(Of PurchaseOrder)
+            search.Text = "Finn bestilling"
+            search.Filter = "AllRecieved=0"
+            search.FilterString = "Se ikke mottatte"
+            search.RemoveFilter = "AllRecieved=0"
+            search.RemoveFilterString = "Se alle"
+            If search.ShowDialog() = DialogResult.OK Then
+                mPurchaseOrder.ID = search.SelectedItem.ID
+                ShowOrder()
+            End If
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Enter i bestillingsnr henter bestillingen med det nummeret.
+    ''' </summary>
+    Private Sub TextBox1_Enter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyDown
+        If e.KeyCode = Keys.Enter AndAlso IsNumeric(TextBox1.Text) Then
+            e.SuppressKeyPress = True
+            mPurchaseOrder.ID = CInt(TextBox1.Text)
+            ShowOrder()
+        End If
+    End Sub
+
+    Private Sub SearchSupplier()
+        Using search As New GARSATOR.SmartSearch(Of Supplier)
+            search.Text = "Finn leverandør"
+            If search.ShowDialog() = DialogResult.OK Then
+                mPurchaseOrder.Supplier.ID = search.SelectedItem.ID
+                ShowOrder()
+            End If
+        End Using
+    End Sub
+
+    Private Sub SearchEmployee()
+        Using search As New GARSATOR.SmartSearch(Of Employee)
+            search.Text = "Velg medarbeider"
+            If search.ShowDialog() = DialogResult.OK Then
+                mPurchaseOrder.Employee.ID = search.SelectedItem.ID
+                TextBox2.Text = mPurchaseOrder.Employee.Name
+            End If
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Godkjenner varemottaket: det som står i Mottas tas inn på lager til innprisen. Mottas det
+    ''' flere enn det som ventes, spørres det først.
+    ''' </summary>
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        DataGridView1.EndEdit()
+        If mPurchaseOrder.Employee.ID = 0 Then
+            MessageBox.Show("Du må velge medarbeider", "Medarbeider ikke valgt", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
+        Dim over = mPurchaseOrder.OrderLines.Where(Function(l) l.RecieveCount > l.ToRecieveCount).Select(Function(l) l.ArticleNo & " (" & l.RecieveCount & " av " & l.ToRecieveCount & ")").ToArray
+        If over.Length > 0 AndAlso MessageBox.Show("Du tar imot flere enn bestilt av:" & vbCrLf & Join(over, vbCrLf) & vbCrLf & vbCrLf & "Vil du fortsette?", "Flere enn bestilt", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) <> DialogResult.Yes Then
+            Exit Sub
+        End If
+        mSortedOrderlines = mPurchaseOrder.OrderLines.Where(Function(l) l.RecieveCount <> 0).OrderBy(Function(l) l.Article.StandardLocation).ToList
+        Try
+            mPurchaseOrder.Recieve()
+        Catch ex As Exception
+            MessageBox.Show("Kunne ikke ta imot varene." & vbCrLf & "(" & ex.Message & ")", "Feil...", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+        ShowOrder()
+    End Sub
+
+    ''' <summary>
+    ''' Skriver lokasjonslisten for linjene, og avvik fra den elektroniske pakkseddelen når en er
+    ''' hentet.
+    ''' </summary>
+    Private Sub Button12_Click(sender As Object, e As EventArgs) Handles Button12.Click
+        mSortedOrderlines = mPurchaseOrder.OrderLines.OrderBy(Function(l) l.Article.StandardLocation).ToList
+        Dim handlers As New List(Of Printing.PrintPageEventHandler) From {AddressOf Location_PrintPage}
+        If mPurchaseOrder.GetPackingListNo <> String.Empty Then handlers.Add(AddressOf Electronic_PrintPage)
+        For Each h In handlers
+            Using doc As New Printing.PrintDocument
+                If mSetup.Printer <> String.Empty Then doc.PrinterSettings.PrinterName = mSetup.Printer
+                If Not doc.PrinterSettings.IsValid Then
+                    MessageBox.Show(doc.PrinterSettings.PrinterName & " er ikke en gyldig skriver", "Feil...", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Exit Sub
+                End If
+                mCurrentPos = 0 : mCurrentPage = 0 : mMaxArticleNo = 0
+                AddHandler doc.PrintPage, h
+                doc.Print()
+            End Using
+        Next
+    End Sub
+
+    Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
+        Close()
     End Sub
 
 End Class

@@ -24,7 +24,7 @@ Public Class SearchPhonebookData
     ''' Phone2 comes last, after Birthdate, not next to Phone. Callers that pass arguments by
     ''' position must keep this order.
     ''' </summary>
-    Public Sub New(ByVal Name As String, ByVal PbAddress As String, ByVal PbZip As String, ByVal PbCity As String, ByVal Address As String, ByVal Zip As String, ByVal City As String, ByVal Phone As String, ByVal Fax As String, ByVal Email As String, ByVal CompanyNo As String, Birthdate As Date?, Phone2 As String)
+    Public Sub New(ByVal Name As String, ByVal PbAddress As String, ByVal PbZip As String, ByVal PbCity As String, ByVal Address As String, ByVal Zip As String, ByVal City As String, ByVal Phone As String, ByVal Fax As String, ByVal Email As String, ByVal CompanyNo As String, Optional Birthdate As Date? = Nothing, Optional Phone2 As String = Nothing)
         ' A Nothing argument keeps the String.Empty default, so a new instance never returns
         ' Nothing from a string property. The setters have no such check, so an assignment can
         ' still store Nothing.

@@ -18,13 +18,12 @@ Partial Public Class SetupForm
     ''' is recognised, so it has to be zero when a print job starts.
     ''' </summary>
     Private mPageHeight, mPageWidth, mPageNumber As Integer
-    Private Property PrePaymentArticle As Article
     ''' <summary>
     ''' Prints a two-page report. Page 1 holds the general settings, accounts and VAT rates. Page 2
     ''' holds the posting groups on the left and the bank cards on the right.
     ''' </summary>
     Private Sub PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
-        Dim PageDocument As PrintDocument = sender
+        Dim PageDocument As Printing.PrintDocument = sender
 
         ' Shifts the preview by the hard margins so the preview lines up with the printed page
         ' when OriginAtMargins is set.

@@ -16,6 +16,15 @@ Partial Public Class SetupForm
 
     Private WithEvents PrePaymentArticle As Article
 
+    Private SetupUI As SetupUI
+
+    Private SetupMobilePayment As SetupMobilePayment
+
+    ''' <summary>
+    ''' Dashbordinnstillingene (SendTurnover, DashboardRESTUrl) ligger i Setup.
+    ''' </summary>
+    Private mDashboard As Setup
+
 #End Region
 
 

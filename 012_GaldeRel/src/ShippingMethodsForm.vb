@@ -8,7 +8,7 @@ Public Class ShippingMethodsForm
         ' property.
         DataGridView1.AutoGenerateColumns = False
         DataGridView1.DataSource = ShippingMethods
-        GenerateColumns("ID,Name", DataGridView1)
+        DataGridViewMaker.GenerateColumns("ID,Name", DataGridView1)
     End Sub
     Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' Nothing is accepted unless every row passes; on failure the form stays open with the

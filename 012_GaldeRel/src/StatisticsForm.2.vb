@@ -1,3 +1,4 @@
+Imports PCKBO
 Partial Public Class StatisticsForm
     Inherits System.Windows.Forms.Form
 

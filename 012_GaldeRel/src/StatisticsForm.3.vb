@@ -11,7 +11,6 @@ Partial Public Class StatisticsForm
     Private mActiveRowLimit As New List(Of StatisticsNumberFilter)
     Private mPageBreaks As New List(Of Integer)
     Private mSumRows As New Dictionary(Of Integer, List(Of Integer))
-    Public Property StatisticsSetup As String
 
     Public Sub New()
         ' This call is required by the designer.

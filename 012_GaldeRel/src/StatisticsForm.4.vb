@@ -1073,19 +1073,19 @@ Public Sub GenerateData()
                         Case StatisticsGroupItems.CustomerNo
                             ' When several customer fields are grouped, the row Tag holds the
                             ' customer of the last one.
-                            GDVR2.Tag = New Customer(IsNull(SqlReader(i), 0))
+                            GDVR2.Tag = New Customer(CInt(IsNull(SqlReader(i), 0)))
                             GDVTC.Value = GDVR2.Tag.CustomerNo
                         Case StatisticsGroupItems.Customer
-                            GDVR2.Tag = New Customer(IsNull(SqlReader(i), 0))
+                            GDVR2.Tag = New Customer(CInt(IsNull(SqlReader(i), 0)))
                             GDVTC.Value = GDVR2.Tag.Name
                         Case StatisticsGroupItems.ArticleGroup1
-                            GDVTC.Value = New MainGroup(IsNull(SqlReader(i), 0)).Name
+                            GDVTC.Value = New MainGroup(CInt(IsNull(SqlReader(i), 0))).Name
                         Case StatisticsGroupItems.ArticleGroup2
-                            GDVTC.Value = New ArticleGroup2(IsNull(SqlReader(i), 0)).Name
+                            GDVTC.Value = New ArticleGroup2(CInt(IsNull(SqlReader(i), 0))).Name
                         Case StatisticsGroupItems.ArticleGroup3
-                            GDVTC.Value = New ArticleGroup3(IsNull(SqlReader(i), 0)).Name
+                            GDVTC.Value = New ArticleGroup3(CInt(IsNull(SqlReader(i), 0))).Name
                         Case StatisticsGroupItems.Supplier
-                            Dim Su As New Supplier(IsNull(SqlReader(i), 0))
+                            Dim Su As New Supplier(CInt(IsNull(SqlReader(i), 0)))
                             GDVTC.Value = Su.SupplierNo & " - " & Su.Name
                         Case StatisticsGroupItems.Department
                             If Not SqlReader.IsDBNull(i) Then
@@ -1118,7 +1118,7 @@ Public Sub GenerateData()
                             ' converter, so any display text defined for the enum appears.
                             GDVTC.Value = TypeDescriptor.GetConverter(GetType(VatBase)).ConvertToString([Enum].ToObject(GetType(VatBase), IsNull(SqlReader(i), 0)))
                         Case StatisticsGroupItems.DaysTakingGroup
-                            GDVTC.Value = New DaysTakingGroup(IsNull(SqlReader(i), 0)).Name
+                            GDVTC.Value = New DaysTakingGroup(CInt(IsNull(SqlReader(i), 0))).Name
                         Case StatisticsGroupItems.OrderType
                             GDVTC.Value = TypeDescriptor.GetConverter(GetType(OrderType)).ConvertToString([Enum].ToObject(GetType(OrderType), IsNull(SqlReader(i), 0)))
                         Case StatisticsGroupItems.Color
@@ -1217,10 +1217,10 @@ Public Sub GenerateData()
                             ' article grouping.
                             GDVTC.Tag = SqlReader.Item("ArtId")
                         Case StatisticsGroupItems.InvoicedCustomer
-                            GDVR2.Tag = New Customer(IsNull(SqlReader(i), 0))
+                            GDVR2.Tag = New Customer(CInt(IsNull(SqlReader(i), 0)))
                             GDVTC.Value = GDVR2.Tag.Name
                         Case StatisticsGroupItems.InvoicedCustomerNo
-                            GDVR2.Tag = New Customer(IsNull(SqlReader(i), 0))
+                            GDVR2.Tag = New Customer(CInt(IsNull(SqlReader(i), 0)))
                             GDVTC.Value = GDVR2.Tag.CustomerNo
                         Case StatisticsGroupItems.Gender
                             GDVTC.Value = TypeDescriptor.GetConverter(GetType(Gender)).ConvertToString([Enum].ToObject(GetType(Gender), IsNull(SqlReader(i), 0)))

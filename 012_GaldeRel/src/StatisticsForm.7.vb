@@ -6,7 +6,7 @@ Partial Public Class StatisticsForm
     Inherits System.Windows.Forms.Form
 
     Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
-        Dim SetupName As String = InputBox("Navn på oppsett", "Oppsettsnavn")
+        Dim SetupName As String = Interaction.InputBox("Navn på oppsett", "Oppsettsnavn")
         ' Cancelling the InputBox also returns an empty string, so both cancel and a blank name
         ' abort without changes.
         If SetupName = String.Empty Then Exit Sub

@@ -1,5 +1,4 @@
 Imports PELLANOR
-Imports PELLANOR.Common
 Imports GARSATOR
 Imports PCKBO
 Imports System.Data.SqlClient

@@ -1,4 +1,5 @@
 Imports PELLANOR
+Imports PCKBO
 
 Public Class StatisticsNumberFiltersForm
 
@@ -69,7 +70,7 @@ Public Class StatisticsNumberFiltersForm
     ''' </summary>
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         For i As Integer = 0 To Filters.Count - 1
-            Filters(i).CompareOperator = CompareOperator.EqualTo
+            Filters(i).CompareOperator = CompareOperator.Equal
             Filters(i).Value = String.Empty
         Next
     End Sub

@@ -152,7 +152,7 @@ Public Class WrappingTextCell
         Return tff
     End Function
 
-    Protected Overrides Function GetPreferredSize(graphics As Graphics, cellStyle As DataGridViewCellStyle, rowIndex As Integer, constraintSize As Size) As Size
+    Protected Overrides Function GetPreferredSize(graphics As Graphics, cellStyle As DataGridViewCellStyle, rowIndex As Integer, constraintSize As System.Drawing.Size) As System.Drawing.Size
         Dim d = TryCast(Me.DataGridView.Rows(rowIndex).DataBoundItem, OrderLine)
         If d Is Nothing OrElse String.IsNullOrWhiteSpace(d.Info) Then
             Return MyBase.GetPreferredSize(graphics, cellStyle, rowIndex, constraintSize)
@@ -184,7 +184,7 @@ Public Class WrappingTextCell
             Dim preferred As Integer = height + verticalBorders + cellStyle.Padding.Vertical
 
             ' Only the height is supplied; the width part is 0.
-            Return New Size(0, preferred)
+            Return New System.Drawing.Size(0, preferred)
 
         End If
         Return MyBase.GetPreferredSize(graphics, cellStyle, rowIndex, constraintSize)

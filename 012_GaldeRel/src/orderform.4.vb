@@ -9,6 +9,8 @@ Imports System.ComponentModel
 Imports System.Data
 Imports Touch
 Imports GARSATOR
+Imports MessageBox = System.Windows.Forms.MessageBox
+Imports ComponentModel = System.ComponentModel
 
 Partial Public Class orderform
     Inherits System.Windows.Forms.Form
@@ -341,7 +343,7 @@ Partial Public Class orderform
             ' height. The buttons are packed into rows 64 px apart, at 51, 115 and 179.
             If Monitor.Height < 700 Then
                 PictureBox1.Visible = False
-                Me.MinimumSize = New Size(Me.MinimumSize.Width, 600)
+                Me.MinimumSize = New System.Drawing.Size(Me.MinimumSize.Width, 600)
                 Monitor = Screen.GetWorkingArea(Me.Location)
                 Me.Height = Monitor.Height
 

@@ -9,6 +9,12 @@ Public Class ShortCuts
         ParkOrder = 33
         SaveCreditOrder = 32
         CashPayment = 31
+        ' Kundeklubb/bonusprogram (SetupDillerForm).
+        BonusProgram = 30
+        ' Kassens navn på de samme plassene.
+        cmdNewOrder = 34
+        cmdCredit = 32
+        cmdCash = 31
     End Enum
 
 #Region "Private Members"

@@ -1,6 +1,7 @@
 ' Stand-in for ComponentOne C1Input's C1DateEdit (C1.Win.C1Input, a commercial control no
-' registry serves). Only the members Touch's DateInput sets and reads: a text box that holds a
-' date (or nothing), shows it in the chosen format and reads the typed text back as a date.
+' registry serves). Only the members Touch's DateInput and GaldeRel's ProjectForm set and read: a
+' text box that holds a date (or nothing), shows it in the chosen format and reads the typed text
+' back as a date. The drop-down's looks (calendar texts, fonts, button image) are kept, not shown.
 Imports System.ComponentModel
 
 Namespace C1.Win.C1Input
@@ -38,6 +39,17 @@ Namespace C1.Win.C1Input
     Public Class DropDownCalendarSettings
         Public Property DayNameLength As Integer = 3
         Public Property Font As Font
+        Public Property ClearText As String = String.Empty
+        Public Property TodayText As String = String.Empty
+        Public Property DayNamesFont As Font
+        Public Property TitleFont As Font
+        Public Property RightToLeft As RightToLeft
+        Public Property ShowWeekNumbers As Boolean
+    End Class
+
+    ''' <summary>Images of the control's buttons (kept for the designer).</summary>
+    Public Class DropDownButtonImages
+        Public Property DropImage As Image
     End Class
 
     Public Class C1DateEdit
@@ -50,6 +62,7 @@ Namespace C1.Win.C1Input
         Public Event ValueChanged As EventHandler
 
         Public ReadOnly Property Calendar As New DropDownCalendarSettings
+        Public ReadOnly Property ButtonImages As New DropDownButtonImages
         Public Property CustomFormat As String = String.Empty
         Public Property EmptyAsNull As Boolean
         Public Property VerticalAlign As VerticalAlignEnum

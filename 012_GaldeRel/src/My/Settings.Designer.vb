@@ -496,6 +496,16 @@ Namespace My
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8097/lookup/LookupCustomerInfo.asmx")>  _
+        Public ReadOnly Property GaldeRel_no_galderel_lookup_LookupCustomerInfo() As String
+            Get
+                Return CType(Me("GaldeRel_no_galderel_lookup_LookupCustomerInfo"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
          Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8095/elma/elma.asmx")>  _
         Public ReadOnly Property GaldeRel_no_galderel_www_Elma() As String
             Get
@@ -516,7 +526,7 @@ Namespace My
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8095/tk/Telefonkatalogen")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8096/tk/Telefonkatalogen")>  _
         Public ReadOnly Property GaldeRel_no_telefonkatalogen_bedrift_Telefonkatalogen() As String
             Get
                 Return CType(Me("GaldeRel_no_telefonkatalogen_bedrift_Telefonkatalogen"),String)
@@ -526,10 +536,20 @@ Namespace My
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8095/tk/TkbCompanyDataService")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8096/tk/TkbCompanyDataService")>  _
         Public ReadOnly Property GaldeRel_no_telefonkatalogen_regnskap_TkbCompanyDataService() As String
             Get
                 Return CType(Me("GaldeRel_no_telefonkatalogen_regnskap_TkbCompanyDataService"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8098/brreg/BrReg")>  _
+        Public ReadOnly Property GaldeRel_no_galderel_brreg_BrReg() As String
+            Get
+                Return CType(Me("GaldeRel_no_galderel_brreg_BrReg"),String)
             End Get
         End Property
         

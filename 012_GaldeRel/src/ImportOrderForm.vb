@@ -1,0 +1,16 @@
+''' <summary>
+''' Importer ordre (åpnes fra programinnstillingene).
+''' </summary>
+Public Class ImportOrderForm
+    Inherits System.Windows.Forms.Form
+
+    Private WithEvents Button1 As New Button With {.Text = "Lukk", .Left = 12, .Top = 12, .DialogResult = DialogResult.Cancel}
+
+    Public Sub New()
+        Me.Text = "Importer ordre"
+        Me.ClientSize = New Drawing.Size(300, 50)
+        Me.StartPosition = FormStartPosition.CenterParent
+        Me.Controls.Add(Button1)
+        Me.CancelButton = Button1
+    End Sub
+End Class

@@ -1,0 +1,54 @@
+Imports PELLANOR
+Imports PCKBO
+
+''' <summary>
+''' Favorittknappene (FavouritesForm over tabellen Favourites), i en ny database på SQL Server-stand-in.
+''' </summary>
+Public Class FavouritesFormTests
+
+    Private Shared Sub NewDatabase()
+        Dim s = Environment.GetEnvironmentVariable("GALDEREL_TEST_SERVER")
+        Dim cs = If(String.IsNullOrEmpty(s), "Server=127.0.0.1;User=sa;Password=Galderel1!", s) & ";Database=F" & Guid.NewGuid.ToString("N").Substring(0, 12)
+        Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(cs), Database.DataBaseName(cs), Database.UserName(cs), Database.Password(cs))
+        Setup.ResetShared()
+        PCKBO.Convert.CheckDatabase()
+    End Sub
+
+    Private Shared Sub Pump()
+        For i = 1 To 5
+            Application.DoEvents()
+        Next
+    End Sub
+
+    ''' <summary>Knappene på første side, i rekkefølge linje for linje.</summary>
+    Private Shared Function Cells(ByVal f As Form) As List(Of Button)
+        Dim tabs = CType(f.Controls("Favourites1").Controls(0), TabControl)
+        Return tabs.TabPages(0).Controls.OfType(Of Button).ToList
+    End Function
+
+    <Fact>
+    Public Sub A_favourite_made_from_a_customer_is_placed_saved_and_there_when_reopened()
+        NewDatabase()
+        Using f As New GaldeRel.FavouritesForm("Kari Nordmann", "%K10001", New System.Drawing.Bitmap(40, 40))
+            f.Show()
+            Pump()
+            ' Første ledige knapp brukeren trykker på, får favoritten.
+            Cells(f)(3).PerformClick()
+            Pump()
+            Assert.Equal("Kari Nordmann", f.Controls("TextBox2").Text)
+            Assert.Equal("%K10001", f.Controls("TextBox3").Text)
+            CType(f.Controls("Button6"), Button).PerformClick()
+        End Using
+
+        Using f As New GaldeRel.FavouritesForm
+            f.Show()
+            Pump()
+            Dim btn = CType(Cells(f)(3).Tag, Touch.FavouriteButton)
+            Assert.Equal("Kari Nordmann", btn.Text)
+            Assert.Equal("%K10001", btn.Command)
+            Assert.NotNull(btn.Picture)
+            ' De andre knappene er fortsatt ledige.
+            Assert.Equal(1, Cells(f).Where(Function(b) CType(b.Tag, Touch.FavouriteButton).Command <> String.Empty).Count)
+        End Using
+    End Sub
+End Class

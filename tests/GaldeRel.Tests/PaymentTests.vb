@@ -1,0 +1,321 @@
+Imports System.Reflection
+Imports PELLANOR
+Imports PCKBO
+
+''' <summary>
+''' Kassens betalingsbilde (CashOrderPaymentForm), åpnet direkte på en ordre i en ny database:
+''' kontant med vekslepenger og avrunding, kort gjennom Navigation.SharedItuForm mot Connect2T-
+''' terminalen (stubs/Connect2TTerminal, godkjent og avvist), annullering, og tilgodelapp.
+''' </summary>
+Public Class PaymentTests
+
+    Private Shared Sub NewDatabase()
+        Dim s = Environment.GetEnvironmentVariable("GALDEREL_TEST_SERVER")
+        Dim cs = If(String.IsNullOrEmpty(s), "Server=127.0.0.1;User=sa;Password=Galderel1!", s) & ";Database=B" & Guid.NewGuid.ToString("N").Substring(0, 12)
+        Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(cs), Database.DataBaseName(cs), Database.UserName(cs), Database.Password(cs))
+        Setup.ResetShared()
+        PCKBO.Convert.CheckDatabase()
+        Dim v As New Vat With {.Name = "Høy", .Percentage = 25}
+        v.Save()
+        Dim pg As New PostingGroup
+        pg.Vat1.ID = v.ID
+        pg.Save()
+        ' 100 gir 125 kr med mva, 101 gir 99,74 kr.
+        For Each a In {New Article With {.ArticleNo = "100", .Name = "Vare", .NetPrice = 100}, New Article With {.ArticleNo = "101", .Name = "Skjev", .NetPrice = 79.79D}}
+            a.PostingGroup.ID = pg.ID
+            a.Save()
+        Next
+    End Sub
+
+    Private Shared Function NewOrder(ByVal ArticleNo As String, ByVal Count As Decimal) As Order
+        Dim o As New Order
+        o.AddOrderLine(ArticleNo, Count)
+        Return o
+    End Function
+
+    Private Shared Sub Pump()
+        For i = 1 To 5
+            Application.DoEvents()
+        Next
+    End Sub
+
+    ''' <summary>Kjører action på neste synlige skjema av typen når det vises (modalt).</summary>
+    Private Shared Sub WhenShown(Of TForm As Form)(ByVal action As Action(Of TForm))
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible)
+                               If f Is Nothing Then Return
+                               t.Stop()
+                               t.Dispose()
+                               action(f)
+                           End Sub
+        t.Start()
+    End Sub
+
+    Private Shared Function Ctl(Of T As Control)(ByVal f As Form, ByVal name As String) As T
+        Return CType(f.Controls.Find(name, True)(0), T)
+    End Function
+
+    Private Shared Sub [Call](ByVal f As Form, ByVal name As String, ParamArray args As Object())
+        f.GetType.GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, args)
+    End Sub
+
+    Private Shared Function Open(ByVal o As Order) As GaldeRel.CashOrderPaymentForm
+        Dim f As New GaldeRel.CashOrderPaymentForm(o, New Setup, Nothing)
+        f.Show()
+        Pump()
+        Return f
+    End Function
+
+    ''' <summary>Oppsettet for Connect2T-terminalen på stand-in-terminalens port.</summary>
+    Private Shared Function Terminal() As Connect2TTerminal.Terminal
+        Dim t As New Connect2TTerminal.Terminal()
+        Dim s As New Setup
+        s.ITUInUse = True
+        s.ItuDriver = ITUForm.ItuDriverEnun.PAX
+        s.ItuProtocol = ITUForm.ProtocolEnum.Connect2T
+        s.ITUComPort = "127.0.0.1:" & t.Port
+        s.Save()
+        GaldeRel.Navigation.SharedItuForm = New ITUForm
+        Return t
+    End Function
+
+    <Fact>
+    Public Sub A_cash_sale_gives_change_and_the_payments_add_up_to_the_order()
+        NewDatabase()
+        Dim o = NewOrder("100", 2)
+        Using f = Open(o)
+            Ctl(Of Button)(f, "Button6").PerformClick()          ' 500-lapp
+            Assert.Equal("Tilbake", Ctl(Of Label)(f, "Label4").Text)
+            Assert.Equal((250D).ToString("n"), Ctl(Of Label)(f, "Label5").Text)
+            Ctl(Of Button)(f, "Button10").PerformClick()
+            Assert.Equal(DialogResult.OK, f.DialogResult)
+        End Using
+        Assert.Equal({500D, -250D}, o.CashPayments.Select(Function(cp) cp.Amount).ToArray)
+        o.SetOrderType(OrderType.Normal)
+        o.Save()
+        Assert.Equal(250D, New Order(o.ID).CashPayments.Sum(Function(cp) cp.Amount))
+    End Sub
+
+    <Fact>
+    Public Sub The_rest_in_cash_is_rounded_to_half_kroner_and_the_rounding_is_a_payment()
+        NewDatabase()
+        Dim o = NewOrder("101", 1)
+        Assert.Equal(99.74D, o.Amount)
+        Using f = Open(o)
+            Assert.Equal((99.5D).ToString("n"), Ctl(Of Label)(f, "Label5").Text)
+            Ctl(Of Button)(f, "Button10").PerformClick()
+        End Using
+        Assert.Equal({-1, -9}, o.CashPayments.Select(Function(cp) cp.CashPaymentType).ToArray)
+        Assert.Equal({99.5D, 0.24D}, o.CashPayments.Select(Function(cp) cp.Amount).ToArray)
+    End Sub
+
+    <Fact>
+    Public Sub Change_is_not_given_from_a_card_payment()
+        NewDatabase()
+        Dim o = NewOrder("100", 1)
+        Using t = Terminal()
+            Dim f = Open(o)
+            Ctl(Of TextBox)(f, "TextBox1").Text = "200"
+            Ctl(Of Button)(f, "Button3").PerformClick()
+            Assert.Equal(200D, o.CashPayments.Single.Amount)
+            WhenShown(Of Touch.MessageBox)(Sub(m) m.Close())
+            Ctl(Of Button)(f, "Button10").PerformClick()
+            Assert.NotEqual(DialogResult.OK, f.DialogResult)
+            Assert.Single(o.CashPayments)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_mixed_payment_cash_then_card_through_the_terminal_is_approved()
+        NewDatabase()
+        Dim o = NewOrder("100", 2)
+        Using t = Terminal()
+            Using f = Open(o)
+                Ctl(Of TextBox)(f, "TextBox1").Text = "100"
+                Ctl(Of Button)(f, "Button1").PerformClick()
+                Assert.Equal((150D).ToString("n"), Ctl(Of TextBox)(f, "TextBox1").Text)
+                Ctl(Of Button)(f, "Button3").PerformClick()
+                Ctl(Of Button)(f, "Button10").PerformClick()
+                Assert.Equal(DialogResult.OK, f.DialogResult)
+            End Using
+        End Using
+        Dim card = o.CashPayments.Single(Function(cp) cp.CashPaymentType >= 0)
+        Assert.Equal(150D, card.Amount)
+        Assert.False(String.IsNullOrEmpty(card.IntRef))
+        Assert.Contains("GODKJENT", o.RecieptText)
+        Assert.Equal(250D, o.CashPayments.Sum(Function(cp) cp.Amount))
+    End Sub
+
+    <Fact>
+    Public Sub A_card_payment_declined_at_the_terminal_leaves_the_order_unpaid()
+        NewDatabase()
+        Dim o = NewOrder("100", 2)
+        Using t = Terminal()
+            t.Question = "Godkjenne kjøpet?"
+            Using f = Open(o)
+                WhenShown(Of ITUForm)(Sub(itu)
+                                          Dim answer As New Timer With {.Interval = 50}
+                                          AddHandler answer.Tick, Sub()
+                                                                      Dim no = itu.Controls.OfType(Of FlowLayoutPanel).SelectMany(Function(p) p.Controls.OfType(Of Button)).FirstOrDefault(Function(b) b.Text = "Nei")
+                                                                      If no Is Nothing Then Return
+                                                                      answer.Stop()
+                                                                      WhenShown(Of Touch.MessageBox)(Sub(m) m.Close())
+                                                                      no.PerformClick()
+                                                                  End Sub
+                                          answer.Start()
+                                      End Sub)
+                Ctl(Of Button)(f, "Button3").PerformClick()
+                Assert.Equal(ItuFormResultEnum.NotApproved, GaldeRel.Navigation.SharedItuForm.Result)
+                Assert.Empty(o.CashPayments)
+                Assert.Equal((250D).ToString("n"), Ctl(Of Label)(f, "Label5").Text)
+                f.DialogResult = DialogResult.Cancel
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_card_payment_removed_is_reversed_at_the_terminal()
+        NewDatabase()
+        Dim o = NewOrder("100", 1)
+        Using t = Terminal()
+            Using f = Open(o)
+                Ctl(Of Button)(f, "Button3").PerformClick()
+                Assert.Single(o.CashPayments)
+                [Call](f, "RemovePayment", o.CashPayments(0))
+                Assert.Empty(o.CashPayments)
+                Assert.Equal(ItuFormResultEnum.Successful, GaldeRel.Navigation.SharedItuForm.Result)
+                ' Samme kjøp kan ikke reverseres to ganger.
+                Ctl(Of Button)(f, "Button3").PerformClick()
+                GaldeRel.Navigation.SharedItuForm.Operation = ItuFormOperationEnum.CancelOperation
+                GaldeRel.Navigation.SharedItuForm.ShowDialog()
+                GaldeRel.Navigation.SharedItuForm.ShowDialog()
+                Assert.Equal(ItuFormResultEnum.NotApproved, GaldeRel.Navigation.SharedItuForm.Result)
+                o.CashPayments.Clear()
+                f.DialogResult = DialogResult.Cancel
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Without_a_terminal_driver_the_card_payment_is_not_made()
+        NewDatabase()
+        Dim s As New Setup
+        s.ITUInUse = True
+        s.Save()
+        GaldeRel.Navigation.SharedItuForm = New ITUForm
+        Dim o = NewOrder("100", 1)
+        Using f = Open(o)
+            WhenShown(Of Touch.MessageBox)(Sub(m) m.Close())
+            Ctl(Of Button)(f, "Button3").PerformClick()
+            Assert.Equal(ItuFormResultEnum.NoContact, GaldeRel.Navigation.SharedItuForm.Result)
+            Assert.Empty(o.CashPayments)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_credit_note_pays_once_and_is_refused_the_second_time()
+        NewDatabase()
+        Dim note = NewOrder("100", -1)
+        note.RefundNote = True
+        note.SetOrderType(OrderType.Normal)
+        note.Save()
+
+        Dim first = NewOrder("100", 2)
+        Using f = Open(first)
+            [Call](f, "PayByCreditNote", CStr(note.ID))
+            Assert.Equal(125D, first.CashPayments.Single.Amount)
+            Assert.Equal(note.ID, first.CashPayments.Single.CreditNoteID)
+            Ctl(Of Button)(f, "Button10").PerformClick()
+        End Using
+        first.SetOrderType(OrderType.Normal)
+        first.Save()
+
+        Dim second = NewOrder("100", 2)
+        Using f = Open(second)
+            Dim shown As String = Nothing
+            WhenShown(Of Touch.MessageBox)(Sub(m)
+                                               shown = m.Text
+                                               m.Close()
+                                           End Sub)
+            [Call](f, "PayByCreditNote", CStr(note.ID))
+            Assert.Equal("Brukt tidligere", shown)
+            Assert.Empty(second.CashPayments)
+        End Using
+    End Sub
+    Private Shared Function FreePort() As Integer
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start()
+        Dim port = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+        l.Stop()
+        Return port
+    End Function
+
+    <Fact>
+    Public Sub A_central_gift_card_sold_then_used_for_part_of_a_sale_shows_its_rest()
+        NewDatabase()
+        Dim s As New Setup With {.LicenceNo = "1001", .CentralizedGiftCardId = 1}
+        s.Save()
+        Setup.ResetShared()
+        Using service As New GiftCardService.GiftCardServer(FreePort())
+            service.Start()
+            PCKBO.Settings.Default("GiftCardServiceUrl") = service.Url
+            Dim gc As New PCKBO.no.galderel.GaldeRelGiftCard.GaldeRelGiftCard
+            Assert.Equal(0, gc.Sale("1001", "777", 500, "kasse", "nøkkel").Result)
+            Dim o = NewOrder("100", 2)
+            Dim rest As String = Nothing
+            Using f = Open(o)
+                Ctl(Of TextBox)(f, "TextBox1").Text = "200"
+                WhenShown(Of PCKGiftCardSummaryForm)(Sub(g)
+                                                         rest = g.Controls.OfType(Of Label).Last.Text
+                                                         g.Close()
+                                                     End Sub)
+                [Call](f, "PayByGiftCard", "777", 200D)
+                Assert.Equal(200D, o.CashPayments.Single.Amount)
+            End Using
+            Assert.Equal((300D).ToString("n"), rest)
+            Assert.Equal(300D, gc.CheckBalance("1001", "777", "kasse", "nøkkel").CurrentAmount)
+            ' Et kort som ikke er solgt, gir ingen betaling.
+            Using f = Open(NewOrder("100", 1))
+                WhenShown(Of Touch.MessageBox)(Sub(m) m.Close())
+                [Call](f, "PayByGiftCard", "999", 50D)
+            End Using
+        End Using
+    End Sub
+    <Fact>
+    Public Sub A_cash_withdrawal_is_saved_and_its_slip_printed_on_the_receipt_printer()
+        NewDatabase()
+        Dim emp As New Employee With {.Name = "Kari Kasse"}
+        emp.Save()
+        ' CUPS-køen "Fil" (.ci/run) sender jobben til 127.0.0.1:9100, der testen tar imot den.
+        Dim printer As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 9100)
+        printer.Start()
+        Try
+            Dim job = Threading.Tasks.Task.Run(Function()
+                                                    Using c = printer.AcceptTcpClient(), st = c.GetStream(), ms As New IO.MemoryStream
+                                                        st.CopyTo(ms)
+                                                        Return Text.Encoding.UTF8.GetString(ms.ToArray)
+                                                    End Using
+                                                End Function)
+            OposPrinter.Printer = New Microsoft.PointOfService.PosPrinter("Fil")
+            Using f As New GaldeRel.OrderCashWithdrawal
+                f.CashWithdrawal.Employee.ID = emp.ID
+                f.CashWithdrawal.Amount = 300
+                f.CashWithdrawal.Description = "Veksel til banken"
+                f.Show()
+                Pump()
+                Ctl(Of Button)(f, "Button2").PerformClick()
+                Assert.Equal(DialogResult.OK, f.DialogResult)
+                Assert.True(f.CashWithdrawal.ID > 0)
+            End Using
+            Assert.True(job.Wait(30000), "skriveren fikk ingen jobb")
+            Assert.Contains("Uttak i kasse", job.Result)
+            Assert.Contains("Gjelder:     Veksel til banken", job.Result)
+            Assert.Contains(OposPrinter.FeedCut, job.Result)
+        Finally
+            OposPrinter.Printer = Nothing
+            printer.Stop()
+        End Try
+        Assert.Equal(300D, New CashWithdrawal(New SmartList(Of CashWithdrawal)("").Single.ID).Amount)
+    End Sub
+End Class

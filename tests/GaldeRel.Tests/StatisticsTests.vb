@@ -1,0 +1,267 @@
+Imports PELLANOR
+Imports PCKBO
+
+''' <summary>
+''' Statistikken (StatisticsForm og skjemaene satt opp fra den) på salg gjort i en ny database.
+''' </summary>
+Public Class StatisticsTests
+
+    Private Shared mSeller, mOther As Employee
+
+    ''' <summary>
+    ''' To varegrupper med én vare hver (100 kr), og tre salg i dag: 2 stk av vare 100 solgt av
+    ''' Kari, 1 stk av vare 200 solgt av Ola, 1 stk av vare 100 solgt av Ola med 20 kr i tips.
+    ''' </summary>
+    Private Shared Sub NewDatabaseWithSales()
+        Dim s = Environment.GetEnvironmentVariable("GALDEREL_TEST_SERVER")
+        Dim cs = If(String.IsNullOrEmpty(s), "Server=127.0.0.1;User=sa;Password=Galderel1!", s) & ";Database=S" & Guid.NewGuid.ToString("N").Substring(0, 12)
+        Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(cs), Database.DataBaseName(cs), Database.UserName(cs), Database.Password(cs))
+        Setup.ResetShared()
+        PCKBO.Convert.CheckDatabase()
+        Dim v As New Vat With {.Name = "Mva 25", .Percentage = 25}
+        v.Save()
+        Dim pg As New PostingGroup
+        pg.Vat1.ID = v.ID
+        pg.Save()
+        mSeller = New Employee With {.Name = "Kari"}
+        mSeller.Save()
+        mOther = New Employee With {.Name = "Ola"}
+        mOther.Save()
+        For Each ArtNo In {"100", "200"}
+            Dim mg As New MainGroup With {.Name = "Gruppe " & ArtNo}
+            mg.Save()
+            Dim a As New Article With {.ArticleNo = ArtNo, .Name = "Vare " & ArtNo, .NetPrice = 100, .StockControl = True}
+            a.PostingGroup.ID = pg.ID
+            a.MainGroup.ID = mg.ID
+            a.Save()
+        Next
+        Sell("100", 2, mSeller, 0)
+        Sell("200", 1, mOther, 0)
+        Sell("100", 1, mOther, 20)
+    End Sub
+
+    Private Shared Sub Sell(ByVal ArticleNo As String, ByVal Count As Decimal, ByVal Seller As Employee, ByVal Tip As Decimal)
+        Dim o As New Order
+        o.SetOrderType(OrderType.Invoice)
+        o.Employee.ID = Seller.ID
+        o.AddOrderLine(ArticleNo, Count, Seller.ID)
+        o.InvoiceDate = Now
+        o.CashPayments.Add(New CashPayment(CashPayment.CashPaymentTypeEnum.Cash, o, 125 * Count + Tip, String.Empty, 0, Tip, String.Empty))
+        o.Save()
+    End Sub
+
+    Private Shared Function Ctl(Of T As Control)(ByVal f As Form, ByVal Name As String) As T
+        Return CType(f.Controls.Find(Name, True)(0), T)
+    End Function
+
+    Private Shared Sub Pump()
+        For i = 1 To 5
+            Application.DoEvents()
+        Next
+    End Sub
+
+    ''' <summary>Kjører action på neste synlige skjema av typen når det vises (modalt).</summary>
+    Private Shared Function WhenShown(Of TForm As Form)(ByVal action As Action(Of TForm)) As Timer
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible AndAlso Not TypeOf x Is GaldeRel.StatisticsForm)
+                               If f IsNot Nothing Then
+                                   t.Stop()
+                                   t.Dispose()
+                                   action(f)
+                               End If
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    ''' <summary>
+    ''' Krysser av grupperingene og verdiene, setter perioden og kjører statistikken.
+    ''' </summary>
+    Private Shared Sub Run(ByVal f As GaldeRel.StatisticsForm, ByVal FromDate As Date, ByVal ToDate As Date, ByVal Groups As StatisticsGroupItems(), ByVal Values As StatisticsValueItems())
+        For Each g In Groups
+            f.SetItemChecked(g)
+        Next
+        For Each v In Values
+            f.SetItemChecked(v)
+        Next
+        Ctl(Of DateTimePicker)(f, "DateTimePicker1").Value = FromDate
+        Ctl(Of DateTimePicker)(f, "DateTimePicker2").Value = ToDate
+        Ctl(Of Button)(f, "Button1").PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Radene med en verdi i første kolonne: gruppenavn og tallet i kolonnen.
+    ''' </summary>
+    Private Shared Function Rows(ByVal f As GaldeRel.StatisticsForm, ByVal Column As Integer) As Dictionary(Of String, Decimal)
+        Dim r As New Dictionary(Of String, Decimal)
+        For Each row As DataGridViewRow In Ctl(Of DataGridView)(f, "DataGridView1").Rows
+            Dim key = If(row.Cells(0).Value, String.Empty).ToString
+            If key <> String.Empty AndAlso Not r.ContainsKey(key) AndAlso row.Cells(Column).Value IsNot Nothing AndAlso IsNumeric(row.Cells(Column).Value) Then r(key) = CDec(row.Cells(Column).Value)
+        Next
+        Return r
+    End Function
+
+    <Fact>
+    Public Sub StatisticsForm_groups_turnover_by_article_group()
+        NewDatabaseWithSales()
+        Using f As New GaldeRel.StatisticsForm
+            f.Show()
+            Pump()
+            Run(f, Today, Today.AddDays(1).AddMinutes(-1), {StatisticsGroupItems.ArticleGroup1}, {StatisticsValueItems.Count, StatisticsValueItems.Amount})
+            Dim counts = Rows(f, 1)
+            Dim amounts = Rows(f, 2)
+            Assert.Equal(3D, counts("Gruppe 100"))
+            Assert.Equal(1D, counts("Gruppe 200"))
+            Assert.True(amounts("Gruppe 200") > 0)
+            Assert.Equal(3 * amounts("Gruppe 200"), amounts("Gruppe 100"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StatisticsForm_groups_turnover_by_employee()
+        NewDatabaseWithSales()
+        Using f As New GaldeRel.StatisticsForm
+            f.Show()
+            Pump()
+            Run(f, Today, Today.AddDays(1).AddMinutes(-1), {StatisticsGroupItems.Employee}, {StatisticsValueItems.Count})
+            Dim counts = Rows(f, 1)
+            Assert.Equal(2D, counts("Kari"))
+            Assert.Equal(2D, counts("Ola"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_period_without_sales_gives_an_empty_result_not_an_error()
+        NewDatabaseWithSales()
+        Using f As New GaldeRel.StatisticsForm
+            f.Show()
+            Pump()
+            Run(f, Today.AddYears(-2), Today.AddYears(-1), {StatisticsGroupItems.ArticleGroup1}, {StatisticsValueItems.Amount})
+            Assert.Empty(Rows(f, 1))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub The_number_filter_keeps_only_lines_with_two_or_more()
+        NewDatabaseWithSales()
+        Using f As New GaldeRel.StatisticsForm
+            f.Show()
+            Pump()
+            WhenShown(Of GaldeRel.StatisticsNumberFiltersForm)(Sub(n)
+                                                                   ' Første linje er "Antall": større eller lik 2.
+                                                                   Dim panel = Ctl(Of Panel)(n, "Panel1")
+                                                                   panel.Controls.OfType(Of ComboBox).First.SelectedItem = CompareOperator.GreaterOrEqual
+                                                                   Dim txt = panel.Controls.OfType(Of TextBox).First
+                                                                   txt.Focus()
+                                                                   txt.Text = "2"
+                                                                   Ctl(Of Button)(n, "Button1").Focus()
+                                                                   Ctl(Of Button)(n, "Button1").PerformClick()
+                                                               End Sub)
+            Ctl(Of Button)(f, "Button18").PerformClick()
+            Assert.Equal(Drawing.Color.Red, Ctl(Of Button)(f, "Button18").ForeColor)
+            Run(f, Today, Today.AddDays(1).AddMinutes(-1), {StatisticsGroupItems.Employee}, {StatisticsValueItems.Count})
+            Dim counts = Rows(f, 1)
+            Assert.Equal(2D, counts("Kari"))
+            Assert.False(counts.ContainsKey("Ola"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_saved_layout_is_listed_and_reloads_its_groups_and_values()
+        NewDatabaseWithSales()
+        PCKBO.Settings.Default.StatisticsSetup = Nothing
+        Using f As New GaldeRel.StatisticsForm
+            f.Show()
+            Pump()
+            f.SetItemChecked(StatisticsGroupItems.Employee)
+            f.SetItemChecked(StatisticsValueItems.Count)
+            ' Navnet skrives i InputBox-vinduet som Button12 åpner.
+            WhenShown(Of Form)(Sub(ib)
+                                   ib.Controls.OfType(Of TextBox).First.Text = "Selgere, i dag"
+                                   ib.AcceptButton.PerformClick()
+                               End Sub)
+            Ctl(Of Button)(f, "Button12").PerformClick()
+            Assert.Contains("Selgere. i dag", Ctl(Of ListBox)(f, "ListBox1").Items.Cast(Of String))
+        End Using
+        Using f As New GaldeRel.StatisticsForm
+            f.Show()
+            Pump()
+            Ctl(Of ListBox)(f, "ListBox1").SelectedItem = "Selgere. i dag"
+            Pump()
+            Assert.Equal("Selger", Ctl(Of CheckedListBox)(f, "CheckedListBox1").CheckedItems(0).ToString)
+            Assert.Equal("Antall", Ctl(Of CheckedListBox)(f, "CheckedListBox2").CheckedItems(0).ToString)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub The_result_shows_as_a_chart_and_goes_to_Excel()
+        NewDatabaseWithSales()
+        Using f As New GaldeRel.StatisticsForm
+            f.Show()
+            Pump()
+            Run(f, Today, Today.AddDays(1).AddMinutes(-1), {StatisticsGroupItems.ArticleGroup1}, {StatisticsValueItems.Amount})
+            Dim series As Integer = -1
+            WhenShown(Of GaldeRel.ChartForm)(Sub(c)
+                                                 Dim chart As Object = c.Controls.Find("Panel1", True)(0).Controls(0)
+                                                 series = chart.ChartGroups(0).ChartData.SeriesList.Count
+                                                 c.Close()
+                                             End Sub)
+            Ctl(Of Button)(f, "Button17").PerformClick()
+            Assert.Equal(2, series)
+            Dim file = GARSATOR.DataGridViewRemap.MakeExcelFile(Ctl(Of GARSATOR.DataGridViewRemap)(f, "DataGridView1"))
+            Assert.True(IO.File.Exists(file))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExtraAmountReportForm_shows_the_tips_of_the_day()
+        NewDatabaseWithSales()
+        Using f As New GaldeRel.ExtraAmountReportForm(Now)
+            f.Show()
+            Pump()
+            Assert.Equal(20D.ToString("n"), f.Controls.Find("Label4", True)(0).Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ArticleStatisticsForm_shows_the_months_sales_of_one_article()
+        NewDatabaseWithSales()
+        Dim a As New Article
+        a.Fetch("ArticleNo='100'")
+        Using f As New GaldeRel.ArticleStatisticsForm
+            f.ArticleID = a.ID
+            f.Show()
+            Pump()
+            Assert.Equal(3D, Rows(f, 1)(Today.Month.ToString))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StockStatisticsForm_shows_the_stock_of_the_sold_article_per_location()
+        NewDatabaseWithSales()
+        Using f As New GaldeRel.StockStatisticsForm
+            f.SetComboBox1SelectedIndex(1)
+            f.SetGroupChecked("Lager")
+            f.SetItemChecked("Saldo")
+            f.AutoRefresh = True
+            f.Show()
+            Pump()
+            ' Ingen varemottak: solgt 3 + 1 stk gir saldo -3 og -1.
+            Dim stock = Rows(f, 2)
+            Assert.Equal(-3D, stock("100 - Vare 100"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub The_other_statistics_forms_open_set_up_for_their_subject()
+        NewDatabaseWithSales()
+        For Each f As Form In {New GaldeRel.PurchaseStatisticsForm, New GaldeRel.ArticleAnalysisForm}
+            Using f
+                f.Show()
+                Pump()
+                Assert.True(Ctl(Of CheckedListBox)(f, "CheckedListBox1").CheckedItems.Count > 0)
+            End Using
+        Next
+    End Sub
+End Class
