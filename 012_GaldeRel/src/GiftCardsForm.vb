@@ -190,7 +190,7 @@ Public Class GiftCardsForm
         End If
 
         If MessageBox.Show("Denne funksjonen legger valgte gavekorts restverdi inn som betaling på en ordre og så selges det et sentralt gavekort." & vbNewLine & vbNewLine & "Fortsette?", "Fortsette?", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-            Dim lGaldeRelGiftCard As New no.galderel.GaldeRelGiftCard.GaldeRelGiftCard
+            Dim lGaldeRelGiftCard As New PCKBO.no.galderel.GaldeRelGiftCard.GaldeRelGiftCard
             ' Keyed by the OrderLine objects that are added to lOrder.OrderLines.
             Dim lSerialNos As New Dictionary(Of OrderLine, String)
             Dim lCount As Integer = 0
@@ -259,7 +259,7 @@ Public Class GiftCardsForm
                 ' The first save happens before any central sale, so the lines have IDs for
                 ' ExternalReferences.AddReference.
                 lOrder.Save()
-                Dim lSuccessfullOrderLineSales As Dictionary(Of OrderLine, List(Of no.galderel.GaldeRelGiftCard.GiftCardSale)) = Nothing
+                Dim lSuccessfullOrderLineSales As Dictionary(Of OrderLine, List(Of PCKBO.no.galderel.GaldeRelGiftCard.GiftCardSale)) = Nothing
                 For Each lOrderLine In lOrder.OrderLines
                     ' A Result of 0 means the central card was sold. Any other value cancels every
                     ' sale already made in this run, deletes the order and throws.
@@ -289,11 +289,11 @@ Public Class GiftCardsForm
                         End If
                     Else
                         If lSuccessfullOrderLineSales Is Nothing Then
-                            lSuccessfullOrderLineSales = New Dictionary(Of OrderLine, List(Of no.galderel.GaldeRelGiftCard.GiftCardSale))
-                            lSuccessfullOrderLineSales.Add(lOrderLine, New List(Of no.galderel.GaldeRelGiftCard.GiftCardSale))
+                            lSuccessfullOrderLineSales = New Dictionary(Of OrderLine, List(Of PCKBO.no.galderel.GaldeRelGiftCard.GiftCardSale))
+                            lSuccessfullOrderLineSales.Add(lOrderLine, New List(Of PCKBO.no.galderel.GaldeRelGiftCard.GiftCardSale))
                         Else
                             If Not lSuccessfullOrderLineSales.ContainsKey(lOrderLine) Then
-                                lSuccessfullOrderLineSales.Add(lOrderLine, New List(Of no.galderel.GaldeRelGiftCard.GiftCardSale))
+                                lSuccessfullOrderLineSales.Add(lOrderLine, New List(Of PCKBO.no.galderel.GaldeRelGiftCard.GiftCardSale))
                             End If
                         End If
                         lSuccessfullOrderLineSales(lOrderLine).Add(lNewGiftCard)
