@@ -64,7 +64,7 @@ Public Class StatisticsTests
     Private Shared Function WhenShown(Of TForm As Form)(ByVal action As Action(Of TForm)) As Timer
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible AndAlso Not TypeOf x Is GaldeRel.StatisticsForm)
+                               Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso Not TypeOf x Is GaldeRel.StatisticsForm)
                                If f IsNot Nothing Then
                                    t.Stop()
                                    t.Dispose()
