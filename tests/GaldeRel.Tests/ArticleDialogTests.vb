@@ -6,14 +6,6 @@ Imports PELLANOR
 ''' </summary>
 Public Class ArticleDialogTests
 
-    Private Shared Sub NewDatabase()
-        Dim s = Environment.GetEnvironmentVariable("GALDEREL_TEST_SERVER")
-        Dim cs = If(String.IsNullOrEmpty(s), "Server=127.0.0.1;User=sa;Password=Galderel1!", s) & ";Database=A" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(cs), Database.DataBaseName(cs), Database.UserName(cs), Database.Password(cs))
-        PCKBO.Setup.ResetShared()
-        PCKBO.Convert.CheckDatabase()
-    End Sub
-
     Private Shared Function Named(Of T As Control)(ByVal parent As Control, ByVal Name As String) As T
         Return CType(parent.Controls.Find(Name, True).Single, T)
     End Function

@@ -6,19 +6,6 @@ Imports PCKBO
 ''' </summary>
 Public Class ArticleFormTests
 
-    Private Shared Sub NewDatabase()
-        Dim s = Environment.GetEnvironmentVariable("GALDEREL_TEST_SERVER")
-        Dim cs = If(String.IsNullOrEmpty(s), "Server=127.0.0.1;User=sa;Password=Galderel1!", s) & ";Database=A" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(cs), Database.DataBaseName(cs), Database.UserName(cs), Database.Password(cs))
-        Setup.ResetShared()
-        PCKBO.Convert.CheckDatabase()
-        ' Registrene varekortet henter lister fra, så lenge CheckDatabase ikke lager tabellene deres.
-        For Each t In {GetType(Department), GetType(AcObject), GetType(Project)}
-            Dim cols = t.GetProperty("Columns", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
-            Database.UpdateTable(t.Name & "s", CType(cols, ColumnDef()))
-        Next
-    End Sub
-
     Private Shared Function Control(Of T As Control)(f As Form, name As String) As T
         Return CType(f.Controls.Find(name, True).Single, T)
     End Function
@@ -44,12 +31,6 @@ Public Class ArticleFormTests
         t.Start()
         Return Function() shown
     End Function
-
-    Private Shared Sub Pump()
-        For i = 1 To 5
-            Application.DoEvents()
-        Next
-    End Sub
 
     ''' <summary>Kjører action på neste synlige skjema av typen når det vises (modalt).</summary>
     Private Shared Function WhenShown(Of TForm As Form)(ByVal action As Action(Of TForm)) As Timer

@@ -8,20 +8,6 @@ Imports PCKBO
 ''' </summary>
 Public Class BasicRegisterTests
 
-    Private Shared Sub NewDatabase()
-        Dim s = Environment.GetEnvironmentVariable("GALDEREL_TEST_SERVER")
-        Dim cs = If(String.IsNullOrEmpty(s), "Server=127.0.0.1;User=sa;Password=Galderel1!", s) & ";Database=B" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(cs), Database.DataBaseName(cs), Database.UserName(cs), Database.Password(cs))
-        Setup.ResetShared()
-        PCKBO.Convert.CheckDatabase()
-    End Sub
-
-    Private Shared Sub Pump()
-        For i = 1 To 5
-            Application.DoEvents()
-        Next
-    End Sub
-
     ''' <summary>Skriver i en celle (eller krysser av) slik brukeren gjør.</summary>
     Private Shared Sub Type(ByVal dgv As DataGridView, ByVal row As Integer, ByVal column As String, ByVal text As String)
         dgv.CurrentCell = dgv.Rows(row).Cells(column)

@@ -6,20 +6,6 @@ Imports PCKBO
 ''' </summary>
 Public Class FavouritesFormTests
 
-    Private Shared Sub NewDatabase()
-        Dim s = Environment.GetEnvironmentVariable("GALDEREL_TEST_SERVER")
-        Dim cs = If(String.IsNullOrEmpty(s), "Server=127.0.0.1;User=sa;Password=Galderel1!", s) & ";Database=F" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(cs), Database.DataBaseName(cs), Database.UserName(cs), Database.Password(cs))
-        Setup.ResetShared()
-        PCKBO.Convert.CheckDatabase()
-    End Sub
-
-    Private Shared Sub Pump()
-        For i = 1 To 5
-            Application.DoEvents()
-        Next
-    End Sub
-
     ''' <summary>Knappene på første side, i rekkefølge linje for linje.</summary>
     Private Shared Function Cells(ByVal f As Form) As List(Of Button)
         Dim tabs = CType(f.Controls("Favourites1").Controls(0), TabControl)

@@ -6,14 +6,6 @@ Imports Phonebook
 ''' </summary>
 Public Class PhonebookTests
 
-    Private Shared Function FreePort() As Integer
-        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        l.Start()
-        Dim port = CType(l.LocalEndpoint, Net.IPEndPoint).Port
-        l.Stop()
-        Return port
-    End Function
-
     ''' <summary>Proxyenes adresser er GaldeRels innstillinger (My.Settings er Friend).</summary>
     Private Shared Sub PointSettingsAt(s As Server)
         Dim settings = CType(GetType(GaldeRel.SearchPhonebookData).Assembly.GetType("GaldeRel.My.MySettings").GetProperty("Default").GetValue(Nothing), Configuration.ApplicationSettingsBase)

@@ -45,12 +45,6 @@ Public Class ReminderTests
         o.Save()
     End Sub
 
-    Private Shared Sub Pump()
-        For i = 1 To 5
-            Application.DoEvents()
-        Next
-    End Sub
-
     <Fact>
     Public Sub The_form_prints_a_reminder_for_the_overdue_invoice()
         NewDatabase()

@@ -17,14 +17,6 @@ Public Class StartTests
         Return If(String.IsNullOrEmpty(s), "Server=127.0.0.1;User=sa;Password=Galderel1!", s)
     End Function
 
-    Private Shared Function FreePort() As Integer
-        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        l.Start()
-        Dim port = CType(l.LocalEndpoint, Net.IPEndPoint).Port
-        l.Stop()
-        Return port
-    End Function
-
     Private Shared Function TableExists(ByVal Table As String) As Boolean
         Using dbc As New SqlConnection(Database.CurrentDatabase)
             Using cmd As New SqlCommand("select count(*) from sys.objects where type='U' and name=@name", dbc)

@@ -13,11 +13,7 @@ Public Class StatisticsTests
     ''' Kari, 1 stk av vare 200 solgt av Ola, 1 stk av vare 100 solgt av Ola med 20 kr i tips.
     ''' </summary>
     Private Shared Sub NewDatabaseWithSales()
-        Dim s = Environment.GetEnvironmentVariable("GALDEREL_TEST_SERVER")
-        Dim cs = If(String.IsNullOrEmpty(s), "Server=127.0.0.1;User=sa;Password=Galderel1!", s) & ";Database=S" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(cs), Database.DataBaseName(cs), Database.UserName(cs), Database.Password(cs))
-        Setup.ResetShared()
-        PCKBO.Convert.CheckDatabase()
+        NewDatabase()
         Dim v As New Vat With {.Name = "Mva 25", .Percentage = 25}
         v.Save()
         Dim pg As New PostingGroup
@@ -53,12 +49,6 @@ Public Class StatisticsTests
     Private Shared Function Ctl(Of T As Control)(ByVal f As Form, ByVal Name As String) As T
         Return CType(f.Controls.Find(Name, True)(0), T)
     End Function
-
-    Private Shared Sub Pump()
-        For i = 1 To 5
-            Application.DoEvents()
-        Next
-    End Sub
 
     ''' <summary>Kjører action på neste synlige skjema av typen når det vises (modalt).</summary>
     Private Shared Function WhenShown(Of TForm As Form)(ByVal action As Action(Of TForm)) As Timer
