@@ -80,6 +80,7 @@ Public Class Article
             ("Recommended", "bit", False),
             ("HideWebIfEmpty", "bit", False),
             ("NonStockItem", "bit", False),
+            ("UsePrognosis", "bit", False),
             ("PurchasePrice", "decimal(18,4)", 0D),
             ("AveragePurchasePrice", "decimal(18,4)", 0D),
             ("ListPurchasePrice", "decimal(18,4)", 0D),
@@ -588,6 +589,26 @@ Public Class Article
     End Property
 
     ''' <summary>
+    ''' Neste innkjøp som ventes inn for varen og fargen/størrelsen (0 = alle): den eldste åpne
+    ''' bestillingen med rest å motta. Bekreftet når bestillingen er sendt leverandøren; ventet
+    ''' dato er bestillingsdatoen pluss varens leveringstid i dager. Ingen bestilling gir antall 0.
+    ''' </summary>
+    Public Function GetNextPurchaseInfo(ByVal SizeColorID As Integer) As NextPurchaseInfo
+        If mID = 0 Then Return New NextPurchaseInfo(0, False, Nothing)
+        Using dbc As New SqlConnection(Database.CurrentDatabase)
+            Using cmd As New SqlCommand("select top 1 sum(p.ToRecieveAverage), PurchaseOrders.SentToSupplier, PurchaseOrders.OrderDate from PurchaseOrderLines p inner join PurchaseOrders on PurchaseOrders.PurchaseOrderID=p.PurchaseOrderID where PurchaseOrders.OrderType=0 and PurchaseOrders.AllRecieved=0 and p.LineType=1 and p.ToRecieveAverage>0 and p.ArticleID=@ArticleID" & If(SizeColorID = 0, "", " and p.SizeColorID=@SizeColorID") & " group by PurchaseOrders.PurchaseOrderID, PurchaseOrders.SentToSupplier, PurchaseOrders.OrderDate order by PurchaseOrders.OrderDate, PurchaseOrders.PurchaseOrderID", dbc)
+                cmd.Parameters.AddWithValue("ArticleID", mID)
+                cmd.Parameters.AddWithValue("SizeColorID", SizeColorID)
+                dbc.Open()
+                Using r = cmd.ExecuteReader
+                    If Not r.Read Then Return New NextPurchaseInfo(0, False, Nothing)
+                    Return New NextPurchaseInfo(IsNull(r(0), 0D), IsNull(r(1), False), If(IsDBNull(r(2)), CType(Nothing, Date?), r.GetDateTime(2).AddDays(PurchaseLeadTime)))
+                End Using
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>
     ''' Saldo på et lagersted for en farge/størrelse (0 = alle).
     ''' </summary>
     Public Function GetStock(ByVal LocationID As Integer, ByVal SizeColorID As Integer) As Decimal
@@ -990,6 +1011,16 @@ Public Class Article
         End Get
         Set(value As Boolean)
             SetValue("NonStockItem", value)
+        End Set
+    End Property
+
+    <PCKAttribute(PropertyType.Native, "", 60, "Bruk prognose")>
+    Public Property UsePrognosis As Boolean
+        Get
+            Return GetValue(Of Boolean)("UsePrognosis")
+        End Get
+        Set(value As Boolean)
+            SetValue("UsePrognosis", value)
         End Set
     End Property
 
