@@ -126,10 +126,13 @@ Public Class Navigation
         If LicenceRefused Then Return
         Dim TheSetup As New Setup
         Dim FormName As String
+        Dim Args As Object() = {}
         If TheSetup.SelfServiceOrderForm Then
             FormName = "SelfServiceOrderForm"
         ElseIf TheSetup.WebRegisterUrl <> String.Empty Then
             FormName = TheSetup.WebRegisterVersion.ToString
+            ' Webkassene får adressen til siden sin.
+            Args = {TheSetup.WebRegisterUrl}
         Else
             FormName = "orderform"
         End If
@@ -138,7 +141,7 @@ Public Class Navigation
             MessageBox.Show("Kassen er ikke tilgjengelig i denne versjonen av programmet", "Ikke tilgjengelig", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return
         End If
-        Dim t As New Threading.Thread(Sub() Application.Run(CType(Activator.CreateInstance(FormType), Form)))
+        Dim t As New Threading.Thread(Sub() Application.Run(CType(Activator.CreateInstance(FormType, Args), Form)))
         t.SetApartmentState(Threading.ApartmentState.STA)
         t.Start()
     End Sub

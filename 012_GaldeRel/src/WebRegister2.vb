@@ -1,5 +1,6 @@
 Imports System.Data.SqlClient
 Imports System.Runtime.InteropServices
+Imports PCKBO
 
 Public Class WebRegister2
 

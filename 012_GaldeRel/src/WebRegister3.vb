@@ -637,11 +637,11 @@ Public Class WebRegister3
 
                     If Setup.SharedCentralizedGiftCardId > 0 Then
                         Dim cardNo = GiftCardNo.Trim()
-                        Dim pck = New no.galderel.GaldeRelGiftCard.GaldeRelGiftCard()
-                        Dim result As no.galderel.GaldeRelGiftCard.GiftCardDetails = pck.CheckBalance(mSetup.LicenceNo, cardNo, My.Computer.Name & "\" & My.User.Name, Encrypting.Encrypt(My.Computer.Name & "\" & My.User.Name, "GIFTCARD_KEY_PLACEHOLDER"))
+                        Dim pck = New PCKBO.no.galderel.GaldeRelGiftCard.GaldeRelGiftCard()
+                        Dim result As PCKBO.no.galderel.GaldeRelGiftCard.GiftCardDetails = pck.CheckBalance(mSetup.LicenceNo, cardNo, My.Computer.Name & "\" & My.User.Name, Encrypting.Encrypt(My.Computer.Name & "\" & My.User.Name, "GIFTCARD_KEY_PLACEHOLDER"))
                         If result.Result = 0 Then
                             If result.CurrentAmount >= amountBeforeTip Or mAllowPartPayment Then
-                                Dim resultUse As no.galderel.GaldeRelGiftCard.GiftCardUse = pck.Use(mSetup.LicenceNo, cardNo, amountBeforeTip, My.Computer.Name & "\" & My.User.Name, Encrypting.Encrypt(My.Computer.Name & "\" & My.User.Name, "GIFTCARD_KEY_PLACEHOLDER"))
+                                Dim resultUse As PCKBO.no.galderel.GaldeRelGiftCard.GiftCardUse = pck.Use(mSetup.LicenceNo, cardNo, amountBeforeTip, My.Computer.Name & "\" & My.User.Name, Encrypting.Encrypt(My.Computer.Name & "\" & My.User.Name, "GIFTCARD_KEY_PLACEHOLDER"))
                                 If resultUse.Result = 0 Then
                                     Dim cp As New CashPayment(CashPayment.CashPaymentTypeEnum.CentralizedGiftCard, mOrder, resultUse.Amount, resultUse.GiftCardNo, resultUse.Id, 0, Nothing)
                                     mOrder.CashPayments.Add(cp)
@@ -660,7 +660,7 @@ Public Class WebRegister3
 
                                     If Not CompleteSale(False) Then
                                         'Revers forbruk av gavekort
-                                        Dim resultCancelUse As no.galderel.GaldeRelGiftCard.GiftCardCancelUse = pck.CancelUse(mSetup.LicenceNo, resultUse.Id, resultUse.Amount, My.Computer.Name & "\" & My.User.Name, Encrypting.Encrypt(My.Computer.Name & "\" & My.User.Name, "GIFTCARD_KEY_PLACEHOLDER"))
+                                        Dim resultCancelUse As PCKBO.no.galderel.GaldeRelGiftCard.GiftCardCancelUse = pck.CancelUse(mSetup.LicenceNo, resultUse.Id, resultUse.Amount, My.Computer.Name & "\" & My.User.Name, Encrypting.Encrypt(My.Computer.Name & "\" & My.User.Name, "GIFTCARD_KEY_PLACEHOLDER"))
                                         If resultCancelUse.Result <> 0 Then
                                             mLastError = "Kunne ikke gjennomføre salget og vi klarte ikke reversere gavekort transaksjonen! " & vbNewLine & "Si ifra i kassa"
                                         Else
@@ -1005,7 +1005,7 @@ Public Class WebRegister3
         End Sub
         Private Sub cancelCentralizedGiftCardUse()
             If mOrder.IsChanged AndAlso mOrder.OrderType <> OrderType.Invoice AndAlso mOrder.CashPayments.Count > 0 Then
-                Dim pck = New no.galderel.GaldeRelGiftCard.GaldeRelGiftCard()
+                Dim pck = New PCKBO.no.galderel.GaldeRelGiftCard.GaldeRelGiftCard()
                 For Each cp In mOrder.CashPayments
                     If cp.CashPaymentType = PCKBO.CashPayment.CashPaymentTypeEnum.CentralizedGiftCard Then
                         pck.CancelUse(mSetup.LicenceNo, cp.IntRef, cp.Amount, My.Computer.Name & "\" & My.User.Name, Encrypting.Encrypt(My.Computer.Name & "\" & My.User.Name, "GIFTCARD_KEY_PLACEHOLDER"))
@@ -1091,7 +1091,7 @@ Public Class WebRegister3
             PriceUnitAmount = value.PriceUnitAmount
             StockControl = value.StockControl
             If Not value.Image Is Nothing Then
-                Base64Image = Convert.ToBase64String(Tools.ResizeImageAndReturnByteArray(value.Image, 250, 250, True, True))
+                Base64Image = Convert.ToBase64String(PELLANOR.Tools.ResizeImageAndReturnByteArray(value.Image, 250, 250, True, True))
             End If
             For Each aa In value.Alternatives
                 Alternatives.Add(New Alternative(aa))

@@ -142,6 +142,7 @@ Public Class Convert
         Database.UpdateTable("PCKLinks", PCKLink.Columns)
         Database.UpdateTable("ImportDefinitions", ImportDefinition.Columns)
         Database.UpdateTable("ImportFields", ImportField.Columns)
+        Database.UpdateTable("SignatureLogs", SignatureLog.Columns)
 
         Dim TheSetup As New Setup
         TheSetup.DbVersion = DatabaseVersion.ToString

@@ -152,6 +152,34 @@ Public Class PostingGroup
         End If
     End Sub
 
+    ''' <summary>
+    ''' Sann når gruppen har en alternativ mva-sats (Vat2).
+    ''' </summary>
+    Public ReadOnly Property AlternativeVatDefined As Boolean
+        Get
+            Return mVat2ID > 0
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Mva av Amount (uten mva): med Alternative regnes den med den alternative satsen når gruppen
+    ''' har en. Uten mva-plikt (salget eller gruppen) er den 0. Med VatBase Avanse regnes den bare
+    ''' av avansen, Amount minus PurchasePrice.
+    ''' </summary>
+    Public Function GetVatAmount(ByVal Amount As Decimal, ByVal VatTax As Boolean, ByVal Alternative As Boolean, ByVal VatBase As Integer, ByVal PurchasePrice As Decimal) As Decimal
+        If Not VatTax OrElse Not mVatTax Then Return 0
+        Dim Percentage = If(Alternative AndAlso AlternativeVatDefined, Vat2, Vat1).Percentage
+        If VatBase = PCKBO.VatBase.Margin Then Amount = Math.Max(Amount - PurchasePrice, 0)
+        Return Amount * Percentage / 100
+    End Function
+
+    ''' <summary>
+    ''' Prisen med mva for NetPrice (uten mva), regnet som GetVatAmount.
+    ''' </summary>
+    Public Function ToVatPrice(ByVal NetPrice As Decimal, ByVal VatTax As Boolean, ByVal Alternative As Boolean, ByVal VatBase As Integer, ByVal PurchasePrice As Decimal) As Decimal
+        Return NetPrice + GetVatAmount(NetPrice, VatTax, Alternative, VatBase, PurchasePrice)
+    End Function
+
     Private Sub Vat1IdChanged(ByVal sender As Object, ByVal e As IdChangedEventArgs)
         If ChangeProperty(mVat1ID, mVat1.ID) Then OnPropertyChange("Vat1")
     End Sub

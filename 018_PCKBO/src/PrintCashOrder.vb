@@ -31,6 +31,27 @@ Public Class PrintCashOrder
     End Sub
 
     ''' <summary>
+    ''' Kvitteringen som PDF, lagt ut for kvitteringsskriveren som oppgis (standardskriveren når
+    ''' den ikke finnes): hver side tegnes som bilde på en side i dokumentet.
+    ''' </summary>
+    Public Function GetCashOrderPdf(ByVal Printer As String) As C1.C1Pdf.C1PdfDocument
+        Using doc = MakeReceipt(Nothing)
+            If Not String.IsNullOrEmpty(Printer) Then doc.PrinterSettings.PrinterName = Printer
+            If Not doc.PrinterSettings.IsValid Then doc.PrinterSettings.PrinterName = Nothing
+            Dim Preview As New Printing.PreviewPrintController
+            doc.PrintController = Preview
+            doc.Print()
+            Dim Pages = Preview.GetPreviewPageInfo
+            Dim Pdf As New C1.C1Pdf.C1PdfDocument(doc.DefaultPageSettings.PaperSize.Kind, False)
+            For i = 0 To Pages.Length - 1
+                If i > 0 Then Pdf.NewPage()
+                Pdf.DrawImage(Pages(i).Image, Pdf.PageRectangle)
+            Next
+            Return Pdf
+        End Using
+    End Function
+
+    ''' <summary>
     ''' Én etikett per solgt enhet av varene som skal ha etikett (Article.PrintLabels).
     ''' </summary>
     Public Sub PrintArticleLabels(ByVal Printer As String)

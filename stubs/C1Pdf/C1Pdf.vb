@@ -1,5 +1,5 @@
 ' Stand-in for ComponentOne C1Pdf (C1.C1Pdf, a commercial PDF library no registry serves). Only
-' what GARSATOR's PrintDataGridView.Mail calls: a document of pages, each page an image stretched
+' what GARSATOR's PrintDataGridView.Mail and PCKBO's PrintCashOrder.GetCashOrderPdf call: a document of pages, each page an image stretched
 ' over it, saved as a real PDF through the PDFsharp package.
 Imports System.Drawing.Printing
 Imports PdfSharp.Drawing
@@ -74,6 +74,23 @@ Namespace C1.C1Pdf
                 mGfx = Nothing
             End If
             mDoc.Save(fileName)
+        End Sub
+
+        Private mBytes As Byte()
+
+        ''' <summary>Writes the PDF to stream; the document is laid out once, so it can be saved again.</summary>
+        Public Sub Save(ByVal stream As System.IO.Stream)
+            If mBytes Is Nothing Then
+                If mGfx IsNot Nothing Then
+                    mGfx.Dispose()
+                    mGfx = Nothing
+                End If
+                Using ms As New System.IO.MemoryStream
+                    mDoc.Save(ms, False)
+                    mBytes = ms.ToArray
+                End Using
+            End If
+            stream.Write(mBytes, 0, mBytes.Length)
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose

@@ -683,4 +683,11 @@ Namespace no.fame.ws
             End Get
         End Property
     End Class
+    ' The event delegates of the fame proxy (Reference.vb), which the generated file lacks.
+    Public Delegate Sub GetOrderCompletedEventHandler(ByVal sender As Object, ByVal e As GetOrderCompletedEventArgs)
+    Public Delegate Sub getOrderByIdCompletedEventHandler(ByVal sender As Object, ByVal e As getOrderByIdCompletedEventArgs)
+    Public Delegate Sub GetOrderListCompletedEventHandler(ByVal sender As Object, ByVal e As GetOrderListCompletedEventArgs)
+    Public Delegate Sub updateOrderStatusCompletedEventHandler(ByVal sender As Object, ByVal e As updateOrderStatusCompletedEventArgs)
+    Public Delegate Sub updateOrderLineCompletedEventHandler(ByVal sender As Object, ByVal e As updateOrderLineCompletedEventArgs)
+    Public Delegate Sub cancelOrderCompletedEventHandler(ByVal sender As Object, ByVal e As cancelOrderCompletedEventArgs)
 End Namespace
