@@ -36,15 +36,36 @@ Public Class StatisticsTests
         Sell("100", 1, mOther, 20)
     End Sub
 
-    Private Shared Sub Sell(ByVal ArticleNo As String, ByVal Count As Decimal, ByVal Seller As Employee, ByVal Tip As Decimal)
+    Private Shared Function Sell(ByVal ArticleNo As String, ByVal Count As Decimal, ByVal Seller As Employee, ByVal Tip As Decimal, Optional ByVal CustomerID As Integer = 0, Optional ByVal ProjectID As Integer = 0, Optional ByVal SerialNo As String = Nothing) As Order
         Dim o As New Order
         o.SetOrderType(OrderType.Invoice)
         o.Employee.ID = Seller.ID
+        If CustomerID > 0 Then o.Customer.ID = CustomerID
+        If ProjectID > 0 Then o.Project.ID = ProjectID
         o.AddOrderLine(ArticleNo, Count, Seller.ID)
+        If SerialNo IsNot Nothing Then o.OrderLines(0).SerialNumbers(0).SerialNumber = SerialNo
         o.InvoiceDate = Now
         o.CashPayments.Add(New CashPayment(CashPayment.CashPaymentTypeEnum.Cash, o, 125 * Count + Tip, String.Empty, 0, Tip, String.Empty))
         o.Save()
-    End Sub
+        Return o
+    End Function
+
+    ''' <summary>
+    ''' To salg i dag til kunden Kari Kunde (mobil 912 34 567) på prosjektet Tak; gir linjenes beløp.
+    ''' </summary>
+    Private Shared Function SellToCustomerOnProject(ByRef Customer As Customer, ByRef Project As Project) As Decimal
+        Customer = New Customer With {.Name = "Kari Kunde", .AutoNewNo = True, .Telephone = "912 34 567"}
+        Customer.Save()
+        Project = New Project With {.Name = "Tak", .AutoNewNo = True}
+        Project.Save()
+        Return Sell("100", 1, mSeller, 0, Customer.ID, Project.ID).OrderLines(0).Amount + Sell("200", 2, mOther, 0, Customer.ID, Project.ID).OrderLines(0).Amount
+    End Function
+
+    ''' <summary>Summen av kolonnen som viser egenskapen.</summary>
+    Private Shared Function ColumnSum(ByVal Grid As DataGridView, ByVal PropertyName As String) As Decimal
+        Dim col = Grid.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.DataPropertyName = PropertyName)
+        Return Grid.Rows.Cast(Of DataGridViewRow).Sum(Function(r) CDec(r.Cells(col.Index).Value))
+    End Function
 
     Private Shared Function Ctl(Of T As Control)(ByVal f As Form, ByVal Name As String) As T
         Return CType(f.Controls.Find(Name, True)(0), T)
@@ -253,5 +274,107 @@ Public Class StatisticsTests
                 Assert.True(Ctl(Of CheckedListBox)(f, "CheckedListBox1").CheckedItems.Count > 0)
             End Using
         Next
+    End Sub
+    <Fact>
+    Public Sub CustomerStatisticsForm_shows_the_lines_the_customer_bought()
+        NewDatabaseWithSales()
+        Dim c As Customer = Nothing, p As Project = Nothing
+        Dim sold = SellToCustomerOnProject(c, p)
+        Using f As New GaldeRel.CustomerStatisticsForm
+            f.CustomerID = c.ID
+            f.Show()
+            Pump()
+            Dim grid = Ctl(Of DataGridView)(f, "DataGridView1")
+            Assert.Equal(2, grid.Rows.Count)
+            Assert.Equal(sold, ColumnSum(grid, "Amount"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EmployeeStatisticsForm_shows_the_sellers_lines_of_the_period()
+        NewDatabaseWithSales()
+        Using f As New GaldeRel.EmployeeStatisticsForm
+            f.Show()
+            Pump()
+            WhenShown(Of GaldeRel.SelectEmployee)(Sub(d) d.Controls.OfType(Of Button).First(Function(x) x.Text = "Ola").PerformClick())
+            Ctl(Of Button)(f, "Button1").PerformClick()
+            Ctl(Of DateTimePicker)(f, "DateTimePicker1").Value = Today
+            Ctl(Of DateTimePicker)(f, "DateTimePicker2").Value = Today.AddDays(1).AddMinutes(-1)
+            Ctl(Of Button)(f, "Button2").PerformClick()
+            ' Ola solgte én vare 100 og én vare 200.
+            Dim grid = Ctl(Of DataGridView)(f, "DataGridView1")
+            Assert.Equal(2, grid.Rows.Count)
+            Dim lines As New SmartList(Of OrderLine)("EmployeeID=" & mOther.ID)
+            Assert.Equal(lines.Sum(Function(l) l.Amount), ColumnSum(grid, "Amount"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ProjectStatisticsForm_shows_the_lines_and_orders_of_the_project()
+        NewDatabaseWithSales()
+        Dim c As Customer = Nothing, p As Project = Nothing
+        Dim sold = SellToCustomerOnProject(c, p)
+        Using f As New GaldeRel.ProjectStatisticsForm
+            f.ProjectID = p.ID
+            f.Show()
+            Pump()
+            Assert.Equal(sold, ColumnSum(Ctl(Of DataGridView)(f, "DataGridView1"), "Amount"))
+            Assert.Equal(2, Ctl(Of DataGridView)(f, "DataGridViewRemap1").Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub An_SMS_goes_to_the_customers_in_the_result()
+        NewDatabaseWithSales()
+        Dim c As Customer = Nothing, p As Project = Nothing
+        SellToCustomerOnProject(c, p)
+        Dim setup As New Setup With {.LicenceNo = "1001", .SMSPassword = "sms-passord"}
+        setup.Save()
+        Setup.ResetShared()
+        Using sms As New SmsService.SmsServer(FreePort())
+            sms.Start()
+            PCKBO.Settings.Default("SmsServiceUrl") = sms.Url
+            Using f As New GaldeRel.StatisticsForm
+                f.Show()
+                Pump()
+                Run(f, Today, Today.AddDays(1).AddMinutes(-1), {StatisticsGroupItems.Customer}, {StatisticsValueItems.Amount})
+                Ctl(Of DataGridView)(f, "DataGridView1").SelectAll()
+                WhenShown(Of GaldeRel.SendSMSForm)(Sub(s)
+                                                       s.Controls.OfType(Of TextBox).ElementAt(1).Text = "Takk for handelen!"
+                                                       WhenShown(Of GaldeRel.SendSMSResultForm)(Sub(r) r.Close())
+                                                       s.Controls.OfType(Of Button).First(Function(b) b.Text = "Send").PerformClick()
+                                                   End Sub)
+                Ctl(Of Button)(f, "Button16").PerformClick()
+            End Using
+            Assert.Equal({"+4791234567"}, sms.Batches.Single.Numbers)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SerialNumberStatisticsForm_lists_the_serial_numbers_sold_in_the_period()
+        NewDatabaseWithSales()
+        Dim a As New Article
+        a.Fetch("ArticleNo='200'")
+        a.SerialNumbers = Article.SerialNumbersEnum.UseSerialNumbers
+        a.Save()
+        For Each Number In {"SN-1", "SN-2"}
+            Dim sn As New SerialNumber With {.SerialNumber = Number}
+            sn.Article.ID = a.ID
+            sn.Save()
+        Next
+        Sell("200", 1, mSeller, 0, SerialNo:="SN-1")
+        Using f As New GaldeRel.SerialNumberStatisticsForm
+            f.Show()
+            Pump()
+            Ctl(Of Button)(f, "Button1").PerformClick()
+            ' SN-2 er verken tatt inn eller ut i perioden.
+            Dim rows = Ctl(Of DataGridView)(f, "DataGridView1").Rows.Cast(Of DataGridViewRow).Select(Function(r) CType(r.DataBoundItem, SerialNumber)).ToList
+            Assert.Equal("SN-1", rows.Single.SerialNumber)
+            Assert.Equal(SerialNumberOutType.OrderLine, rows.Single.OutType)
+            Ctl(Of DateTimePicker)(f, "DateTimePicker1").Value = Today.AddYears(-2)
+            Ctl(Of DateTimePicker)(f, "DateTimePicker2").Value = Today.AddYears(-1)
+            Ctl(Of Button)(f, "Button1").PerformClick()
+            Assert.Equal(0, Ctl(Of DataGridView)(f, "DataGridView1").Rows.Count)
+        End Using
     End Sub
 End Class
