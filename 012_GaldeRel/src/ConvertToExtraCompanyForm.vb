@@ -7,6 +7,21 @@ Public Class ConvertToExtraCompanyForm
         AddHandler Button1.Click, AddressOf Button1_Click
     End Sub
 
+    ''' <summary>
+    ''' Gir denne databasens oppsett firmaopplysningene i feltene.
+    ''' </summary>
+    Private Sub Button1_Click(sender As Object, e As EventArgs)
+        Dim setup As New PCKBO.Setup
+        setup.Name = TextBox1.Text
+        setup.Name2 = TextBox2.Text
+        setup.MailingAddress = TextBox3.Text
+        setup.MailingZip = TextBox4.Text
+        setup.MailingCity = TextBox5.Text
+        setup.CompanyNo = TextBox6.Text
+        setup.Save()
+        Me.Close()
+    End Sub
+
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
 
         Me.Close()

@@ -12,6 +12,7 @@ Partial Public Class SetupForm
         SetupUI = New SetupUI
         SetupMobilePayment = New SetupMobilePayment
         mDashboard = Setup
+        AddHandler Button31.Click, AddressOf Button31_Click
     End Sub
 
     ''' <summary>
@@ -234,5 +235,122 @@ Partial Public Class SetupForm
 
     Private Sub Button16_Click(sender As Object, e As EventArgs) Handles Button16.Click
         ShowForm(New ConvertToExtraCompanyForm)
+    End Sub
+
+    ''' <summary>
+    ''' Skriver ut regnskapsoppsettet (PrintPage: innstillinger, kontoer, bokføringsgrupper og
+    ''' bankkort) i forhåndsvisning.
+    ''' </summary>
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
+        mStdFont = New Drawing.Font("Arial", 9)
+        mBldFont = New Drawing.Font("Arial", 9, FontStyle.Bold)
+        mItlFont = New Drawing.Font("Arial", 9, FontStyle.Italic)
+        mLrgFont = New Drawing.Font("Arial", 11, FontStyle.Bold)
+        mELrgFont = New Drawing.Font("Arial", 14, FontStyle.Bold)
+        mPageNumber = 0
+        Using doc As New Printing.PrintDocument With {.OriginAtMargins = True}
+            If Not String.IsNullOrEmpty(Setup.Printer) Then doc.PrinterSettings.PrinterName = Setup.Printer
+            AddHandler doc.PrintPage, AddressOf PrintPage
+            Using d As New PrintPreviewDialog With {.Document = doc}
+                d.ShowDialog()
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Brukernavn og passord for regnskapssystemet gjelder bare UniMicro, og det samme gjør importen
+    ''' av varer og kunder derfra.
+    ''' </summary>
+    Private Sub ComboBox7_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox7.SelectedIndexChanged
+        Dim UniMicro = TypeOf ComboBox7.SelectedItem Is AccountingJournalTypeEnum AndAlso CType(ComboBox7.SelectedItem, AccountingJournalTypeEnum) = AccountingJournalTypeEnum.UniMicro
+        GroupBox9.Visible = UniMicro
+        GroupBox46.Visible = UniMicro
+    End Sub
+
+    ''' <summary>
+    ''' Tester innloggingen i UniMicro med brukernavnet som er satt.
+    ''' </summary>
+    Private Sub Button86_Click(sender As Object, e As EventArgs) Handles Button86.Click
+        Try
+            Dim Name = New ElectronicVouchers.UniMicro().Connect(Setup.AccountingJournalUsername)
+            MessageBox.Show("Koblet til UniMicro som " & Name, "UniMicro", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Kunne ikke koble til UniMicro", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Åpner adressen til nettkassen.
+    ''' </summary>
+    Private Sub LinkLabel3_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel3.LinkClicked
+        If Not String.IsNullOrWhiteSpace(Setup.WebRegisterUrl) Then Process.Start(Setup.WebRegisterUrl)
+    End Sub
+
+    ''' <summary>
+    ''' Sjekker lisensen hos lisenstjeneren.
+    ''' </summary>
+    Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Button7.Click
+        Dim State = New Licence().CheckLicence(Setup)
+        MessageBox.Show("Lisensen er " & State.ToString, "Lisens", MessageBoxButtons.OK, If(State = Licence.LicenceState.Valid, MessageBoxIcon.Information, MessageBoxIcon.Warning))
+    End Sub
+
+    ''' <summary>
+    ''' Registrerer denne maskinen og brukeren på lisensen.
+    ''' </summary>
+    Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click
+        If New Licence().Login(Setup) Then
+            MessageBox.Show("Maskinen er registrert på lisensen.", "Lisens", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Else
+            MessageBox.Show("Lisenstjeneren godtok ikke registreringen.", "Lisens", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Sender en prøve-e-post til administratoren (AdminEmail).
+    ''' </summary>
+    Private Sub Button61_Click(sender As Object, e As EventArgs) Handles Button61.Click
+        Dim Result = Email.SendEmail(False, Setup.LicenceNo, Setup.DefaultEmail, Setup.Name, SetupUI.AdminEmail, String.Empty, String.Empty, "Test fra GaldeRel", "Denne e-posten viser at e-post til administrator virker.")
+        If Result = String.Empty Then
+            MessageBox.Show("E-post er sendt til " & SetupUI.AdminEmail, "E-post", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Else
+            MessageBox.Show(Result, "Kunne ikke sende e-post", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End If
+    End Sub
+
+    Private Shared Function ChooseFolder(ByVal Path As String) As String
+        Using d As New FolderBrowserDialog With {.SelectedPath = Path}
+            If d.ShowDialog = DialogResult.OK Then Return d.SelectedPath
+        End Using
+        Return Path
+    End Function
+
+    ' Mapper: bilag, kundeskjermens bilder, regnskapsfiler, Kodabas, Bestseller
+    Private Sub Button65_Click(sender As Object, e As EventArgs) Handles Button65.Click
+        Setup.DefaultAccountingJournalPath = ChooseFolder(Setup.DefaultAccountingJournalPath)
+    End Sub
+
+    Private Sub Button67_Click(sender As Object, e As EventArgs) Handles Button67.Click
+        Setup.CustomerScreenImageCatalog = ChooseFolder(Setup.CustomerScreenImageCatalog)
+    End Sub
+
+    Private Sub Button71_Click(sender As Object, e As EventArgs) Handles Button71.Click
+        Setup.AccountingJournalPath = ChooseFolder(Setup.AccountingJournalPath)
+    End Sub
+
+    Private Sub Button23_Click(sender As Object, e As EventArgs) Handles Button23.Click
+        Setup.KodabasPath = ChooseFolder(Setup.KodabasPath)
+    End Sub
+
+    Private Sub Button43_Click(sender As Object, e As EventArgs) Handles Button43.Click
+        Setup.BestsellerPath = ChooseFolder(Setup.BestsellerPath)
+    End Sub
+
+    ''' <summary>
+    ''' Filen varene eksporteres til.
+    ''' </summary>
+    Private Sub Button70_Click(sender As Object, e As EventArgs) Handles Button70.Click
+        Using d As New SaveFileDialog With {.FileName = Setup.ArticleExportFileName, .OverwritePrompt = False}
+            If d.ShowDialog = DialogResult.OK Then Setup.ArticleExportFileName = d.FileName
+        End Using
     End Sub
 End Class

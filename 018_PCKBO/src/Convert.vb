@@ -37,7 +37,7 @@ Public Class Convert
     Public Shared Function CheckDatabase() As String
         RaiseEvent StatusChanged("Oppdaterer tabeller")
         Database.UpdateTable("Setup", Setup.Columns)
-        Database.UpdateTable("LicenceLogins", Licence.Columns)
+        Database.UpdateTable("Users", Licence.Columns)
         Database.UpdateTable("WebShops", WebShop.Columns)
         Database.UpdateTable("Vats", Vat.Columns)
         Database.UpdateTable("PostingGroups", PostingGroup.Columns)
@@ -142,6 +142,8 @@ Public Class Convert
         Database.UpdateTable("PCKLinks", PCKLink.Columns)
         Database.UpdateTable("ImportDefinitions", ImportDefinition.Columns)
         Database.UpdateTable("ImportFields", ImportField.Columns)
+        Database.UpdateTable("ITUCards", ITUCard.Columns)
+        Database.UpdateTable("CustomFormats", CustomFormats.Columns)
         Database.UpdateTable("SignatureLogs", SignatureLog.Columns)
 
         Dim TheSetup As New Setup

@@ -10,4 +10,81 @@ Public Class ElectronicVouchers
     Public Shared Function MustSpecifyEachInvoice(ByVal JournalType As AccountingJournalTypeEnum) As Boolean
         Return JournalType = AccountingJournalTypeEnum.UniMicro
     End Function
+
+    ''' <summary>
+    ''' Klient mot UniMicro sitt REST-API (Settings.UniMicroUrl): kobler til med brukernavnet og
+    ''' henter produkter og kunder som JSON.
+    ''' </summary>
+    Public Class UniMicro
+        Private mUserName As String
+
+        Public Class Product
+            Public Property PartName As String
+            Public Property Name As String
+            Public Property Description As String
+            Public Property ListPrice As Decimal?
+            Public Property PriceExVat As Decimal?
+            Public Property PriceIncVat As Decimal?
+            Public Property Unit As String
+        End Class
+
+        Public Class Customer
+            Public Property CustomerNumber As Integer?
+            Public Property OrgNumber As String
+            Public Property Info As BusinessRelation
+        End Class
+
+        Public Class BusinessRelation
+            Public Property Name As String
+            Public Property DefaultPhone As Phone
+            Public Property DefaultEmail As Email
+            Public Property InvoiceAddress As Address
+        End Class
+
+        Public Class Phone
+            Public Property Number As String
+        End Class
+
+        Public Class Email
+            Public Property EmailAddress As String
+        End Class
+
+        Public Class Address
+            Public Property AddressLine1 As String
+            Public Property PostalCode As String
+            Public Property City As String
+        End Class
+
+        ''' <summary>
+        ''' Kobler til med brukernavnet. Svaret er brukernavnet UniMicro kjenner brukeren under.
+        ''' </summary>
+        Public Function Connect(ByVal UserName As String) As String
+            Using wc = NewClient()
+                mUserName = wc.UploadString(Settings.Default.UniMicroUrl & "connect", UserName).Trim
+            End Using
+            Return mUserName
+        End Function
+
+        Public Function GetProducts() As List(Of Product)
+            Return [Get](Of List(Of Product))("biz/products")
+        End Function
+
+        Public Function GetCustomers() As List(Of Customer)
+            Return [Get](Of List(Of Customer))("biz/customers?expand=Info.DefaultPhone,Info.DefaultEmail,Info.InvoiceAddress")
+        End Function
+
+        Private Function [Get](Of T)(ByVal Path As String) As T
+            Using wc = NewClient()
+                Dim json = wc.DownloadData(Settings.Default.UniMicroUrl & Path)
+                Dim ser As New Runtime.Serialization.Json.DataContractJsonSerializer(GetType(T))
+                Return CType(ser.ReadObject(New IO.MemoryStream(json)), T)
+            End Using
+        End Function
+
+        Private Function NewClient() As Net.WebClient
+            Dim wc As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
+            If Not String.IsNullOrEmpty(mUserName) Then wc.Headers.Add("X-UserName", mUserName)
+            Return wc
+        End Function
+    End Class
 End Class

@@ -50,7 +50,7 @@ Public Class Licence
     Public Function Login(ByVal Setup As Setup) As Boolean
         If Ask("login", Setup, My.Computer.Name, My.User.Name) <> "Valid" Then Return False
         Using dbc As New SqlConnection(Database.CurrentDatabase)
-            Using cmd As New SqlCommand("insert into LicenceLogins (MachineName, UserName, LoginDate) values (@MachineName, @UserName, getdate())", dbc)
+            Using cmd As New SqlCommand("insert into Users (MachineName, UserName, LoginDate) values (@MachineName, @UserName, getdate())", dbc)
                 cmd.Parameters.AddWithValue("MachineName", My.Computer.Name)
                 cmd.Parameters.AddWithValue("UserName", My.User.Name)
                 dbc.Open()
@@ -66,7 +66,7 @@ Public Class Licence
     Public Shared Function VerifyLogin(ByVal ConnectionString As String, ByVal MachineName As String, ByVal UserName As String) As Boolean
         Try
             Using dbc As New SqlConnection(ConnectionString)
-                Using cmd As New SqlCommand("select count(*) from LicenceLogins where MachineName=@MachineName and UserName=@UserName", dbc)
+                Using cmd As New SqlCommand("select count(*) from Users where MachineName=@MachineName and UserName=@UserName", dbc)
                     cmd.Parameters.AddWithValue("MachineName", MachineName)
                     cmd.Parameters.AddWithValue("UserName", UserName)
                     dbc.Open()
@@ -77,6 +77,21 @@ Public Class Licence
             Return False
         End Try
     End Function
+
+    ''' <summary>
+    ''' Melder en feil til lisenstjeneren (lisensnr og feilen). Sjekker ingenting; går det ikke
+    ''' å melde, blir feilen ikke meldt.
+    ''' </summary>
+    Public Shared Sub ReportError(ByVal Ex As Exception)
+        Try
+            Using wc As New WebClient
+                wc.Encoding = Text.Encoding.UTF8
+                wc.QueryString.Add("licenceNo", Setup.SharedLicenceNo)
+                wc.UploadString(Settings.Default.LicenceServerUrl & "error", Ex.ToString)
+            End Using
+        Catch wex As WebException
+        End Try
+    End Sub
 
     Private Shared Function Ask(ByVal Command As String, ByVal Setup As Setup, ByVal MachineName As String, ByVal UserName As String) As String
         Try

@@ -35,4 +35,26 @@ Public NotInheritable Class Settings
             Return CType(Me("LicenceServerUrl"), String)
         End Get
     End Property
+
+    ''' <summary>
+    ''' RelayServer, som holder tilgangene til databasen (ExternalLoginsForm).
+    ''' </summary>
+    <System.Configuration.ApplicationScopedSettingAttribute(),
+     System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8102/relay/")>
+    Public ReadOnly Property RelayServerUrl() As String
+        Get
+            Return CType(Me("RelayServerUrl"), String)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' UniMicro sitt REST-API (regnskap: import av varer og kunder).
+    ''' </summary>
+    <System.Configuration.ApplicationScopedSettingAttribute(),
+     System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8103/unimicro/api/")>
+    Public ReadOnly Property UniMicroUrl() As String
+        Get
+            Return CType(Me("UniMicroUrl"), String)
+        End Get
+    End Property
 End Class

@@ -62,6 +62,7 @@ Public Class Setup
     Private mOrderTemplateID As Integer
     Private mDeliveredOrderTemplateId As Integer
     Private mArticleLabelLayoutID As Integer
+    Private mArticleLabelLayout As LabelLayout
     Private mGiftCardArticleID As Integer
     Private mCentralizedGiftCardId As Integer
     Private mPrePaymentArticleID As Integer
@@ -635,9 +636,31 @@ Public Class Setup
             Return mArticleLabelLayoutID
         End Get
         Set(value As Integer)
-            If ChangeProperty(mArticleLabelLayoutID, value) Then OnPropertyChange("ArticleLabelLayoutID")
+            If ChangeProperty(mArticleLabelLayoutID, value) Then
+                mArticleLabelLayout = Nothing
+                OnPropertyChange("ArticleLabelLayoutID")
+            End If
         End Set
     End Property
+    ''' <summary>
+    ''' Etikettoppsettet for varer (ArticleLabelLayoutID) som objekt; et annet ID på det velger et
+    ''' annet oppsett.
+    ''' </summary>
+    <PCKAttribute(PropertyType.PCKObject, "", 100, "Etikettoppsett for varer")>
+    Public ReadOnly Property ArticleLabelLayout As LabelLayout
+        Get
+            If mArticleLabelLayout Is Nothing Then
+                mArticleLabelLayout = New LabelLayout(mArticleLabelLayoutID)
+                mArticleLabelLayout.SetDenyCreate(True)
+                AddHandler mArticleLabelLayout.IdChanged, AddressOf ArticleLabelLayoutIdChanged
+            End If
+            Return mArticleLabelLayout
+        End Get
+    End Property
+
+    Private Sub ArticleLabelLayoutIdChanged(ByVal sender As Object, ByVal e As IdChangedEventArgs)
+        If ChangeProperty(mArticleLabelLayoutID, mArticleLabelLayout.ID) Then OnPropertyChange("ArticleLabelLayout")
+    End Sub
     <PCKAttribute(PropertyType.Native, "", 80, "Gavekortvare")>
     Public Property GiftCardArticleID As Integer
         Get
@@ -2933,6 +2956,7 @@ Public Class Setup
         mOrderTemplateID = 0
         mDeliveredOrderTemplateId = 0
         mArticleLabelLayoutID = 0
+        If mArticleLabelLayout IsNot Nothing Then mArticleLabelLayout.Clear()
         mGiftCardArticleID = 0
         mCentralizedGiftCardId = 0
         mPrePaymentArticleID = 0
@@ -3225,6 +3249,7 @@ Public Class Setup
             mOrderTemplateID = IsNull(SqlReader(49), 0)
             mDeliveredOrderTemplateId = IsNull(SqlReader(50), 0)
             mArticleLabelLayoutID = IsNull(SqlReader(51), 0)
+            mArticleLabelLayout = Nothing
             mGiftCardArticleID = IsNull(SqlReader(52), 0)
             mCentralizedGiftCardId = IsNull(SqlReader(53), 0)
             mPrePaymentArticleID = IsNull(SqlReader(54), 0)

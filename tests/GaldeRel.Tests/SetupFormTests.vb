@@ -27,6 +27,258 @@ Public Class SetupFormTests
         End Using
     End Function
 
+    ''' <summary>
+    ''' Svarer på meldingsbokser mens testen kjører: Ja der det spørres, ellers lukkes de
+    ''' (SetupForm melder skrivere som ikke finnes). Importens gjennomsynsliste lukkes også.
+    ''' </summary>
+    Private Shared Function CloseMessageBoxes() As Timer
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each m In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso (x.GetType.Name = "MessageBoxForm" OrElse TypeOf x Is GARSATOR.GenericDataGridForm)).ToList
+                                   Dim yes = m.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.DialogResult = DialogResult.Yes OrElse b.Text.Replace("&", "") = "Yes" OrElse b.Text.Replace("&", "") = "Ja")
+                                   If yes IsNot Nothing Then yes.PerformClick() Else m.Close()
+                               Next
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
+        Dim until = Now.AddSeconds(10)
+        Do Until condition() OrElse Now > until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ''' <summary>
+    ''' Velger fanene kontrollen ligger på, slik brukeren gjør før hun endrer den.
+    ''' </summary>
+    Private Shared Function OnTab(Of T As Control)(ByVal f As Form, ByVal name As String) As T
+        Dim c = Control(Of T)(f, name)
+        Dim p = c.Parent
+        Dim pages As New List(Of TabPage)
+        While p IsNot Nothing
+            If TypeOf p Is TabPage Then pages.Insert(0, CType(p, TabPage))
+            p = p.Parent
+        End While
+        For Each page In pages
+            CType(page.Parent, TabControl).SelectedTab = page
+            Pump()
+        Next
+        Return c
+    End Function
+
+    ''' <summary>
+    ''' En innstilling på hver fane endres i kontrollen og lagres med OK; den står der når vinduet
+    ''' åpnes igjen.
+    ''' </summary>
+    <Fact>
+    Public Sub SetupFormKeepsWhatIsChangedOnEachTab()
+        NewDatabase()
+        Using closer = CloseMessageBoxes()
+            Using f As New GaldeRel.SetupForm
+                f.Show()
+                Pump()
+                OnTab(Of TextBox)(f, "TextBox29").Text = "Storgata 1"
+                OnTab(Of CheckBox)(f, "CheckBox29").Checked = True
+                OnTab(Of TextBox)(f, "TextBox66").Text = "35"
+                OnTab(Of CheckBox)(f, "CheckBox9").Checked = True
+                OnTab(Of TextBox)(f, "TextBox61").Text = "Velkommen"
+                OnTab(Of CheckBox)(f, "CheckBox50").Checked = True
+                OnTab(Of ComboBox)(f, "ComboBox11").SelectedIndex = 2
+                OnTab(Of CheckBox)(f, "CheckBox61").Checked = True
+                OnTab(Of CheckBox)(f, "CheckBox37").Checked = True
+                OnTab(Of TextBox)(f, "TextBox88").Text = "K:\Kodabas"
+                OnTab(Of TextBox)(f, "TextBox18").Text = "1000"
+                Control(Of Button)(f, "Button1").PerformClick()
+            End Using
+            Dim s As New PCKBO.Setup
+            Assert.Equal("Storgata 1", s.VisitingAddress)
+            Assert.True(s.AutomaticInvoiceFee)
+            Assert.Equal(35D, s.InvoiceFeeAmount)
+            Assert.Equal("Velkommen", s.DisplayWelcomeLine1)
+            Assert.True(s.UseInternalEmail)
+            Assert.Equal(2, s.AutoOpenForm)
+            Assert.True(s.ItuAskExtra)
+            Assert.True(s.BackupAfterDaystaking)
+            Assert.Equal("K:\Kodabas", s.KodabasPath)
+            Dim ui As New PCKBO.SetupUI
+            Assert.True(ui.CashJournalCompact)
+            Assert.Equal(1000, CInt(ui.CustomerNoStart))
+            Using f As New GaldeRel.SetupForm
+                f.Show()
+                Pump()
+                Assert.Equal("Storgata 1", OnTab(Of TextBox)(f, "TextBox29").Text)
+                Assert.True(OnTab(Of CheckBox)(f, "CheckBox9").Checked)
+                Assert.Equal(2, OnTab(Of ComboBox)(f, "ComboBox11").SelectedIndex)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SetupFormCancelKeepsNothing()
+        NewDatabase()
+        Using closer = CloseMessageBoxes()
+            Using f As New GaldeRel.SetupForm
+                f.Show()
+                Pump()
+                OnTab(Of TextBox)(f, "TextBox33").Text = "Ikke lagret"
+                Control(Of Button)(f, "Button2").PerformClick()
+            End Using
+        End Using
+        Assert.NotEqual("Ikke lagret", New PCKBO.Setup().Name)
+    End Sub
+
+    ''' <summary>
+    ''' Tilgang til databasen gis hos RelayServer (stubs/RelayServer) i ExternalLoginsForm; listen
+    ''' fordeler tilgangene på fanene for e-post, databaser og apper.
+    ''' </summary>
+    <Fact>
+    Public Sub ExternalLoginsFormGrantsAccessAtTheRelayServer()
+        NewDatabase()
+        Dim s As New PCKBO.Setup
+        s.LicenceNo = "4242"
+        s.Save()
+        PCKBO.Setup.ResetShared()
+        Dim port = FreePort()
+        Dim relay As New RelayServer.Server(port)
+        relay.Start()
+        PCKBO.Settings.Default("RelayServerUrl") = "http://127.0.0.1:" & port & "/relay/"
+        relay.Accesses("4242").Add("1000,demo,db" & vbTab & "nøkkel")
+        relay.Accesses("4242").Add("2026-01-01T10:00:00 4242 1#Kasse" & vbTab & "passord")
+        Try
+            Using closer = CloseMessageBoxes()
+                Using f As New GaldeRel.ExternalLoginsForm
+                    f.Show()
+                    Dim grid1 = Control(Of DataGridView)(f, "DataGridViewRemap1")
+                    Dim grid2 = Control(Of DataGridView)(f, "DataGridViewRemap2")
+                    Dim grid3 = Control(Of DataGridView)(f, "DataGridViewRemap3")
+                    WaitFor(Function() grid2.Rows.Count > 0)
+                    Assert.Equal("1000,demo,db", CStr(grid2.Rows(0).Cells(0).Value))
+                    Assert.Equal("2026-01-01T10:00:00 4242 1#Kasse", CStr(grid3.Rows(0).Cells(0).Value))
+                    Dim input As New Timer With {.Interval = 50}
+                    AddHandler input.Tick, Sub()
+                                               Dim b = Application.OpenForms.OfType(Of PCKBO.InputBox).FirstOrDefault(Function(x) x.Modal)
+                                               If b IsNot Nothing Then
+                                                   input.Stop()
+                                                   b.Controls.OfType(Of TextBox).First.Text = "ola@example.no"
+                                                   b.AcceptButton.PerformClick()
+                                               End If
+                                           End Sub
+                    input.Start()
+                    Control(Of Button)(f, "Button1").PerformClick()
+                    input.Dispose()
+                    WaitFor(Function() grid1.Rows.Count > 0)
+                    Assert.Equal("ola@example.no", CStr(grid1.Rows(0).Cells(0).Value))
+                End Using
+            End Using
+            Assert.Contains("ola@example.no", relay.Accesses("4242"))
+        Finally
+            relay.Stop()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Kundene hentes fra UniMicro (stubs/UniMicro) med knappen i programinnstillingene; en kunde
+    ''' uten adresse får bare nummer og navn.
+    ''' </summary>
+    <Fact>
+    Public Sub UniMicroCustomersAreImported()
+        NewDatabase()
+        Dim s As New PCKBO.Setup
+        s.AccountingJournalType = PCKBO.AccountingJournalTypeEnum.UniMicro
+        s.AccountingJournalUsername = "regnskap"
+        s.Save()
+        Dim port = FreePort()
+        Dim um As New UniMicro.Server(port)
+        um.Start()
+        PCKBO.Settings.Default("UniMicroUrl") = "http://127.0.0.1:" & port & "/unimicro/api/"
+        Try
+            Using closer = CloseMessageBoxes()
+                Using f As New GaldeRel.SetupForm
+                    f.Show()
+                    Pump()
+                    OnTab(Of Button)(f, "Button63").PerformClick()
+                End Using
+            End Using
+            Assert.Contains("regnskap", um.Connected)
+        Finally
+            um.Stop()
+        End Try
+        Dim c As New PCKBO.Customer
+        Assert.True(c.Fetch("CustomerNo=10001"))
+        Assert.Equal("Fjellet Regnskap AS", c.Name)
+        Assert.Equal("999888777", c.CompanyNo)
+        Assert.Equal("0150", c.MailingZip)
+        Assert.Equal("post@fjellet.example", c.Email)
+        Dim k As New PCKBO.Customer
+        Assert.True(k.Fetch("CustomerNo=10002"))
+        Assert.Equal("Kari Nordmann", k.Name)
+    End Sub
+
+    ''' <summary>
+    ''' Konverter til ekstra firma: firmaopplysningene i feltene blir databasens.
+    ''' </summary>
+    <Fact>
+    Public Sub ConvertToExtraCompanyTakesTheCompanyDetails()
+        NewDatabase()
+        Using f As New GaldeRel.ConvertToExtraCompanyForm
+            f.Show()
+            Control(Of TextBox)(f, "TextBox1").Text = "Datter AS"
+            Control(Of TextBox)(f, "TextBox4").Text = "5003"
+            Control(Of TextBox)(f, "TextBox5").Text = "BERGEN"
+            Control(Of TextBox)(f, "TextBox6").Text = "912345678"
+            Control(Of Button)(f, "Button1").PerformClick()
+        End Using
+        Dim s As New PCKBO.Setup
+        Assert.Equal("Datter AS", s.Name)
+        Assert.Equal("BERGEN", s.MailingCity)
+        Assert.Equal("912345678", s.CompanyNo)
+    End Sub
+
+    ''' <summary>
+    ''' Klientoppsettet lagres, og "Importer nå" henter PCKLink-filen fra mappen i oppsettet.
+    ''' </summary>
+    <Fact>
+    Public Sub SetupClientFormSavesAndImportsFromTheFolder()
+        NewDatabase()
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath, "klient-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+        IO.File.WriteAllLines(IO.Path.Combine(folder, "hk.txt"), {"START", "A" & vbTab & "3" & vbTab & "Sko" & vbTab & "30"}, Text.Encoding.GetEncoding(1252))
+        Using closer = CloseMessageBoxes()
+            Using f As New GaldeRel.SetupClientForm
+                f.Show()
+                Control(Of TextBox)(f, "TextBox1").Text = folder
+                Control(Of TextBox)(f, "TextBox4").Text = "hk.txt"
+                Dim favourites = CType(f.Controls.OfType(Of CheckedListBox).Last, CheckedListBox)
+                favourites.SetItemChecked(0, True)
+                f.Controls.OfType(Of Button).Single(Function(b) b.Text = "Importer nå").PerformClick()
+            End Using
+        End Using
+        Dim sc As New PCKBO.SetupClient
+        Assert.False(sc.Ftp)
+        Assert.Equal(folder, sc.Server)
+        Assert.Equal("hk.txt", sc.FileName)
+        Assert.Equal(PCKBO.SetupClient.FavouritesImport._Shop, sc.IncludeFavorites)
+        Assert.True(New PCKBO.MainGroup().Fetch("Name='Sko'"))
+        Assert.Empty(IO.Directory.GetFiles(folder))
+    End Sub
+
+    <Fact>
+    Public Sub SetupPrintingFormKeepsTheEhfDelivery()
+        NewDatabase()
+        Using f As New GaldeRel.SetupPrintingForm
+            f.Show()
+            f.Controls.OfType(Of ComboBox).Single.SelectedItem = PCKBO.EHFDeliveryMethodEnum.Email
+            f.Controls.OfType(Of TextBox).Single.Text = "778"
+            f.Controls.OfType(Of Button).Single(Function(b) b.Text = "OK").PerformClick()
+        End Using
+        Dim sp As New PCKBO.SetupPrinting
+        Assert.Equal(PCKBO.EHFDeliveryMethodEnum.Email, sp.EHFDeliveryMethod)
+        Assert.Equal(778, sp.EASubscriptionNo)
+    End Sub
+
     <Fact>
     Public Sub QueryFormRunsSelect()
         NewDatabase()
@@ -70,9 +322,8 @@ Public Class SetupFormTests
         Assert.Equal(String.Empty, Database.BackupDatabaseToDisk(file))
         setup.Name = "Etter backup"
         setup.Save()
-        ' Etter tilbakeleggingen sletter RestoreDatabase fra tabellen Users, som ingen lager ennå,
-        ' så meldingen sjekkes ikke her; dataene er likevel lagt tilbake.
-        Database.RestoreDatabase(file)
+        ' Tilbakeleggingen sletter innloggingene på lisensen (tabellen Users) og melder ingen feil.
+        Assert.Equal(String.Empty, Database.RestoreDatabase(file))
         Assert.Equal("Før backup", CStr(Scalar("select Name from Setup")))
     End Sub
 End Class

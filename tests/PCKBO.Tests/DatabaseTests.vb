@@ -9,7 +9,7 @@ Public Class DatabaseTests
 
         Convert.CheckDatabase()
 
-        For Each t In {"Setup", "LicenceLogins", "WebShops"}
+        For Each t In {"Setup", "Users", "WebShops"}
             Assert.True(TableExists(cs, t), t)
         Next
         Dim s As New Setup

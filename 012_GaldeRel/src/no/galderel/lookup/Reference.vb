@@ -30,6 +30,15 @@ Namespace no.galderel.lookup
         Public Function LookupAccounting(ByVal companyId As Long) As CompanyInfo
             Return CType(Me.Invoke("LookupAccounting", New Object() {companyId})(0), CompanyInfo)
         End Function
+
+        ''' <summary>
+        ''' Personene som passer til et telefonnummer eller et navn (tom når ingen passer).
+        ''' </summary>
+        <SoapHeaderAttribute("AuthenticationHeaderValue"),
+         SoapDocumentMethodAttribute("https://GaldeRel.no/WebServices/Lookup", RequestNamespace:="https://GaldeRel.no/WebServices", ResponseNamespace:="https://GaldeRel.no/WebServices", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
+        Public Function Lookup(ByVal query As String) As CustomerInfo()
+            Return CType(Me.Invoke("Lookup", New Object() {query})(0), CustomerInfo())
+        End Function
     End Class
 
     <XmlTypeAttribute([Namespace]:="https://GaldeRel.no/WebServices"),
@@ -92,6 +101,11 @@ Namespace no.galderel.lookup
         Public Property Year As String
         Public Property Currency As String
         Public Property Accounts As Account()
+    End Class
+
+    <XmlTypeAttribute([Namespace]:="https://GaldeRel.no/WebServices")>
+    Public Class CustomerInfo
+        <XmlElement(IsNullable:=True)> Public Property BirthDate As Date?
     End Class
 
     <XmlTypeAttribute([Namespace]:="https://GaldeRel.no/WebServices")>
