@@ -5,7 +5,7 @@ Public Class DataGridViewMaker
     Public Shared Sub GenerateColumns(ByVal DefaultValues As String, ByVal DataGridView As DataGridView)
         If DataGridView.DataSource Is Nothing Then Exit Sub
         ' Layout key = grid Tag + parent control name + list item type name.
-        Dim TagName As String = DataGridView.Tag & DataGridView.Parent.Name & System.Windows.Forms.ListBindingHelper.GetListItemType(DataGridView.DataSource, DataGridView.DataMember).Name
+        Dim TagName As String = DataGridView.Tag & DataGridView.Parent.Name & ListBindingHelper.GetListItemType(DataGridView.DataSource, DataGridView.DataMember).Name
 
         If My.Settings.FieldDef Is Nothing Then My.Settings.FieldDef = New System.Collections.Specialized.StringCollection
         Dim FieldDefSplited() As String
@@ -22,7 +22,7 @@ Public Class DataGridViewMaker
         ' DefaultColumns, then "ID" alone.
         If DefaultValues <> String.Empty Then GenerateColumns(DataGridView, DefaultValues) : Exit Sub
 
-        Dim attribs As PELLANOR.PCKClassAttribute() = System.Windows.Forms.ListBindingHelper.GetListItemType(DataGridView.DataSource, DataGridView.DataMember).GetCustomAttributes(GetType(PELLANOR.PCKClassAttribute), False)
+        Dim attribs As PELLANOR.PCKClassAttribute() = ListBindingHelper.GetListItemType(DataGridView.DataSource, DataGridView.DataMember).GetCustomAttributes(GetType(PELLANOR.PCKClassAttribute), False)
         If attribs.Length > 0 Then
             GenerateColumns(DataGridView, attribs(0).DefaultColumns)
         Else
@@ -262,7 +262,7 @@ Public Class DataGridViewMaker
         ' drop-down is stored under "Owner.ID", not "Owner". A "#Autofilter" entry of 0 turns
         ' AutoFilter off and any other value turns it on. Without that entry, autofilter stays -1
         ' and AutoFilter is left as it is.
-        If My.Settings.ColumnWidths.TryGetValue(DataGridView.Tag & DataGridView.Parent.Name & System.Windows.Forms.ListBindingHelper.GetListItemType(DataGridView.DataSource, DataGridView.DataMember).Name, Result) Then
+        If My.Settings.ColumnWidths.TryGetValue(DataGridView.Tag & DataGridView.Parent.Name & ListBindingHelper.GetListItemType(DataGridView.DataSource, DataGridView.DataMember).Name, Result) Then
             Dim ColumnWidth As Integer
             For Each c As DataGridViewColumn In newColumns
                 If Result.TryGetValue(c.DataPropertyName, ColumnWidth) Then

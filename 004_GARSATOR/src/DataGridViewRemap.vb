@@ -138,17 +138,28 @@ Public Class DataGridViewRemap
     End Property
 
     ''' <summary>
-    ''' The handler on the old currency manager is removed before the new one is looked up.
+    ''' The handler on the old currency manager is removed before the new one is subscribed.
     ''' Rebinding therefore never leaves duplicate or stale ListChanged subscriptions.
     ''' </summary>
     Private Sub CheckCurrencyManager()
+        Dim currencyManager = If(BindingContext IsNot Nothing AndAlso DataSource IsNot Nothing, TryCast(BindingContext(DataSource, DataMember), CurrencyManager), Nothing)
         If mCurrencyManager IsNot Nothing Then
             RemoveHandler mCurrencyManager.ListChanged, AddressOf List_Changed
+            ' On a new DataMember Mono takes the grid's own handlers off the new member's list, not
+            ' off the list the grid was bound to, which then goes on passing its changes to the grid.
+            If IsMono AndAlso currencyManager IsNot mCurrencyManager Then
+                RemoveHandler mCurrencyManager.ListChanged, CType([Delegate].CreateDelegate(GetType(ListChangedEventHandler), Me, GetType(DataGridView).GetMethod("OnListChanged", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)), ListChangedEventHandler)
+                RemoveHandler mCurrencyManager.PositionChanged, CType([Delegate].CreateDelegate(GetType(EventHandler), Me, GetType(DataGridView).GetMethod("OnListPositionChanged", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)), EventHandler)
+            End If
         End If
-        If BindingContext IsNot Nothing AndAlso DataSource IsNot Nothing Then
-            mCurrencyManager = TryCast(BindingContext(DataSource, DataMember), CurrencyManager)
-        Else
-            mCurrencyManager = Nothing
+        mCurrencyManager = currencyManager
+        ' Mono's currency manager for a DataMember reads the master's current item whenever the
+        ' master's position changes, and fails when the master list is emptied; it follows the
+        ' master only while the master has an item.
+        If IsMono AndAlso mCurrencyManager IsNot Nothing AndAlso Not String.IsNullOrEmpty(DataMember) Then
+            Dim master = BindingContext(DataSource, DataMember.Substring(0, Math.Max(0, DataMember.LastIndexOf("."c))))
+            mFollowMaster = CType([Delegate].CreateDelegate(GetType(EventHandler), mCurrencyManager, "parent_PositionChanged", False, False), EventHandler)
+            If mFollowMaster IsNot Nothing Then RemoveHandler master.PositionChanged, mFollowMaster : RemoveHandler master.PositionChanged, AddressOf Master_PositionChanged : AddHandler master.PositionChanged, AddressOf Master_PositionChanged
         End If
         If mCurrencyManager IsNot Nothing Then
             AddHandler mCurrencyManager.ListChanged, AddressOf List_Changed
@@ -156,6 +167,41 @@ Public Class DataGridViewRemap
         Else
             mAdvancedSort = Nothing
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Mono's currency manager for a DataMember (the detail of a master list) reads the master's
+    ''' current item when it is made, and fails while the master list is empty; until the master
+    ''' has an item the grid has no binding context, and binds when the first one comes.
+    ''' </summary>
+    Public Overrides Property BindingContext As BindingContext
+        Get
+            Dim context = MyBase.BindingContext
+            If IsMono AndAlso context IsNot Nothing AndAlso DataSource IsNot Nothing AndAlso Not String.IsNullOrEmpty(DataMember) Then
+                Dim master = context(DataSource, DataMember.Substring(0, Math.Max(0, DataMember.LastIndexOf("."c))))
+                If master.Count = 0 Then
+                    RemoveHandler master.CurrentChanged, AddressOf Master_CurrentChanged
+                    AddHandler master.CurrentChanged, AddressOf Master_CurrentChanged
+                    Return Nothing
+                End If
+            End If
+            Return context
+        End Get
+        Set(value As BindingContext)
+            MyBase.BindingContext = value
+        End Set
+    End Property
+
+    Private mFollowMaster As EventHandler
+
+    Private Sub Master_PositionChanged(sender As Object, e As EventArgs)
+        If CType(sender, BindingManagerBase).Count > 0 Then mFollowMaster(sender, e)
+    End Sub
+
+    Private Sub Master_CurrentChanged(sender As Object, e As EventArgs)
+        If CType(sender, BindingManagerBase).Count = 0 Then Return
+        RemoveHandler CType(sender, BindingManagerBase).CurrentChanged, AddressOf Master_CurrentChanged
+        OnBindingContextChanged(EventArgs.Empty)
     End Sub
 
     Private Sub List_Changed(sender As Object, e As ListChangedEventArgs)
@@ -201,6 +247,9 @@ Public Class DataGridViewRemap
         If Not outer.HasValue Then mCellTarget = rowIndex
         If columnIndex >= 0 AndAlso mNewRowColumn.HasValue Then columnIndex = mNewRowColumn.Value : mNewRowColumn = Nothing
         Try
+            ' A move within the new row before anything is typed makes Mono cancel the row's item and
+            ' then enter a cell of the row it took away; the cell leaves the row first and comes back.
+            If IsMono AndAlso Not outer.HasValue AndAlso mCurrencyManager IsNot Nothing AndAlso rowIndex = NewRowIndex AndAlso rowIndex = CurrentCellAddress.Y AndAlso columnIndex <> CurrentCellAddress.X AndAlso RowCount = mCurrencyManager.Count AndAlso Not IsCurrentRowDirty Then MyBase.SetCurrentCellAddressCore(-1, -1, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
             Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
         Finally
             mCellTarget = outer

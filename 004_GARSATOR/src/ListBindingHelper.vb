@@ -29,7 +29,13 @@ Public NotInheritable Class ListBindingHelper
         Return System.Windows.Forms.ListBindingHelper.GetList(dataSource, dataMember)
     End Function
 
+    ''' <summary>
+    ''' Mono looks a DataMember up on the list rather than on its items and gives the member's own
+    ''' type; as in .NET, a list member gives the type of its items.
+    ''' </summary>
     Public Shared Function GetListItemType(ByVal dataSource As Object, ByVal dataMember As String) As Type
-        Return System.Windows.Forms.ListBindingHelper.GetListItemType(dataSource, dataMember)
+        If String.IsNullOrEmpty(dataMember) Then Return System.Windows.Forms.ListBindingHelper.GetListItemType(dataSource, dataMember)
+        Dim Member As Type = If(GetListItemProperties(dataSource, dataMember.Substring(0, Math.Max(0, dataMember.LastIndexOf("."c))), Nothing).Find(dataMember.Substring(dataMember.LastIndexOf("."c) + 1), True)?.PropertyType, GetType(Object))
+        Return If(Member.GetProperty("Item", {GetType(Integer)})?.PropertyType, Member)
     End Function
 End Class

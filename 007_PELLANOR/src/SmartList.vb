@@ -1367,7 +1367,8 @@ NextSort:
         Else
             ' For a nested list, the item type of the last accessor's property is described.
             type = listAccessors(listAccessors.Length - 1).PropertyType
-            type = System.Windows.Forms.ListBindingHelper.GetListItemType(type)
+            ' Mono's GetListItemType takes a Type for a list and gives RuntimeType; the indexer gives the items' type.
+            type = If(type.GetProperty("Item", {GetType(Integer)})?.PropertyType, System.Windows.Forms.ListBindingHelper.GetListItemType(type))
         End If
 
         Return ObjectBase.GetItemProperties(type)

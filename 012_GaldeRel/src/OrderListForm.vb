@@ -22,26 +22,6 @@ Public Class OrderListForm
       DataGridViewMaker.GenerateColumns("deliverydate,ordertemplate,ordertype,customer.name,orderdate,amount,Info", DataGridViewRemap1)
     End If
 
-    ' Mono's related binding needs a current order; with none yet, the line grid waits for the
-    ' first one.
-    If mOrderList.Count > 0 Then BindLines() Else AddHandler BindingContext(mOrderList).CurrentChanged, AddressOf FirstOrder
-
-    Me.Size = New System.Drawing.Size(1024, 730)
-    Me.CenterToParent()
-
-    ComboBox1.DataSource = System.Enum.GetValues(GetType(OrderDocumentPrinter))
-    ' Restores the printer that the Closing handler saved.
-    ComboBox1.SelectedItem = System.Enum.ToObject(GetType(OrderDocumentPrinter), My.Settings.OrderListFormPrinter)
-
-  End Sub
-
-  Private Sub FirstOrder(sender As Object, e As EventArgs)
-    If mOrderList.Count = 0 Then Exit Sub
-    RemoveHandler CType(sender, BindingManagerBase).CurrentChanged, AddressOf FirstOrder
-    BindLines()
-  End Sub
-
-  Private Sub BindLines()
     DataGridViewRemap2.AutoGenerateColumns = False
     DataGridViewRemap2.DataSource = mOrderList
     ' Same data source with the "orderlines" member, so this grid follows the order selected in
@@ -52,6 +32,14 @@ Public Class OrderListForm
     Else
       DataGridViewMaker.GenerateColumns("articleno,description,count,Info", DataGridViewRemap2)
     End If
+
+    Me.Size = New System.Drawing.Size(1024, 730)
+    Me.CenterToParent()
+
+    ComboBox1.DataSource = System.Enum.GetValues(GetType(OrderDocumentPrinter))
+    ' Restores the printer that the Closing handler saved.
+    ComboBox1.SelectedItem = System.Enum.ToObject(GetType(OrderDocumentPrinter), My.Settings.OrderListFormPrinter)
+
   End Sub
 
   Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click

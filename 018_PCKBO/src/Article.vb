@@ -215,11 +215,32 @@ Public Class Article
         Set(value As String)
             value = If(value, String.Empty).Trim
             If value = ArticleNo Then Return
+            ' "+" gir en ny vare med neste ledige varenummer.
+            If value = "+" Then value = NextFreeArticleNo()
             If value <> String.Empty AndAlso FetchArticleNo(value) Then Return
             If mID > 0 OrElse DenyCreate Then Clear()
             If Not DenyCreate Then SetValue("ArticleNo", value)
         End Set
     End Property
+
+    ''' <summary>
+    ''' Neste ledige varenummer: ett over det høyeste numeriske.
+    ''' </summary>
+    Private Shared Function NextFreeArticleNo() As String
+        Dim max As Long = 0
+        Using dbc As New SqlConnection(Database.CurrentDatabase)
+            Using cmd As New SqlCommand("select ArticleNo from Articles", dbc)
+                dbc.Open()
+                Using r = cmd.ExecuteReader
+                    While r.Read
+                        Dim n As Long
+                        If Not r.IsDBNull(0) AndAlso Long.TryParse(r.GetString(0), n) Then max = Math.Max(max, n)
+                    End While
+                End Using
+            End Using
+        End Using
+        Return CStr(max + 1)
+    End Function
 
     ''' <summary>
     ''' Gir varen et nytt varenummer. Usann når en annen vare har nummeret.

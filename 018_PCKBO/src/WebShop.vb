@@ -280,6 +280,24 @@ Public Class WebShop
     End Function
 
     ''' <summary>
+    ''' Fyller listen med køen til nettbutikken: varene som er synlige på nett og har en annen saldo
+    ''' enn den nettbutikken sist fikk (eller ingen). Tom ved suksess, ellers feilmeldingen.
+    ''' </summary>
+    Public Shared Function GetStockQueue(ByVal articles As IList) As String
+        Dim w As New WebShop
+        If Not w.Activated Then Return NotActivated
+        Return Service(w, Sub(ws)
+                              Dim sent As New Dictionary(Of String, Decimal)
+                              For Each x In ws.Invoke("GetArticleStock", Arg("licenceNo", Setup.SharedLicenceNo)).Elements(Ns + "Article")
+                                  sent(CStr(x.Element(Ns + "ArticleNo"))) = Dec(x, "Stock")
+                              Next
+                              For Each a As Article In New SmartList(Of Article)("VisibleOnWeb=1 order by ArticleNo")
+                                  If Not sent.ContainsKey(a.ArticleNo) OrElse sent(a.ArticleNo) <> a.Stock Then articles.Add(a)
+                              Next
+                          End Sub)
+    End Function
+
+    ''' <summary>
     ''' Sender en kunde (eller en kredittsøker, som da får kreditt) til nettbutikken. Tom ved
     ''' suksess, ellers feilmeldingen.
     ''' </summary>

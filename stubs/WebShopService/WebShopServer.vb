@@ -1,5 +1,5 @@
 ' Stand-in for the web-shop service that GaldeRel (WebshopCreateForm, WebshopOrdersForm and its dialogs,
-' WebShopCreditApplicantsForm, WebshopDeliveredOrdersForm, ArticleForm2, CustomerForm) reaches through the
+' WebShopCreditApplicantsForm, WebshopDeliveredOrdersForm, ArticleForm2, WebshopQueueForm, CustomerForm) reaches through the
 ' PCKBO proxy no.galderel.WebShop (SOAP 1.1, namespace https://GaldeRel.no/WebServices/WebShop).
 ' Kept in memory: the shops made by CreateWebShop, the web orders (placed with PlaceOrder, as a shop
 ' customer would), their shipment info and returns, the stock sent per article, the customers sent and the
@@ -158,6 +158,11 @@ Public Class WebShopServer
             Case "UpdateArticleStock"
                 If String.IsNullOrEmpty(s("articleNo")) Then Return Fail(res, "Ukjent vare")
                 Stock(s("articleNo")) = Decimal.Parse(s("stock"), CultureInfo.InvariantCulture)
+                Return Ok(res)
+            Case "GetArticleStock"
+                For Each kv In Stock
+                    res.Add(New XElement(Ns + "Article", New XElement(Ns + "ArticleNo", kv.Key), Amount("Stock", kv.Value)))
+                Next
                 Return Ok(res)
             Case "SendCustomerInfo"
                 Dim c = Contacts.FirstOrDefault(Function(x) x("contactId") = s("contactId"))

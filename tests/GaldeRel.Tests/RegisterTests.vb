@@ -143,4 +143,74 @@ Public Class RegisterTests
         AddEditDelete(Of GaldeRel.LocationForm)("DataGridView1", "Button1", "Name")
     End Sub
 
+    ''' <summary>
+    ''' Et hode-/linjeskjermbilde (to rutenett over samme liste, linjerutenettet med DataMember) i en
+    ''' tom database: brukeren legger til den første raden og en linje under den; OK lagrer, og raden
+    ''' og linjen står der når skjermbildet åpnes igjen.
+    ''' </summary>
+    Private Shared Sub AddWithLine(Of TForm As {Form, New})(ByVal grid As String, ByVal lineGrid As String, ByVal ok As String, ByVal column As String, ByVal lineColumn As String)
+        NewDatabase()
+        mLastError = Nothing
+        AddHandler Application.ThreadException, AddressOf KeepError
+        Try
+            Using f As New TForm
+                f.Show()
+                Pump()
+                Dim g = Control(Of DataGridView)(f, grid)
+                Dim lines = Control(Of DataGridView)(f, lineGrid)
+                Type(g, g.NewRowIndex, column, "Alfa")
+                Type(lines, lines.NewRowIndex, lineColumn, "12")
+                Control(Of Button)(f, ok).PerformClick()
+                Pump()
+            End Using
+            Using f As New TForm
+                f.Show()
+                Pump()
+                Dim g = Control(Of DataGridView)(f, grid)
+                Dim lines = Control(Of DataGridView)(f, lineGrid)
+                Assert.Equal({"Alfa"}, g.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(column).FormattedValue)).ToArray)
+                Assert.Equal({"12"}, lines.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(lineColumn).FormattedValue)).ToArray)
+            End Using
+            Assert.Null(mLastError)
+        Finally
+            RemoveHandler Application.ThreadException, AddressOf KeepError
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PostingGroups_and_their_lines_are_kept()
+        AddWithLine(Of GaldeRel.PostingGroupForm)("DataGridViewRemap1", "DataGridViewRemap2", "Button5", "Name", "Account")
+    End Sub
+
+    <Fact>
+    Public Sub LabelLayouts_and_their_fields_are_kept()
+        AddWithLine(Of GaldeRel.LabelLayoutsForm)("DataGridView1", "DataGridView2", "Button1", "Name", "X")
+    End Sub
+
+    ''' <summary>
+    ''' Brukeren sletter den eneste bokføringsgruppen (linjerutenettet følger den) og legger til en ny med
+    ''' en linje; OK lagrer bare den nye.
+    ''' </summary>
+    <Fact>
+    Public Sub The_only_posting_group_deleted_and_a_new_one_added_is_kept()
+        NewDatabase()
+        mLastError = Nothing
+        AddHandler Application.ThreadException, AddressOf KeepError
+        Try
+            Assert.Equal({"Beta"}, Edit(Of GaldeRel.PostingGroupForm)("DataGridViewRemap1", "Button5", "Name", Sub(g)
+                                                                                                                   Dim lines = Control(Of DataGridView)(g.FindForm, "DataGridViewRemap2")
+                                                                                                                   Type(g, g.NewRowIndex, "Name", "Alfa")
+                                                                                                                   Type(lines, lines.NewRowIndex, "Account", "1")
+                                                                                                                   g.CurrentCell = g.Rows(0).Cells(0)
+                                                                                                                   g.Rows(0).Selected = True
+                                                                                                                   GetType(DataGridView).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New KeyEventArgs(Keys.Delete)})
+                                                                                                                   Type(g, g.NewRowIndex, "Name", "Beta")
+                                                                                                                   Type(lines, lines.NewRowIndex, "Account", "2")
+                                                                                                               End Sub))
+            Assert.Null(mLastError)
+        Finally
+            RemoveHandler Application.ThreadException, AddressOf KeepError
+        End Try
+    End Sub
+
 End Class

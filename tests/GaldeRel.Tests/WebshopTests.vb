@@ -3,24 +3,18 @@ Imports PCKBO
 
 ''' <summary>
 ''' Nettbutikken (issue 23) mot stand-in i stubs/WebShopService: oppretting fra WebshopCreateForm,
-''' en nettordre hentes, leveres med transportør og kollinr., returneres, og en kredittsøker godkjennes.
-''' Skjemaene bak lisensen åpnes direkte.
+''' en nettordre hentes i WebshopOrdersForm, leveres med transportør og kollinr., vises som levert og
+''' returneres, en kredittsøker godkjennes, og køen sender en endret saldo. Skjemaene bak lisensen
+''' åpnes direkte.
 ''' </summary>
 Public Class WebshopTests
 
-    Private Shared Function NewShop() As WebShopService.WebShopServer
-        Dim s = Environment.GetEnvironmentVariable("GALDEREL_TEST_SERVER")
-        Dim cs = If(String.IsNullOrEmpty(s), "Server=127.0.0.1;User=sa;Password=Galderel1!", s) & ";Database=W" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(cs), Database.DataBaseName(cs), Database.UserName(cs), Database.Password(cs))
-        Setup.ResetShared()
-        PCKBO.Convert.CheckDatabase()
-        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        l.Start()
-        Dim port = CType(l.LocalEndpoint, Net.IPEndPoint).Port
-        l.Stop()
-        Dim shop As New WebShopService.WebShopServer(port)
+    Private Shared Function NewShop(Optional ByVal activate As Boolean = True) As WebShopService.WebShopServer
+        TestDatabase.NewDatabase()
+        Dim shop As New WebShopService.WebShopServer(TestDatabase.FreePort)
         shop.Start()
         PCKBO.Settings.Default("WebShopServiceUrl") = shop.Url
+        If Not activate Then Return shop
         Dim wsUrl = String.Empty, err = String.Empty
         Assert.True(WebShop.CreateWebShop("butikk@example.no", err, wsUrl), err)
         Dim w As New WebShop
@@ -35,38 +29,77 @@ Public Class WebshopTests
     End Function
 
     <Fact>
-    Public Sub The_licence_check_through_the_proxy_warns()
-        Using shop = NewShop()
-            Assert.True(New PCKBO.no.galderel.WebShop().CheckLicence(Setup.SharedLicenceNo, WebShop.mWsUrl).Warning)
+    Public Sub A_shop_is_created_and_activated_from_WebshopCreateForm()
+        Using shop = NewShop(False)
+            Dim shown As New List(Of String)
+            Using f As New GaldeRel.WebshopCreateForm
+                ' WebView2 har ingen motor under Mono; skjult som når navigeringen feiler.
+                Find(Of Control)(f, "WebView21").Hide()
+                f.Show()
+                AnswerMessageBoxes(shown, DialogResult.Yes, DialogResult.OK)
+                WhenShown(Of PCKBO.InputBox)(Sub(i)
+                                                 i.Controls.OfType(Of TextBox).First.Text = "butikk@example.no"
+                                                 i.DialogResult = DialogResult.OK
+                                             End Sub)
+                Find(Of Button)(f, "Button2").PerformClick()
+            End Using
+            Assert.Equal({"Opprette nettbutikk", "Nettbutikk opprettet"}, shown)
+            Assert.Equal("butikk@example.no", shop.Shops(Setup.SharedLicenceNo))
+            Dim w As New WebShop
+            Assert.True(w.Activated)
+            Assert.Equal(shop.Url, w.WsUrl)
+            ' To varer ("+" gir neste ledige varenummer), ikke én vare med gebyrnavnet.
+            Assert.Equal("Nettbutikk frakt", w.FreightArticle.Name)
+            Assert.Equal("Nettbutikk gebyr", w.ExtraCostArticle.Name)
         End Using
     End Sub
 
     <Fact>
-    Public Sub A_web_order_is_fetched_delivered_and_returned()
+    Public Sub A_web_order_is_shown_delivered_and_returned()
         Using shop = NewShop()
             Dim a As New Article With {.ArticleNo = "100", .Name = "Vare 100", .NetPrice = 100}
             a.Save()
-            Dim no = shop.PlaceOrder(New WebShopService.WebOrder With {.Name = "Ola Nordmann", .City = "Oslo",
-                .Lines = New List(Of WebShopService.WebOrderLine) From {New WebShopService.WebOrderLine With {.ArticleNo = "100", .Count = 2, .Price = 100}}})
-            Assert.Equal(String.Empty, WebShop.GetOrdersNow)
-            Dim open As New SmartList(Of Order)("Ordertype=3 and isnull(AllDelivered,0)=0")
-            Assert.Equal(1, open.Count)
-            Assert.Equal(CStr(no), open(0).ExternalRef)
+            Dim no = 0
+            For Each name In {"Ola Nordmann", "Kari Nordmann"}
+                no = shop.PlaceOrder(New WebShopService.WebOrder With {.Name = name, .City = "Oslo",
+                    .Lines = New List(Of WebShopService.WebOrderLine) From {New WebShopService.WebOrderLine With {.ArticleNo = "100", .Count = 2, .Price = 100}}})
+            Next
             Dim t As New Transporter With {.Name = "Posten", .PackageNoRequired = True}
             t.Save()
-            Using f As New GaldeRel.WebshopDeliveryForm
-                f.InitialOrderId = open(0).ID
+            Dim shown As New List(Of String)
+            Using f As New GaldeRel.WebshopOrdersForm
                 f.Show()
-                CType(f.Controls.Find("ComboBox1", True)(0), ComboBox).SelectedValue = t.ID
-                f.Controls.Find("TextBox1", True)(0).Text = "PK123"
-                CType(f.Controls.Find("Button1", True)(0), Button).PerformClick()
+                ' Lisenssjekken står ved lag: stand-in advarer alltid.
+                AnswerMessageBoxes(shown, DialogResult.OK)
+                Find(Of Button)(f, "Button1").PerformClick()
+                Dim grid = Find(Of DataGridView)(f, "DataGridViewRemap1")
+                Assert.Equal(2, Rows(grid))
+                ' Den andre av to ordrer leveres: Monos CurrencyManager kaster når en liste med underliste (OrderLines) fylles tom.
+                grid.CurrentCell = grid.Rows(1).Cells(0)
+                WhenShown(Of GaldeRel.WebshopDeliveryForm)(Sub(d)
+                                                              Find(Of ComboBox)(d, "ComboBox1").SelectedValue = t.ID
+                                                              Find(Of TextBox)(d, "TextBox1").Text = "PK123"
+                                                              Find(Of Button)(d, "Button1").PerformClick()
+                                                          End Sub)
+                AnswerMessageBoxes(shown, DialogResult.OK)
+                Find(Of Button)(f, "Button4").PerformClick()
+                Assert.Equal(1, Rows(grid))
             End Using
-            Assert.Equal("PK123", shop.Orders(0).PackageNo)
-            Assert.Equal("Posten", shop.Orders(0).Transporter)
-            Assert.Equal(1, New SmartList(Of Order)("Ordertype=3 and AllDelivered=1").Count)
-            Assert.Equal(String.Empty, WebShop.ReturnOrder(open(0), New Dictionary(Of String, Decimal) From {{"100", 1D}}))
-            Assert.Equal(1D, shop.Orders(0).Lines(0).Returned)
-            Assert.NotEqual(String.Empty, WebShop.ReturnOrder(open(0), New Dictionary(Of String, Decimal) From {{"100", 2D}}))
+            Assert.Equal({"Advarsel fra webshop", "Advarsel fra webshop"}, shown)
+            Assert.Equal("PK123", shop.Orders(1).PackageNo)
+            Assert.Equal("Posten", shop.Orders(1).Transporter)
+            Using f As New GaldeRel.WebshopDeliveredOrdersForm
+                f.Show()
+                Assert.Equal(1, Rows(Find(Of DataGridView)(f, "DataGridViewRemap1")))
+                WhenShown(Of GaldeRel.WebshopReturnOrdersForm)(Sub(r)
+                                                                  Find(Of DataGridView)(r, "DataGridView1").Rows(0).Cells("Retur").Value = 1D
+                                                                  Find(Of Button)(r, "Button1").PerformClick()
+                                                              End Sub)
+                Find(Of Button)(f, "Button4").PerformClick()
+            End Using
+            Assert.Equal(1D, shop.Orders(1).Lines(0).Returned)
+            ' Returen er ført som en ordre med negativt antall på samme nettbutikkordrenummer.
+            Assert.Contains(New SmartList(Of Order)("Ordertype=3 and ExternalRef='" & no & "'"), Function(o) o.OrderLines(0).Count = -1D)
         End Using
     End Sub
 
@@ -74,14 +107,78 @@ Public Class WebshopTests
     Public Sub A_credit_applicant_is_approved()
         Using shop = NewShop()
             shop.AddCreditApplicant(New Dictionary(Of String, String) From {{"name", "Firma AS"}, {"orgNo", "912345678"}, {"invoicePostNo", "0150"}})
-            Dim list As New SmartList(Of CreditApplicant)()
-            Assert.Equal(String.Empty, WebShop.GetCreditApplicants(list))
-            Assert.Equal(1, list.Count)
-            Assert.Equal(String.Empty, WebShop.SendCustomerInfo(list(0)))
-            Assert.True(list(0).CreditApproved)
-            list.Clear()
-            WebShop.GetCreditApplicants(list)
-            Assert.Empty(list)
+            Dim shown As New List(Of String)
+            Using f As New GaldeRel.WebShopCreditApplicantsForm
+                f.Show()
+                Find(Of Button)(f, "Button1").PerformClick()
+                Assert.Equal(1, Rows(Find(Of DataGridView)(f, "DataGridViewRemap1")))
+                AnswerMessageBoxes(shown, DialogResult.Yes)
+                Find(Of Button)(f, "Button2").PerformClick()
+            End Using
+            Assert.Equal({"Bekreft oppretting"}, shown)
+            Assert.Equal("true", shop.Contacts(0)("creditApproved"))
+            Assert.True(New Customer().Fetch("WebshopCustomerID=1 and Name='Firma AS'"))
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub The_queue_shows_and_sends_a_changed_articles_stock()
+        Using shop = NewShop()
+            For Each a In {New Article With {.ArticleNo = "200", .Name = "På nett", .VisibleOnWeb = True},
+                           New Article With {.ArticleNo = "201", .Name = "Ikke på nett"},
+                           New Article With {.ArticleNo = "202", .Name = "Sendt før", .VisibleOnWeb = True}}
+                a.Save()
+            Next
+            ' Nettbutikken fikk 5 av vare 200 sist (saldoen er 0 nå), og 0 av vare 202.
+            shop.Stock("200") = 5
+            shop.Stock("202") = 0
+            Using f As New GaldeRel.WebshopQueueForm
+                f.Show()
+                Dim grid = Find(Of DataGridView)(f, "DataGridView1")
+                Assert.Equal({"200"}, grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)))
+                Find(Of Button)(f, "Button1").PerformClick()
+                Assert.Equal(0D, shop.Stock("200"))
+                Assert.Equal(0, grid.Rows.Count)
+            End Using
+        End Using
+    End Sub
+
+    Private Shared Function Rows(ByVal grid As DataGridView) As Integer
+        Return grid.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow)
+    End Function
+
+    Private Shared Function Find(Of T As Control)(ByVal f As Control, ByVal name As String) As T
+        Return CType(f.Controls.Find(name, True)(0), T)
+    End Function
+
+    ''' <summary>Kjører action på neste synlige skjema av typen når det vises (modalt).</summary>
+    Private Shared Sub WhenShown(Of TForm As Form)(ByVal action As Action(Of TForm))
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible)
+                               If f Is Nothing Then Return
+                               t.Stop()
+                               t.Dispose()
+                               action(f)
+                           End Sub
+        t.Start()
+    End Sub
+
+    ''' <summary>Svarer på de neste meldingsboksene (Monos MessageBoxForm) i rekkefølge og legger titlene i shown.</summary>
+    Private Shared Sub AnswerMessageBoxes(ByVal shown As List(Of String), ByVal ParamArray answers As DialogResult())
+        Dim t As New Timer With {.Interval = 50}
+        Dim answered As New List(Of Form)
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm" AndAlso Not answered.Contains(x))
+                               If f Is Nothing Then Return
+                               answered.Add(f)
+                               shown.Add(f.Text)
+                               f.DialogResult = answers(answered.Count - 1)
+                               If answered.Count = answers.Length Then
+                                   t.Stop()
+                                   t.Dispose()
+                               End If
+                           End Sub
+        t.Start()
     End Sub
 End Class

@@ -120,4 +120,20 @@ Public Class SmartListTests
         Assert.Equal(4, list.Count)
         Assert.Empty(list.DeletedItems)
     End Sub
+    ''' <summary>A master item whose detail list a grid binds to through a DataMember.</summary>
+    Public Class Basket
+        Public ReadOnly Property Fruits As New SmartList(Of MemArticle)
+    End Class
+
+    ''' <summary>
+    ''' A nested list (a grid's DataMember) is described by its items' properties; under Mono the
+    ''' list type was taken for a list and gave RuntimeType's, and a lines grid got no columns.
+    ''' </summary>
+    <Fact>
+    Public Sub NestedListIsDescribedByItsItems()
+        Dim baskets As New SmartList(Of Basket)
+        Dim member = baskets.GetItemProperties(Nothing).Find("Fruits", True)
+        Assert.NotNull(baskets.GetItemProperties({member}).Find("Price", True))
+    End Sub
+
 End Class
