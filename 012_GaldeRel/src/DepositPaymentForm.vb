@@ -2,7 +2,7 @@ Imports PCKBO
 Imports GARSATOR
 Imports PELLANOR
 
-Public Class DepositPaymentForm
+Public Class DepositPaymentFormNew
     Private mDeposit As Deposit
     Private mRounding As Decimal
     Private mCash As Decimal
@@ -196,8 +196,8 @@ Public Class DepositPaymentForm
             If numInput.ShowDialog = Windows.Forms.DialogResult.OK Then
                 Dim giftCardNumber As String = numInput.Controls("Answer").Text.Trim()
 
-                Dim gc As New no.galderel.GaldeRelGiftCard.GaldeRelGiftCard()
-                Dim giftCardUse As no.galderel.GaldeRelGiftCard.GiftCardUse
+                Dim gc As New PCKBO.no.galderel.GaldeRelGiftCard.GaldeRelGiftCard()
+                Dim giftCardUse As PCKBO.no.galderel.GaldeRelGiftCard.GiftCardUse
 
                 Dim allowedAmount As Decimal = Amount
 
@@ -325,8 +325,8 @@ Public Class DepositPaymentForm
                         End If
                     Next
 
-                    Dim gc As New no.galderel.GaldeRelGiftCard.GaldeRelGiftCard()
-                    Dim creditNoteUse As no.galderel.GaldeRelGiftCard.CreditNoteUse = gc.UseCreditNote(mSetup.LicenceNo, creditNoteNumber, My.Computer.Name & "\" & My.User.Name, Encrypting.Encrypt(My.Computer.Name & "\" & My.User.Name, "GIFTCARD_SERVICE_KEY"), True)
+                    Dim gc As New PCKBO.no.galderel.GaldeRelGiftCard.GaldeRelGiftCard()
+                    Dim creditNoteUse As PCKBO.no.galderel.GaldeRelGiftCard.CreditNoteUse = gc.UseCreditNote(mSetup.LicenceNo, creditNoteNumber, My.Computer.Name & "\" & My.User.Name, Encrypting.Encrypt(My.Computer.Name & "\" & My.User.Name, "GIFTCARD_SERVICE_KEY"), True)
                     If creditNoteUse.Result = 0 Then
                         mDeposit.Payments.Add(New DepositPayment(-11, creditNoteUse.Amount, mDeposit, creditNoteUse.CreditNoteId, creditNoteUse.CreditNoteNo))
                     ElseIf creditNoteUse.Result = 2 Then
@@ -430,8 +430,8 @@ Public Class DepositPaymentForm
                 End If
             ElseIf mDeposit.Payments(e.RowIndex).DepositPaymentType = -10 Then
                 If mDeposit.Payments(e.RowIndex).IntRef > 0 Then
-                    Dim gc As New no.galderel.GaldeRelGiftCard.GaldeRelGiftCard()
-                    Dim cancelUse As no.galderel.GaldeRelGiftCard.GiftCardCancelUse = gc.CancelUse(mSetup.LicenceNo, mDeposit.Payments(e.RowIndex).IntRef, mDeposit.Payments(e.RowIndex).Amount, My.Computer.Name & "\" & My.User.Name, Encrypting.Encrypt(My.Computer.Name & "\" & My.User.Name, "GIFTCARD_SERVICE_KEY"))
+                    Dim gc As New PCKBO.no.galderel.GaldeRelGiftCard.GaldeRelGiftCard()
+                    Dim cancelUse As PCKBO.no.galderel.GaldeRelGiftCard.GiftCardCancelUse = gc.CancelUse(mSetup.LicenceNo, mDeposit.Payments(e.RowIndex).IntRef, mDeposit.Payments(e.RowIndex).Amount, My.Computer.Name & "\" & My.User.Name, Encrypting.Encrypt(My.Computer.Name & "\" & My.User.Name, "GIFTCARD_SERVICE_KEY"))
                     If cancelUse.Result = 0 Then
                         mDeposit.Payments.RemoveAt(e.RowIndex)
                         Dim giftcardSummary As New PCKGiftCardSummaryForm( _
@@ -446,8 +446,8 @@ Public Class DepositPaymentForm
                 End If
             ElseIf mDeposit.Payments(e.RowIndex).DepositPaymentType = -11 Then
                 If mDeposit.Payments(e.RowIndex).IntRef > 0 Then
-                    Dim gc As New no.galderel.GaldeRelGiftCard.GaldeRelGiftCard()
-                    Dim cancelUse As no.galderel.GaldeRelGiftCard.CreditNoteCancelUse = gc.CancelCreditNoteUse(mSetup.LicenceNo, mDeposit.Payments(e.RowIndex).StringRef, mDeposit.Payments(e.RowIndex).IntRef, My.Computer.Name & "\" & My.User.Name, Encrypting.Encrypt(My.Computer.Name & "\" & My.User.Name, "GIFTCARD_SERVICE_KEY"))
+                    Dim gc As New PCKBO.no.galderel.GaldeRelGiftCard.GaldeRelGiftCard()
+                    Dim cancelUse As PCKBO.no.galderel.GaldeRelGiftCard.CreditNoteCancelUse = gc.CancelCreditNoteUse(mSetup.LicenceNo, mDeposit.Payments(e.RowIndex).StringRef, mDeposit.Payments(e.RowIndex).IntRef, My.Computer.Name & "\" & My.User.Name, Encrypting.Encrypt(My.Computer.Name & "\" & My.User.Name, "GIFTCARD_SERVICE_KEY"))
 
                     If cancelUse.Result = 0 Then
                         mDeposit.Payments.RemoveAt(e.RowIndex)

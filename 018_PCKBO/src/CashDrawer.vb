@@ -1,6 +1,8 @@
 ''' <summary>
-''' Kasseskuffen med åpen/lukket-sensor ved kasse med integrert skuff. Uten driver for skuffen
-''' svarer Init False med årsaken i InitMessage, og skuffen åpnes ikke.
+''' Kasseskuffen. Den åpnes gjennom kvitteringsskriveren: koden i Setup.OpenCashDrawerHexString
+''' sendes rått til Setup.CashPrinter (som innbetalingsbildet gjør). Uten kode er det ingen skuff:
+''' Init svarer False med årsaken i InitMessage, og OpenDrawer åpner ingenting. En skuff på
+''' skriveren melder ikke om den er åpen eller lukket.
 ''' </summary>
 Public Class CashDrawer
 
@@ -22,7 +24,7 @@ Public Class CashDrawer
     ''' </summary>
     Public Shared ReadOnly Property IsActive As Boolean
         Get
-            Return False
+            Return OpenCode() <> String.Empty
         End Get
     End Property
 
@@ -42,7 +44,8 @@ Public Class CashDrawer
     End Property
 
     Public Shared Function Init() As Boolean
-        mInitMessage = "Driver for kasseskuff mangler."
+        If IsActive Then Return True
+        mInitMessage = "Ingen kasseskuff er satt opp (kode for å åpne kasseskuff mangler i programinnstillingene)."
         Return False
     End Function
 
@@ -50,7 +53,21 @@ Public Class CashDrawer
     ''' Åpner skuffen; sann når den ble åpnet.
     ''' </summary>
     Public Shared Function OpenDrawer() As Boolean
-        Return False
+        Dim code = OpenCode()
+        If code = String.Empty Then Return False
+        Return RawPrinterHelper.SendStringToPrinter(New Setup().CashPrinter, code)
+    End Function
+
+    ''' <summary>
+    ''' Koden som åpner skuffen, fra hex-strengen i programinnstillingene (to siffer per tegn).
+    ''' </summary>
+    Private Shared Function OpenCode() As String
+        Dim hex = New Setup().OpenCashDrawerHexString
+        Dim s As String = String.Empty
+        For i As Integer = 1 To Len(hex) - 1 Step 2
+            s &= Chr(System.Convert.ToInt32(Mid(hex, i, 2), 16))
+        Next
+        Return s
     End Function
 
     ''' <summary>

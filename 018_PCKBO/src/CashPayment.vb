@@ -17,6 +17,7 @@ Public Class CashPayment
         GiftCard = -3
         Currency = -5
         CashOther = -7
+        Rounding = -9
         CentralizedGiftCard = -10
         MobilePay = -13
     End Enum
@@ -116,6 +117,7 @@ Public Class CashPayment
                 Case CashPaymentTypeEnum.CreditNote : Return "Tilgodelapp"
                 Case CashPaymentTypeEnum.GiftCard : Return "Gavekort"
                 Case CashPaymentTypeEnum.Currency : Return "Valuta " & Currency.ISO
+                Case CashPaymentTypeEnum.Rounding : Return "Avrunding"
                 Case CashPaymentTypeEnum.CentralizedGiftCard : Return "Sentralt gavekort"
                 Case CashPaymentTypeEnum.MobilePay : Return "Mobilbetaling"
                 Case Else : Return "Bankkort"

@@ -22,6 +22,9 @@ Public Class Deposit
     Private mAmount As Decimal
     Private mInvoiceNo As Integer
     Private mReceiptText As String
+    Private mDescription As String
+    Private mKid As String
+    Private mPayments As SmartList(Of DepositPayment)
 
     Public Sub New()
         Init()
@@ -86,6 +89,7 @@ Public Class Deposit
         End Get
         Set(value As Decimal)
             If ChangeProperty(mAmount, value) Then OnPropertyChange("Amount")
+            SetIsValid([Error] = String.Empty)
         End Set
     End Property
 
@@ -96,7 +100,41 @@ Public Class Deposit
         End Get
         Set(value As Integer)
             If ChangeProperty(mInvoiceNo, value) Then OnPropertyChange("InvoiceNo")
+            SetIsValid([Error] = String.Empty)
         End Set
+    End Property
+
+    <PCKAttribute(PropertyType.Text, "", 150, "Tekst")>
+    Public Property Description As String
+        Get
+            Return mDescription
+        End Get
+        Set(value As String)
+            If ChangeProperty(mDescription, value) Then OnPropertyChange("Description")
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' KID (kundeidentifikasjon) på innbetalingen.
+    ''' </summary>
+    <PCKAttribute(PropertyType.Text, "", 100, "KID")>
+    Public Property Kid As String
+        Get
+            Return mKid
+        End Get
+        Set(value As String)
+            If ChangeProperty(mKid, value) Then OnPropertyChange("Kid")
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Betalingene (kontant, kort, gavekort ...) som dekker innbetalingen; lagres med den.
+    ''' </summary>
+    Public ReadOnly Property Payments As SmartList(Of DepositPayment)
+        Get
+            If mPayments Is Nothing Then mPayments = New SmartList(Of DepositPayment)(Me, mID > 0)
+            Return mPayments
+        End Get
     End Property
 
     Public Property ReceiptText As String
@@ -142,7 +180,9 @@ Public Class Deposit
                 New ColumnDef("DepositDate", "datetime", False),
                 New ColumnDef("Amount", "decimal(18,2)", False, False, "0"),
                 New ColumnDef("InvoiceNo", "int", False, False, "0"),
-                New ColumnDef("ReceiptText", "nvarchar(max)", False)}
+                New ColumnDef("ReceiptText", "nvarchar(max)", False),
+                New ColumnDef("Description", "nvarchar(200)", False),
+                New ColumnDef("Kid", "nvarchar(30)", False)}
         End Get
     End Property
 
@@ -164,11 +204,15 @@ Public Class Deposit
         mAmount = 0D
         mInvoiceNo = 0
         mReceiptText = String.Empty
+        mDescription = String.Empty
+        mKid = String.Empty
+        mPayments = Nothing
+        mIsValid = False
     End Sub
 
     Protected Overrides Sub DeleteMe()
         ResetSqlConnection()
-        Using cmd As New SqlCommand("delete from Deposits where DepositID=@DepositID", SqlCon)
+        Using cmd As New SqlCommand("delete from DepositPayments where DepositID=@DepositID; delete from Deposits where DepositID=@DepositID", SqlCon)
             cmd.Parameters.AddWithValue("DepositID", mID)
             SqlCon.Open()
             Try
@@ -183,7 +227,7 @@ Public Class Deposit
         If SqlReader Is Nothing Then
             ResetSqlConnection()
             SqlCon.Open()
-            Dim cmd As New SqlCommand(Order.SelectSql("select DepositID, DaysTakingID, DaysTakingGroupID, CustomerID, EmployeeID, DepartmentID, DepositDate, Amount, InvoiceNo, ReceiptText from Deposits", filter, "DepositID"), SqlCon)
+            Dim cmd As New SqlCommand(Order.SelectSql("select DepositID, DaysTakingID, DaysTakingGroupID, CustomerID, EmployeeID, DepartmentID, DepositDate, Amount, InvoiceNo, ReceiptText, Description, Kid from Deposits", filter, "DepositID"), SqlCon)
             SqlReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
         End If
         Dim found = SqlReader.Read()
@@ -203,8 +247,12 @@ Public Class Deposit
             mAmount = IsNull(SqlReader(7), 0D)
             mInvoiceNo = IsNull(SqlReader(8), 0)
             mReceiptText = IsNull(SqlReader(9), String.Empty)
+            mDescription = IsNull(SqlReader(10), String.Empty)
+            mKid = IsNull(SqlReader(11), String.Empty)
+            If mPayments IsNot Nothing Then mPayments.Fill(Me)
             SetObjectState(IObjectBase.ObjectStateEnum.Unchanged)
             SetIsChanged(False)
+            SetIsValid([Error] = String.Empty)
             If oldID <> mID Then OnIdChanged()
             OnPropertyChange(String.Empty)
         End If
@@ -220,9 +268,9 @@ Public Class Deposit
         ResetSqlConnection()
         Using cmd As SqlCommand = SqlCon.CreateCommand
             If mID = 0 Then
-                cmd.CommandText = "insert into Deposits (DaysTakingID, DaysTakingGroupID, CustomerID, EmployeeID, DepartmentID, DepositDate, Amount, InvoiceNo, ReceiptText) values (@DaysTakingID, @DaysTakingGroupID, @CustomerID, @EmployeeID, @DepartmentID, @DepositDate, @Amount, @InvoiceNo, @ReceiptText); select cast(scope_identity() as int)"
+                cmd.CommandText = "insert into Deposits (DaysTakingID, DaysTakingGroupID, CustomerID, EmployeeID, DepartmentID, DepositDate, Amount, InvoiceNo, ReceiptText, Description, Kid) values (@DaysTakingID, @DaysTakingGroupID, @CustomerID, @EmployeeID, @DepartmentID, @DepositDate, @Amount, @InvoiceNo, @ReceiptText, @Description, @Kid); select cast(scope_identity() as int)"
             Else
-                cmd.CommandText = "update Deposits set DaysTakingID=@DaysTakingID, DaysTakingGroupID=@DaysTakingGroupID, CustomerID=@CustomerID, EmployeeID=@EmployeeID, DepartmentID=@DepartmentID, DepositDate=@DepositDate, Amount=@Amount, InvoiceNo=@InvoiceNo, ReceiptText=@ReceiptText where DepositID=@DepositID; select @DepositID"
+                cmd.CommandText = "update Deposits set DaysTakingID=@DaysTakingID, DaysTakingGroupID=@DaysTakingGroupID, CustomerID=@CustomerID, EmployeeID=@EmployeeID, DepartmentID=@DepartmentID, DepositDate=@DepositDate, Amount=@Amount, InvoiceNo=@InvoiceNo, ReceiptText=@ReceiptText, Description=@Description, Kid=@Kid where DepositID=@DepositID; select @DepositID"
             End If
             cmd.Parameters.AddWithValue("DepositID", mID)
             cmd.Parameters.AddWithValue("DaysTakingID", mDaysTakingID)
@@ -234,6 +282,8 @@ Public Class Deposit
             cmd.Parameters.AddWithValue("Amount", mAmount)
             cmd.Parameters.AddWithValue("InvoiceNo", mInvoiceNo)
             cmd.Parameters.AddWithValue("ReceiptText", If(mReceiptText, String.Empty))
+            cmd.Parameters.AddWithValue("Description", If(mDescription, String.Empty))
+            cmd.Parameters.AddWithValue("Kid", If(mKid, String.Empty))
             SqlCon.Open()
             Try
                 Dim oldID = mID
@@ -243,6 +293,7 @@ Public Class Deposit
                 SqlCon.Close()
             End Try
         End Using
+        If mPayments IsNot Nothing Then mPayments.AcceptChanges()
     End Sub
 #End Region
 End Class

@@ -23,6 +23,11 @@ Public Class DepositPayment
         ClearMe()
     End Sub
 
+    Public Sub New(ByVal Deposit As Deposit)
+        Me.New()
+        mDeposit = Deposit
+    End Sub
+
     Public Sub New(ByVal DepositPaymentType As Integer, ByVal Amount As Decimal, ByVal Deposit As Deposit)
         Me.New()
         mDeposit = Deposit

@@ -108,6 +108,7 @@ Public Class PaymentTests
         End Using
         Assert.Equal({-1, -9}, o.CashPayments.Select(Function(cp) cp.CashPaymentType).ToArray)
         Assert.Equal({99.5D, 0.24D}, o.CashPayments.Select(Function(cp) cp.Amount).ToArray)
+        Assert.Equal("Avrunding", o.CashPayments(1).Name)
     End Sub
 
     <Fact>
@@ -115,14 +116,15 @@ Public Class PaymentTests
         NewDatabase()
         Dim o = NewOrder("100", 1)
         Using t = Terminal()
-            Dim f = Open(o)
-            Ctl(Of TextBox)(f, "TextBox1").Text = "200"
-            Ctl(Of Button)(f, "Button3").PerformClick()
-            Assert.Equal(200D, o.CashPayments.Single.Amount)
-            WhenShown(Of Touch.MessageBox)(Sub(m) m.Close())
-            Ctl(Of Button)(f, "Button10").PerformClick()
-            Assert.NotEqual(DialogResult.OK, f.DialogResult)
-            Assert.Single(o.CashPayments)
+            Using f = Open(o)
+                Ctl(Of TextBox)(f, "TextBox1").Text = "200"
+                Ctl(Of Button)(f, "Button3").PerformClick()
+                Assert.Equal(200D, o.CashPayments.Single.Amount)
+                WhenShown(Of Touch.MessageBox)(Sub(m) m.Close())
+                Ctl(Of Button)(f, "Button10").PerformClick()
+                Assert.NotEqual(DialogResult.OK, f.DialogResult)
+                Assert.Single(o.CashPayments)
+            End Using
         End Using
     End Sub
 
@@ -288,15 +290,9 @@ Public Class PaymentTests
         Dim emp As New Employee With {.Name = "Kari Kasse"}
         emp.Save()
         ' CUPS-køen "Fil" (.ci/run) sender jobben til 127.0.0.1:9100, der testen tar imot den.
-        Dim printer As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 9100)
-        printer.Start()
+        Dim printer = PrinterPort()
         Try
-            Dim job = Threading.Tasks.Task.Run(Function()
-                                                    Using c = printer.AcceptTcpClient(), st = c.GetStream(), ms As New IO.MemoryStream
-                                                        st.CopyTo(ms)
-                                                        Return Text.Encoding.UTF8.GetString(ms.ToArray)
-                                                    End Using
-                                                End Function)
+            Dim job = PrintJob(printer, "Uttak i kasse")
             OposPrinter.Printer = New Microsoft.PointOfService.PosPrinter("Fil")
             Using f As New GaldeRel.OrderCashWithdrawal
                 f.CashWithdrawal.Employee.ID = emp.ID
@@ -317,5 +313,188 @@ Public Class PaymentTests
             printer.Stop()
         End Try
         Assert.Equal(300D, New CashWithdrawal(New SmartList(Of CashWithdrawal)("").Single.ID).Amount)
+    End Sub
+
+    ''' <summary>Porten 9100 som CUPS-køen "Fil" skriver til; den deles med andre tester, så det ventes til den er ledig.</summary>
+    Private Shared Function PrinterPort() As Net.Sockets.TcpListener
+        Dim until = Now.AddMinutes(3)
+        Do
+            Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 9100)
+            Try
+                l.Start()
+                Return l
+            Catch ex As Net.Sockets.SocketException When Now < until
+                Threading.Thread.Sleep(500)
+            End Try
+        Loop
+    End Function
+
+    ''' <summary>Tar imot én utskriftsjobb på CUPS-køen "Fil" (127.0.0.1:9100).</summary>
+    ''' Jobber fra andre tester på samme kø hoppes over: den første som inneholder teksten, gis tilbake.
+    Private Shared Function PrintJob(ByVal printer As Net.Sockets.TcpListener, ByVal contains As String) As Threading.Tasks.Task(Of String)
+        Return Threading.Tasks.Task.Run(Function()
+                                            Do
+                                                Using c = printer.AcceptTcpClient(), st = c.GetStream(), ms As New IO.MemoryStream
+                                                    st.CopyTo(ms)
+                                                    Dim job = Text.Encoding.UTF8.GetString(ms.ToArray)
+                                                    If job.Contains(contains) Then Return job
+                                                End Using
+                                            Loop
+                                        End Function)
+    End Function
+
+    <Fact>
+    Public Sub A_deposit_on_an_invoice_is_registered_and_its_receipt_printed()
+        NewDatabase()
+        Dim c As New Customer With {.Name = "Ola Kunde"}
+        c.Save()
+        Dim inv = NewOrder("100", 2)
+        inv.Customer.ID = c.ID
+        inv.SetOrderType(OrderType.OrderTemplate)
+        inv.SetInvoiceNo(5001)
+        inv.Save()
+        Dim s As New Setup With {.CashPrinter = "Fil"}
+        s.Save()
+        Dim printer = PrinterPort()
+        Dim dep As New Deposit With {.InvoiceNo = 5001, .Amount = 250, .Kid = "50010"}
+        Try
+            Dim job = PrintJob(printer, "%!PS")
+            dep.Customer.ID = c.ID
+            Assert.True(dep.IsValid)
+            Using f As New GaldeRel.DepositPaymentFormNew With {.Deposit = dep}
+                f.Show()
+                Pump()
+                Assert.Equal((250D).ToString("n"), Ctl(Of TextBox)(f, "TextBox1").Text)
+                Ctl(Of TextBox)(f, "TextBox1").Text = "100"
+                Ctl(Of Button)(f, "Button1").PerformClick()
+                Assert.Equal((150D).ToString("n"), Ctl(Of Label)(f, "Label5").Text)
+                Ctl(Of Button)(f, "Button11").PerformClick()
+                Ctl(Of Button)(f, "Button10").PerformClick()
+                Assert.Equal(DialogResult.OK, f.DialogResult)
+            End Using
+            Assert.True(job.Wait(30000), "skriveren fikk ingen jobb")
+            Assert.StartsWith("%!PS", job.Result)
+        Finally
+            printer.Stop()
+        End Try
+        Dim saved As New Deposit(dep.ID)
+        Assert.Equal("50010", saved.Kid)
+        Assert.Equal({-1, -4}, saved.Payments.Select(Function(p) p.DepositPaymentType).ToArray)
+        Assert.Equal(250D, saved.Payments.Sum(Function(p) p.Amount))
+        Dim invoice As New Invoice
+        Assert.True(invoice.Fetch("InvoiceNo=5001"))
+        Assert.Equal(0D, invoice.UnpaidAmount)
+        Assert.Equal(InvoiceState.Paid, invoice.State)
+    End Sub
+
+    <Fact>
+    Public Sub A_deposit_without_an_invoice_number_is_refused()
+        NewDatabase()
+        Using f As New GaldeRel.DepositForm
+            f.Deposit.Amount = 100
+            f.Show()
+            Pump()
+            Dim shown = False
+            WhenShown(Of Touch.MessageBox)(Sub(m)
+                                               shown = True
+                                               m.Close()
+                                           End Sub)
+            Ctl(Of Button)(f, "Button2").PerformClick()
+            Assert.True(shown)
+            Assert.Equal("Fakturanummer mangler", f.Deposit.Error)
+            Assert.False(f.Deposit.IsValid)
+            Assert.Equal(0, f.Deposit.ID)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_prepayment_is_sold_as_a_cash_sale_and_deducted_on_the_order()
+        NewDatabase()
+        Dim pp As New Article With {.ArticleNo = "FORSK", .Name = "Forskudd", .NetPrice = 0}
+        pp.PostingGroup.ID = New SmartList(Of PostingGroup)("").Single.ID
+        pp.Save()
+        Dim s As New Setup With {.PrePaymentArticleID = pp.ID, .PrePaymentText = "Forskudd på"}
+        s.Save()
+        Dim o = NewOrder("100", 2)
+        Using f As New GaldeRel.PrePaymentForm(o, New Setup, Nothing)
+            f.Show()
+            Pump()
+            f.Controls.OfType(Of TextBox).Single.Text = "100"
+            ' Betalingsbildet som forskuddet åpner (ikke et som står igjen fra en annen test).
+            Dim before = Application.OpenForms.OfType(Of GaldeRel.CashOrderPaymentForm).ToList
+            Dim t As New Timer With {.Interval = 50}
+            AddHandler t.Tick, Sub()
+                                   Dim p = Application.OpenForms.OfType(Of GaldeRel.CashOrderPaymentForm).FirstOrDefault(Function(x) x.Visible AndAlso Not before.Contains(x))
+                                   If p Is Nothing Then Return
+                                   t.Stop()
+                                   Ctl(Of Button)(p, "Button10").PerformClick()
+                               End Sub
+            t.Start()
+            f.Controls.OfType(Of Button).First(Function(b) b.Text = "Betal forskudd").PerformClick()
+            Assert.Equal(DialogResult.OK, f.DialogResult)
+        End Using
+        Assert.Equal(150D, o.Amount)
+        Assert.Equal(-100D, o.OrderLines.Last.GrossAmount)
+        Dim sale As New Order
+        Assert.True(sale.Fetch("OrderType=" & CInt(OrderType.Normal)))
+        Assert.Equal(100D, sale.Amount)
+        Assert.Equal("Forskudd på", sale.OrderLines.Single.Description)
+        Assert.Equal(100D, sale.CashPayments.Sum(Function(cp) cp.Amount))
+    End Sub
+
+    <Fact>
+    Public Sub The_balance_of_a_central_gift_card_shows_what_is_used_and_left()
+        NewDatabase()
+        Using service As New GiftCardService.GiftCardServer(FreePort())
+            service.Start()
+            PCKBO.Settings.Default("GiftCardServiceUrl") = service.Url
+            Dim gc As New PCKBO.no.galderel.GaldeRelGiftCard.GaldeRelGiftCard
+            gc.Sale("1001", "778", 500, "kasse", "nøkkel")
+            gc.Use("1001", "778", 120, "kasse", "nøkkel")
+            Using f As New PCKGiftCardDetailsForm(gc.CheckBalance("1001", "778", "kasse", "nøkkel"))
+                Dim texts = f.Controls.OfType(Of Label).Select(Function(l) l.Text).ToList
+                Assert.Equal((120D).ToString("n"), texts(texts.IndexOf("Brukt") + 1))
+                Assert.Equal((380D).ToString("n"), texts(texts.IndexOf("Saldo") + 1))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Terminal_card_types_are_made_once_and_keep_their_account()
+        NewDatabase()
+        Using f As New GaldeRel.ITUCardsForm
+            f.Show()
+            Pump()
+            Ctl(Of Button)(f, "Button4").PerformClick()
+            Dim grid = Ctl(Of DataGridView)(f, "DataGridView1")
+            Dim cards = CType(grid.DataSource, SmartList(Of ITUCard))
+            Dim visa = cards.Single(Function(c) c.BBSID = "1")
+            visa.Account = 1920
+            visa.ShowOnCashSpesification = True
+            Ctl(Of Button)(f, "Button2").PerformClick()
+            Ctl(Of Button)(f, "Button4").PerformClick()
+            Assert.True(cards.Count > 1)
+            Assert.Equal(cards.Count, cards.Select(Function(c) c.BBSID).Distinct.Count)
+            Assert.Equal(1920, cards.Single(Function(c) c.BBSID = "1").Account)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub The_drawer_opens_through_the_receipt_printer_and_without_a_code_there_is_no_drawer()
+        NewDatabase()
+        Assert.False(CashDrawer.Init())
+        Assert.False(CashDrawer.OpenDrawer())
+        Dim s As New Setup With {.CashPrinter = "Fil", .OpenCashDrawerHexString = "1B700019FA"}
+        s.Save()
+        Dim printer = PrinterPort()
+        Try
+            Dim job = PrintJob(printer, Chr(27) & "p" & Chr(0))
+            Assert.True(CashDrawer.Init())
+            Assert.True(CashDrawer.OpenDrawer())
+            Assert.True(job.Wait(30000), "skriveren fikk ingen jobb")
+            Assert.False(CashDrawer.ReportsOpenClosedState)
+        Finally
+            printer.Stop()
+        End Try
     End Sub
 End Class
