@@ -163,6 +163,7 @@ Public Class EmployeeCashSalesOfTodayForm
             Doc.DocumentName = "Salg i dag"
         End If
         AddHandler Doc.PrintPage, AddressOf PrintDocument_PrintPage
+        AddHandler Doc.QueryPageSettings, AddressOf SetPrintableArea
         ' PrintPage continues from mCurrentOrder across pages, so it has to restart at zero for
         ' every print job.
         mCurrentOrder = 0

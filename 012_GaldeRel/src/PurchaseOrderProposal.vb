@@ -1,3 +1,4 @@
+Imports PCKBO
 Imports System.ComponentModel
 
 ''' <summary>

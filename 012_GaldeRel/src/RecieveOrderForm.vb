@@ -435,6 +435,7 @@ Partial Public Class RecieveOrderForm
         mReceivedPrintDocument = New Printing.PrintDocument
         AddHandler mReceivedPrintDocument.BeginPrint, AddressOf mReceivedPrintDocument_BeginPrint
         AddHandler mReceivedPrintDocument.PrintPage, AddressOf mReceivedPrintDocument_PrintPage
+        AddHandler mReceivedPrintDocument.QueryPageSettings, AddressOf SetPrintableArea
         DataGridView1.AutoGenerateColumns = False
         DataGridView1.DataSource = mPurchaseOrder.OrderLines
         GARSATOR.DataGridViewMaker.GenerateColumns("ArticleNo,Description,ToRecieveCount,RecieveCount,RecievePackingCount,RecievePrice,RecieveCurrencyPrice,Discount,RecieveFreight,RecieveCurrencyAmount,LabelCount", DataGridView1)
@@ -549,6 +550,7 @@ Partial Public Class RecieveOrderForm
                 End If
                 mCurrentPos = 0 : mCurrentPage = 0 : mMaxArticleNo = 0
                 AddHandler doc.PrintPage, h
+                AddHandler doc.QueryPageSettings, AddressOf SetPrintableArea
                 doc.Print()
             End Using
         Next

@@ -126,6 +126,19 @@ Partial Public Class orderform
     ''' </summary>
     Friend Sub AddArticle(ByVal Text As String)
         Dim count As Decimal = 1
+        If Text.StartsWith("*") Then
+            ' Antallskommandoene (se FavouritesHelpForm): *x setter antallet på aktiv linje, *+x og
+            ' *-x legger til og trekker fra, "* -x" setter -x.
+            Dim ol = If(CurrentLine, LastLine)
+            Dim rest = Text.Substring(1)
+            If ol Is Nothing OrElse Not Decimal.TryParse(rest.Trim.TrimStart("+"c), count) Then Return
+            If rest.StartsWith("+") OrElse rest.StartsWith("-") Then
+                ol.Count += count
+            Else
+                ol.Count = count
+            End If
+            Return
+        End If
         Dim star = Text.IndexOf("*"c)
         If star > 0 AndAlso Decimal.TryParse(Text.Substring(0, star), count) Then Text = Text.Substring(star + 1)
         Try
@@ -140,6 +153,16 @@ Partial Public Class orderform
         Get
             If DataGridView1.CurrentRow Is Nothing OrElse DataGridView1.CurrentRow.IsNewRow OrElse DataGridView1.CurrentRow.Index >= mOrder.OrderLines.Count Then Return Nothing
             Return mOrder.OrderLines(DataGridView1.CurrentRow.Index)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Sist lagt til linje (ellers den siste), Nothing uten linjer.
+    ''' </summary>
+    Private ReadOnly Property LastLine As OrderLine
+        Get
+            If mOrder.OrderLines.Count = 0 Then Return Nothing
+            Return mOrder.OrderLines(If(mLastOrderLineChange >= 0 AndAlso mLastOrderLineChange < mOrder.OrderLines.Count, mLastOrderLineChange, mOrder.OrderLines.Count - 1))
         End Get
     End Property
 
@@ -693,7 +716,7 @@ Partial Public Class orderform
         End If
         Dim arg = Command.Substring(3).Trim
         Dim number As Decimal
-        Dim last As OrderLine = If(mOrder.OrderLines.Count > 0, mOrder.OrderLines(If(mLastOrderLineChange >= 0 AndAlso mLastOrderLineChange < mOrder.OrderLines.Count, mLastOrderLineChange, mOrder.OrderLines.Count - 1)), Nothing)
+        Dim last = LastLine
         Select Case Char.ToLower(Command(2))
             Case "d"c
                 If Integer.TryParse(arg, Nothing) Then

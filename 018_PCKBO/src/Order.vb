@@ -610,10 +610,12 @@ Public Class Order
     End Sub
 
     Private Sub OrderLinesChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs)
-        OnAmountChanged()
-        Validate()
         If e.ListChangedType = ListChangedType.ItemAdded AndAlso String.IsNullOrWhiteSpace(mExternalLoyalty) AndAlso
             mOrderLines(e.NewIndex).Article.LoyaltyProgramId > 0 Then RaiseEvent LoyaltyCardNoWanted(Me)
+        ' Plukk og miks regnes på nytt når linjene endres (Apply endrer selv linjene og stopper da her).
+        If e.ListChangedType = ListChangedType.ItemAdded OrElse e.ListChangedType = ListChangedType.ItemDeleted OrElse e.ListChangedType = ListChangedType.ItemChanged Then ComboDiscount.Apply(Me)
+        OnAmountChanged()
+        Validate()
     End Sub
 
     Private Sub OrderLineDeleted(ByVal sender As Object, ByVal e As ItemDeletedEventArgs)
@@ -621,7 +623,7 @@ Public Class Order
     End Sub
 
     Private Sub PartsChanged(ByVal sender As Object, ByVal e As IsChangedChangedEventArgs)
-        If e.NewState Then SetIsChanged(True)
+        If e.NewState Then SetObjectState(IObjectBase.ObjectStateEnum.Modified) : SetIsChanged(True)
     End Sub
 
     ' Linjenes hendelser sendes videre til ordrens mottakere. Linjer uten egne mottakere sender

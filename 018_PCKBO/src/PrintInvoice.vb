@@ -3,8 +3,9 @@ Imports PELLANOR
 ''' <summary>
 ''' Fakturering og fakturautskrift. MakeInvoices gir kredittordrene fakturanummer (oppsettets
 ''' neste fakturanummer; en kunde med samlefaktura får ett nummer for alle sine ordre i runden),
-''' fakturadato og forfall, og sender fakturaene: på e-post til kundens fakturaadresse, ellers til
-''' skriveren. Ellers forhåndsvisning, kopi og e-post av fakturaer som er laget.
+''' fakturadato og forfall, og sender fakturaene: som EHF til kunder som skal ha det (lagret i
+''' katalogen og sendt slik utskriftsoppsettet sier), ellers på e-post til kundens fakturaadresse,
+''' ellers til skriveren. Ellers forhåndsvisning, kopi og e-post av fakturaer som er laget.
 ''' </summary>
 Public Class PrintInvoice
 
@@ -34,11 +35,26 @@ Public Class PrintInvoice
     ''' </summary>
     Public Property IncludeTreshold As Decimal
 
+    Private mEHFInvoicesCount As Integer
+    Private mEHFInvoicesPath As String = String.Empty
+
     ''' <summary>
-    ''' Elektroniske fakturaer (EHF) lages ikke her, så tallet er 0 og katalogen tom.
+    ''' EHF-fakturaene fra siste kjøring: antallet som ble laget og sendt (SetupPrinting.EHFDeliveryMethod).
     ''' </summary>
     Public ReadOnly Property EHFInvoicesCount As Integer
-    Public ReadOnly Property EHFInvoicesPath As String = String.Empty
+        Get
+            Return mEHFInvoicesCount
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Katalogen EHF-fakturaene lagres i (SetupPrinting.EHFPath, ellers EHF under Mine dokumenter).
+    ''' </summary>
+    Public ReadOnly Property EHFInvoicesPath As String
+        Get
+            Return mEHFInvoicesPath
+        End Get
+    End Property
 
     ''' <summary>
     ''' Fakturerer ordrene og sender fakturaene. Uten SkipVerify får VerifyPrint fakturaene som
@@ -47,6 +63,9 @@ Public Class PrintInvoice
     Public Sub MakeInvoices(ByVal Orders As IList(Of Order), ByVal SkipVerify As Boolean)
         mErrors.Clear()
         Dim s As New Setup
+        Dim sp As New SetupPrinting
+        mEHFInvoicesCount = 0
+        mEHFInvoicesPath = If(sp.EHFPath <> String.Empty, sp.EHFPath, IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "EHF"))
         Dim groups As New List(Of List(Of Order))
         Dim byCustomer As New Dictionary(Of Integer, List(Of Order))
         For Each o In Orders
@@ -62,6 +81,15 @@ Public Class PrintInvoice
         Dim sent As New SmartList(Of InvoiceToVerity)
         For Each g In groups
             If g.Sum(Function(o) o.Amount) < IncludeTreshold Then Continue For
+            ' EHF går til kjøperens org.nr og krever selgerens; uten dem faktureres ikke ordrene.
+            Dim c = g(0).GetCustomer
+            If c.EHFInvoice Then
+                Dim missing = If(UBL.GetOnlyDigits(c.CompanyNo).Length <> 9, c.Name, If(UBL.GetOnlyDigits(s.CompanyNo).Length <> 9, s.Name, Nothing))
+                If missing IsNot Nothing Then
+                    mErrors.AppendLine("Ordre " & g(0).ID & ": EHF-faktura krever gyldig org.nr for " & missing)
+                    Continue For
+                End If
+            End If
             Try
                 Dim no = s.NextInvoiceNo
                 s.NextInvoiceNo = no + 1
@@ -75,7 +103,7 @@ Public Class PrintInvoice
                     o.DueDate = InvoiceDate.Date.AddDays(days)
                     o.Save()
                 Next
-                sent.Add(Send(g, s))
+                sent.Add(Send(g, s, sp))
             Catch ex As Exception
                 mErrors.AppendLine("Ordre " & g(0).ID & ": " & ex.Message)
             End Try
@@ -83,12 +111,16 @@ Public Class PrintInvoice
         If sent.Count > 0 AndAlso Not SkipVerify Then RaiseEvent VerifyPrint(Me, New InvoiceToVerifyEventArgs(sent))
     End Sub
 
-    Private Function Send(ByVal Orders As List(Of Order), ByVal s As Setup) As InvoiceToVerity
+    Private Function Send(ByVal Orders As List(Of Order), ByVal s As Setup, ByVal sp As SetupPrinting) As InvoiceToVerity
         Dim c = Orders(0).GetCustomer
         Dim v As New InvoiceToVerity With {.InvoiceNo = Orders(0).InvoiceNo, .Orders = New SmartList(Of Order)}
         For Each o In Orders
             v.Orders.Add(o)
         Next
+        If c.EHFInvoice Then
+            SendEHF(Orders, s, sp, v)
+            Return v
+        End If
         Using doc As New PrintLines("Faktura " & v.InvoiceNo)
             AddInvoice(doc, Orders, s, False)
             If c.InvoiceEmail <> String.Empty Then
@@ -104,6 +136,39 @@ Public Class PrintInvoice
         End Using
         Return v
     End Function
+
+    ''' <summary>
+    ''' Lagrer EHF-fakturaen i EHFInvoicesPath og sender den: på e-post eller FTP til
+    ''' aksesspunktet. Direkte sending har ingen mottaker i programmet, så fakturaen blir da
+    ''' liggende i katalogen som ved None.
+    ''' </summary>
+    Private Sub SendEHF(ByVal Orders As List(Of Order), ByVal s As Setup, ByVal sp As SetupPrinting, ByVal v As InvoiceToVerity)
+        Dim name = "EHF-" & v.InvoiceNo & ".xml"
+        Dim file = IO.Path.Combine(mEHFInvoicesPath, name)
+        IO.Directory.CreateDirectory(mEHFInvoicesPath)
+        Using w = Xml.XmlWriter.Create(file, New Xml.XmlWriterSettings With {.Encoding = New Text.UTF8Encoding(False), .Indent = True})
+            UBL.MakeInvoice(Orders, s).Save(w)
+        End Using
+        v.SendBy = "EHF"
+        Select Case sp.EHFDeliveryMethod
+            Case EHFDeliveryMethodEnum.Email
+                Dim result = PELLANOR.Email.SendEmail(False, s.LicenceNo, s.DefaultEmail, s.Name, sp.EHFEmail, String.Empty, String.Empty, "EHF-faktura " & v.InvoiceNo & " fra " & s.Name, name, file)
+                If Not String.IsNullOrWhiteSpace(result) Then Throw New Exception(result)
+                v.SendByDetails = "EHF på e-post til " & sp.EHFEmail
+            Case EHFDeliveryMethodEnum.FTP
+                Dim ftp As New PELLANOR.Ftp With {.Server = sp.EHFFtpServer, .User = sp.EHFFtpUser, .Password = sp.EHFFtpPassword}
+                Dim data = IO.File.ReadAllBytes(file)
+                Try
+                    ftp.UploadFile(name).Write(data, 0, data.Length)
+                Finally
+                    ftp.CloseStream()
+                End Try
+                v.SendByDetails = "EHF på FTP til " & sp.EHFFtpServer
+            Case Else
+                v.SendByDetails = "EHF lagret i " & mEHFInvoicesPath
+        End Select
+        mEHFInvoicesCount += 1
+    End Sub
 
     ''' <summary>
     ''' Viser fakturaene for ordrene fra og med Index (ordre uten fakturanummer som utkast).

@@ -176,6 +176,18 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("Microsoft Sans Serif, 6.75pt")>  _
+        Public Property DefaultSmaller() As Global.System.Drawing.Font
+            Get
+                Return CType(Me("DefaultSmaller"),Global.System.Drawing.Font)
+            End Get
+            Set
+                Me("DefaultSmaller") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("Microsoft Sans Serif, 8.25pt, style=Bold")>  _
         Public Property GroupBoxFont() As Global.System.Drawing.Font
             Get
