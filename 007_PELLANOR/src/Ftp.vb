@@ -17,6 +17,8 @@ Public Class Ftp
     Private mRequest As FtpWebRequest
 
     Private Function MakeRequest(ByVal FileName As String, ByVal Method As String) As FtpWebRequest
+        ' En opplasting som pågår avsluttes før neste kommando (backupen sletter og omdøper rett etter).
+        CloseStream()
         Dim host As String = Server
         If host.StartsWith("ftp://", StringComparison.OrdinalIgnoreCase) Then host = host.Substring(6)
         Dim slash As Integer = host.IndexOf("/"c)
