@@ -312,8 +312,7 @@ Public Class ArticleFormTests
         Dim o As New Order
         o.AddOrderLine("901", 2)
         o.AddOrderLine("902", 1)
-        Assert.Equal(150D, o.Amount)
-        ComboDiscount.Apply(o)
+        ' Ordren regner rabatten selv når linjene endres (uten den: 150).
         Assert.Equal(100D, o.Amount)
         Assert.Equal("3 for 100", o.OrderLines.Last.Description)
     End Sub
