@@ -197,6 +197,8 @@ Public Class ArticleFormTests
 
     ''' <summary>Tar imot neste utskriftsjobb på 127.0.0.1:9100 (CUPS-køen "Fil" i CI) mens action kjører.</summary>
     Private Shared Function PrintJob(ByVal action As Action) As String
+        ' Jobber andre tester har lagt i køen, kommer ellers først.
+        Process.Start("cancel", "-a").WaitForExit()
         Dim printer As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 9100)
         printer.Start()
         Try
