@@ -222,7 +222,7 @@ Partial Class CustomerDiscountForm
     Friend WithEvents DataGridViewCommands1 As GARSATOR.DataGridViewCommands
     Friend WithEvents Button4 As System.Windows.Forms.Button
     Friend WithEvents HelperButton1 As GARSATOR.HelperButton
-    Friend WithEvents TabControl1 As TabControl
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
     Friend WithEvents TabPage1 As TabPage
     Friend WithEvents TabPage2 As TabPage
     Friend WithEvents Label2 As Label

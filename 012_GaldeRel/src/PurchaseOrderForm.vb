@@ -9,21 +9,30 @@ Imports PCKBO
 ''' </summary>
 Public Class PurchaseOrderForm
 
-    Private WithEvents mPurchaseOrder As New PurchaseOrder
-    Private mSuppliers As New SmartList(Of Supplier)("status=0 order by Name")
-    Private mEmployees As New SmartList(Of Employee)("Active=1 order by Name")
+    Protected WithEvents mPurchaseOrder As PurchaseOrder
+    Protected mEmployees As New SmartList(Of Employee)("Active=1 order by Name")
 
-    Private Sub PurchaseOrderForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        mSuppliers.Insert(0, New Supplier("(Velg)"))
-        mEmployees.Insert(0, New Employee("(Velg)"))
-        ComboBox1.DisplayMember = "Name" : ComboBox1.ValueMember = "ID" : ComboBox1.DataSource = mSuppliers
-        ComboBox2.DisplayMember = "Name" : ComboBox2.ValueMember = "ID" : ComboBox2.DataSource = mEmployees
-        DataGridView1.AutoGenerateColumns = False
-        DataGridViewMaker.GenerateColumns("ArticleNo,Description,Count,Price,ToRecieveCount", DataGridView1)
-        ShowOrder()
+    Public Sub New()
+        Me.New(New PurchaseOrder)
     End Sub
 
-    Private Sub ShowOrder()
+    Protected Sub New(ByVal po As PurchaseOrder)
+        InitializeComponent()
+        mPurchaseOrder = po
+    End Sub
+
+    Protected Overridable Sub PurchaseOrderForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Dim suppliers As New SmartList(Of Supplier)("status=0 order by Name")
+        suppliers.Insert(0, New Supplier("(Velg)"))
+        mEmployees.Insert(0, New Employee("(Velg)"))
+        ComboBox1.DisplayMember = "Name" : ComboBox1.ValueMember = "ID" : ComboBox1.DataSource = suppliers
+        ComboBox2.DisplayMember = "Name" : ComboBox2.ValueMember = "ID" : ComboBox2.DataSource = mEmployees
+        DataGridView1.AutoGenerateColumns = False
+        ShowOrder()
+        DataGridViewMaker.GenerateColumns("ArticleNo,Description,Count,Price,ToRecieveCount", DataGridView1)
+    End Sub
+
+    Protected Overridable Sub ShowOrder()
         TextBox1.Text = If(mPurchaseOrder.ID = 0, String.Empty, mPurchaseOrder.ID.ToString)
         ComboBox1.SelectedValue = mPurchaseOrder.Supplier.ID
         ComboBox2.SelectedValue = mPurchaseOrder.Employee.ID
@@ -36,12 +45,12 @@ Public Class PurchaseOrderForm
         If e.KeyCode = Keys.Enter AndAlso IsNumeric(TextBox1.Text) Then
             e.SuppressKeyPress = True
             mPurchaseOrder.ID = CInt(TextBox1.Text)
-            If mPurchaseOrder.ID = 0 Then MessageBox.Show("Fant ikke bestilling nr " & TextBox1.Text, "Ikke funnet")
+            If mPurchaseOrder.ID = 0 Then MessageBox.Show("Fant ikke " & Text.ToLower & " nr " & TextBox1.Text, "Ikke funnet")
             ShowOrder()
         End If
     End Sub
 
-    Private Sub ComboBox1_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles ComboBox1.SelectionChangeCommitted
+    Protected Overridable Sub ComboBox1_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles ComboBox1.SelectionChangeCommitted
         mPurchaseOrder.Supplier.ID = CInt(ComboBox1.SelectedValue)
     End Sub
 
@@ -61,7 +70,7 @@ Public Class PurchaseOrderForm
     ''' <summary>
     ''' Lagrer; en bestilling må ha leverandør og medarbeider.
     ''' </summary>
-    Private Function SaveOrder() As Boolean
+    Protected Overridable Function SaveOrder() As Boolean
         DataGridView1.EndEdit()
         If mPurchaseOrder.Supplier.ID = 0 OrElse mPurchaseOrder.Employee.ID = 0 Then
             MessageBox.Show("Du må velge leverandør og medarbeider", "Kan ikke lagre", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -76,7 +85,7 @@ Public Class PurchaseOrderForm
         SaveOrder()
     End Sub
 
-    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
+    Protected Overridable Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         If Not SaveOrder() Then Exit Sub
         Try
             With New PrintPurchaseOrder

@@ -13,7 +13,7 @@ Public Class WaiterMessagesForm
     Public Class Message
         Public Sub New()
             Me.ID = CInt((Now - New DateTime(2014, 5, 1)).TotalSeconds)
-            Me.gm = String.Empty
+            Me.Message = String.Empty
         End Sub
         Private _ID As Integer
         Property ID() As Integer
@@ -25,7 +25,7 @@ Public Class WaiterMessagesForm
             End Set
         End Property
         Private _Message As String
-        Property gm() As String
+        Property Message() As String
             Get
                 Return Me._Message
             End Get

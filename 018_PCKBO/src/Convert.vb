@@ -145,6 +145,7 @@ Public Class Convert
         Database.UpdateTable("ITUCards", ITUCard.Columns)
         Database.UpdateTable("CustomFormats", CustomFormats.Columns)
         Database.UpdateTable("SignatureLogs", SignatureLog.Columns)
+        Database.UpdateTable("CustomerDiscounts", CustomerDiscount.Columns)
 
         Dim TheSetup As New Setup
         TheSetup.DbVersion = DatabaseVersion.ToString

@@ -178,6 +178,14 @@ Partial Public Class ITUForm
             RunConnect2T()
             Return
         End If
+        If UsesBaxi() Then
+            RunBaxi()
+            Return
+        End If
+        If UsesPayPoint() Then
+            RunPayPoint()
+            Return
+        End If
         mLastStatus = "Driver for bankterminal mangler."
         mStatusLabel.Text = mLastStatus
         DialogResult = DialogResult.Cancel

@@ -753,7 +753,7 @@ Public Class Order
             RaiseEvent RecalcOrder(Me, ce)
             If Not ce.Cancel Then
                 For Each ol In mOrderLines
-                    ol.ReloadPrice(False, False)
+                    ol.ReloadPrice(True, False)
                 Next
             End If
         End If

@@ -594,6 +594,7 @@ Public Class OrderLine
         mPriceType = OLPriceType.Article
         mNetPrice = ArticlePrice()
         LoadVat()
+        ApplyCustomerDiscount(True)
         If Article.UseSizeColor AndAlso SizeColorID = 0 Then
             Dim e As New ChooseSizeColorEventArgs(Article)
             If ChooseSizeColorEvent IsNot Nothing Then
@@ -655,6 +656,21 @@ Public Class OrderLine
     End Function
 
     ''' <summary>
+    ''' Kunderabatten (CustomerDiscount) for ordrens kunde: en kontraktspris settes som linjens pris,
+    ''' ellers blir rabatten linjens rabatt når WithDiscount er sann. Varer uten rabatt får ingen.
+    ''' </summary>
+    Private Sub ApplyCustomerDiscount(ByVal WithDiscount As Boolean)
+        If mOrder Is Nothing OrElse mOrder.Customer.ID = 0 OrElse Article.NoDiscount Then Return
+        Dim cd = CustomerDiscount.Find(Article, mOrder.Customer)
+        If cd Is Nothing Then Return
+        If cd.PriceType = OLPriceType.Contract Then
+            SetNetPrice(mNetPrice * (1 - cd.Discount / 100), OLPriceType.Contract)
+        ElseIf WithDiscount Then
+            SetDiscount(cd.Discount, OLDiscountType.Percent)
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Mva-satsen fra varens bokføringsgruppe: Vat2 når ordren har alternativ mva og gruppen har
     ''' en alternativ sats, ellers Vat1.
     ''' </summary>
@@ -666,14 +682,15 @@ Public Class OrderLine
     End Sub
 
     ''' <summary>
-    ''' Henter prisen fra varen på nytt; med ResetDiscount fjernes rabatten, med ReloadCost hentes
-    ''' kostprisen også.
+    ''' Henter prisen fra varen på nytt; med ResetDiscount fjernes rabatten (og kunderabatten legges
+    ''' inn), med ReloadCost hentes kostprisen også.
     ''' </summary>
     Public Sub ReloadPrice(ByVal ResetDiscount As Boolean, ByVal ReloadCost As Boolean)
         If mArticleID = 0 Then Return
         SetNetPrice(ArticlePrice(), OLPriceType.Article)
         LoadVat()
         If ResetDiscount Then SetDiscount(0, OLDiscountType.Percent)
+        ApplyCustomerDiscount(ResetDiscount)
         If ReloadCost Then CostPrice = Article.PurchasePrice
     End Sub
 

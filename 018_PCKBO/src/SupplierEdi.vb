@@ -12,7 +12,7 @@ Imports PELLANOR
 ''' bestilling: vår bestillingsnr;merket;varenr;leverandørs varenr;antall
 ''' pakkseddel: vår bestillingsnr;ordrenr;varenr;antall;pris;rabatt;valuta
 ''' </summary>
-<PCKClass("Supplier,Address,UserName,Password,EdiFormat", "Supplier.Name", "EDI oppsett", "EDI oppsett")>
+<PCKClass("Supplier.ID,Supplier.Name,Address,UserName,Password,EdiFormat", "Supplier.Name", "EDI oppsett", "EDI oppsett")>
 Public Class SupplierEdi
     Inherits ObjectBase
 
@@ -104,7 +104,7 @@ Public Class SupplierEdi
         If String.IsNullOrWhiteSpace(mAddress) Then Throw New WarningException("Leverandøren har ikke EDI oppsett")
         Dim lines As New List(Of String)
         For Each l In PurchaseOrder.OrderLines
-            lines.Add(String.Join(";", PurchaseOrder.ID, PurchaseOrder.Reference, l.ArticleNo, l.Article.SupplierArticleNo, l.Count.ToString(CultureInfo.InvariantCulture)))
+            lines.Add(String.Join(";", PurchaseOrder.ID, PurchaseOrder.Reference, l.ArticleNo, l.Article.SupplierArticleNo, l.Count.ToString("0.####", CultureInfo.InvariantCulture)))
         Next
         Dim data = Text.Encoding.UTF8.GetBytes(String.Join(vbCrLf, lines) & vbCrLf)
         Dim fileName = "PO" & PurchaseOrder.ID & ".csv"

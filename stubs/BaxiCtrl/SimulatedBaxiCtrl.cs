@@ -20,6 +20,8 @@ using BAXILib;
 
 namespace BaxiCtrlStandIn
 {
+    // The ProgId under which the program creates the control (CreateObject finds the stand-in by it).
+    [ProgId("BAXILib.BaxiCtrl")]
     public sealed class SimulatedBaxiCtrl : BaxiCtrl, _IBaxiInternal, IConnectionPointContainer
     {
         public const int Accepted = 1;

@@ -19,6 +19,8 @@ using PAYPOINTAPILib;
 
 namespace PayPointApiStandIn
 {
+    // The ProgId under which the program creates the server (CreateObject finds the stand-in by it).
+    [ProgId("PAYPOINTAPILib.paypoint")]
     public sealed class SimulatedPaypoint : paypoint, IpaypointEvents_Event, IConnectionPointContainer
     {
         public const int Ok = 0, ErrNotOpen = -1, ErrBusy = -2, ErrParameter = -3, ErrNothingToCancel = -4;

@@ -44,7 +44,7 @@ start() {
     fi
     echo "$pgport" > "$STATE/pgport"
     as_pg "$PG_BIN/pg_ctl" -D "$PGDATA" -w -l "$STATE/postgres.log" \
-      -o "-p $pgport -c listen_addresses=127.0.0.1 -k $STATE -c max_connections=200 -c fsync=off" start >/dev/null
+      -o "-p $pgport -c listen_addresses=127.0.0.1 -k $STATE -c max_connections=300 -c fsync=off" start >/dev/null
   fi
   "$PG_BIN/psql" -h 127.0.0.1 -p "$pgport" -U postgres -d postgres -tAc "SELECT 1 FROM pg_database WHERE datname='sqlserver'" | grep -q 1 \
     || "$PG_BIN/psql" -h 127.0.0.1 -p "$pgport" -U postgres -d postgres -qc "CREATE DATABASE sqlserver" >/dev/null

@@ -6,23 +6,18 @@ Imports PELLANOR
 ''' </summary>
 Public Class PurchasingTests
 
-    Private Shared Sub NewDatabase()
-        Dim s = Environment.GetEnvironmentVariable("GALDEREL_TEST_SERVER")
-        Dim cs = If(String.IsNullOrEmpty(s), "Server=127.0.0.1;User=sa;Password=Galderel1!", s) & ";Database=P" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(cs), Database.DataBaseName(cs), Database.UserName(cs), Database.Password(cs))
-        PCKBO.Setup.ResetShared()
-        PCKBO.Convert.CheckDatabase()
-    End Sub
-
-    Private Shared Sub Pump()
-        For i = 1 To 5
-            Application.DoEvents()
-        Next
-    End Sub
-
     Private Shared Function Control(Of T As Control)(ByVal f As Form, ByVal name As String) As T
         Return CType(f.Controls.Find(name, True).Single, T)
     End Function
+
+    ''' <summary>Skriver i en celle i første rad slik brukeren gjør.</summary>
+    Private Shared Sub Type(ByVal g As DataGridView, ByVal column As String, ByVal text As String)
+        g.CurrentCell = g.Rows(0).Cells(column)
+        Assert.True(g.BeginEdit(True))
+        g.EditingControl.Text = text
+        g.NotifyCurrentCellDirty(True)
+        Assert.True(g.EndEdit())
+    End Sub
 
     Private Shared Function NewArticle(ByVal ArticleNo As String) As PCKBO.Article
         Dim a As New PCKBO.Article With {.ArticleNo = ArticleNo, .Name = "Vare " & ArticleNo, .StockControl = True}
@@ -64,6 +59,7 @@ Public Class PurchasingTests
         Using f As New StockOrderForm(so)
             f.Show()
             Pump()
+            Assert.Equal("300", CStr(Control(Of DataGridView)(f, "DataGridView1").Rows(0).Cells("ArticleNo").FormattedValue))
             Control(Of Button)(f, "Button3").PerformClick()
             Pump()
             Assert.True(Control(Of CheckBox)(f, "CheckBox1").Checked)
@@ -98,5 +94,78 @@ Public Class PurchasingTests
             Control(Of Button)(f, "Button2").PerformClick()
         End Using
         Assert.Equal(8D, New PCKBO.Article(a.ID).PurchaseOrderCount)
+    End Sub
+
+    ''' <summary>
+    ''' EDI-oppsettet lages i SupplierEDIForm (ftp-mappe eller e-postadresse); bestillingen skrives inn
+    ''' og sendes med Send, og linjene kommer fram til FTP- eller e-posttjenestens stand-in.
+    ''' </summary>
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub A_purchase_order_is_sent_by_the_suppliers_EDI_setting(ByVal ByFtp As Boolean)
+        NewDatabase()
+        Dim setup As New PCKBO.Setup With {.Name = "Butikken AS", .DefaultEmail = "butikk@example.no"}
+        setup.Save()
+        Dim a = NewArticle("500")
+        a.SupplierArticleNo = "L-500"
+        a.Save()
+        Dim s As New PCKBO.Supplier With {.Name = "Lev"}
+        s.Save()
+        Dim e As New PCKBO.Employee With {.Name = "Ola"}
+        e.Save()
+        Dim po As New PCKBO.PurchaseOrder With {.Reference = "Uke 12"}
+        po.Supplier.ID = s.ID
+        po.Employee.ID = e.ID
+        po.Save()
+        Dim root = IO.Path.Combine(IO.Path.GetTempPath, "po-" & Guid.NewGuid.ToString("N"))
+        Dim prefix = "http://127.0.0.1:" & FreePort() & "/webservices/"
+        Using ftp As New FtpStandIn.FtpServer(root, "lev", "hemmelig"), mail As New EmailService.EmailTrackingServer(prefix, root, "YOUR_ENCRYPTION_KEY")
+            ftp.Start()
+            mail.Start()
+            Dim settings = CType(GetType(Email).Assembly.GetType("PELLANOR.Settings").GetProperty("Default").GetValue(Nothing), Configuration.ApplicationSettingsBase)
+            settings("PELLANOR_no_galderel_webservices_EmailTracking") = prefix & "emailtracking.asmx"
+            Using f As New SupplierEDIForm
+                f.Show()
+                Pump()
+                Dim g = Control(Of DataGridView)(f, "DataGridView1")
+                Type(g, "Supplier.ID", s.ID.ToString)
+                Assert.Equal("Lev", CStr(g.Rows(0).Cells("Supplier.Name").FormattedValue))
+                Type(g, "Address", If(ByFtp, "ftp://127.0.0.1:" & ftp.Port & "/", "ordre@lev.example"))
+                Type(g, "UserName", "lev")
+                Type(g, "Password", "hemmelig")
+                Control(Of Button)(f, "Button3").PerformClick()
+            End Using
+            Using f As New PurchaseOrderForm
+                f.Show()
+                Pump()
+                Dim t = Control(Of TextBox)(f, "TextBox1")
+                t.Text = po.ID.ToString
+                GetType(PurchaseOrderForm).GetMethod("TextBox1_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {t, New KeyEventArgs(Keys.Enter)})
+                Type(Control(Of DataGridView)(f, "DataGridView1"), "ArticleNo", "500")
+                Type(Control(Of DataGridView)(f, "DataGridView1"), "Count", "8")
+                Dim title As String = Nothing
+                Dim answer As New Timer With {.Interval = 50}
+                AddHandler answer.Tick, Sub()
+                                            Dim m = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm")
+                                            If m Is Nothing Then Return
+                                            answer.Stop()
+                                            title = m.Text
+                                            m.DialogResult = DialogResult.OK
+                                        End Sub
+                answer.Start()
+                Control(Of Button)(f, "Button4").PerformClick()
+                Assert.Equal("Sendt", title)
+            End Using
+        End Using
+        Dim expected = po.ID & ";Uke 12;500;L-500;8" & vbCrLf
+        If ByFtp Then
+            Assert.Equal(expected, IO.File.ReadAllText(IO.Path.Combine(root, "PO" & po.ID & ".csv")))
+        Else
+            Dim eml = IO.File.ReadAllText(IO.Directory.GetFiles(root, "*.eml").Single)
+            Assert.Contains("ordre@lev.example", eml)
+            Assert.Contains(System.Convert.ToBase64String(Text.Encoding.UTF8.GetBytes(expected)), eml)
+        End If
+        Assert.True(New PCKBO.PurchaseOrder(po.ID).SentToSupplier)
     End Sub
 End Class

@@ -8,6 +8,8 @@ Imports PELLANOR
 Friend Module TestDatabase
 
     Friend Sub NewDatabase()
+        ' Forrige tests tilkoblinger lukkes, ellers holder hver testdatabase sine åpne til prosessen slutter.
+        Data.SqlClient.SqlConnection.ClearAllPools()
         Dim s = Environment.GetEnvironmentVariable("GALDEREL_TEST_SERVER")
         Dim cs = If(String.IsNullOrEmpty(s), "Server=127.0.0.1;User=sa;Password=Galderel1!", s) & ";Database=T" & Guid.NewGuid.ToString("N").Substring(0, 12)
         Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(cs), Database.DataBaseName(cs), Database.UserName(cs), Database.Password(cs))
