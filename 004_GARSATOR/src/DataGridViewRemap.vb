@@ -659,6 +659,8 @@ Public Class DataGridViewRemap
             For mStep As Integer = 0 To mLimit - 1
                 If mStep + mRow = mCurrencyManager.Count Then
                     mCurrencyManager.AddNew()
+                    ' Mono gives the added item no row of its own (the new row stays the last row); the grid is bound anew.
+                    If IsMono AndAlso RowCount = mCurrencyManager.Count Then mCurrencyManager.EndCurrentEdit() : mCurrencyManager.Refresh()
                 End If
                 If Rows(mStep + mRow).IsNewRow Then
                     mCurrencyManager.EndCurrentEdit()
@@ -678,8 +680,11 @@ Public Class DataGridViewRemap
                         ' the converter for the cell's ValueType, and each value that fails to
                         ' convert is counted so it can be reported in one message.
                         If mValueCell.Value Is Nothing OrElse mValueCell.Value.ToString <> mText.Trim Then
+                            ' Mono leaves a bound column's value type at Object; .NET has the bound property's type.
+                            Dim mValueType = mValueCell.ValueType
+                            If IsMono AndAlso mValueType Is GetType(Object) Then mValueType = If(mCurrencyManager.GetItemProperties.Find(Columns(mColumnIndex).DataPropertyName, True)?.PropertyType, mValueType)
                             Try
-                                mValueCell.Value = TypeDescriptor.GetConverter(mValueCell.ValueType).ConvertFromString(mText.Trim)
+                                mValueCell.Value = TypeDescriptor.GetConverter(mValueType).ConvertFromString(mText.Trim)
                             Catch ex As Exception
                                 mErrorCount += 1
                             End Try

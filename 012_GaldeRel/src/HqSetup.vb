@@ -1,8 +1,9 @@
 ''' <summary>
-''' Hovedkontor (lenken "Hovedkontor" i Admin). Her står foreløpig bare favorittknappen som
-''' PCKLink-importen samler opp; skjermbildet for hovedkontoret er ikke skrevet.
+''' Hovedkontor (lenken "Hovedkontor" i Admin): hovedkontorets liste over butikkene det er koblet
+''' til (PCKLinkForm), og favorittknappen som PCKLink-importen samler opp.
 ''' </summary>
 Public Class HqSetup
+    Inherits PCKLinkForm
 
     ''' <summary>
     ''' En favorittknapp slik den står i PCKLink-filen (linjene "X" og "XX"), før den skrives til

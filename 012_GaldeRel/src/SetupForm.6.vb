@@ -12,7 +12,6 @@ Partial Public Class SetupForm
         SetupUI = New SetupUI
         SetupMobilePayment = New SetupMobilePayment
         mDashboard = Setup
-        AddHandler Button31.Click, AddressOf Button31_Click
     End Sub
 
     ''' <summary>
@@ -337,11 +336,11 @@ Partial Public Class SetupForm
         Setup.AccountingJournalPath = ChooseFolder(Setup.AccountingJournalPath)
     End Sub
 
-    Private Sub Button23_Click(sender As Object, e As EventArgs) Handles Button23.Click
+    Private Sub Button69_Click(sender As Object, e As EventArgs) Handles Button69.Click
         Setup.KodabasPath = ChooseFolder(Setup.KodabasPath)
     End Sub
 
-    Private Sub Button43_Click(sender As Object, e As EventArgs) Handles Button43.Click
+    Private Sub Button68_Click(sender As Object, e As EventArgs) Handles Button68.Click
         Setup.BestsellerPath = ChooseFolder(Setup.BestsellerPath)
     End Sub
 

@@ -27,5 +27,15 @@ Partial Public Class SetupForm
 
 #End Region
 
+    ''' <summary>
+    ''' Filen ordrene importeres fra (OrderImportFileName). Knappen er en av "..."-knappene ved
+    ''' filstiene (Button65-71).
+    ''' </summary>
+    Private Sub Button66_Click(sender As Object, e As EventArgs) Handles Button66.Click
+        Using d As New OpenFileDialog With {.FileName = Setup.OrderImportFileName, .CheckFileExists = False}
+            If d.ShowDialog = DialogResult.OK Then Setup.OrderImportFileName = d.FileName
+        End Using
+    End Sub
+
 
 End Class

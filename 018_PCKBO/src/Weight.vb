@@ -99,13 +99,24 @@ Public Class Weight
         End If
         Dim readNo = Threading.Interlocked.Increment(mReadNo)
         Dim context = If(Threading.SynchronizationContext.Current, New Threading.SynchronizationContext)
+        Dim post As Action(Of Action) = Sub(a) context.Post(Sub() a(), Nothing)
+        ' Monos WindowsFormsSynchronizationContext sender til tråden som laget den første av dem, ikke til
+        ' denne (kassen går i egen tråd); en kontroll laget her sender svaret hit.
+        If TypeOf context Is WindowsFormsSynchronizationContext Then
+            Dim here As New Control
+            here.CreateControl()
+            post = Sub(a) here.BeginInvoke(New MethodInvoker(Sub()
+                                                                 here.Dispose()
+                                                                 a()
+                                                             End Sub))
+        End If
         Dim stream = mStream
         Dim serial = mPort
         Threading.Tasks.Task.Run(
             Sub()
                 Dim e As New WeightReadEventArgs(False, 0)
                 For i = 0 To Math.Max(mReadRetries, 0)
-                    If readNo <> mReadNo Then Return
+                    If readNo <> mReadNo Then Exit For
                     Dim value As Decimal
                     Try
                         value = Parse(Ask(stream, serial))
@@ -117,7 +128,9 @@ Public Class Weight
                         Exit For
                     End If
                 Next
-                If readNo = mReadNo Then context.Post(Sub() RaiseEvent WeightRead(e), Nothing)
+                post(Sub()
+                         If readNo = mReadNo Then RaiseEvent WeightRead(e)
+                     End Sub)
             End Sub)
     End Sub
 

@@ -6,19 +6,6 @@ Imports PELLANOR
 ''' </summary>
 Public Class ArticleDialogTests
 
-    Private Shared Function Named(Of T As Control)(ByVal parent As Control, ByVal Name As String) As T
-        Return CType(parent.Controls.Find(Name, True).Single, T)
-    End Function
-
-    Private Shared Function Find(Of T As Control)(ByVal parent As Control) As List(Of T)
-        Dim found As New List(Of T)
-        For Each c As Control In parent.Controls
-            If TypeOf c Is T Then found.Add(CType(c, T))
-            found.AddRange(Find(Of T)(c))
-        Next
-        Return found
-    End Function
-
     <Fact>
     Public Sub Counts_for_several_sizes_and_colours_are_chosen_in_the_list()
         NewDatabase()
@@ -33,7 +20,7 @@ Public Class ArticleDialogTests
             frm.ShowListButton = True
             frm.Show()
             Application.DoEvents()
-            Assert.Equal("Rød" & vbCrLf & "M" & vbCrLf & "(0)", Find(Of Button)(Named(Of Panel)(frm, "Panel1")).First.Text)
+            Assert.Equal("Rød" & vbCrLf & "M" & vbCrLf & "(0)", Find(Of Button)(Find(Of Panel)(frm, "Panel1")).First.Text)
 
             Find(Of Button)(frm).Single(Function(b) b.Text = "(Liste)").PerformClick()
             Dim counts = CType(Find(Of DataGridView)(frm).Single.DataSource, SmartList(Of PCKBO.SizeColorCount))
@@ -71,10 +58,10 @@ Public Class ArticleDialogTests
 
         Using frm As New GaldeRel.DeleteEanForm
             frm.Show()
-            Named(Of TextBox)(frm, "TextBox1").Text = "24"
-            Named(Of Button)(frm, "Button1").PerformClick()
+            Find(Of TextBox)(frm, "TextBox1").Text = "24"
+            Find(Of Button)(frm, "Button1").PerformClick()
             Application.DoEvents()
-            Dim grid = Named(Of DataGridView)(frm, "DataGridViewRemap1")
+            Dim grid = Find(Of DataGridView)(frm, "DataGridViewRemap1")
             Assert.Equal(1, grid.Rows.Count)
             Dim row = grid.Rows(0)
             Assert.Equal("GML", row.Cells("ArticleNo").Value)

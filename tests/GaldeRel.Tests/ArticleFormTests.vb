@@ -6,10 +6,6 @@ Imports PCKBO
 ''' </summary>
 Public Class ArticleFormTests
 
-    Private Shared Function Control(Of T As Control)(f As Form, name As String) As T
-        Return CType(f.Controls.Find(name, True).Single, T)
-    End Function
-
     Private Shared Function Ean13(ByVal First12 As String) As String
         Return First12 & Ean.CheckDigit(First12)
     End Function
@@ -32,38 +28,6 @@ Public Class ArticleFormTests
         Return Function() shown
     End Function
 
-    ''' <summary>Kjører action på neste synlige skjema av typen når det vises (modalt).</summary>
-    Private Shared Function WhenShown(Of TForm As Form)(ByVal action As Action(Of TForm)) As Timer
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible)
-                               If f Is Nothing Then Return
-                               t.Stop()
-                               t.Dispose()
-                               action(f)
-                           End Sub
-        t.Start()
-        Return t
-    End Function
-
-    ''' <summary>Svarer på de neste MessageBox-ene (Monos MessageBoxForm) i rekkefølge, og legger titlene i shown.</summary>
-    Private Shared Sub AnswerMessageBoxes(shown As List(Of String), ParamArray answers As DialogResult())
-        Dim t As New Timer With {.Interval = 50}
-        Dim answered As New List(Of Form)
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm" AndAlso Not answered.Contains(x))
-                               If f Is Nothing Then Return
-                               answered.Add(f)
-                               shown.Add(f.Text)
-                               f.DialogResult = answers(answered.Count - 1)
-                               If answered.Count = answers.Length Then
-                                   t.Stop()
-                                   t.Dispose()
-                               End If
-                           End Sub
-        t.Start()
-    End Sub
-
     Private Shared Function NewArticle(ByVal ArticleNo As String, Optional ByVal Stock As Decimal = 0) As Article
         Dim a As New Article With {.ArticleNo = ArticleNo, .Name = "Vare " & ArticleNo, .StockControl = True, .PurchasePrice = 10D, .NetPrice = 20D}
         a.Save()
@@ -82,7 +46,7 @@ Public Class ArticleFormTests
     End Function
 
     Private Shared Sub Type(f As Form, box As String, value As String)
-        Dim tb = Control(Of TextBox)(f, box)
+        Dim tb = Find(Of TextBox)(f, box)
         tb.Text = value
         tb.DataBindings("Text").WriteValue()
     End Sub
@@ -95,10 +59,10 @@ Public Class ArticleFormTests
             Type(f, "TextBox1", "1001")
             Type(f, "TextBox2", "Genser")
             Type(f, "TextBox11", "199")
-            Dim eans = CType(Control(Of DataGridView)(f, "DataGridView2").DataSource, SmartList(Of EanNo))
+            Dim eans = CType(Find(Of DataGridView)(f, "DataGridView2").DataSource, SmartList(Of EanNo))
             eans.AddNew().EanNo = Ean13("703801000001")
             eans.AddNew().EanNo = Ean13("703801000002")
-            Control(Of Button)(f, "Button15").PerformClick()
+            Find(Of Button)(f, "Button15").PerformClick()
             f.Close()
         End Using
 
@@ -122,7 +86,7 @@ Public Class ArticleFormTests
             Type(f, "TextBox2", "Andre")
             f.EditArticle.EanNos.AddNew().EanNo = Ean13("703801000009")
             Dim message = CloseNextMessage()
-            Control(Of Button)(f, "Button15").PerformClick()
+            Find(Of Button)(f, "Button15").PerformClick()
             Assert.StartsWith("Feil i strekkode", message())
             f.Close()
         End Using
@@ -138,13 +102,13 @@ Public Class ArticleFormTests
         Using f As New GaldeRel.StockForm
             f.Show()
             Pump()
-            Dim g = Control(Of DataGridView)(f, "DataGridView1")
+            Dim g = Find(Of DataGridView)(f, "DataGridView1")
             Assert.Equal(1, g.Rows.Count)
             g.Rows(0).Selected = True
             WhenShown(Of GaldeRel.SelectEmployee)(Sub(s) s.Controls.OfType(Of Button).First(Function(b) CInt(b.Tag) = 0).PerformClick())
             ' Saldoen som forslag (Ja), så meldingen om tellingen.
             AnswerMessageBoxes(shown, DialogResult.Yes, DialogResult.OK)
-            Control(Of Button)(f, "Button3").PerformClick()
+            Find(Of Button)(f, "Button3").PerformClick()
         End Using
         Assert.Equal({"Saldo som antall?", "Telling lagret"}, shown)
         Dim count = New SmartList(Of StockOrder)("AllRecieved=0").Single
@@ -174,19 +138,19 @@ Public Class ArticleFormTests
         Using f As New GaldeRel.StockTransferForm
             f.Show()
             Pump()
-            Dim c1 = Control(Of ComboBox)(f, "ComboBox1")
+            Dim c1 = Find(Of ComboBox)(f, "ComboBox1")
             c1.SelectedValue = fromLoc.ID
             c1.DataBindings("SelectedValue").WriteValue()
-            Dim c2 = Control(Of ComboBox)(f, "ComboBox2")
+            Dim c2 = Find(Of ComboBox)(f, "ComboBox2")
             c2.SelectedValue = toLoc.ID
             c2.DataBindings("SelectedValue").WriteValue()
-            Control(Of TextBox)(f, "TextBox9").Text = "601"
-            PressKey(Control(Of TextBox)(f, "TextBox9"), Keys.Enter)
-            Control(Of TextBox)(f, "TextBox8").Text = "4"
-            PressKey(Control(Of TextBox)(f, "TextBox8"), Keys.Enter)
+            Find(Of TextBox)(f, "TextBox9").Text = "601"
+            PressKey(Find(Of TextBox)(f, "TextBox9"), Keys.Enter)
+            Find(Of TextBox)(f, "TextBox8").Text = "4"
+            PressKey(Find(Of TextBox)(f, "TextBox8"), Keys.Enter)
             WhenShown(Of GARSATOR.SmartSearch(Of Employee))(Sub(s) CType(s.Controls.Find("OK_Button", True).Single, Button).PerformClick())
             AnswerMessageBoxes(shown, DialogResult.No)
-            Control(Of Button)(f, "Button2").PerformClick()
+            Find(Of Button)(f, "Button2").PerformClick()
         End Using
         Assert.Equal({"Utskrift?"}, shown)
         a = New Article(a.ID)
@@ -194,27 +158,6 @@ Public Class ArticleFormTests
         Assert.Equal(4D, a.GetStock(toLoc.ID, 0))
         Assert.Equal(10D, a.Stock)
     End Sub
-
-    ''' <summary>Tar imot neste utskriftsjobb på 127.0.0.1:9100 (CUPS-køen "Fil" i CI) mens action kjører.</summary>
-    Private Shared Function PrintJob(ByVal action As Action) As String
-        ' Jobber andre tester har lagt i køen, kommer ellers først.
-        Process.Start("cancel", "-a").WaitForExit()
-        Dim printer As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 9100)
-        printer.Start()
-        Try
-            Dim job = Threading.Tasks.Task.Run(Function()
-                                                    Using c = printer.AcceptTcpClient(), s = c.GetStream(), ms As New IO.MemoryStream
-                                                        s.CopyTo(ms)
-                                                        Return Text.Encoding.ASCII.GetString(ms.ToArray)
-                                                    End Using
-                                                End Function)
-            action()
-            Assert.True(job.Wait(30000), "the printer got no job")
-            Return job.Result
-        Finally
-            printer.Stop()
-        End Try
-    End Function
 
     <Fact>
     Public Sub ArticleLabelForm_prints_labels_for_three_articles()
@@ -228,11 +171,11 @@ Public Class ArticleFormTests
                                Using f As New GaldeRel.ArticleLabelForm
                                    f.Show()
                                    Pump()
-                                   Dim g = Control(Of DataGridView)(f, "DataGridView1")
+                                   Dim g = Find(Of DataGridView)(f, "DataGridView1")
                                    Assert.Equal(3, g.Rows.Count)
                                    g.SelectAll()
-                                   Control(Of TextBox)(f, "TextBox1").Text = "1"
-                                   Control(Of Button)(f, "Button1").PerformClick()
+                                   Find(Of TextBox)(f, "TextBox1").Text = "1"
+                                   Find(Of Button)(f, "Button1").PerformClick()
                                End Using
                            End Sub)
         Assert.StartsWith("%!PS", job)
@@ -248,8 +191,8 @@ Public Class ArticleFormTests
         Using f As New GaldeRel.ArticlesForm
             f.Show()
             Pump()
-            Control(Of Button)(f, "Button1").PerformClick()
-            Dim g = Control(Of DataGridView)(f, "DataGridView1")
+            Find(Of Button)(f, "Button1").PerformClick()
+            Dim g = Find(Of DataGridView)(f, "DataGridView1")
             Assert.Equal({"801", "802"}, g.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("ArticleNo").FormattedValue)).ToArray)
             WhenShown(Of GaldeRel.ArticleForm2)(Sub(a)
                                                     opened = a.EditArticle.ArticleNo
@@ -268,9 +211,9 @@ Public Class ArticleFormTests
         Using f As New GaldeRel.LabelLayoutsForm
             f.Show()
             Pump()
-            Control(Of ComboBox)(f, "ComboBox1").SelectedItem = ArticleLabelType.Hylleetikett
-            Control(Of Button)(f, "Button7").PerformClick()
-            Control(Of Button)(f, "Button2").PerformClick()
+            Find(Of ComboBox)(f, "ComboBox1").SelectedItem = ArticleLabelType.Hylleetikett
+            Find(Of Button)(f, "Button7").PerformClick()
+            Find(Of Button)(f, "Button2").PerformClick()
         End Using
         Dim l = New SmartList(Of LabelLayout)("Name='Hylleetikett'").Single
         Assert.Equal(70D, l.Width)
@@ -305,11 +248,11 @@ Public Class ArticleFormTests
         Using f As New GaldeRel.ComboDiscountsForm
             f.Show()
             Pump()
-            Dim lines = CType(CType(f.BindingContext(Control(Of DataGridView)(f, "DataGridViewRemap2").DataSource, "ComboDiscountLines"), CurrencyManager).List, SmartList(Of ComboDiscountLine))
+            Dim lines = CType(CType(f.BindingContext(Find(Of DataGridView)(f, "DataGridViewRemap2").DataSource, "ComboDiscountLines"), CurrencyManager).List, SmartList(Of ComboDiscountLine))
             For Each articleNo In {"901", "902"}
                 lines.AddNew().Article.ID = New Article(articleNo).ID
             Next
-            Control(Of Button)(f, "Button1").PerformClick()
+            Find(Of Button)(f, "Button1").PerformClick()
         End Using
         Dim o As New Order
         o.AddOrderLine("901", 2)
@@ -328,11 +271,11 @@ Public Class ArticleFormTests
             f.Show()
             Pump()
             WhenShown(Of GaldeRel.SnSeriesForm)(Sub(s)
-                                                     Control(Of ComboBox)(s, "ComboBox1").SelectedIndex = 0
-                                                     Control(Of TextBox)(s, "TextBox1").Text = "0098"
-                                                     Control(Of Button)(s, "OK_Button").PerformClick()
+                                                     Find(Of ComboBox)(s, "ComboBox1").SelectedIndex = 0
+                                                     Find(Of TextBox)(s, "TextBox1").Text = "0098"
+                                                     Find(Of Button)(s, "OK_Button").PerformClick()
                                                  End Sub)
-            Control(Of Button)(f, "Button1").PerformClick()
+            Find(Of Button)(f, "Button1").PerformClick()
         End Using
         Assert.Equal({"X1", "0098", "0099"}, serials.Select(Function(s) s.SerialNumber).ToArray)
     End Sub
@@ -351,7 +294,7 @@ Public Class ArticleFormTests
             f.Show()
             Pump()
             AnswerMessageBoxes(shown, DialogResult.OK)
-            Control(Of Button)(f, "Button3").PerformClick()
+            Find(Of Button)(f, "Button3").PerformClick()
         End Using
         Assert.Equal({"Åpne oppslag"}, shown)
 
@@ -364,7 +307,7 @@ Public Class ArticleFormTests
         Using f As New GaldeRel.ArticleStockLookupDetailsForm With {.Article = a}
             f.Show()
             Pump()
-            Dim rows = CType(Control(Of DataGridView)(f, "DataGridView1").DataSource, SmartList(Of ArticleStockLookupDetail))
+            Dim rows = CType(Find(Of DataGridView)(f, "DataGridView1").DataSource, SmartList(Of ArticleStockLookupDetail))
             Dim row = rows.Single
             Assert.Equal("Butikk 2", row.ShopName)
             Assert.Equal(ArticleStockLookupDetail.HitTypeEnum.Ean, row.HitType)
@@ -387,9 +330,9 @@ Public Class ArticleFormTests
             Pump()
             Type(f, "TextBox1", "127.0.0.1")
             Type(f, "TextBox2", central)
-            Control(Of CheckBox)(f, "SyncByArticleNo").Checked = True
-            Control(Of CheckBox)(f, "SyncByArticleNo").DataBindings("Checked").WriteValue()
-            Control(Of Button)(f, "Button1").PerformClick()
+            Find(Of CheckBox)(f, "SyncByArticleNo").Checked = True
+            Find(Of CheckBox)(f, "SyncByArticleNo").DataBindings("Checked").WriteValue()
+            Find(Of Button)(f, "Button1").PerformClick()
         End Using
         Assert.Equal(central, New SmartList(Of ExternalDatabase)(True).Single.Database)
         Dim local As New Article With {.ArticleNo = "1200", .Name = "Gammelt navn", .NetPrice = 50D}
@@ -398,7 +341,7 @@ Public Class ArticleFormTests
             f.Show()
             Pump()
             f.Controls.OfType(Of CheckBox).Single(Function(c) CType(c.Tag, ExternalDatabase.UpdatableFields) = ExternalDatabase.UpdatableFields.Name).Checked = True
-            Control(Of Button)(f, "Button1").PerformClick()
+            Find(Of Button)(f, "Button1").PerformClick()
             Assert.True(f.ArticlesChanged)
         End Using
         Assert.Equal("Nytt navn", local.Name)
@@ -414,22 +357,22 @@ Public Class ArticleFormTests
         Using f As New GaldeRel.ImportArticleDefinitionsForm
             f.Show()
             Pump()
-            Dim g = Control(Of DataGridView)(f, "DataGridView1")
+            Dim g = Find(Of DataGridView)(f, "DataGridView1")
             Dim defs = CType(g.DataSource, SmartList(Of ImportDefinition))
             Dim d = defs.AddNew()
             d.Name = "Leverandørfil"
             d.SkipLines = 1
             defs.EndNew(0)
             g.CurrentCell = g.Rows(0).Cells(0)
-            Dim fields = CType(Control(Of DataGridView)(f, "DataGridView2").DataSource, SmartList(Of ImportField))
+            Dim fields = CType(Find(Of DataGridView)(f, "DataGridView2").DataSource, SmartList(Of ImportField))
             For Each c In {(1, "ArticleNo"), (2, "Name"), (3, "NetPrice"), (4, "EanNo")}
                 Dim fld = fields.AddNew()
                 fld.ColumnNo = c.Item1
                 fld.Field = c.Item2
             Next
-            Control(Of TextBox)(f, "TextBox1").Text = file
+            Find(Of TextBox)(f, "TextBox1").Text = file
             AnswerMessageBoxes(shown, DialogResult.OK)
-            Control(Of Button)(f, "Button1").PerformClick()
+            Find(Of Button)(f, "Button1").PerformClick()
         End Using
         IO.File.Delete(file)
         Assert.Equal({"Import"}, shown)
@@ -453,9 +396,9 @@ Public Class ArticleFormTests
         Using f As New GaldeRel.ComponentsForm(New Article("1400"))
             f.Show()
             Pump()
-            Assert.Equal("1400", Control(Of TextBox)(f, "TextBox1").Text)
-            Assert.Equal(20D, Decimal.Parse(Control(Of TextBox)(f, "TextBox6").Text))
-            Assert.Equal(1, Control(Of DataGridView)(f, "DataGridView1").Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
+            Assert.Equal("1400", Find(Of TextBox)(f, "TextBox1").Text)
+            Assert.Equal(20D, Decimal.Parse(Find(Of TextBox)(f, "TextBox6").Text))
+            Assert.Equal(1, Find(Of DataGridView)(f, "DataGridView1").Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
         End Using
     End Sub
 
@@ -467,15 +410,15 @@ Public Class ArticleFormTests
         Using f As New GaldeRel.WebArticleGroupsForm
             f.Show()
             Pump()
-            CType(Control(Of DataGridView)(f, "DataGridViewRemap1").DataSource, SmartList(Of WebArticleGroup1)).AddNew().Name = "Klær"
-            Control(Of Button)(f, "Button1").PerformClick()
+            CType(Find(Of DataGridView)(f, "DataGridViewRemap1").DataSource, SmartList(Of WebArticleGroup1)).AddNew().Name = "Klær"
+            Find(Of Button)(f, "Button1").PerformClick()
         End Using
         Assert.Equal("Klær", New SmartList(Of WebArticleGroup1)(True).Single.Name)
         Using f As New GaldeRel.OrderLineRulesForm
             f.Show()
             Pump()
-            CType(Control(Of DataGridView)(f, "DataGridView1").DataSource, SmartList(Of OrderLineRule)).AddNew().Name = "Redusert mva"
-            Control(Of Button)(f, "Button1").PerformClick()
+            CType(Find(Of DataGridView)(f, "DataGridView1").DataSource, SmartList(Of OrderLineRule)).AddNew().Name = "Redusert mva"
+            Find(Of Button)(f, "Button1").PerformClick()
         End Using
         Assert.Equal("Redusert mva", New SmartList(Of OrderLineRule)(True).Single.Name)
     End Sub
@@ -490,8 +433,8 @@ Public Class ArticleFormTests
             f.Show()
             Pump()
             AnswerMessageBoxes(shown, DialogResult.Yes)
-            Control(Of Button)(f, "Button4").PerformClick()
-            Control(Of Button)(f, "Button3").PerformClick()
+            Find(Of Button)(f, "Button4").PerformClick()
+            Find(Of Button)(f, "Button3").PerformClick()
         End Using
         CustomerSync.GetAccessList.Clear()
         Assert.Equal({"Legge til?"}, shown)

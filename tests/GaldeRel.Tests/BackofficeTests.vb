@@ -60,76 +60,10 @@ Public Class BackofficeTests
         Return po
     End Function
 
-    Private Shared Function Control(Of T As Control)(ByVal f As Form, ByVal name As String) As T
-        Return CType(f.Controls.Find(name, True).First, T)
-    End Function
-
-    Private Shared Function Scalar(ByVal Sql As String) As Object
-        Using dbc As New SqlConnection(Database.CurrentDatabase), cmd As New SqlCommand(Sql, dbc)
-            dbc.Open()
-            Return cmd.ExecuteScalar
-        End Using
-    End Function
-
     ''' <summary>Tast i en tekstboks slik tastaturet gjør (alle KeyDown-behandlerne får tasten).</summary>
     Private Shared Sub Press(ByVal c As Control, ByVal key As Keys)
         GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {New KeyEventArgs(key)})
     End Sub
-
-    ''' <summary>Kjører action på neste synlige skjema av typen når det vises (modalt).</summary>
-    Private Shared Sub WhenShown(Of TForm As Form)(ByVal action As Action(Of TForm))
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible)
-                               If f Is Nothing Then Return
-                               t.Stop()
-                               t.Dispose()
-                               action(f)
-                           End Sub
-        t.Start()
-    End Sub
-
-    ''' <summary>Svarer på de neste meldingsboksene (Monos MessageBoxForm) i rekkefølge og legger titlene i shown.</summary>
-    Private Shared Sub AnswerMessageBoxes(ByVal shown As List(Of String), ByVal ParamArray answers As DialogResult())
-        Dim t As New Timer With {.Interval = 50}
-        Dim answered As New List(Of Form)
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm" AndAlso Not answered.Contains(x))
-                               If f Is Nothing Then Return
-                               answered.Add(f)
-                               shown.Add(f.Text)
-                               f.DialogResult = answers(answered.Count - 1)
-                               If answered.Count = answers.Length Then
-                                   t.Stop()
-                                   t.Dispose()
-                               End If
-                           End Sub
-        t.Start()
-    End Sub
-
-    ''' <summary>
-    ''' Lytter som skriveren på 127.0.0.1:9100 (CUPS-køen sender dit). Andre tester bruker samme
-    ''' port, så det ventes til den er ledig. Gir den første jobben som tekst.
-    ''' </summary>
-    Private Shared Function ListenAsPrinter(ByRef listener As Net.Sockets.TcpListener) As Threading.Tasks.Task(Of String)
-        Dim until = Date.Now.AddMinutes(3)
-        Do
-            Try
-                listener = New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 9100)
-                listener.Start()
-                Exit Do
-            Catch ex As Net.Sockets.SocketException When Date.Now < until
-                Threading.Thread.Sleep(500)
-            End Try
-        Loop
-        Dim l = listener
-        Return Threading.Tasks.Task.Run(Function()
-                                            Using c = l.AcceptTcpClient(), s = c.GetStream(), ms As New IO.MemoryStream
-                                                s.CopyTo(ms)
-                                                Return Text.Encoding.ASCII.GetString(ms.ToArray)
-                                            End Using
-                                        End Function)
-    End Function
 
     ''' <summary>
     ''' Skjemaer som bygges sammen med kassen (orderform), laget sent bundet så testfilen bygger uten dem.
@@ -139,10 +73,10 @@ Public Class BackofficeTests
     End Function
 
     Private Shared Function OpenOrder(ByVal f As RecieveOrderForm, ByVal po As PurchaseOrder) As SmartList(Of PurchaseOrderLine)
-        Dim t = Control(Of TextBox)(f, "TextBox1")
+        Dim t = Find(Of TextBox)(f, "TextBox1")
         t.Text = po.ID.ToString
         Press(t, Keys.Enter)
-        Return CType(Control(Of DataGridView)(f, "DataGridView1").DataSource, SmartList(Of PurchaseOrderLine))
+        Return CType(Find(Of DataGridView)(f, "DataGridView1").DataSource, SmartList(Of PurchaseOrderLine))
     End Function
 
     <Fact>
@@ -153,12 +87,12 @@ Public Class BackofficeTests
             f.Show()
             Pump()
             Dim lines = OpenOrder(f, po)
-            Assert.Equal("Lev AS", Control(Of TextBox)(f, "TextBox5").Text)
+            Assert.Equal("Lev AS", Find(Of TextBox)(f, "TextBox5").Text)
             Assert.Equal(10D, lines(0).ToRecieveCount)
             lines(0).RecieveCount = 4
             lines(0).RecievePrice = 50
-            Control(Of Button)(f, "Button1").PerformClick()
-            Assert.Equal(6D, CType(Control(Of DataGridView)(f, "DataGridView1").DataSource, SmartList(Of PurchaseOrderLine))(0).ToRecieveCount)
+            Find(Of Button)(f, "Button1").PerformClick()
+            Assert.Equal(6D, CType(Find(Of DataGridView)(f, "DataGridView1").DataSource, SmartList(Of PurchaseOrderLine))(0).ToRecieveCount)
         End Using
         Dim a As New Article("100")
         Assert.Equal(4D, a.Stock)
@@ -172,23 +106,18 @@ Public Class BackofficeTests
     Public Sub The_approved_receipt_is_printed_from_the_earlier_receipts()
         NewDatabase()
         Dim po = NewPurchaseOrder(3)
-        Dim printer As Net.Sockets.TcpListener = Nothing
         Using f As New RecieveOrderForm
             f.Show()
             Pump()
             Dim lines = OpenOrder(f, po)
             lines(0).RecieveCount = 3
             lines(0).RecievePrice = 80
-            Control(Of Button)(f, "Button1").PerformClick()
-            Dim job = ListenAsPrinter(printer)
-            Try
-                WhenShown(Of GARSATOR.ButtonSelectForm(Of Date))(Sub(d) d.Controls.Find("FlowLayoutPanel1", True).Single.Controls.OfType(Of Button).First(Function(b) b.Text = "(Alle)").PerformClick())
-                Control(Of Button)(f, "Button9").PerformClick()
-                Assert.True(job.Wait(60000), "the printer got no job")
-                Assert.StartsWith("%!PS", job.Result)
-            Finally
-                printer.Stop()
-            End Try
+            Find(Of Button)(f, "Button1").PerformClick()
+            Dim job = PrintJob(Sub()
+                                   WhenShown(Of GARSATOR.ButtonSelectForm(Of Date))(Sub(d) d.Controls.Find("FlowLayoutPanel1", True).Single.Controls.OfType(Of Button).First(Function(b) b.Text = "(Alle)").PerformClick())
+                                   Find(Of Button)(f, "Button9").PerformClick()
+                               End Sub)
+            Assert.StartsWith("%!PS", job)
         End Using
     End Sub
 
@@ -203,12 +132,12 @@ Public Class BackofficeTests
             lines(0).RecieveCount = 7
             Dim shown As New List(Of String)
             AnswerMessageBoxes(shown, DialogResult.No)
-            Control(Of Button)(f, "Button1").PerformClick()
+            Find(Of Button)(f, "Button1").PerformClick()
             Assert.Equal({"Flere enn bestilt"}, shown)
             Assert.Equal(0D, New Article("100").Stock)
 
             AnswerMessageBoxes(shown, DialogResult.Yes)
-            Control(Of Button)(f, "Button1").PerformClick()
+            Find(Of Button)(f, "Button1").PerformClick()
         End Using
         Assert.Equal(7D, New Article("100").Stock)
         Assert.Equal(0D, New Article("100").PurchaseOrderCount)
@@ -227,10 +156,10 @@ Public Class BackofficeTests
             f.Show()
             Pump()
             Dim lines = OpenOrder(f, po)
-            Assert.Equal("EUR", CType(Control(Of ComboBox)(f, "ComboBox3").SelectedItem, Currency).ISO)
+            Assert.Equal("EUR", CType(Find(Of ComboBox)(f, "ComboBox3").SelectedItem, Currency).ISO)
             lines(0).RecieveCount = 2
             lines(0).RecieveCurrencyPrice = 10
-            Control(Of Button)(f, "Button1").PerformClick()
+            Find(Of Button)(f, "Button1").PerformClick()
         End Using
         Dim a As New Article("100")
         Assert.Equal(2D, a.Stock)
@@ -255,16 +184,16 @@ Public Class BackofficeTests
         Using f As New PurchaseOrderProposalsForm
             f.Show()
             Pump()
-            Control(Of DateTimePicker)(f, "DateTimePicker1").Value = Now.AddDays(30)
-            Control(Of Button)(f, "Button5").PerformClick()
-            Dim lines = CType(Control(Of DataGridView)(f, "DataGridViewRemap1").DataSource, SmartList(Of PurchaseOrderProposal))
+            Find(Of DateTimePicker)(f, "DateTimePicker1").Value = Now.AddDays(30)
+            Find(Of Button)(f, "Button5").PerformClick()
+            Dim lines = CType(Find(Of DataGridView)(f, "DataGridViewRemap1").DataSource, SmartList(Of PurchaseOrderProposal))
             Assert.Equal({"100:AvailableStockUnderZero:3", "200:AvailableStockUnderMinimim:8"},
                          lines.Select(Function(l) l.Article.ArticleNo & ":" & l.ProposalReason.ToString & ":" & l.SuggestedCount.ToString("0")).OrderBy(Function(x) x).ToArray)
 
             WhenShown(Of SelectEmployee)(Sub(d) d.Controls.OfType(Of Button).First(Function(x) x.Text = "Ola").PerformClick())
             Dim shown As New List(Of String)
             AnswerMessageBoxes(shown, DialogResult.OK)
-            Control(Of Button)(f, "Button7").PerformClick()
+            Find(Of Button)(f, "Button7").PerformClick()
             Assert.Equal({"Ferdig..."}, shown)
             Assert.Empty(lines)
         End Using
@@ -286,9 +215,9 @@ Public Class BackofficeTests
         Using f As New PurchaseOrderProposalsForm
             f.Show()
             Pump()
-            Control(Of DateTimePicker)(f, "DateTimePicker1").Value = Now.AddDays(30)
-            Control(Of Button)(f, "Button5").PerformClick()
-            Dim lines = CType(Control(Of DataGridView)(f, "DataGridViewRemap1").DataSource, SmartList(Of PurchaseOrderProposal))
+            Find(Of DateTimePicker)(f, "DateTimePicker1").Value = Now.AddDays(30)
+            Find(Of Button)(f, "Button5").PerformClick()
+            Dim lines = CType(Find(Of DataGridView)(f, "DataGridViewRemap1").DataSource, SmartList(Of PurchaseOrderProposal))
             Dim l = lines.Single
             Assert.Equal("100", l.Article.ArticleNo)
             Assert.Equal(0D, l.AvailableStock)
@@ -305,12 +234,12 @@ Public Class BackofficeTests
         Using f As New OrderDeliveryForm(New Order(o.ID))
             f.Show()
             Pump()
-            Dim rows = Control(Of DataGridView)(f, "DataGridViewRemap1").Rows.Cast(Of DataGridViewRow).Select(Function(r) r.DataBoundItem).ToArray
+            Dim rows = Find(Of DataGridView)(f, "DataGridViewRemap1").Rows.Cast(Of DataGridViewRow).Select(Function(r) r.DataBoundItem).ToArray
             Assert.Equal(2, rows.Length)
             rows(0).DeliverCount = 1
             Assert.Equal(2D, CDec(rows(0).ToDeliverCount))
             rows(1).DeliverCount = 2
-            Control(Of Button)(f, "Button1").PerformClick()
+            Find(Of Button)(f, "Button1").PerformClick()
             Assert.Equal(DialogResult.OK, f.DialogResult)
         End Using
         Dim delivered = CInt(Scalar("select OrderId from OrderHistoryOrder where OhId=" & o.ID & " and Delivered=1"))
@@ -327,8 +256,8 @@ Public Class BackofficeTests
         Using f As New OrderDeliveryForm(New Order(o.ID))
             f.Show()
             Pump()
-            Control(Of DataGridView)(f, "DataGridViewRemap1").Rows(0).DataBoundItem.DeliverCount = 2
-            Control(Of Button)(f, "Button1").PerformClick()
+            Find(Of DataGridView)(f, "DataGridViewRemap1").Rows(0).DataBoundItem.DeliverCount = 2
+            Find(Of Button)(f, "Button1").PerformClick()
         End Using
         Assert.Equal(1, CInt(Scalar("select count(*) from OrderHistoryOrder where OrderId=" & o.ID & " and Delivered=1")))
         Dim shown As New List(Of String)
@@ -353,27 +282,22 @@ Public Class BackofficeTests
         Dim later = NewOrder(OrderType.OrderTemplate, c.ID, 1)
         later.InvoiceDate = Now.Date.AddDays(5)
         later.Save()
-        Dim printer As Net.Sockets.TcpListener = Nothing
         Using f As New PrintInvoiceForm
             f.Show()
             Pump()
-            Dim listed = CType(Control(Of DataGridView)(f, "DataGridView1").DataSource, SmartList(Of Order))
+            Dim listed = CType(Find(Of DataGridView)(f, "DataGridView1").DataSource, SmartList(Of Order))
             Assert.Equal({o.ID}, listed.Select(Function(x) x.ID).ToArray)
-            Dim job = ListenAsPrinter(printer)
-            Try
-                Dim verified As Boolean
-                WhenShown(Of PrintInvoiceVerifyForm)(Sub(d)
-                                                         verified = True
-                                                         Control(Of Button)(d, "Button1").PerformClick()
-                                                     End Sub)
-                Control(Of DataGridView)(f, "DataGridView1").ClearSelection()
-                Control(Of Button)(f, "Button1").PerformClick()
-                Assert.True(verified)
-                Assert.True(job.Wait(60000), "the printer got no job")
-                Assert.StartsWith("%!PS", job.Result)
-            Finally
-                printer.Stop()
-            End Try
+            Dim job = PrintJob(Sub()
+                                   Dim verified As Boolean
+                                   WhenShown(Of PrintInvoiceVerifyForm)(Sub(d)
+                                                                            verified = True
+                                                                            Find(Of Button)(d, "Button1").PerformClick()
+                                                                        End Sub)
+                                   Find(Of DataGridView)(f, "DataGridView1").ClearSelection()
+                                   Find(Of Button)(f, "Button1").PerformClick()
+                                   Assert.True(verified)
+                               End Sub)
+            Assert.StartsWith("%!PS", job)
             Assert.Empty(listed)
         End Using
         Assert.True(New Order(o.ID).InvoiceNo > 0)
@@ -397,19 +321,19 @@ Public Class BackofficeTests
             Using f As Form = NewForm("CreditOrdersForm")
                 f.Show()
                 Pump()
-                Dim dgv = Control(Of DataGridView)(f, "DataGridView1")
+                Dim dgv = Find(Of DataGridView)(f, "DataGridView1")
                 Dim rowOf = Function(id As Integer) dgv.Rows.Cast(Of DataGridViewRow).First(Function(r) CType(r.DataBoundItem, Order).ID = id)
                 Dim shown As New List(Of String)
                 AnswerMessageBoxes(shown, DialogResult.OK)
-                Control(Of Button)(f, "Button9").PerformClick()
+                Find(Of Button)(f, "Button9").PerformClick()
                 Assert.Equal({"Sjekk ferdig"}, shown)
                 Assert.Equal(Drawing.Color.Green, rowOf(ids(0)).Cells(0).Style.BackColor)
                 Assert.Equal(Drawing.Color.Red, rowOf(ids(1)).Cells(0).Style.BackColor)
 
                 rowOf(ids(1)).Selected = True
-                Control(Of Button)(f, "Button11").PerformClick()
+                Find(Of Button)(f, "Button11").PerformClick()
                 AnswerMessageBoxes(shown, DialogResult.Yes)
-                Control(Of Button)(f, "Button1").PerformClick()
+                Find(Of Button)(f, "Button1").PerformClick()
                 Assert.Equal("Slette varer?", shown.Last)
             End Using
         End Using
@@ -439,10 +363,10 @@ Public Class BackofficeTests
             CObj(f).ArticleID = New Article("100").ID
             f.Show()
             Pump()
-            Dim ids = Function(name As String) Control(Of DataGridView)(f, name).Rows.Cast(Of DataGridViewRow).Select(Function(r) CType(r.DataBoundItem, Order).ID).ToArray
+            Dim ids = Function(name As String) Find(Of DataGridView)(f, name).Rows.Cast(Of DataGridViewRow).Select(Function(r) CType(r.DataBoundItem, Order).ID).ToArray
             Assert.Equal({counted.ID}, ids("DataGridViewRemap1"))
             Assert.Equal({offer.ID}, ids("DataGridViewRemap3"))
-            Assert.Equal("100", Control(Of TextBox)(f, "TextBox1").Text)
+            Assert.Equal("100", Find(Of TextBox)(f, "TextBox1").Text)
         End Using
     End Sub
 End Class

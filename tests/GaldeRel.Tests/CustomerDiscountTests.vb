@@ -7,10 +7,6 @@ Imports PCKBO
 ''' </summary>
 Public Class CustomerDiscountTests
 
-    Private Shared Function Control(Of T As Control)(f As Form, name As String) As T
-        Return CType(f.Controls.Find(name, True).Single, T)
-    End Function
-
     ''' <summary>Varer med nettopris i en bokføringsgruppe med 25 % mva, i varegruppen når den er gitt.</summary>
     Private Shared Sub Articles(mainGroupID As Integer, ParamArray articles As (No As String, NetPrice As Decimal, NoDiscount As Boolean)())
         Dim vat As New Vat With {.Name = "Høy", .Percentage = 25}
@@ -35,18 +31,18 @@ Public Class CustomerDiscountTests
         Using f As New GaldeRel.CustomerDiscountForm
             f.Show()
             Pump()
-            Dim d = CType(Control(Of DataGridView)(f, "DataGridView1").DataSource, SmartList(Of CustomerDiscount)).AddNew()
+            Dim d = CType(Find(Of DataGridView)(f, "DataGridView1").DataSource, SmartList(Of CustomerDiscount)).AddNew()
             d.Customer.CustomerNo = c.CustomerNo
             d.Article.ArticleNo = "901"
             d.Discount = 10
-            Control(Of Button)(f, "Button2").PerformClick()
+            Find(Of Button)(f, "Button2").PerformClick()
         End Using
         Using f As New GaldeRel.CustomerDiscountForm
             f.Show()
             Pump()
             ' Sorteringen finner alle feltene den sorterer på.
-            Control(Of Button)(f, "Button4").PerformClick()
-            Dim rows = Control(Of DataGridView)(f, "DataGridView1").Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).ToList
+            Find(Of Button)(f, "Button4").PerformClick()
+            Dim rows = Find(Of DataGridView)(f, "DataGridView1").Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).ToList
             Assert.Single(rows)
             Assert.Equal("Kari Kunde", rows(0).Cells("Customer.Name").Value)
             Assert.Equal("Vare 901", rows(0).Cells("Article.Name").Value)

@@ -8,32 +8,6 @@ Imports Phonebook
 ''' </summary>
 Public Class CustomerFormTests
 
-    Private Shared Function Control(Of T As Control)(f As Form, name As String) As T
-        Return CType(f.Controls.Find(name, True).Single, T)
-    End Function
-
-    Private Shared Sub PumpUntil(done As Func(Of Boolean))
-        Dim until = Date.Now.AddSeconds(10)
-        Do Until done() OrElse Date.Now > until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-    End Sub
-
-    ''' <summary>Kjører action på neste synlige skjema av typen når det vises (modalt).</summary>
-    Private Shared Sub WhenShown(Of TForm As Form)(ByVal action As Action(Of TForm), Optional ByVal where As Func(Of TForm, Boolean) = Nothing)
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible AndAlso (where Is Nothing OrElse where(x)))
-                               If f IsNot Nothing Then
-                                   t.Stop()
-                                   t.Dispose()
-                                   action(f)
-                               End If
-                           End Sub
-        t.Start()
-    End Sub
-
     ''' <summary>Kontroll i et skjema uten designer (WithEvents-feltet har ikke Name).</summary>
     Private Shared Function Member(Of T)(f As Object, name As String) As T
         Return CType(f.GetType.GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), T)
@@ -42,24 +16,6 @@ Public Class CustomerFormTests
     Private Shared Function GaldeRelSettings() As Configuration.ApplicationSettingsBase
         Return CType(GetType(GaldeRel.SearchPhonebookData).Assembly.GetType("GaldeRel.My.MySettings").GetProperty("Default").GetValue(Nothing), Configuration.ApplicationSettingsBase)
     End Function
-
-    ''' <summary>Svarer på de neste MessageBox-ene (Monos MessageBoxForm) i rekkefølge, og legger titlene i shown.</summary>
-    Private Shared Sub AnswerMessageBoxes(shown As List(Of String), ParamArray answers As DialogResult())
-        Dim t As New Timer With {.Interval = 50}
-        Dim answered As New List(Of Form)
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm" AndAlso Not answered.Contains(x))
-                               If f Is Nothing Then Return
-                               answered.Add(f)
-                               shown.Add(f.Text)
-                               f.DialogResult = answers(answered.Count - 1)
-                               If answered.Count = answers.Length Then
-                                   t.Stop()
-                                   t.Dispose()
-                               End If
-                           End Sub
-        t.Start()
-    End Sub
 
     Private Shared Sub Execute(sql As String, ParamArray values As Object())
         Using dbc As New SqlClient.SqlConnection(Database.CurrentDatabase)
@@ -77,18 +33,18 @@ Public Class CustomerFormTests
     Private Shared Sub PickInSmartSearch(c As Customer)
         WhenShown(Of GARSATOR.SmartSearch(Of Customer))(
             Sub(ss)
-                Dim grid = Control(Of DataGridView)(ss, "DataGridView1")
+                Dim grid = Find(Of DataGridView)(ss, "DataGridView1")
                 PumpUntil(Function() grid.Rows.Cast(Of DataGridViewRow).Any(Function(r) CType(r.DataBoundItem, Customer).ID = c.ID))
                 Dim row = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CType(r.DataBoundItem, Customer).ID = c.ID)
                 grid.CurrentCell = row.Cells.Cast(Of DataGridViewCell).First(Function(x) x.Visible)
                 row.Selected = True
-                Control(Of Button)(ss, "OK_Button").PerformClick()
+                Find(Of Button)(ss, "OK_Button").PerformClick()
             End Sub)
     End Sub
 
     ''' <summary>Viser fanen knappen ligger på og trykker den.</summary>
     Private Shared Sub Click(f As Form, name As String)
-        Dim b = Control(Of Button)(f, name)
+        Dim b = Find(Of Button)(f, name)
         Dim p As Control = b.Parent
         Do Until p Is Nothing
             If TypeOf p Is TabPage Then CType(p.Parent, TabControl).SelectedTab = CType(p, TabPage)
@@ -108,19 +64,19 @@ Public Class CustomerFormTests
 
             Using f As New GaldeRel.CustomerForm
                 f.Show()
-                Control(Of CheckBox)(f, "CheckBox2").Checked = True
-                Control(Of TextBox)(f, "TextBox2").Text = "Kari Nordmann"
-                Control(Of TextBox)(f, "TextBox2").Select()
+                Find(Of CheckBox)(f, "CheckBox2").Checked = True
+                Find(Of TextBox)(f, "TextBox2").Text = "Kari Nordmann"
+                Find(Of TextBox)(f, "TextBox2").Select()
                 WhenShown(Of GaldeRel.SearchPhonebookDataForm)(
                     Sub(p)
-                        Dim list = Control(Of ListView)(p, "ListView1")
+                        Dim list = Find(Of ListView)(p, "ListView1")
                         PumpUntil(Function() list.Items.Count > 0)
-                        Control(Of Button)(p, "OK_Button").PerformClick()
+                        Find(Of Button)(p, "OK_Button").PerformClick()
                     End Sub)
-                Control(Of Button)(f, "Button7").PerformClick()
+                Find(Of Button)(f, "Button7").PerformClick()
                 Assert.Equal("Bakkeveien 7B", f.Customer.MailingAddress)
                 Assert.Equal("Oslo", f.Customer.MailingCity)
-                Control(Of Button)(f, "Button2").PerformClick()
+                Find(Of Button)(f, "Button2").PerformClick()
                 Assert.True(f.Customer.ID > 0)
                 Assert.True(f.Customer.CustomerNo > 0)
             End Using
@@ -128,8 +84,8 @@ Public Class CustomerFormTests
 
         Using f As New GaldeRel.CustomersForm
             f.Show()
-            Control(Of Button)(f, "Button6").PerformClick()
-            Dim grid = Control(Of DataGridView)(f, "DataGridView1")
+            Find(Of Button)(f, "Button6").PerformClick()
+            Dim grid = Find(Of DataGridView)(f, "DataGridView1")
             Dim found = grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CType(r.DataBoundItem, Customer)).Single(Function(c) c IsNot Nothing AndAlso c.Name = "Kari Nordmann")
             Assert.Equal("0465", found.MailingZip)
         End Using
@@ -142,9 +98,9 @@ Public Class CustomerFormTests
             GaldeRelSettings()("GaldeRel_no_galderel_lookup_LookupCustomerInfo") = s.Url
             Using f As New GaldeRel.CompanyInfoForm("987 654 321")
                 f.Show()
-                Assert.Equal("Fjordkaffe AS (Bergen Kaffebrenneri AS)", Control(Of TextBox)(f, "TextBox2").Text)
-                Assert.Equal("Registrert i mva registeret", Control(Of Label)(f, "Label12").Text)
-                Dim tabs = Control(Of TabControl)(f, "TabControl1")
+                Assert.Equal("Fjordkaffe AS (Bergen Kaffebrenneri AS)", Find(Of TextBox)(f, "TextBox2").Text)
+                Assert.Equal("Registrert i mva registeret", Find(Of Label)(f, "Label12").Text)
+                Dim tabs = Find(Of TabControl)(f, "TabControl1")
                 Assert.Equal({"2023", "2022"}, tabs.TabPages.Cast(Of TabPage).Select(Function(t) t.Text))
                 Dim rows = tabs.TabPages(0).Controls.OfType(Of DataGridView).Single.Rows.Cast(Of DataGridViewRow)
                 Assert.Equal(12400000D, rows.Single(Function(r) CStr(r.Cells(0).Value) = "Salgsinnteker").Cells(1).Value)
@@ -157,13 +113,13 @@ Public Class CustomerFormTests
         NewDatabase()
         Using f As New GaldeRel.CustomerForm
             f.Show()
-            Control(Of TextBox)(f, "TextBox2").Text = "Ola"
-            Control(Of TextBox)(f, "TextBox2").Text = String.Empty
-            Control(Of TextBox)(f, "TextBox1").Select()
+            Find(Of TextBox)(f, "TextBox2").Text = "Ola"
+            Find(Of TextBox)(f, "TextBox2").Text = String.Empty
+            Find(Of TextBox)(f, "TextBox1").Select()
             Application.DoEvents()
             Assert.False(f.Customer.IsValid)
             Dim ep = CType(GetType(GaldeRel.CustomerForm).GetField("_ErrorProvider1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ErrorProvider)
-            Assert.NotEqual(String.Empty, ep.GetError(Control(Of TextBox)(f, "TextBox2")))
+            Assert.NotEqual(String.Empty, ep.GetError(Find(Of TextBox)(f, "TextBox2")))
         End Using
     End Sub
 
@@ -182,7 +138,7 @@ Public Class CustomerFormTests
                 Member(Of TextBox)(f, "TextBox2").Text = "Velkommen til salg!"
                 WhenShown(Of GaldeRel.SendSMSResultForm)(
                     Sub(r)
-                        receivers = Control(Of DataGridView)(r, "DataGridView1").Rows.Cast(Of DataGridViewRow).Select(Function(x) CStr(x.Cells(0).Value) & " " & CStr(x.Cells(1).Value)).ToList
+                        receivers = Find(Of DataGridView)(r, "DataGridView1").Rows.Cast(Of DataGridViewRow).Select(Function(x) CStr(x.Cells(0).Value) & " " & CStr(x.Cells(1).Value)).ToList
                         r.Close()
                     End Sub)
                 Member(Of Button)(f, "Button1").PerformClick()
@@ -206,17 +162,17 @@ Public Class CustomerFormTests
 
         Using f As New GaldeRel.GdprForm
             ' WebView2 har ingen motor under Mono (maling kaller user32); skjult som når navigeringen feiler.
-            Control(Of Control)(f, "WebView21").Hide()
+            Find(Of Control)(f, "WebView21").Hide()
             f.Show()
             Dim shown As New List(Of String)
             PickInSmartSearch(old)
             AnswerMessageBoxes(shown, DialogResult.Yes, DialogResult.OK)
-            Control(Of Button)(f, "Button2").PerformClick()
+            Find(Of Button)(f, "Button2").PerformClick()
             Assert.Equal({"Kan ikke slettes. Anonymisere?", "Kunde anonymisert"}, shown)
 
             PickInSmartSearch(recent)
             AnswerMessageBoxes(shown, DialogResult.OK)
-            Control(Of Button)(f, "Button2").PerformClick()
+            Find(Of Button)(f, "Button2").PerformClick()
             Assert.Equal("Kan ikke slettes", shown.Last)
         End Using
 
@@ -261,18 +217,18 @@ Public Class CustomerFormTests
         NewDatabase()
         Using f As New GaldeRel.ValidGiftCardsForm
             f.Show()
-            Dim list = CType(Control(Of DataGridView)(f, "DataGridViewRemap1").DataSource, SmartList(Of ValidGiftCard))
+            Dim list = CType(Find(Of DataGridView)(f, "DataGridViewRemap1").DataSource, SmartList(Of ValidGiftCard))
             Dim series = list.AddNew
             series.FromNo = 1000
             series.ToNo = 1999
             series.Description = "Trykte kort"
-            Control(Of Button)(f, "Button1").PerformClick()
+            Find(Of Button)(f, "Button1").PerformClick()
             Dim wrong = list.AddNew
             wrong.FromNo = 500
             wrong.ToNo = 400
             Dim shown As New List(Of String)
             AnswerMessageBoxes(shown, DialogResult.OK)
-            Control(Of Button)(f, "Button1").PerformClick()
+            Find(Of Button)(f, "Button1").PerformClick()
             Assert.Equal({"Kan ikke lagre"}, shown)
         End Using
         Dim saved As New SmartList(Of ValidGiftCard)(True)
@@ -303,8 +259,6 @@ Public Class CustomerFormTests
         setup.Save()
         Setup.ResetShared()
 
-        Dim printer As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 9100)
-        printer.Start()
         Dim central As New GiftCardService.GiftCardServer(FreePort())
         central.Start()
         PCKBO.Settings.Default("GiftCardServiceUrl") = central.Url
@@ -314,31 +268,23 @@ Public Class CustomerFormTests
                 AnswerMessageBoxes(shown, DialogResult.OK)
                 f.Show()
                 PumpUntil(Function() shown.Count = 1)
-                Control(Of Button)(f, "Button1").PerformClick()
-                Dim grid = Control(Of DataGridView)(f, "DataGridView1")
+                Find(Of Button)(f, "Button1").PerformClick()
+                Dim grid = Find(Of DataGridView)(f, "DataGridView1")
                 Assert.Equal(note.ID, CType(grid.Rows.Cast(Of DataGridViewRow).Single.DataBoundItem, Order).ID)
-                Assert.Equal(125D.ToString("n"), Control(Of Label)(f, "Label3").Text)
-                Dim job = Threading.Tasks.Task.Run(Function()
-                                                       Using client = printer.AcceptTcpClient(), ms As New IO.MemoryStream
-                                                           client.GetStream.CopyTo(ms)
-                                                           Return Text.Encoding.ASCII.GetString(ms.ToArray)
-                                                       End Using
-                                                   End Function)
-                Control(Of Button)(f, "Button2").PerformClick()
-                Assert.True(job.Wait(60000), "skriveren fikk ingen jobb")
-                Assert.StartsWith("%!PS", job.Result)
+                Assert.Equal(125D.ToString("n"), Find(Of Label)(f, "Label3").Text)
+                Dim job = PrintJob(Sub() Find(Of Button)(f, "Button2").PerformClick())
+                Assert.StartsWith("%!PS", job)
 
                 grid.Rows(0).Selected = True
                 AnswerMessageBoxes(shown, DialogResult.Yes, DialogResult.OK)
-                Control(Of Button)(f, "Button6").PerformClick()
+                Find(Of Button)(f, "Button6").PerformClick()
                 Assert.Equal("Flytting OK", shown.Last)
                 Assert.Equal(note.ID & ":125", central.CreditNotes.Select(Function(n) n.No & ":" & n.Amount.ToString("0")).Single)
                 ' En sentral tilgodelapp er ikke lenger åpen her.
-                Control(Of Button)(f, "Button1").PerformClick()
+                Find(Of Button)(f, "Button1").PerformClick()
                 Assert.Equal(0, grid.Rows.Count)
             End Using
         Finally
-            printer.Stop()
             central.Dispose()
         End Try
     End Sub
@@ -353,7 +299,7 @@ Public Class CustomerFormTests
         Execute("insert into Orders (CustomerID, InvoicedCustomerID, OrderType) values (@p0, @p0, 1)", dup.ID)
         Using f As New GaldeRel.JoinCustomersForm
             f.Show()
-            Dim grid = Control(Of DataGridView)(f, "DataGridViewRemap1")
+            Dim grid = Find(Of DataGridView)(f, "DataGridViewRemap1")
             Dim list = CType(grid.DataSource, ComponentModel.BindingList(Of JoinCustomer))
             list.AddNew.Customer.CustomerNo = dup.CustomerNo
             list.AddNew.Customer.CustomerNo = keep.CustomerNo
@@ -361,10 +307,10 @@ Public Class CustomerFormTests
             For Each r In {0, 1}
                 grid.CurrentCell = grid.Rows(r).Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
             Next
-            Assert.True(Control(Of Button)(f, "Button1").Enabled)
+            Assert.True(Find(Of Button)(f, "Button1").Enabled)
             Dim shown As New List(Of String)
             AnswerMessageBoxes(shown, DialogResult.OK)
-            Control(Of Button)(f, "Button1").PerformClick()
+            Find(Of Button)(f, "Button1").PerformClick()
             Assert.Equal(0, list.Count)
         End Using
         Using dbc As New SqlClient.SqlConnection(Database.CurrentDatabase), cmd As New SqlClient.SqlCommand("select count(*) from Orders where CustomerID=@p0; ", dbc)
@@ -408,7 +354,7 @@ Public Class CustomerFormTests
         Using f As New GaldeRel.CustomerLedgersForm(c.ID)
             f.Show()
             Application.DoEvents()
-            Dim open = Control(Of DataGridView)(f, "DataGridViewRemap1").Rows.Cast(Of DataGridViewRow).Select(Function(r) CType(r.DataBoundItem, Invoice)).Single
+            Dim open = Find(Of DataGridView)(f, "DataGridViewRemap1").Rows.Cast(Of DataGridViewRow).Select(Function(r) CType(r.DataBoundItem, Invoice)).Single
             Assert.Equal(1001, open.InvoiceNo)
             Assert.Equal(100D, open.PaidAmount)
             Assert.Equal(150D, open.UnpaidAmount)
@@ -425,18 +371,18 @@ Public Class CustomerFormTests
         Dim id As Integer
         Using f As New GaldeRel.CustomerForm
             f.Show()
-            Control(Of CheckBox)(f, "CheckBox2").Checked = True
+            Find(Of CheckBox)(f, "CheckBox2").Checked = True
             ' Hver verdi skrives til kunden når fokus går videre (validering).
-            Control(Of TextBox)(f, "TextBox2").Select()
-            Control(Of TextBox)(f, "TextBox2").Text = "Fjordkaffe AS"
-            Control(Of ComboBox)(f, "ComboBox1").Select()
-            Control(Of ComboBox)(f, "ComboBox1").SelectedValue = term.ID
-            Control(Of ComboBox)(f, "ComboBox2").Select()
-            Control(Of ComboBox)(f, "ComboBox2").SelectedValue = group.ID
-            Control(Of TextBox)(f, "TextBox1").Select()
+            Find(Of TextBox)(f, "TextBox2").Select()
+            Find(Of TextBox)(f, "TextBox2").Text = "Fjordkaffe AS"
+            Find(Of ComboBox)(f, "ComboBox1").Select()
+            Find(Of ComboBox)(f, "ComboBox1").SelectedValue = term.ID
+            Find(Of ComboBox)(f, "ComboBox2").Select()
+            Find(Of ComboBox)(f, "ComboBox2").SelectedValue = group.ID
+            Find(Of TextBox)(f, "TextBox1").Select()
             Click(f, "Button25")
             Click(f, "Button25")
-            Control(Of Button)(f, "Button2").PerformClick()
+            Find(Of Button)(f, "Button2").PerformClick()
             id = f.Customer.ID
         End Using
         Dim saved As New Customer(id)
@@ -457,7 +403,7 @@ Public Class CustomerFormTests
                 f.Customer.CompanyNo = "987 654 321"
                 Dim shown As New List(Of String)
                 AnswerMessageBoxes(shown, DialogResult.Yes)
-                Dim link = Control(Of LinkLabel)(f, "LinkLabel1")
+                Dim link = Find(Of LinkLabel)(f, "LinkLabel1")
                 GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
                 Assert.Equal({"Kunden er registrert"}, shown)
                 Assert.True(f.Customer.EHFInvoice)
@@ -473,29 +419,18 @@ Public Class CustomerFormTests
     <Fact>
     Public Sub An_address_label_is_printed_for_the_customer()
         NewDatabase()
-        Dim printer As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 9100)
-        printer.Start()
-        Try
-            Using f As New GaldeRel.CustomerForm
-                f.Show()
-                f.Customer.Name = "Kari Nordmann"
-                f.Customer.MailingAddress = "Bakkeveien 7B"
-                Control(Of ComboBox)(f, "ComboBox4").SelectedItem = CustomerLabelType.Address
-                Dim job = Threading.Tasks.Task.Run(Function()
-                                                       Using client = printer.AcceptTcpClient(), ms As New IO.MemoryStream
-                                                           client.GetStream.CopyTo(ms)
-                                                           Return Text.Encoding.ASCII.GetString(ms.ToArray)
-                                                       End Using
-                                                   End Function)
-                ' Monos PrintDialog er et CommonDialog-skjema; standardknappen skriver ut.
-                WhenShown(Of Form)(Sub(d) d.AcceptButton.PerformClick(), Function(d) d.GetType.FullName = "System.Windows.Forms.CommonDialog+DialogForm")
-                Click(f, "Button12")
-                Assert.True(job.Wait(60000), "skriveren fikk ingen jobb")
-                Assert.StartsWith("%!PS", job.Result)
-            End Using
-        Finally
-            printer.Stop()
-        End Try
+        Using f As New GaldeRel.CustomerForm
+            f.Show()
+            f.Customer.Name = "Kari Nordmann"
+            f.Customer.MailingAddress = "Bakkeveien 7B"
+            Find(Of ComboBox)(f, "ComboBox4").SelectedItem = CustomerLabelType.Address
+            Dim job = PrintJob(Sub()
+                                   ' Monos PrintDialog er et CommonDialog-skjema; standardknappen skriver ut.
+                                   WhenShown(Of Form)(Sub(d) d.AcceptButton.PerformClick(), Function(d) d.GetType.FullName = "System.Windows.Forms.CommonDialog+DialogForm")
+                                   Click(f, "Button12")
+                               End Sub)
+            Assert.StartsWith("%!PS", job)
+        End Using
     End Sub
 
     <Fact>
@@ -504,14 +439,14 @@ Public Class CustomerFormTests
         Using f As New GaldeRel.TouchCustomerForm
             f.Show()
             ' Verdiene skrives til kunden når fokus går videre (validering).
-            Control(Of CheckBox)(f, "CheckBox2").Select()
-            Control(Of CheckBox)(f, "CheckBox2").Checked = True
+            Find(Of CheckBox)(f, "CheckBox2").Select()
+            Find(Of CheckBox)(f, "CheckBox2").Checked = True
             For Each field In {("TextBox2", "Ola Touch"), ("TextBox9", "91234567")}
-                Control(Of TextBox)(f, field.Item1).Select()
-                Control(Of TextBox)(f, field.Item1).Text = field.Item2
+                Find(Of TextBox)(f, field.Item1).Select()
+                Find(Of TextBox)(f, field.Item1).Text = field.Item2
             Next
-            Control(Of TextBox)(f, "TextBox3").Select()
-            Control(Of Button)(f, "Button2").PerformClick()
+            Find(Of TextBox)(f, "TextBox3").Select()
+            Find(Of Button)(f, "Button2").PerformClick()
             Assert.Equal(String.Empty, f.NewItem.Name)
         End Using
         Dim c As New Customer
@@ -565,8 +500,8 @@ Public Class CustomerFormTests
                 AnswerMessageBoxes(shown, DialogResult.OK)
                 f.Show()
                 PumpUntil(Function() shown.Count = 1)
-                Control(Of Button)(f, "Button1").PerformClick()
-                Dim grid = Control(Of DataGridView)(f, "DataGridView1")
+                Find(Of Button)(f, "Button1").PerformClick()
+                Dim grid = Find(Of DataGridView)(f, "DataGridView1")
                 Assert.Equal(2, grid.Rows.Count)
                 For Each r As DataGridViewRow In grid.Rows
                     r.Selected = True
@@ -575,13 +510,13 @@ Public Class CustomerFormTests
                 Dim last = CStr(CType(grid.SelectedRows(grid.SelectedRows.Count - 1).DataBoundItem, DataRowView)("serialnumber"))
                 central.Cards.Add(New GiftCardService.Card With {.Id = 99, .LicenceNo = "1001", .No = last, .Initial = 1, .Balance = 1})
                 AnswerMessageBoxes(shown, DialogResult.Yes)
-                Dim failed = Assert.Throws(Of ComponentModel.WarningException)(Sub() Control(Of Button)(f, "Button5").PerformClick())
+                Dim failed = Assert.Throws(Of ComponentModel.WarningException)(Sub() Find(Of Button)(f, "Button5").PerformClick())
                 Assert.Contains("Gavekortet er solgt før", failed.Message)
                 Assert.Equal({last}, central.Cards.Select(Function(c) c.No))
 
                 central.Cards.Clear()
                 AnswerMessageBoxes(shown, DialogResult.Yes, DialogResult.OK)
-                Control(Of Button)(f, "Button5").PerformClick()
+                Find(Of Button)(f, "Button5").PerformClick()
                 Assert.Equal(4, shown.Count)
             End Using
             Assert.Equal({"7001:500", "7002:300"}, central.Cards.Select(Function(c) c.No & ":" & c.Balance.ToString("0")).OrderBy(Function(x) x))

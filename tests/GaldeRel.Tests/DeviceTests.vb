@@ -8,28 +8,6 @@ Imports PCKBO
 ''' </summary>
 Public Class DeviceTests
 
-    ''' <summary>Kjører action på neste synlige skjema av typen når det vises (modalt).</summary>
-    Private Shared Sub WhenShown(Of TForm As Form)(ByVal action As Action(Of TForm))
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible)
-                               If f Is Nothing Then Return
-                               t.Stop()
-                               t.Dispose()
-                               action(f)
-                           End Sub
-        t.Start()
-    End Sub
-
-    Private Shared Sub WaitFor(ByVal done As Func(Of Boolean))
-        Dim until = Now.AddSeconds(10)
-        While Not done() AndAlso Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-        Assert.True(done())
-    End Sub
-
     Private Shared Sub Click(ByVal f As Form, ByVal name As String)
         CType(f.Controls.Find(name, True)(0), Button).PerformClick()
     End Sub
@@ -49,11 +27,12 @@ Public Class DeviceTests
             Dim f = OpenCashMachineForm(machine)
             Try
                 machine.Insert(500)
-                WaitFor(Function() f.Controls.Find("Label2", True)(0).Text = (500D).ToString("n"))
+                PumpUntil(Function() f.Controls.Find("Label2", True)(0).Text = (500D).ToString("n"))
                 Click(f, "Button3")          ' Veksle
                 Assert.Equal(500, machine.PaidOut.Sum())
                 Assert.DoesNotContain(500, machine.PaidOut)
-                WaitFor(Function() f.Controls.Find("Label2", True)(0).Text = (0D).ToString("n"))
+                PumpUntil(Function() f.Controls.Find("Label2", True)(0).Text = (0D).ToString("n"))
+                Assert.Equal((0D).ToString("n"), f.Controls.Find("Label2", True)(0).Text)
 
                 Dim before = machine.Total
                 machine.Insert(1000, 100)
@@ -81,7 +60,7 @@ Public Class DeviceTests
             Dim f = OpenCashMachineForm(machine)
             Try
                 machine.Insert(500)
-                WaitFor(Function() f.CachMachine.InsertedCash = 500)
+                PumpUntil(Function() f.CachMachine.InsertedCash = 500)
                 WhenShown(Of Touch.MessageBox)(Sub(m) m.Close())
                 Click(f, "Button3")          ' Veksle
                 Assert.Equal({500}, machine.PaidOut.ToArray)

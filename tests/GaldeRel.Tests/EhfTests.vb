@@ -40,11 +40,11 @@ Public Class EhfTests
         Using f As New SetupPrintingForm
             f.Show()
             f.Controls.OfType(Of ComboBox).Single.SelectedItem = Method
-            Ctl(Of TextBox)(f, "EHFPath").Text = IO.Path.Combine(IO.Path.GetTempPath, "ehf-" & Guid.NewGuid.ToString("N"))
-            Ctl(Of TextBox)(f, "EHFEmail").Text = "ehf@aksesspunkt.example"
-            Ctl(Of TextBox)(f, "EHFFtpUser").Text = "ap"
-            Ctl(Of TextBox)(f, "EHFFtpPassword").Text = "hemmelig"
-            Ctl(Of Button)(f, "Button1").PerformClick()
+            Find(Of TextBox)(f, "EHFPath").Text = IO.Path.Combine(IO.Path.GetTempPath, "ehf-" & Guid.NewGuid.ToString("N"))
+            Find(Of TextBox)(f, "EHFEmail").Text = "ehf@aksesspunkt.example"
+            Find(Of TextBox)(f, "EHFFtpUser").Text = "ap"
+            Find(Of TextBox)(f, "EHFFtpPassword").Text = "hemmelig"
+            Find(Of Button)(f, "Button1").PerformClick()
         End Using
         Return o
     End Function
@@ -55,10 +55,10 @@ Public Class EhfTests
         Using f As New PrintInvoiceForm
             f.Show()
             Pump()
-            If Verify Then WhenShown(Of PrintInvoiceVerifyForm)(Sub(d) Ctl(Of Button)(d, "Button1").PerformClick())
+            If Verify Then WhenShown(Of PrintInvoiceVerifyForm)(Sub(d) Find(Of Button)(d, "Button1").PerformClick())
             AnswerMessageBoxes(shown, DialogResult.OK)
-            Ctl(Of DataGridView)(f, "DataGridView1").ClearSelection()
-            Ctl(Of Button)(f, "Button1").PerformClick()
+            Find(Of DataGridView)(f, "DataGridView1").ClearSelection()
+            Find(Of Button)(f, "Button1").PerformClick()
             Pump()
         End Using
         Return shown
@@ -119,45 +119,4 @@ Public Class EhfTests
         Assert.Contains("org.nr for Kunde AS", CStr(Scalar("select Text from Logs where LogType=" & CInt(LogTypeEnum.PrintInvoiceError))))
     End Sub
 
-    Private Shared Function Ctl(Of T As Control)(ByVal f As Form, ByVal name As String) As T
-        Return CType(f.Controls.Find(name, True).First, T)
-    End Function
-
-    Private Shared Function Scalar(ByVal Sql As String) As Object
-        Using dbc As New SqlConnection(Database.CurrentDatabase), cmd As New SqlCommand(Sql, dbc)
-            dbc.Open()
-            Return cmd.ExecuteScalar
-        End Using
-    End Function
-
-    ''' <summary>Kjører action på neste synlige skjema av typen når det vises (modalt).</summary>
-    Private Shared Sub WhenShown(Of TForm As Form)(ByVal action As Action(Of TForm))
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible)
-                               If f Is Nothing Then Return
-                               t.Stop()
-                               t.Dispose()
-                               action(f)
-                           End Sub
-        t.Start()
-    End Sub
-
-    ''' <summary>Svarer på de neste meldingsboksene (Monos MessageBoxForm) i rekkefølge og legger titlene i shown.</summary>
-    Private Shared Sub AnswerMessageBoxes(ByVal shown As List(Of String), ByVal ParamArray answers As DialogResult())
-        Dim t As New Timer With {.Interval = 50}
-        Dim answered As New List(Of Form)
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm" AndAlso Not answered.Contains(x))
-                               If f Is Nothing Then Return
-                               answered.Add(f)
-                               shown.Add(f.Text)
-                               f.DialogResult = answers(answered.Count - 1)
-                               If answered.Count = answers.Length Then
-                                   t.Stop()
-                                   t.Dispose()
-                               End If
-                           End Sub
-        t.Start()
-    End Sub
 End Class

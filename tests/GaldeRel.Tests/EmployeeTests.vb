@@ -20,23 +20,6 @@ Public Class EmployeeTests
         Assert.True(dgv.EndEdit())
     End Sub
 
-    ''' <summary>Kjører action på neste synlige skjema av typen når det vises (modalt).</summary>
-    Private Shared Function WhenShown(Of TForm As Form)(ByVal action As Action(Of TForm)) As Timer
-        Dim t As New Timer With {.Interval = 50}
-        Dim seen = 0
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible)
-                               If f IsNot Nothing Then seen += 1
-                               If seen >= 2 Then
-                                   t.Stop()
-                                   t.Dispose()
-                                   action(f)
-                               End If
-                           End Sub
-        t.Start()
-        Return t
-    End Function
-
     ''' <summary>Ansattnummer + Enter i SelectEmployee, og svaret på passordspørsmålet.</summary>
     Private Shared Function LogIn(ByVal employeeID As Integer, ByVal password As String) As Employee
         Using s As New GaldeRel.SelectEmployee

@@ -10,11 +10,7 @@ Imports PCKBO
 Public Class PaymentTests
 
     Private Shared Sub NewDatabase()
-        Dim s = Environment.GetEnvironmentVariable("GALDEREL_TEST_SERVER")
-        Dim cs = If(String.IsNullOrEmpty(s), "Server=127.0.0.1;User=sa;Password=Galderel1!", s) & ";Database=B" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(cs), Database.DataBaseName(cs), Database.UserName(cs), Database.Password(cs))
-        Setup.ResetShared()
-        PCKBO.Convert.CheckDatabase()
+        TestDatabase.NewDatabase()
         Dim v As New Vat With {.Name = "Høy", .Percentage = 25}
         v.Save()
         Dim pg As New PostingGroup
@@ -31,29 +27,6 @@ Public Class PaymentTests
         Dim o As New Order
         o.AddOrderLine(ArticleNo, Count)
         Return o
-    End Function
-
-    Private Shared Sub Pump()
-        For i = 1 To 5
-            Application.DoEvents()
-        Next
-    End Sub
-
-    ''' <summary>Kjører action på neste synlige skjema av typen når det vises (modalt).</summary>
-    Private Shared Sub WhenShown(Of TForm As Form)(ByVal action As Action(Of TForm))
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible)
-                               If f Is Nothing Then Return
-                               t.Stop()
-                               t.Dispose()
-                               action(f)
-                           End Sub
-        t.Start()
-    End Sub
-
-    Private Shared Function Ctl(Of T As Control)(ByVal f As Form, ByVal name As String) As T
-        Return CType(f.Controls.Find(name, True)(0), T)
     End Function
 
     Private Shared Sub [Call](ByVal f As Form, ByVal name As String, ParamArray args As Object())
@@ -85,10 +58,10 @@ Public Class PaymentTests
         NewDatabase()
         Dim o = NewOrder("100", 2)
         Using f = Open(o)
-            Ctl(Of Button)(f, "Button6").PerformClick()          ' 500-lapp
-            Assert.Equal("Tilbake", Ctl(Of Label)(f, "Label4").Text)
-            Assert.Equal((250D).ToString("n"), Ctl(Of Label)(f, "Label5").Text)
-            Ctl(Of Button)(f, "Button10").PerformClick()
+            Find(Of Button)(f, "Button6").PerformClick()          ' 500-lapp
+            Assert.Equal("Tilbake", Find(Of Label)(f, "Label4").Text)
+            Assert.Equal((250D).ToString("n"), Find(Of Label)(f, "Label5").Text)
+            Find(Of Button)(f, "Button10").PerformClick()
             Assert.Equal(DialogResult.OK, f.DialogResult)
         End Using
         Assert.Equal({500D, -250D}, o.CashPayments.Select(Function(cp) cp.Amount).ToArray)
@@ -103,8 +76,8 @@ Public Class PaymentTests
         Dim o = NewOrder("101", 1)
         Assert.Equal(99.74D, o.Amount)
         Using f = Open(o)
-            Assert.Equal((99.5D).ToString("n"), Ctl(Of Label)(f, "Label5").Text)
-            Ctl(Of Button)(f, "Button10").PerformClick()
+            Assert.Equal((99.5D).ToString("n"), Find(Of Label)(f, "Label5").Text)
+            Find(Of Button)(f, "Button10").PerformClick()
         End Using
         Assert.Equal({-1, -9}, o.CashPayments.Select(Function(cp) cp.CashPaymentType).ToArray)
         Assert.Equal({99.5D, 0.24D}, o.CashPayments.Select(Function(cp) cp.Amount).ToArray)
@@ -117,11 +90,11 @@ Public Class PaymentTests
         Dim o = NewOrder("100", 1)
         Using t = Terminal()
             Using f = Open(o)
-                Ctl(Of TextBox)(f, "TextBox1").Text = "200"
-                Ctl(Of Button)(f, "Button3").PerformClick()
+                Find(Of TextBox)(f, "TextBox1").Text = "200"
+                Find(Of Button)(f, "Button3").PerformClick()
                 Assert.Equal(200D, o.CashPayments.Single.Amount)
                 WhenShown(Of Touch.MessageBox)(Sub(m) m.Close())
-                Ctl(Of Button)(f, "Button10").PerformClick()
+                Find(Of Button)(f, "Button10").PerformClick()
                 Assert.NotEqual(DialogResult.OK, f.DialogResult)
                 Assert.Single(o.CashPayments)
             End Using
@@ -134,11 +107,11 @@ Public Class PaymentTests
         Dim o = NewOrder("100", 2)
         Using t = Terminal()
             Using f = Open(o)
-                Ctl(Of TextBox)(f, "TextBox1").Text = "100"
-                Ctl(Of Button)(f, "Button1").PerformClick()
-                Assert.Equal((150D).ToString("n"), Ctl(Of TextBox)(f, "TextBox1").Text)
-                Ctl(Of Button)(f, "Button3").PerformClick()
-                Ctl(Of Button)(f, "Button10").PerformClick()
+                Find(Of TextBox)(f, "TextBox1").Text = "100"
+                Find(Of Button)(f, "Button1").PerformClick()
+                Assert.Equal((150D).ToString("n"), Find(Of TextBox)(f, "TextBox1").Text)
+                Find(Of Button)(f, "Button3").PerformClick()
+                Find(Of Button)(f, "Button10").PerformClick()
                 Assert.Equal(DialogResult.OK, f.DialogResult)
             End Using
         End Using
@@ -167,10 +140,10 @@ Public Class PaymentTests
                                                                   End Sub
                                           answer.Start()
                                       End Sub)
-                Ctl(Of Button)(f, "Button3").PerformClick()
+                Find(Of Button)(f, "Button3").PerformClick()
                 Assert.Equal(ItuFormResultEnum.NotApproved, GaldeRel.Navigation.SharedItuForm.Result)
                 Assert.Empty(o.CashPayments)
-                Assert.Equal((250D).ToString("n"), Ctl(Of Label)(f, "Label5").Text)
+                Assert.Equal((250D).ToString("n"), Find(Of Label)(f, "Label5").Text)
                 f.DialogResult = DialogResult.Cancel
             End Using
         End Using
@@ -182,13 +155,13 @@ Public Class PaymentTests
         Dim o = NewOrder("100", 1)
         Using t = Terminal()
             Using f = Open(o)
-                Ctl(Of Button)(f, "Button3").PerformClick()
+                Find(Of Button)(f, "Button3").PerformClick()
                 Assert.Single(o.CashPayments)
                 [Call](f, "RemovePayment", o.CashPayments(0))
                 Assert.Empty(o.CashPayments)
                 Assert.Equal(ItuFormResultEnum.Successful, GaldeRel.Navigation.SharedItuForm.Result)
                 ' Samme kjøp kan ikke reverseres to ganger.
-                Ctl(Of Button)(f, "Button3").PerformClick()
+                Find(Of Button)(f, "Button3").PerformClick()
                 GaldeRel.Navigation.SharedItuForm.Operation = ItuFormOperationEnum.CancelOperation
                 GaldeRel.Navigation.SharedItuForm.ShowDialog()
                 GaldeRel.Navigation.SharedItuForm.ShowDialog()
@@ -209,7 +182,7 @@ Public Class PaymentTests
         Dim o = NewOrder("100", 1)
         Using f = Open(o)
             WhenShown(Of Touch.MessageBox)(Sub(m) m.Close())
-            Ctl(Of Button)(f, "Button3").PerformClick()
+            Find(Of Button)(f, "Button3").PerformClick()
             Assert.Equal(ItuFormResultEnum.NoContact, GaldeRel.Navigation.SharedItuForm.Result)
             Assert.Empty(o.CashPayments)
         End Using
@@ -228,7 +201,7 @@ Public Class PaymentTests
             [Call](f, "PayByCreditNote", CStr(note.ID))
             Assert.Equal(125D, first.CashPayments.Single.Amount)
             Assert.Equal(note.ID, first.CashPayments.Single.CreditNoteID)
-            Ctl(Of Button)(f, "Button10").PerformClick()
+            Find(Of Button)(f, "Button10").PerformClick()
         End Using
         first.SetOrderType(OrderType.Normal)
         first.Save()
@@ -245,14 +218,6 @@ Public Class PaymentTests
             Assert.Empty(second.CashPayments)
         End Using
     End Sub
-    Private Shared Function FreePort() As Integer
-        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        l.Start()
-        Dim port = CType(l.LocalEndpoint, Net.IPEndPoint).Port
-        l.Stop()
-        Return port
-    End Function
-
     <Fact>
     Public Sub A_central_gift_card_sold_then_used_for_part_of_a_sale_shows_its_rest()
         NewDatabase()
@@ -267,7 +232,7 @@ Public Class PaymentTests
             Dim o = NewOrder("100", 2)
             Dim rest As String = Nothing
             Using f = Open(o)
-                Ctl(Of TextBox)(f, "TextBox1").Text = "200"
+                Find(Of TextBox)(f, "TextBox1").Text = "200"
                 WhenShown(Of PCKGiftCardSummaryForm)(Sub(g)
                                                          rest = g.Controls.OfType(Of Label).Last.Text
                                                          g.Close()
@@ -290,58 +255,28 @@ Public Class PaymentTests
         Dim emp As New Employee With {.Name = "Kari Kasse"}
         emp.Save()
         ' CUPS-køen "Fil" (.ci/run) sender jobben til 127.0.0.1:9100, der testen tar imot den.
-        Dim printer = PrinterPort()
         Try
-            Dim job = PrintJob(printer, "Uttak i kasse")
-            OposPrinter.Printer = New Microsoft.PointOfService.PosPrinter("Fil")
-            Using f As New GaldeRel.OrderCashWithdrawal
-                f.CashWithdrawal.Employee.ID = emp.ID
-                f.CashWithdrawal.Amount = 300
-                f.CashWithdrawal.Description = "Veksel til banken"
-                f.Show()
-                Pump()
-                Ctl(Of Button)(f, "Button2").PerformClick()
-                Assert.Equal(DialogResult.OK, f.DialogResult)
-                Assert.True(f.CashWithdrawal.ID > 0)
-            End Using
-            Assert.True(job.Wait(30000), "skriveren fikk ingen jobb")
-            Assert.Contains("Uttak i kasse", job.Result)
-            Assert.Contains("Gjelder:     Veksel til banken", job.Result)
-            Assert.Contains(OposPrinter.FeedCut, job.Result)
+            Dim job = PrintJob(Sub()
+                                   OposPrinter.Printer = New Microsoft.PointOfService.PosPrinter("Fil")
+                                   Using f As New GaldeRel.OrderCashWithdrawal
+                                       f.CashWithdrawal.Employee.ID = emp.ID
+                                       f.CashWithdrawal.Amount = 300
+                                       f.CashWithdrawal.Description = "Veksel til banken"
+                                       f.Show()
+                                       Pump()
+                                       Find(Of Button)(f, "Button2").PerformClick()
+                                       Assert.Equal(DialogResult.OK, f.DialogResult)
+                                       Assert.True(f.CashWithdrawal.ID > 0)
+                                   End Using
+                               End Sub, "Uttak i kasse")
+            Assert.Contains("Uttak i kasse", job)
+            Assert.Contains("Gjelder:     Veksel til banken", job)
+            Assert.Contains(OposPrinter.FeedCut, job)
         Finally
             OposPrinter.Printer = Nothing
-            printer.Stop()
         End Try
         Assert.Equal(300D, New CashWithdrawal(New SmartList(Of CashWithdrawal)("").Single.ID).Amount)
     End Sub
-
-    ''' <summary>Porten 9100 som CUPS-køen "Fil" skriver til; den deles med andre tester, så det ventes til den er ledig.</summary>
-    Private Shared Function PrinterPort() As Net.Sockets.TcpListener
-        Dim until = Now.AddMinutes(3)
-        Do
-            Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 9100)
-            Try
-                l.Start()
-                Return l
-            Catch ex As Net.Sockets.SocketException When Now < until
-                Threading.Thread.Sleep(500)
-            End Try
-        Loop
-    End Function
-
-    ''' <summary>Tar imot én utskriftsjobb på CUPS-køen "Fil" (127.0.0.1:9100).</summary>
-    ''' Jobber fra andre tester på samme kø hoppes over: den første som inneholder teksten, gis tilbake.
-    Private Shared Function PrintJob(ByVal printer As Net.Sockets.TcpListener, ByVal contains As String) As Threading.Tasks.Task(Of String)
-        Return Threading.Tasks.Task.Run(Function()
-                                            Do
-                                                Using c = printer.AcceptTcpClient(), st = c.GetStream(), ms As New IO.MemoryStream
-                                                    st.CopyTo(ms)
-                                                    Dim job = Text.Encoding.UTF8.GetString(ms.ToArray)
-                                                    If job.Contains(contains) Then Return job
-                                                End Using
-                                            Loop
-                                        End Function)
-    End Function
 
     <Fact>
     Public Sub A_deposit_on_an_invoice_is_registered_and_its_receipt_printed()
@@ -355,28 +290,23 @@ Public Class PaymentTests
         inv.Save()
         Dim s As New Setup With {.CashPrinter = "Fil"}
         s.Save()
-        Dim printer = PrinterPort()
         Dim dep As New Deposit With {.InvoiceNo = 5001, .Amount = 250, .Kid = "50010"}
-        Try
-            Dim job = PrintJob(printer, "%!PS")
-            dep.Customer.ID = c.ID
-            Assert.True(dep.IsValid)
-            Using f As New GaldeRel.DepositPaymentFormNew With {.Deposit = dep}
-                f.Show()
-                Pump()
-                Assert.Equal((250D).ToString("n"), Ctl(Of TextBox)(f, "TextBox1").Text)
-                Ctl(Of TextBox)(f, "TextBox1").Text = "100"
-                Ctl(Of Button)(f, "Button1").PerformClick()
-                Assert.Equal((150D).ToString("n"), Ctl(Of Label)(f, "Label5").Text)
-                Ctl(Of Button)(f, "Button11").PerformClick()
-                Ctl(Of Button)(f, "Button10").PerformClick()
-                Assert.Equal(DialogResult.OK, f.DialogResult)
-            End Using
-            Assert.True(job.Wait(30000), "skriveren fikk ingen jobb")
-            Assert.StartsWith("%!PS", job.Result)
-        Finally
-            printer.Stop()
-        End Try
+        Dim job = PrintJob(Sub()
+                               dep.Customer.ID = c.ID
+                               Assert.True(dep.IsValid)
+                               Using f As New GaldeRel.DepositPaymentFormNew With {.Deposit = dep}
+                                   f.Show()
+                                   Pump()
+                                   Assert.Equal((250D).ToString("n"), Find(Of TextBox)(f, "TextBox1").Text)
+                                   Find(Of TextBox)(f, "TextBox1").Text = "100"
+                                   Find(Of Button)(f, "Button1").PerformClick()
+                                   Assert.Equal((150D).ToString("n"), Find(Of Label)(f, "Label5").Text)
+                                   Find(Of Button)(f, "Button11").PerformClick()
+                                   Find(Of Button)(f, "Button10").PerformClick()
+                                   Assert.Equal(DialogResult.OK, f.DialogResult)
+                               End Using
+                           End Sub, "%!PS")
+        Assert.StartsWith("%!PS", job)
         Dim saved As New Deposit(dep.ID)
         Assert.Equal("50010", saved.Kid)
         Assert.Equal({-1, -4}, saved.Payments.Select(Function(p) p.DepositPaymentType).ToArray)
@@ -399,7 +329,7 @@ Public Class PaymentTests
                                                shown = True
                                                m.Close()
                                            End Sub)
-            Ctl(Of Button)(f, "Button2").PerformClick()
+            Find(Of Button)(f, "Button2").PerformClick()
             Assert.True(shown)
             Assert.Equal("Fakturanummer mangler", f.Deposit.Error)
             Assert.False(f.Deposit.IsValid)
@@ -427,7 +357,7 @@ Public Class PaymentTests
                                    Dim p = Application.OpenForms.OfType(Of GaldeRel.CashOrderPaymentForm).FirstOrDefault(Function(x) x.Visible AndAlso Not before.Contains(x))
                                    If p Is Nothing Then Return
                                    t.Stop()
-                                   Ctl(Of Button)(p, "Button10").PerformClick()
+                                   Find(Of Button)(p, "Button10").PerformClick()
                                End Sub
             t.Start()
             f.Controls.OfType(Of Button).First(Function(b) b.Text = "Betal forskudd").PerformClick()
@@ -465,14 +395,14 @@ Public Class PaymentTests
         Using f As New GaldeRel.ITUCardsForm
             f.Show()
             Pump()
-            Ctl(Of Button)(f, "Button4").PerformClick()
-            Dim grid = Ctl(Of DataGridView)(f, "DataGridView1")
+            Find(Of Button)(f, "Button4").PerformClick()
+            Dim grid = Find(Of DataGridView)(f, "DataGridView1")
             Dim cards = CType(grid.DataSource, SmartList(Of ITUCard))
             Dim visa = cards.Single(Function(c) c.BBSID = "1")
             visa.Account = 1920
             visa.ShowOnCashSpesification = True
-            Ctl(Of Button)(f, "Button2").PerformClick()
-            Ctl(Of Button)(f, "Button4").PerformClick()
+            Find(Of Button)(f, "Button2").PerformClick()
+            Find(Of Button)(f, "Button4").PerformClick()
             Assert.True(cards.Count > 1)
             Assert.Equal(cards.Count, cards.Select(Function(c) c.BBSID).Distinct.Count)
             Assert.Equal(1920, cards.Single(Function(c) c.BBSID = "1").Account)
@@ -486,15 +416,10 @@ Public Class PaymentTests
         Assert.False(CashDrawer.OpenDrawer())
         Dim s As New Setup With {.CashPrinter = "Fil", .OpenCashDrawerHexString = "1B700019FA"}
         s.Save()
-        Dim printer = PrinterPort()
-        Try
-            Dim job = PrintJob(printer, Chr(27) & "p" & Chr(0))
-            Assert.True(CashDrawer.Init())
-            Assert.True(CashDrawer.OpenDrawer())
-            Assert.True(job.Wait(30000), "skriveren fikk ingen jobb")
-            Assert.False(CashDrawer.ReportsOpenClosedState)
-        Finally
-            printer.Stop()
-        End Try
+        PrintJob(Sub()
+                     Assert.True(CashDrawer.Init())
+                     Assert.True(CashDrawer.OpenDrawer())
+                 End Sub, Chr(27) & "p" & Chr(0))
+        Assert.False(CashDrawer.ReportsOpenClosedState)
     End Sub
 End Class

@@ -13,18 +13,6 @@ Public Class PhonebookTests
         settings("GaldeRel_no_telefonkatalogen_regnskap_TkbCompanyDataService") = s.CompanyDataUrl
     End Sub
 
-    Private Shared Function Control(Of T As Control)(f As Form, name As String) As T
-        Return CType(f.Controls.Find(name, True).Single, T)
-    End Function
-
-    Private Shared Sub PumpUntil(done As Func(Of Boolean))
-        Dim until = Date.Now.AddSeconds(10)
-        Do Until done() OrElse Date.Now > until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-    End Sub
-
     <Fact>
     Public Sub The_phone_book_finds_a_person_by_name_and_keeps_what_it_does_not_know()
         Using s As New Server(FreePort())
@@ -33,10 +21,10 @@ Public Class PhonebookTests
             Dim data As New GaldeRel.SearchPhonebookData("Kari", "", "", "", "", "", "", "", "22 00 00 00", "", "", Nothing, "99887766")
             Using f As New GaldeRel.SearchPhonebookDataForm(data, "Kari Nordmann")
                 f.Show()
-                Dim list = Control(Of ListView)(f, "ListView1")
+                Dim list = Find(Of ListView)(f, "ListView1")
                 PumpUntil(Function() list.Items.Count > 0)
                 Assert.Equal(1, list.Items.Count)
-                Control(Of Button)(f, "OK_Button").PerformClick()
+                Find(Of Button)(f, "OK_Button").PerformClick()
                 Assert.Equal(DialogResult.OK, f.DialogResult)
                 Assert.Equal("Kari Nordmann", f.ReturnData.Name)
                 Assert.Equal("Bakkeveien 7B", f.ReturnData.VisitingAddress)
@@ -58,14 +46,14 @@ Public Class PhonebookTests
             PointSettingsAt(s)
             Using f As New GaldeRel.SearchPhonebookDataForm(New GaldeRel.SearchPhonebookData("", "", "", "", "", "", "", "", "", "", ""), "AS")
                 f.Show()
-                Dim list = Control(Of ListView)(f, "ListView1")
-                Dim ok = Control(Of Button)(f, "OK_Button")
+                Dim list = Find(Of ListView)(f, "ListView1")
+                Dim ok = Find(Of Button)(f, "OK_Button")
                 PumpUntil(Function() list.Items.Count > 0)
                 ' Flere treff: brukeren må velge selv.
                 Assert.Equal(2, list.Items.Count)
                 Assert.False(ok.Enabled)
-                Control(Of TextBox)(f, "TextBox1").Text = "fjordkaffe bergen"
-                Control(Of Button)(f, "SearchButton").PerformClick()
+                Find(Of TextBox)(f, "TextBox1").Text = "fjordkaffe bergen"
+                Find(Of Button)(f, "SearchButton").PerformClick()
                 Assert.Equal(1, list.Items.Count)
                 ok.PerformClick()
                 Assert.Equal(DialogResult.OK, f.DialogResult)

@@ -6,10 +6,6 @@ Imports PELLANOR
 ''' </summary>
 Public Class PurchasingTests
 
-    Private Shared Function Control(Of T As Control)(ByVal f As Form, ByVal name As String) As T
-        Return CType(f.Controls.Find(name, True).Single, T)
-    End Function
-
     ''' <summary>Skriver i en celle i første rad slik brukeren gjør.</summary>
     Private Shared Sub Type(ByVal g As DataGridView, ByVal column As String, ByVal text As String)
         g.CurrentCell = g.Rows(0).Cells(column)
@@ -31,17 +27,17 @@ Public Class PurchasingTests
         Using f As New SupplierForm
             f.Show()
             Pump()
-            Control(Of TextBox)(f, "TextBox2").Text = "Trelast AS"
-            Control(Of TextBox)(f, "TextBox5").Text = "Bergen"
-            Control(Of Button)(f, "Button1").PerformClick()
+            Find(Of TextBox)(f, "TextBox2").Text = "Trelast AS"
+            Find(Of TextBox)(f, "TextBox5").Text = "Bergen"
+            Find(Of Button)(f, "Button1").PerformClick()
             Assert.Equal(DialogResult.OK, f.DialogResult)
         End Using
         Using f As New SuppliersForm
             f.Show()
             Pump()
-            Control(Of Button)(f, "Button6").PerformClick()
+            Find(Of Button)(f, "Button6").PerformClick()
             Pump()
-            Dim g = Control(Of DataGridView)(f, "DataGridView1")
+            Dim g = Find(Of DataGridView)(f, "DataGridView1")
             Assert.Equal("Trelast AS", CStr(g.Rows(0).Cells("Name").FormattedValue))
             Assert.Equal("Bergen", CStr(g.Rows(0).Cells("MailingCity").FormattedValue))
         End Using
@@ -59,10 +55,10 @@ Public Class PurchasingTests
         Using f As New StockOrderForm(so)
             f.Show()
             Pump()
-            Assert.Equal("300", CStr(Control(Of DataGridView)(f, "DataGridView1").Rows(0).Cells("ArticleNo").FormattedValue))
-            Control(Of Button)(f, "Button3").PerformClick()
+            Assert.Equal("300", CStr(Find(Of DataGridView)(f, "DataGridView1").Rows(0).Cells("ArticleNo").FormattedValue))
+            Find(Of Button)(f, "Button3").PerformClick()
             Pump()
-            Assert.True(Control(Of CheckBox)(f, "CheckBox1").Checked)
+            Assert.True(Find(Of CheckBox)(f, "CheckBox1").Checked)
         End Using
         Assert.Equal(12D, New PCKBO.Article(a.ID).Stock)
     End Sub
@@ -82,16 +78,16 @@ Public Class PurchasingTests
         Using f As New PurchaseOrderForm
             f.Show()
             Pump()
-            Dim t = Control(Of TextBox)(f, "TextBox1")
+            Dim t = Find(Of TextBox)(f, "TextBox1")
             t.Text = po.ID.ToString
             GetType(PurchaseOrderForm).GetMethod("TextBox1_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {t, New KeyEventArgs(Keys.Enter)})
-            Assert.Equal(s.ID, CInt(Control(Of ComboBox)(f, "ComboBox1").SelectedValue))
+            Assert.Equal(s.ID, CInt(Find(Of ComboBox)(f, "ComboBox1").SelectedValue))
             ' Linjen legges til i listen rutenettet viser, slik en ny rad gjør.
-            Dim lines = CType(Control(Of DataGridView)(f, "DataGridView1").DataSource, SmartList(Of PCKBO.PurchaseOrderLine))
+            Dim lines = CType(Find(Of DataGridView)(f, "DataGridView1").DataSource, SmartList(Of PCKBO.PurchaseOrderLine))
             Dim line = lines.AddNew
             line.ArticleNo = "400"
             line.Count = 8
-            Control(Of Button)(f, "Button2").PerformClick()
+            Find(Of Button)(f, "Button2").PerformClick()
         End Using
         Assert.Equal(8D, New PCKBO.Article(a.ID).PurchaseOrderCount)
     End Sub
@@ -128,22 +124,22 @@ Public Class PurchasingTests
             Using f As New SupplierEDIForm
                 f.Show()
                 Pump()
-                Dim g = Control(Of DataGridView)(f, "DataGridView1")
+                Dim g = Find(Of DataGridView)(f, "DataGridView1")
                 Type(g, "Supplier.ID", s.ID.ToString)
                 Assert.Equal("Lev", CStr(g.Rows(0).Cells("Supplier.Name").FormattedValue))
                 Type(g, "Address", If(ByFtp, "ftp://127.0.0.1:" & ftp.Port & "/", "ordre@lev.example"))
                 Type(g, "UserName", "lev")
                 Type(g, "Password", "hemmelig")
-                Control(Of Button)(f, "Button3").PerformClick()
+                Find(Of Button)(f, "Button3").PerformClick()
             End Using
             Using f As New PurchaseOrderForm
                 f.Show()
                 Pump()
-                Dim t = Control(Of TextBox)(f, "TextBox1")
+                Dim t = Find(Of TextBox)(f, "TextBox1")
                 t.Text = po.ID.ToString
                 GetType(PurchaseOrderForm).GetMethod("TextBox1_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {t, New KeyEventArgs(Keys.Enter)})
-                Type(Control(Of DataGridView)(f, "DataGridView1"), "ArticleNo", "500")
-                Type(Control(Of DataGridView)(f, "DataGridView1"), "Count", "8")
+                Type(Find(Of DataGridView)(f, "DataGridView1"), "ArticleNo", "500")
+                Type(Find(Of DataGridView)(f, "DataGridView1"), "Count", "8")
                 Dim title As String = Nothing
                 Dim answer As New Timer With {.Interval = 50}
                 AddHandler answer.Tick, Sub()
@@ -154,7 +150,7 @@ Public Class PurchasingTests
                                             m.DialogResult = DialogResult.OK
                                         End Sub
                 answer.Start()
-                Control(Of Button)(f, "Button4").PerformClick()
+                Find(Of Button)(f, "Button4").PerformClick()
                 Assert.Equal("Sendt", title)
             End Using
         End Using

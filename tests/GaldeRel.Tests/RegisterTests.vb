@@ -9,24 +9,6 @@ Public Class RegisterTests
 
     Private Shared mLastError As Exception
 
-    Private Shared Sub NewDatabase()
-        Dim s = Environment.GetEnvironmentVariable("GALDEREL_TEST_SERVER")
-        Dim cs = If(String.IsNullOrEmpty(s), "Server=127.0.0.1;User=sa;Password=Galderel1!", s) & ";Database=R" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(cs), Database.DataBaseName(cs), Database.UserName(cs), Database.Password(cs))
-        PCKBO.Setup.ResetShared()
-        PCKBO.Convert.CheckDatabase()
-    End Sub
-
-    Private Shared Sub Pump()
-        For i = 1 To 5
-            Application.DoEvents()
-        Next
-    End Sub
-
-    Private Shared Function Control(Of T As Control)(ByVal f As Form, ByVal name As String) As T
-        Return CType(f.Controls.Find(name, True).Single, T)
-    End Function
-
     ''' <summary>Skriver i en celle slik brukeren gjør: begynn redigering, skriv, avslutt.</summary>
     Private Shared Sub Type(ByVal grid As DataGridView, ByVal row As Integer, ByVal column As String, ByVal text As String)
         grid.CurrentCell = grid.Rows(row).Cells(column)
@@ -53,15 +35,15 @@ Public Class RegisterTests
         Using f As New TForm
             f.Show()
             Pump()
-            work(Control(Of DataGridView)(f, grid))
-            Control(Of Button)(f, ok).PerformClick()
+            work(Find(Of DataGridView)(f, grid))
+            Find(Of Button)(f, ok).PerformClick()
             Pump()
             Assert.True(f.IsDisposed OrElse Not f.Visible, "OK lukker ikke skjermbildet")
         End Using
         Using f As New TForm
             f.Show()
             Pump()
-            Dim g = Control(Of DataGridView)(f, grid)
+            Dim g = Find(Of DataGridView)(f, grid)
             Return g.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(column).FormattedValue)).ToArray
         End Using
     End Function
@@ -156,18 +138,18 @@ Public Class RegisterTests
             Using f As New TForm
                 f.Show()
                 Pump()
-                Dim g = Control(Of DataGridView)(f, grid)
-                Dim lines = Control(Of DataGridView)(f, lineGrid)
+                Dim g = Find(Of DataGridView)(f, grid)
+                Dim lines = Find(Of DataGridView)(f, lineGrid)
                 Type(g, g.NewRowIndex, column, "Alfa")
                 Type(lines, lines.NewRowIndex, lineColumn, "12")
-                Control(Of Button)(f, ok).PerformClick()
+                Find(Of Button)(f, ok).PerformClick()
                 Pump()
             End Using
             Using f As New TForm
                 f.Show()
                 Pump()
-                Dim g = Control(Of DataGridView)(f, grid)
-                Dim lines = Control(Of DataGridView)(f, lineGrid)
+                Dim g = Find(Of DataGridView)(f, grid)
+                Dim lines = Find(Of DataGridView)(f, lineGrid)
                 Assert.Equal({"Alfa"}, g.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(column).FormattedValue)).ToArray)
                 Assert.Equal({"12"}, lines.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(lineColumn).FormattedValue)).ToArray)
             End Using
@@ -198,7 +180,7 @@ Public Class RegisterTests
         AddHandler Application.ThreadException, AddressOf KeepError
         Try
             Assert.Equal({"Beta"}, Edit(Of GaldeRel.PostingGroupForm)("DataGridViewRemap1", "Button5", "Name", Sub(g)
-                                                                                                                   Dim lines = Control(Of DataGridView)(g.FindForm, "DataGridViewRemap2")
+                                                                                                                   Dim lines = Find(Of DataGridView)(g.FindForm, "DataGridViewRemap2")
                                                                                                                    Type(g, g.NewRowIndex, "Name", "Alfa")
                                                                                                                    Type(lines, lines.NewRowIndex, "Account", "1")
                                                                                                                    g.CurrentCell = g.Rows(0).Cells(0)

@@ -10,11 +10,7 @@ Imports PCKBO
 Public Class ReminderTests
 
     Private Shared Sub NewDatabase()
-        Dim s = Environment.GetEnvironmentVariable("GALDEREL_TEST_SERVER")
-        Dim cs = If(String.IsNullOrEmpty(s), "Server=127.0.0.1;User=sa;Password=Galderel1!", s) & ";Database=R" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(cs), Database.DataBaseName(cs), Database.UserName(cs), Database.Password(cs))
-        Setup.ResetShared()
-        PCKBO.Convert.CheckDatabase()
+        TestDatabase.NewDatabase()
         Dim v As New Vat With {.Name = "Høy", .Percentage = 25}
         v.Save()
         Dim pg As New PostingGroup
@@ -54,29 +50,18 @@ Public Class ReminderTests
         InvoicedOrder(kari, 1001, -3)
         InvoicedOrder(kari, 1002, 5)
 
-        Dim printer As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 9100)
-        printer.Start()
-        Try
-            Dim job = Threading.Tasks.Task.Run(Function()
-                                                    Using c = printer.AcceptTcpClient(), s = c.GetStream(), ms As New IO.MemoryStream
-                                                        s.CopyTo(ms)
-                                                        Return Text.Encoding.ASCII.GetString(ms.ToArray)
-                                                    End Using
-                                                End Function)
-            Using f As New GaldeRel.PrintRemindersForm
-                f.Show()
-                Pump()
-                Dim dgv = CType(f.Controls("GroupBox1").Controls("DataGridViewRemap1"), DataGridView)
-                Assert.Equal({"1001"}, dgv.Rows.Cast(Of DataGridViewRow).Select(Function(row) CStr(row.Cells("InvoiceNo").FormattedValue)).ToArray)
-                CType(f.Controls("Button1"), Button).PerformClick()
-                Pump()
-                Assert.Equal(0, dgv.Rows.Count)
-            End Using
-            Assert.True(job.Wait(30000), "the printer got no job")
-            Assert.StartsWith("%!PS", job.Result)
-        Finally
-            printer.Stop()
-        End Try
+        Dim job = PrintJob(Sub()
+                               Using f As New GaldeRel.PrintRemindersForm
+                                   f.Show()
+                                   Pump()
+                                   Dim dgv = CType(f.Controls("GroupBox1").Controls("DataGridViewRemap1"), DataGridView)
+                                   Assert.Equal({"1001"}, dgv.Rows.Cast(Of DataGridViewRow).Select(Function(row) CStr(row.Cells("InvoiceNo").FormattedValue)).ToArray)
+                                   CType(f.Controls("Button1"), Button).PerformClick()
+                                   Pump()
+                                   Assert.Equal(0, dgv.Rows.Count)
+                               End Using
+                           End Sub)
+        Assert.StartsWith("%!PS", job)
         Dim i As New Invoice
         Assert.True(i.Fetch("InvoiceNo=1001"))
         Assert.Equal(1, i.LastReminder)

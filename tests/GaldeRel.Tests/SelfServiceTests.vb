@@ -46,13 +46,9 @@ Public Class SelfServiceTests
         Return f
     End Function
 
-    Private Shared Function Control(Of T As Control)(ByVal f As Form, ByVal Name As String) As T
-        Return CType(f.Controls.Find(Name, True)(0), T)
-    End Function
-
     ''' <summary>Skanneren taster strekkoden og Enter.</summary>
     Private Shared Sub Scan(ByVal f As Form, ByVal Barcode As String)
-        Dim tb = Control(Of TextBox)(f, "TextBox1")
+        Dim tb = Find(Of TextBox)(f, "TextBox1")
         tb.Text = Barcode
         f.GetType.GetMethod("TextBox1_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {tb, New KeyEventArgs(Keys.Enter)})
     End Sub
@@ -81,7 +77,7 @@ Public Class SelfServiceTests
                                 Scan(f, "7038010000010")
                                 Scan(f, "7038010000027")
                                 Assert.Equal(175D, OrderOf(f).Amount)
-                                Assert.Equal(175D.ToString("n"), Control(Of Label)(f, "Label3").Text)
+                                Assert.Equal(175D.ToString("n"), Find(Of Label)(f, "Label3").Text)
                                 ' Lisensløkken etter salget står ved lag: ingen innlogging, så den spør og avslutter.
                                 Dim answer As New Timer With {.Interval = 50}
                                 AddHandler answer.Tick, Sub()
@@ -92,7 +88,7 @@ Public Class SelfServiceTests
                                                             box.DialogResult = DialogResult.Cancel
                                                         End Sub
                                 answer.Start()
-                                Control(Of Button)(f, "Button3").PerformClick()
+                                Find(Of Button)(f, "Button3").PerformClick()
                                 Assert.Empty(OrderOf(f).OrderLines)
                             End Using
                         End Sub)
@@ -112,7 +108,7 @@ Public Class SelfServiceTests
         NewArticle("100", 100, "7038010000010")
         OnStaThread(Sub()
                         Using f = OpenForm()
-                            Dim message = Control(Of Label)(f, "Label4")
+                            Dim message = Find(Of Label)(f, "Label4")
                             Scan(f, "7038010000096")
                             Assert.Equal("Fant ikke varen", message.Text)
                             Assert.Empty(OrderOf(f).OrderLines)
@@ -128,7 +124,7 @@ Public Class SelfServiceTests
                                                         input.DialogResult = DialogResult.OK
                                                     End Sub
                             answer.Start()
-                            Control(Of Button)(f, "Button1").PerformClick()
+                            Find(Of Button)(f, "Button1").PerformClick()
                             Assert.Equal("Antallet kan ikke være 0", message.Text)
                             Assert.Equal(1D, OrderOf(f).OrderLines.Single.Count)
                         End Using

@@ -6,12 +6,9 @@ Imports PCKBO
 ''' </summary>
 Public Class SettlementTests
 
+    ''' <summary>Ny database med maskinens dagsoppgjørsgruppe (kasse med skuff, beholdning 1000), mva 25 % og varen 100.</summary>
     Private Shared Sub NewDatabase()
-        Dim s = Environment.GetEnvironmentVariable("GALDEREL_TEST_SERVER")
-        Dim cs = If(String.IsNullOrEmpty(s), "Server=127.0.0.1;User=sa;Password=Galderel1!", s) & ";Database=S" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(cs), Database.DataBaseName(cs), Database.UserName(cs), Database.Password(cs))
-        Setup.ResetShared()
-        PCKBO.Convert.CheckDatabase()
+        TestDatabase.NewDatabase()
         DaysTakingGroup.MatchMachineToDtg()
         DaysTakingGroup.MachineDtg.MachineType = MachineType.Cash_register_with_integrated_cashdrawer
         DaysTakingGroup.MachineDtg.CashBalance = 1000
@@ -26,31 +23,6 @@ Public Class SettlementTests
         a.Save()
     End Sub
 
-    Private Shared Function Ctl(Of T As Control)(ByVal f As Form, ByVal Name As String) As T
-        Return CType(f.Controls.Find(Name, True)(0), T)
-    End Function
-
-    Private Shared Sub Pump()
-        For i = 1 To 5
-            Application.DoEvents()
-        Next
-    End Sub
-
-    ''' <summary>Kjører action på neste synlige skjema av typen når det vises (modalt).</summary>
-    Private Shared Function WhenShown(Of TForm As Form)(ByVal action As Action(Of TForm)) As Timer
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible)
-                               If f IsNot Nothing Then
-                                   t.Stop()
-                                   t.Dispose()
-                                   action(f)
-                               End If
-                           End Sub
-        t.Start()
-        Return t
-    End Function
-
     <Fact>
     Public Sub DaysTakingsForm_shows_the_days_totals_and_takes_the_counted_cash()
         NewDatabase()
@@ -64,22 +36,22 @@ Public Class SettlementTests
             f.Show()
             Pump()
             Assert.Equal(1, f.DaysTaking.Orders.Count)
-            Assert.Contains("Kontant: " & 250D.ToString("n2"), Ctl(Of Label)(f, "Label2").Text)
+            Assert.Contains("Kontant: " & 250D.ToString("n2"), Find(Of Label)(f, "Label2").Text)
             Assert.Equal(1250D, f.DaysTaking.CalculatedNewBalance)
             ' 2 x 500 + 5 x 50 = 1250 talt opp.
             WhenShown(Of GaldeRel.CashCountingForm)(Sub(c)
-                                                        For Each r As DataGridViewRow In Ctl(Of DataGridView)(c, "DataGridView1").Rows
+                                                        For Each r As DataGridViewRow In Find(Of DataGridView)(c, "DataGridView1").Rows
                                                             Dim d = CDec(r.Tag)
                                                             If d = 500 OrElse d = 50 Then
-                                                                Ctl(Of DataGridView)(c, "DataGridView1").CurrentCell = r.Cells(1)
-                                                                Ctl(Of DataGridView)(c, "DataGridView1").BeginEdit(True)
-                                                                Ctl(Of DataGridView)(c, "DataGridView1").EditingControl.Text = If(d = 500, "2", "5")
-                                                                Ctl(Of DataGridView)(c, "DataGridView1").EndEdit()
+                                                                Find(Of DataGridView)(c, "DataGridView1").CurrentCell = r.Cells(1)
+                                                                Find(Of DataGridView)(c, "DataGridView1").BeginEdit(True)
+                                                                Find(Of DataGridView)(c, "DataGridView1").EditingControl.Text = If(d = 500, "2", "5")
+                                                                Find(Of DataGridView)(c, "DataGridView1").EndEdit()
                                                             End If
                                                         Next
-                                                        Ctl(Of Button)(c, "Button1").PerformClick()
+                                                        Find(Of Button)(c, "Button1").PerformClick()
                                                     End Sub)
-            Ctl(Of Button)(f, "Button2").PerformClick()
+            Find(Of Button)(f, "Button2").PerformClick()
             Assert.Equal(1250D, f.DaysTaking.CountedCash)
             Assert.Equal(0D, f.DaysTaking.Difference)
         End Using
@@ -93,11 +65,11 @@ Public Class SettlementTests
         Using f As New GaldeRel.CashDepositForm
             f.Show()
             Pump()
-            Ctl(Of TextBox)(f, "TextBox1").Text = "400"
-            Ctl(Of TextBox)(f, "TextBox2").Text = "Pose 17"
-            Ctl(Of CheckBox)(f, "CheckBox1").Checked = False
-            Ctl(Of Button)(f, "Button1").PerformClick()
-            Assert.Contains("registrert", Ctl(Of Label)(f, "Label6").Text)
+            Find(Of TextBox)(f, "TextBox1").Text = "400"
+            Find(Of TextBox)(f, "TextBox2").Text = "Pose 17"
+            Find(Of CheckBox)(f, "CheckBox1").Checked = False
+            Find(Of Button)(f, "Button1").PerformClick()
+            Assert.Contains("registrert", Find(Of Label)(f, "Label6").Text)
         End Using
         Dim list As New SmartList(Of CashDeposit)(True)
         Assert.Single(list)
@@ -107,13 +79,12 @@ Public Class SettlementTests
         Using l As New GaldeRel.CashDepositListForm
             l.Show()
             Pump()
-            Assert.Equal(1, Ctl(Of DataGridView)(l, "DataGridView1").Rows.Count)
+            Assert.Equal(1, Find(Of DataGridView)(l, "DataGridView1").Rows.Count)
         End Using
     End Sub
 
-    <Fact>
-    Public Sub ReadOcrForm_reads_a_bank_file_and_settles_the_invoice()
-        NewDatabase()
+    ''' <summary>En ordre på to av vare 100 til Kunde AS, fakturert (uten skriver).</summary>
+    Private Shared Function InvoicedOrder() As Order
         Dim c As New Customer With {.Name = "Kunde AS"}
         c.Save()
         Dim o As New Order
@@ -123,6 +94,13 @@ Public Class SettlementTests
         o.Save()
         Dim p As New PrintInvoice With {.Printer = "ingen-skriver"}
         p.MakeInvoices({o}, True)
+        Return o
+    End Function
+
+    <Fact>
+    Public Sub ReadOcrForm_reads_a_bank_file_and_settles_the_invoice()
+        NewDatabase()
+        Dim o = InvoicedOrder()
         Dim no = New Order(o.ID).InvoiceNo
         ' Transaksjonspost 30 (beløp i øre fra kolonne 32, dato ddMMyy fra 15, KID fra 49) og 31.
         Dim rec30 = "NY09" & "10" & "30" & "0000001" & Now.ToString("ddMMyy") & New String("0"c, 11) & "00000000000025000" & OcrPayment.MakeKid(no).PadLeft(25) & New String("0"c, 6)
@@ -132,13 +110,102 @@ Public Class SettlementTests
         Using f As New GaldeRel.ReadOcrForm
             f.Show()
             Pump()
-            Ctl(Of TextBox)(f, "TextBox1").Text = file
-            Ctl(Of Button)(f, "Button2").PerformClick()
-            Assert.Equal(1, Ctl(Of DataGridView)(f, "DataGridView1").Rows.Count)
+            Find(Of TextBox)(f, "TextBox1").Text = file
+            Find(Of Button)(f, "Button2").PerformClick()
+            Assert.Equal(1, Find(Of DataGridView)(f, "DataGridView1").Rows.Count)
         End Using
         Dim inv As New Invoice
         Assert.True(inv.Fetch("InvoiceNo=" & no))
         Assert.Equal(InvoiceState.Paid, inv.State)
         Assert.Equal(250D, inv.PaidAmount)
+    End Sub
+
+    ''' <summary>Et kontantsalg på 2 x vare 100 (250 med mva) i maskinens gruppe.</summary>
+    Private Shared Sub SellForCash()
+        Dim o As New Order
+        o.SetOrderType(OrderType.Invoice)
+        o.DaysTakingGroup.ID = DaysTakingGroup.MachineDtg.ID
+        o.AddOrderLine("100", 2)
+        o.CashPayments.Add(New CashPayment(CashPayment.CashPaymentTypeEnum.Cash, 250D, o))
+        o.Save()
+    End Sub
+
+    <Fact>
+    Public Sub DaysTakingsForm_refuses_a_second_close_with_its_message()
+        NewDatabase()
+        SellForCash()
+        Dim shown As New List(Of String)
+        Using f As New GaldeRel.DaysTakingsForm
+            f.Show()
+            Pump()
+            AnswerMessageBoxes(shown, DialogResult.Yes, DialogResult.OK)
+            WhenShown(Of GaldeRel.DaysTakingCommentForm)(Sub(c)
+                                                             Find(Of TextBox)(c, "TextBox1").Text = "Greit"
+                                                             Find(Of Button)(c, "Button1").PerformClick()
+                                                         End Sub)
+            Find(Of Button)(f, "Button3").PerformClick()
+            Assert.Equal(1, f.DaysTaking.CashSpecificationNo)
+            Find(Of Button)(f, "Button3").PerformClick()
+            Pump()
+        End Using
+        Assert.Equal({"Avslutte dagsoppgjør", "Kan ikke avslutte"}, shown)
+        Assert.Single(New SmartList(Of DaysTaking)("CashSpecificationNo>0"))
+        Assert.Equal(2, New Setup().NextCashSpecificationNo)
+    End Sub
+
+    <Fact>
+    Public Sub DaystakingsApprovalForm_releases_a_closed_days_taking_to_the_cash_journal_when_Setup_asks_for_approval()
+        NewDatabase()
+        Dim s As New Setup With {.ApproveDaystakings = True}
+        s.Save()
+        SellForCash()
+        Dim d As New DaysTaking(DaysTakingGroup.MachineDtg) With {.CountedCash = 1250}
+        Assert.True(d.Close(New Setup))
+        Assert.Equal(DaysTaking.AwaitingApproval, New DaysTaking(d.ID).AccountingJournalNo)
+        Dim shown As New List(Of String)
+        Using f As New GaldeRel.DaystakingsApprovalForm
+            f.Show()
+            Pump()
+            Dim grid = Find(Of DataGridView)(f, "DataGridViewRemap1")
+            Assert.Equal(1, grid.Rows.Count)
+            AnswerMessageBoxes(shown, DialogResult.Yes)
+            Find(Of Button)(f, "Button1").PerformClick()
+            Pump()
+            Assert.Equal(0, grid.Rows.Count)
+        End Using
+        Assert.Equal({"Klargjøre?"}, shown)
+        Assert.Equal(0, New DaysTaking(d.ID).AccountingJournalNo)
+    End Sub
+
+    <Fact>
+    Public Sub ImportOpenInvoicesForm_closes_the_invoices_of_a_pasted_open_items_list()
+        NewDatabase()
+        Dim o = InvoicedOrder()
+        Dim no = New Order(o.ID).InvoiceNo
+        ' Åpen postliste fra regnskapet, limt inn i listen: fakturanummer og restbeløp med tabulator
+        ' mellom, én post per linje. Faktura 999 finnes ikke.
+        Dim file = IO.Path.GetTempFileName
+        IO.File.WriteAllText(file, no & vbTab & "100" & vbCrLf & "999" & vbTab & "50" & vbCrLf)
+        Dim shown As New List(Of String)
+        Using f As New GaldeRel.ImportOpenInvoicesForm
+            AnswerMessageBoxes(shown, DialogResult.OK)
+            f.Show()
+            Pump()
+            Dim grid = Find(Of DataGridView)(f, "DataGridViewRemap1")
+            Clipboard.SetText(IO.File.ReadAllText(file))
+            grid.CurrentCell = grid.Rows(0).Cells(0)
+            GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New KeyEventArgs(Keys.Control Or Keys.V)})
+            Assert.Equal(3, grid.Rows.Count)
+            Assert.Equal(no, CInt(grid.Rows(0).Cells(0).Value))
+            Assert.Equal(100D, CDec(grid.Rows(0).Cells(1).Value))
+            Assert.Equal("Fant ikke fakturanummer.", CStr(grid.Rows(1).Cells(2).Value))
+            Find(Of Button)(f, "OK").PerformClick()
+        End Using
+        Assert.Equal({"Første gangs generering"}, shown)
+        Dim inv As New Invoice
+        Assert.True(inv.Fetch("InvoiceNo=" & no))
+        Assert.Equal(InvoiceState.ManuallyClosed, inv.State)
+        Assert.Equal(150D, inv.PaidAmount)
+        Assert.Single(New SmartList(Of Invoice)(True))
     End Sub
 End Class

@@ -8,10 +8,6 @@ Public Class SetupRegisterTests
 
     Private Shared mLastError As Exception
 
-    Private Shared Function Control(Of T As Control)(ByVal f As Form, ByVal name As String) As T
-        Return CType(f.Controls.Find(name, True).Single, T)
-    End Function
-
     ''' <summary>Skriver i en celle slik brukeren gjør: begynn redigering, skriv, avslutt.</summary>
     Private Shared Sub Type(ByVal grid As DataGridView, ByVal row As Integer, ByVal column As String, ByVal text As String)
         grid.CurrentCell = grid.Rows(row).Cells(column)
@@ -40,15 +36,15 @@ Public Class SetupRegisterTests
             Using f As New TForm
                 f.Show()
                 Pump()
-                userEdit(Control(Of DataGridView)(f, grid))
-                Control(Of Button)(f, ok).PerformClick()
+                userEdit(Find(Of DataGridView)(f, grid))
+                Find(Of Button)(f, ok).PerformClick()
                 Pump()
                 Assert.True(f.IsDisposed OrElse Not f.Visible, "OK lukker ikke skjermbildet")
             End Using
             Using f As New TForm
                 f.Show()
                 Pump()
-                Dim g = Control(Of DataGridView)(f, grid)
+                Dim g = Find(Of DataGridView)(f, grid)
                 Assert.Null(mLastError)
                 Return g.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) String.Join("/", columns.Select(Function(c) CStr(r.Cells(c).FormattedValue)))).ToArray
             End Using

@@ -27,15 +27,6 @@ Public Class StartTests
         End Using
     End Function
 
-    Private Shared Function Find(Of T As Control)(ByVal parent As Control) As List(Of T)
-        Dim found As New List(Of T)
-        For Each c As Control In parent.Controls
-            If TypeOf c Is T Then found.Add(CType(c, T))
-            found.AddRange(Find(Of T)(c))
-        Next
-        Return found
-    End Function
-
     <Fact>
     Public Sub The_start_makes_the_database_refuses_the_licence_and_opens_the_admin_window()
         Dim port = FreePort()

@@ -67,24 +67,8 @@ Public Class StatisticsTests
         Return Grid.Rows.Cast(Of DataGridViewRow).Sum(Function(r) CDec(r.Cells(col.Index).Value))
     End Function
 
-    Private Shared Function Ctl(Of T As Control)(ByVal f As Form, ByVal Name As String) As T
-        Return CType(f.Controls.Find(Name, True)(0), T)
-    End Function
-
-    ''' <summary>Kjører action på neste synlige skjema av typen når det vises (modalt).</summary>
-    Private Shared Function WhenShown(Of TForm As Form)(ByVal action As Action(Of TForm)) As Timer
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso Not TypeOf x Is GaldeRel.StatisticsForm)
-                               If f IsNot Nothing Then
-                                   t.Stop()
-                                   t.Dispose()
-                                   action(f)
-                               End If
-                           End Sub
-        t.Start()
-        Return t
-    End Function
+    ''' <summary>Skjemaene statistikken viser modalt (WhenShown tar ikke statistikkvinduet selv).</summary>
+    Private Shared ReadOnly Modal As Func(Of Form, Boolean) = Function(x) x.Modal AndAlso Not TypeOf x Is GaldeRel.StatisticsForm
 
     ''' <summary>
     ''' Krysser av grupperingene og verdiene, setter perioden og kjører statistikken.
@@ -96,9 +80,9 @@ Public Class StatisticsTests
         For Each v In Values
             f.SetItemChecked(v)
         Next
-        Ctl(Of DateTimePicker)(f, "DateTimePicker1").Value = FromDate
-        Ctl(Of DateTimePicker)(f, "DateTimePicker2").Value = ToDate
-        Ctl(Of Button)(f, "Button1").PerformClick()
+        Find(Of DateTimePicker)(f, "DateTimePicker1").Value = FromDate
+        Find(Of DateTimePicker)(f, "DateTimePicker2").Value = ToDate
+        Find(Of Button)(f, "Button1").PerformClick()
     End Sub
 
     ''' <summary>
@@ -106,7 +90,7 @@ Public Class StatisticsTests
     ''' </summary>
     Private Shared Function Rows(ByVal f As GaldeRel.StatisticsForm, ByVal Column As Integer) As Dictionary(Of String, Decimal)
         Dim r As New Dictionary(Of String, Decimal)
-        For Each row As DataGridViewRow In Ctl(Of DataGridView)(f, "DataGridView1").Rows
+        For Each row As DataGridViewRow In Find(Of DataGridView)(f, "DataGridView1").Rows
             Dim key = If(row.Cells(0).Value, String.Empty).ToString
             If key <> String.Empty AndAlso Not r.ContainsKey(key) AndAlso row.Cells(Column).Value IsNot Nothing AndAlso IsNumeric(row.Cells(Column).Value) Then r(key) = CDec(row.Cells(Column).Value)
         Next
@@ -161,16 +145,16 @@ Public Class StatisticsTests
             Pump()
             WhenShown(Of GaldeRel.StatisticsNumberFiltersForm)(Sub(n)
                                                                    ' Første linje er "Antall": større eller lik 2.
-                                                                   Dim panel = Ctl(Of Panel)(n, "Panel1")
+                                                                   Dim panel = Find(Of Panel)(n, "Panel1")
                                                                    panel.Controls.OfType(Of ComboBox).First.SelectedItem = CompareOperator.GreaterOrEqual
                                                                    Dim txt = panel.Controls.OfType(Of TextBox).First
                                                                    txt.Focus()
                                                                    txt.Text = "2"
-                                                                   Ctl(Of Button)(n, "Button1").Focus()
-                                                                   Ctl(Of Button)(n, "Button1").PerformClick()
-                                                               End Sub)
-            Ctl(Of Button)(f, "Button18").PerformClick()
-            Assert.Equal(Drawing.Color.Red, Ctl(Of Button)(f, "Button18").ForeColor)
+                                                                   Find(Of Button)(n, "Button1").Focus()
+                                                                   Find(Of Button)(n, "Button1").PerformClick()
+                                                               End Sub, Modal)
+            Find(Of Button)(f, "Button18").PerformClick()
+            Assert.Equal(Drawing.Color.Red, Find(Of Button)(f, "Button18").ForeColor)
             Run(f, Today, Today.AddDays(1).AddMinutes(-1), {StatisticsGroupItems.Employee}, {StatisticsValueItems.Count})
             Dim counts = Rows(f, 1)
             Assert.Equal(2D, counts("Kari"))
@@ -191,17 +175,17 @@ Public Class StatisticsTests
             WhenShown(Of Form)(Sub(ib)
                                    ib.Controls.OfType(Of TextBox).First.Text = "Selgere, i dag"
                                    ib.AcceptButton.PerformClick()
-                               End Sub)
-            Ctl(Of Button)(f, "Button12").PerformClick()
-            Assert.Contains("Selgere. i dag", Ctl(Of ListBox)(f, "ListBox1").Items.Cast(Of String))
+                               End Sub, Modal)
+            Find(Of Button)(f, "Button12").PerformClick()
+            Assert.Contains("Selgere. i dag", Find(Of ListBox)(f, "ListBox1").Items.Cast(Of String))
         End Using
         Using f As New GaldeRel.StatisticsForm
             f.Show()
             Pump()
-            Ctl(Of ListBox)(f, "ListBox1").SelectedItem = "Selgere. i dag"
+            Find(Of ListBox)(f, "ListBox1").SelectedItem = "Selgere. i dag"
             Pump()
-            Assert.Equal("Selger", Ctl(Of CheckedListBox)(f, "CheckedListBox1").CheckedItems(0).ToString)
-            Assert.Equal("Antall", Ctl(Of CheckedListBox)(f, "CheckedListBox2").CheckedItems(0).ToString)
+            Assert.Equal("Selger", Find(Of CheckedListBox)(f, "CheckedListBox1").CheckedItems(0).ToString)
+            Assert.Equal("Antall", Find(Of CheckedListBox)(f, "CheckedListBox2").CheckedItems(0).ToString)
         End Using
     End Sub
 
@@ -217,10 +201,10 @@ Public Class StatisticsTests
                                                  Dim chart As Object = c.Controls.Find("Panel1", True)(0).Controls(0)
                                                  series = chart.ChartGroups(0).ChartData.SeriesList.Count
                                                  c.Close()
-                                             End Sub)
-            Ctl(Of Button)(f, "Button17").PerformClick()
+                                             End Sub, Modal)
+            Find(Of Button)(f, "Button17").PerformClick()
             Assert.Equal(2, series)
-            Dim file = GARSATOR.DataGridViewRemap.MakeExcelFile(Ctl(Of GARSATOR.DataGridViewRemap)(f, "DataGridView1"))
+            Dim file = GARSATOR.DataGridViewRemap.MakeExcelFile(Find(Of GARSATOR.DataGridViewRemap)(f, "DataGridView1"))
             Assert.True(IO.File.Exists(file))
         End Using
     End Sub
@@ -271,7 +255,7 @@ Public Class StatisticsTests
             Using f
                 f.Show()
                 Pump()
-                Assert.True(Ctl(Of CheckedListBox)(f, "CheckedListBox1").CheckedItems.Count > 0)
+                Assert.True(Find(Of CheckedListBox)(f, "CheckedListBox1").CheckedItems.Count > 0)
             End Using
         Next
     End Sub
@@ -284,7 +268,7 @@ Public Class StatisticsTests
             f.CustomerID = c.ID
             f.Show()
             Pump()
-            Dim grid = Ctl(Of DataGridView)(f, "DataGridView1")
+            Dim grid = Find(Of DataGridView)(f, "DataGridView1")
             Assert.Equal(2, grid.Rows.Count)
             Assert.Equal(sold, ColumnSum(grid, "Amount"))
         End Using
@@ -296,13 +280,13 @@ Public Class StatisticsTests
         Using f As New GaldeRel.EmployeeStatisticsForm
             f.Show()
             Pump()
-            WhenShown(Of GaldeRel.SelectEmployee)(Sub(d) d.Controls.OfType(Of Button).First(Function(x) x.Text = "Ola").PerformClick())
-            Ctl(Of Button)(f, "Button1").PerformClick()
-            Ctl(Of DateTimePicker)(f, "DateTimePicker1").Value = Today
-            Ctl(Of DateTimePicker)(f, "DateTimePicker2").Value = Today.AddDays(1).AddMinutes(-1)
-            Ctl(Of Button)(f, "Button2").PerformClick()
+            WhenShown(Of GaldeRel.SelectEmployee)(Sub(d) d.Controls.OfType(Of Button).First(Function(x) x.Text = "Ola").PerformClick(), Modal)
+            Find(Of Button)(f, "Button1").PerformClick()
+            Find(Of DateTimePicker)(f, "DateTimePicker1").Value = Today
+            Find(Of DateTimePicker)(f, "DateTimePicker2").Value = Today.AddDays(1).AddMinutes(-1)
+            Find(Of Button)(f, "Button2").PerformClick()
             ' Ola solgte én vare 100 og én vare 200.
-            Dim grid = Ctl(Of DataGridView)(f, "DataGridView1")
+            Dim grid = Find(Of DataGridView)(f, "DataGridView1")
             Assert.Equal(2, grid.Rows.Count)
             Dim lines As New SmartList(Of OrderLine)("EmployeeID=" & mOther.ID)
             Assert.Equal(lines.Sum(Function(l) l.Amount), ColumnSum(grid, "Amount"))
@@ -318,8 +302,8 @@ Public Class StatisticsTests
             f.ProjectID = p.ID
             f.Show()
             Pump()
-            Assert.Equal(sold, ColumnSum(Ctl(Of DataGridView)(f, "DataGridView1"), "Amount"))
-            Assert.Equal(2, Ctl(Of DataGridView)(f, "DataGridViewRemap1").Rows.Count)
+            Assert.Equal(sold, ColumnSum(Find(Of DataGridView)(f, "DataGridView1"), "Amount"))
+            Assert.Equal(2, Find(Of DataGridView)(f, "DataGridViewRemap1").Rows.Count)
         End Using
     End Sub
 
@@ -338,13 +322,13 @@ Public Class StatisticsTests
                 f.Show()
                 Pump()
                 Run(f, Today, Today.AddDays(1).AddMinutes(-1), {StatisticsGroupItems.Customer}, {StatisticsValueItems.Amount})
-                Ctl(Of DataGridView)(f, "DataGridView1").SelectAll()
+                Find(Of DataGridView)(f, "DataGridView1").SelectAll()
                 WhenShown(Of GaldeRel.SendSMSForm)(Sub(s)
                                                        s.Controls.OfType(Of TextBox).ElementAt(1).Text = "Takk for handelen!"
-                                                       WhenShown(Of GaldeRel.SendSMSResultForm)(Sub(r) r.Close())
+                                                       WhenShown(Of GaldeRel.SendSMSResultForm)(Sub(r) r.Close(), Modal)
                                                        s.Controls.OfType(Of Button).First(Function(b) b.Text = "Send").PerformClick()
-                                                   End Sub)
-                Ctl(Of Button)(f, "Button16").PerformClick()
+                                                   End Sub, Modal)
+                Find(Of Button)(f, "Button16").PerformClick()
             End Using
             Assert.Equal({"+4791234567"}, sms.Batches.Single.Numbers)
         End Using
@@ -366,15 +350,15 @@ Public Class StatisticsTests
         Using f As New GaldeRel.SerialNumberStatisticsForm
             f.Show()
             Pump()
-            Ctl(Of Button)(f, "Button1").PerformClick()
+            Find(Of Button)(f, "Button1").PerformClick()
             ' SN-2 er verken tatt inn eller ut i perioden.
-            Dim rows = Ctl(Of DataGridView)(f, "DataGridView1").Rows.Cast(Of DataGridViewRow).Select(Function(r) CType(r.DataBoundItem, SerialNumber)).ToList
+            Dim rows = Find(Of DataGridView)(f, "DataGridView1").Rows.Cast(Of DataGridViewRow).Select(Function(r) CType(r.DataBoundItem, SerialNumber)).ToList
             Assert.Equal("SN-1", rows.Single.SerialNumber)
             Assert.Equal(SerialNumberOutType.OrderLine, rows.Single.OutType)
-            Ctl(Of DateTimePicker)(f, "DateTimePicker1").Value = Today.AddYears(-2)
-            Ctl(Of DateTimePicker)(f, "DateTimePicker2").Value = Today.AddYears(-1)
-            Ctl(Of Button)(f, "Button1").PerformClick()
-            Assert.Equal(0, Ctl(Of DataGridView)(f, "DataGridView1").Rows.Count)
+            Find(Of DateTimePicker)(f, "DateTimePicker1").Value = Today.AddYears(-2)
+            Find(Of DateTimePicker)(f, "DateTimePicker2").Value = Today.AddYears(-1)
+            Find(Of Button)(f, "Button1").PerformClick()
+            Assert.Equal(0, Find(Of DataGridView)(f, "DataGridView1").Rows.Count)
         End Using
     End Sub
 End Class

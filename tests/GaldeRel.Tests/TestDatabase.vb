@@ -2,7 +2,8 @@ Imports PELLANOR
 
 ''' <summary>
 ''' Det testene deler: en ny, tom database på SQL Server-stand-in med programmets tabeller, en ledig
-''' port for stand-in-tjenestene, og meldingspumpen. Tilkoblingen kan overstyres med
+''' port for stand-in-tjenestene, meldingspumpen, svar på skjemaer og meldingsbokser som vises
+''' modalt, og skriveren på 127.0.0.1:9100. Tilkoblingen kan overstyres med
 ''' GALDEREL_TEST_SERVER ("Server=...;User=...;Password=...").
 ''' </summary>
 Friend Module TestDatabase
@@ -30,4 +31,112 @@ Friend Module TestDatabase
             Application.DoEvents()
         Next
     End Sub
+
+    Friend Sub PumpUntil(ByVal done As Func(Of Boolean))
+        Dim until = Date.Now.AddSeconds(15)
+        Do Until done() OrElse Date.Now > until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ''' <summary>
+    ''' Kjører action på neste synlige skjema av typen (som where godtar) når det vises (modalt). Timeren
+    ''' gis tilbake, så den kan stoppes om skjemaet ikke kom.
+    ''' </summary>
+    Friend Function WhenShown(Of TForm As Form)(ByVal action As Action(Of TForm), Optional ByVal where As Func(Of TForm, Boolean) = Nothing) As Timer
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible AndAlso (where Is Nothing OrElse where(x)))
+                               If f Is Nothing Then Return
+                               t.Stop()
+                               t.Dispose()
+                               action(f)
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    ''' <summary>Svarer på de neste MessageBox-ene (Monos MessageBoxForm) i rekkefølge, og legger titlene i shown.</summary>
+    Friend Sub AnswerMessageBoxes(ByVal shown As List(Of String), ByVal ParamArray answers As DialogResult())
+        Dim t As New Timer With {.Interval = 50}
+        Dim answered As New List(Of Form)
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm" AndAlso Not answered.Contains(x))
+                               If f Is Nothing Then Return
+                               answered.Add(f)
+                               shown.Add(f.Text)
+                               f.DialogResult = answers(answered.Count - 1)
+                               If answered.Count = answers.Length Then
+                                   t.Stop()
+                                   t.Dispose()
+                               End If
+                           End Sub
+        t.Start()
+    End Sub
+
+    ''' <summary>Svarer answer (OK) på neste MessageBox og legger tittelen i shown.</summary>
+    Friend Sub AnswerMessageBox(ByVal shown As List(Of String), Optional ByVal answer As DialogResult = DialogResult.OK)
+        AnswerMessageBoxes(shown, answer)
+    End Sub
+
+    ''' <summary>Alle kontrollene av typen under parent, i alle ledd.</summary>
+    Friend Function Find(Of T As Control)(ByVal parent As Control) As List(Of T)
+        Dim found As New List(Of T)
+        For Each c As Control In parent.Controls
+            If TypeOf c Is T Then found.Add(CType(c, T))
+            found.AddRange(Find(Of T)(c))
+        Next
+        Return found
+    End Function
+
+    ''' <summary>Første verdi spørringen gir i gjeldende database.</summary>
+    Friend Function Scalar(ByVal Sql As String) As Object
+        Using dbc As New Data.SqlClient.SqlConnection(Database.CurrentDatabase), cmd As New Data.SqlClient.SqlCommand(Sql, dbc)
+            dbc.Open()
+            Return cmd.ExecuteScalar
+        End Using
+    End Function
+
+    ''' <summary>Kontrollen med navnet under parent, i alle ledd.</summary>
+    Friend Function Find(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
+        Return CType(parent.Controls.Find(name, True)(0), T)
+    End Function
+
+    ''' <summary>
+    ''' Tar imot utskriftsjobben action gir på 127.0.0.1:9100, der CUPS-køen "Fil" sender, og gir den som
+    ''' tekst. Porten deles med andre tester, så det ventes til den er ledig; jobber som ligger igjen i
+    ''' køen slettes først, og med contains hoppes jobber uten den teksten over.
+    ''' </summary>
+    Friend Function PrintJob(ByVal action As Action, Optional ByVal contains As String = Nothing) As String
+        Dim printer As Net.Sockets.TcpListener
+        Dim until = Date.Now.AddMinutes(3)
+        Do
+            printer = New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 9100)
+            Try
+                printer.Start()
+                Exit Do
+            Catch ex As Net.Sockets.SocketException When Date.Now < until
+                Threading.Thread.Sleep(500)
+            End Try
+        Loop
+        Try
+            ' Jobber andre tester har lagt i køen, kommer ellers først.
+            Process.Start("cancel", "-a").WaitForExit()
+            Dim job = Threading.Tasks.Task.Run(Function()
+                                                    Do
+                                                        Using c = printer.AcceptTcpClient(), s = c.GetStream(), ms As New IO.MemoryStream
+                                                            s.CopyTo(ms)
+                                                            Dim got = Text.Encoding.UTF8.GetString(ms.ToArray)
+                                                            If contains Is Nothing OrElse got.Contains(contains) Then Return got
+                                                        End Using
+                                                    Loop
+                                                End Function)
+            action()
+            Assert.True(job.Wait(60000), "the printer got no job")
+            Return job.Result
+        Finally
+            printer.Stop()
+        End Try
+    End Function
 End Module

@@ -10,40 +10,9 @@ Imports PCKBO
 ''' </summary>
 Public Class TillPartsTests
 
-    Private Shared Sub NewDatabase()
-        Dim s = Environment.GetEnvironmentVariable("GALDEREL_TEST_SERVER")
-        Dim cs = If(String.IsNullOrEmpty(s), "Server=127.0.0.1;User=sa;Password=Galderel1!", s) & ";Database=L" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(cs), Database.DataBaseName(cs), Database.UserName(cs), Database.Password(cs))
-        Setup.ResetShared()
-        PCKBO.Convert.CheckDatabase()
-    End Sub
-
-    Private Shared Sub Pump()
-        For i = 1 To 5
-            Application.DoEvents()
-        Next
-    End Sub
-
-    Private Shared Function Named(Of T As Control)(ByVal parent As Control, ByVal Name As String) As T
-        Return CType(parent.Controls.Find(Name, True).Single, T)
-    End Function
-
     Private Shared Function Texts(ByVal c As Control) As String
         Return c.Text & " " & String.Join(" ", c.Controls.Cast(Of Control).Select(Function(x) Texts(x)))
     End Function
-
-    ''' <summary>Kjører action på neste synlige skjema av typen når det vises (modalt).</summary>
-    Private Shared Sub WhenShown(Of TForm As Form)(ByVal action As Action(Of TForm))
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible AndAlso x.Modal)
-                               If f Is Nothing Then Return
-                               t.Stop()
-                               t.Dispose()
-                               action(f)
-                           End Sub
-        t.Start()
-    End Sub
 
     ''' <summary>Lukker neste modale melding og gir teksten i den.</summary>
     Private Shared Function CloseNextMessage() As Func(Of String)
@@ -51,7 +20,7 @@ Public Class TillPartsTests
         WhenShown(Of Form)(Sub(f)
                                shown = Texts(f)
                                f.Close()
-                           End Sub)
+                           End Sub, Function(f) f.Modal)
         Return Function() shown
     End Function
 
@@ -105,12 +74,12 @@ Public Class TillPartsTests
             frm.Show()
             Pump()
             Assert.Equal("Linjeinfo", frm.Text)
-            Assert.Equal("A1", Named(Of TextBox)(frm, "TextBox1").Text)
-            Assert.Equal("5", Named(Of TextBox)(frm, "TextBox12").Text)
+            Assert.Equal("A1", Find(Of TextBox)(frm, "TextBox1").Text)
+            Assert.Equal("5", Find(Of TextBox)(frm, "TextBox12").Text)
             ' Bestillingsdato pluss varens leveringstid (7 dager).
-            Assert.Equal("Bekreftet inn på lager " & orderDate.AddDays(7).ToString("d"), Named(Of Label)(frm, "Label5").Text)
+            Assert.Equal("Bekreftet inn på lager " & orderDate.AddDays(7).ToString("d"), Find(Of Label)(frm, "Label5").Text)
 
-            Dim comment = Named(Of TextBox)(frm, "TextBox11")
+            Dim comment = Find(Of TextBox)(frm, "TextBox11")
             comment.Text = "Hentes fredag"
             comment.DataBindings("Text").WriteValue()
             Assert.Equal("Hentes fredag", line.Info)
@@ -135,8 +104,8 @@ Public Class TillPartsTests
             frm.OrderLine = LineOf(New Order, "B1")
             frm.Show()
             Pump()
-            Assert.False(Named(Of Label)(frm, "Label5").Visible)
-            Assert.False(Named(Of TextBox)(frm, "TextBox12").Visible)
+            Assert.False(Find(Of Label)(frm, "Label5").Visible)
+            Assert.False(Find(Of TextBox)(frm, "TextBox12").Visible)
         End Using
     End Sub
 
@@ -153,11 +122,11 @@ Public Class TillPartsTests
             frm.OrderLine = line
             frm.Show()
             Pump()
-            WhenShown(Of Form)(Sub(f) f.Controls.Find("FlowLayoutPanel1", True).Single.Controls.Cast(Of Button).Single(Function(b) b.Text = "Verksted").PerformClick())
-            Named(Of Button)(frm, "Button5").PerformClick()
+            WhenShown(Of Form)(Sub(f) f.Controls.Find("FlowLayoutPanel1", True).Single.Controls.Cast(Of Button).Single(Function(b) b.Text = "Verksted").PerformClick(), Function(f) f.Modal)
+            Find(Of Button)(frm, "Button5").PerformClick()
             Pump()
             Assert.Equal("Verksted", line.Department.Name)
-            Assert.Equal("Verksted", Named(Of TextBox)(frm, "TextBox5").Text)
+            Assert.Equal("Verksted", Find(Of TextBox)(frm, "TextBox5").Text)
         End Using
     End Sub
 
@@ -178,14 +147,14 @@ Public Class TillPartsTests
             Dim total As String = Nothing
             WhenShown(Of GaldeRel.StockDetailsForm)(Sub(f)
                                                         Application.DoEvents()
-                                                        Dim grid = Named(Of DataGridView)(f, "DataGridView1")
+                                                        Dim grid = Find(Of DataGridView)(f, "DataGridView1")
                                                         For Each r As DataGridViewRow In grid.Rows
                                                             rows.Add(CStr(r.Cells("Location").FormattedValue) & "=" & CInt(r.Cells("AvailableStock").Value))
                                                         Next
-                                                        total = f.Text & ": " & Named(Of Label)(f, "Label2").Text
+                                                        total = f.Text & ": " & Find(Of Label)(f, "Label2").Text
                                                         f.Close()
-                                                    End Sub)
-            Named(Of Button)(frm, "Button4").PerformClick()
+                                                    End Sub, Function(f) f.Modal)
+            Find(Of Button)(frm, "Button4").PerformClick()
             Assert.Equal(7D, Decimal.Parse(total.Substring("Lagerdetaljer: Totalt disponibelt: ".Length)))
             Assert.Equal(2, rows.Count)
             Assert.EndsWith("=4", rows(0))
@@ -212,21 +181,21 @@ Public Class TillPartsTests
             frm.OrderLine = package
             frm.Show()
             Pump()
-            Assert.True(Named(Of Button)(frm, "Button8").Visible)
+            Assert.True(Find(Of Button)(frm, "Button8").Visible)
             Dim articles As New List(Of String)
             Dim nestedButton As New List(Of Boolean)
             WhenShown(Of GaldeRel.SubOrderLinesForm)(Sub(f)
                                                          Application.DoEvents()
-                                                         Dim grid = Named(Of DataGridView)(f, "DataGridView1")
+                                                         Dim grid = Find(Of DataGridView)(f, "DataGridView1")
                                                          For Each r As DataGridViewRow In grid.Rows
                                                              articles.Add(CStr(r.Cells("ArticleNo").Value))
                                                              grid.CurrentCell = r.Cells("ArticleNo")
                                                              Application.DoEvents()
-                                                             nestedButton.Add(Named(Of Button)(f, "Button3").Visible)
+                                                             nestedButton.Add(Find(Of Button)(f, "Button3").Visible)
                                                          Next
                                                          f.Close()
-                                                     End Sub)
-            Named(Of Button)(frm, "Button8").PerformClick()
+                                                     End Sub, Function(f) f.Modal)
+            Find(Of Button)(frm, "Button8").PerformClick()
             Assert.Equal({"A1", "B1"}, articles)
             Assert.Equal({False, True}, nestedButton)
         End Using
@@ -238,10 +207,10 @@ Public Class TillPartsTests
         Using frm As New GaldeRel.ProjectFormTouch
             frm.Show()
             Pump()
-            Dim name = Named(Of TextBox)(frm, "TextBox2")
+            Dim name = Find(Of TextBox)(frm, "TextBox2")
             name.Text = "Tak på låven"
             name.DataBindings("Text").WriteValue()
-            Named(Of Button)(frm, "Button2").PerformClick()
+            Find(Of Button)(frm, "Button2").PerformClick()
             Assert.True(frm.Project.ID > 0)
             Dim saved As New Project(frm.Project.ID)
             Assert.Equal("Tak på låven", saved.Name)
@@ -255,10 +224,10 @@ Public Class TillPartsTests
         Using frm As New GaldeRel.ProjectFormTouch
             frm.Show()
             Pump()
-            Dim name = Named(Of TextBox)(frm, "TextBox2")
+            Dim name = Find(Of TextBox)(frm, "TextBox2")
             name.Text = "Utkast"
             name.DataBindings("Text").WriteValue()
-            Dim close = Named(Of Button)(frm, "Button1")
+            Dim close = Find(Of Button)(frm, "Button1")
             Assert.Equal("Avbryt", close.Text)
             close.PerformClick()
             Assert.True(frm.Visible)
@@ -278,13 +247,13 @@ Public Class TillPartsTests
         Using frm As New GaldeRel.MakePackageForm(order, "Pakke", 120D, 3, New Setup)
             frm.Show()
             Pump()
-            Dim scan = Named(Of TextBox)(frm, "TextBox2")
+            Dim scan = Find(Of TextBox)(frm, "TextBox2")
             scan.Text = "A1"
             KeyDown(scan, Keys.Enter)
             scan.Text = "2*B1"
             KeyDown(scan, Keys.Enter)
             Assert.Equal(0, order.OrderLines.Count)
-            Named(Of Button)(frm, "Button1").PerformClick()
+            Find(Of Button)(frm, "Button1").PerformClick()
         End Using
         Assert.Equal(2, order.OrderLines.Count)
         Assert.Equal(2D, order.OrderLines(1).Count)
@@ -300,11 +269,11 @@ Public Class TillPartsTests
         Using frm As New GaldeRel.MakePackageForm(order, "Pakke", 120D, 3, New Setup)
             frm.Show()
             Pump()
-            Dim scan = Named(Of TextBox)(frm, "TextBox2")
+            Dim scan = Find(Of TextBox)(frm, "TextBox2")
             scan.Text = "2*A1"
             KeyDown(scan, Keys.Enter)
             Dim message = CloseNextMessage()
-            Named(Of Button)(frm, "Button1").PerformClick()
+            Find(Of Button)(frm, "Button1").PerformClick()
             Assert.Contains("Pakken må inneholde 3 varelinjer", message())
             Assert.True(frm.Visible)
         End Using
@@ -319,11 +288,11 @@ Public Class TillPartsTests
         Using frm As New GaldeRel.MakePackageForm(order, "Pakke", 12.34D, 0, New Setup)
             frm.Show()
             Pump()
-            Dim scan = Named(Of TextBox)(frm, "TextBox2")
+            Dim scan = Find(Of TextBox)(frm, "TextBox2")
             ' Prefiks 20: de fire sifrene før kontrollsifferet er beløpet i øre.
             scan.Text = "201234561234" & Ean.CheckDigit("201234561234")
             KeyDown(scan, Keys.Enter)
-            Named(Of Button)(frm, "Button1").PerformClick()
+            Find(Of Button)(frm, "Button1").PerformClick()
         End Using
         Dim line = order.OrderLines.Single
         Assert.Equal("123456", line.ArticleNo)

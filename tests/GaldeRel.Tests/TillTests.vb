@@ -9,33 +9,6 @@ Imports PCKBO
 ''' </summary>
 Public Class TillTests
 
-    Private Shared Sub NewDatabase()
-        Dim s = Environment.GetEnvironmentVariable("GALDEREL_TEST_SERVER")
-        Dim cs = If(String.IsNullOrEmpty(s), "Server=127.0.0.1;User=sa;Password=Galderel1!", s) & ";Database=K" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(cs), Database.DataBaseName(cs), Database.UserName(cs), Database.Password(cs))
-        Setup.ResetShared()
-        PCKBO.Convert.CheckDatabase()
-    End Sub
-
-    Private Shared Sub Pump()
-        For i = 1 To 5
-            Application.DoEvents()
-        Next
-    End Sub
-
-    ''' <summary>Kjører action på neste synlige skjema av typen når det vises (modalt).</summary>
-    Private Shared Sub WhenShown(Of TForm As Form)(ByVal action As Action(Of TForm))
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible)
-                               If f Is Nothing Then Return
-                               t.Stop()
-                               t.Dispose()
-                               action(f)
-                           End Sub
-        t.Start()
-    End Sub
-
     ''' <summary>
     ''' Mva 25 %, varene 100 (100 kr, strekkode 0012345678905) og 200 (200 kr), kontantkunde 1,
     ''' kunden 2 og selgeren Kari uten passord.
@@ -84,10 +57,6 @@ Public Class TillTests
         Return till
     End Function
 
-    Private Shared Function Ctl(Of T As Control)(ByVal f As Form, ByVal name As String) As T
-        Return CType(f.Controls.Find(name, True)(0), T)
-    End Function
-
     Private Shared Function Prop(Of T)(ByVal o As Object, ByVal name As String) As T
         Return CType(o.GetType.GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).GetValue(o), T)
     End Function
@@ -106,8 +75,8 @@ Public Class TillTests
 
     ''' <summary>Skriver i varefeltet og trykker Enter.</summary>
     Private Shared Sub Scan(ByVal till As GaldeRel.orderform, ByVal text As String)
-        Ctl(Of TextBox)(till, "TextBox2").Text = text
-        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Ctl(Of TextBox)(till, "TextBox2"), {New KeyEventArgs(Keys.Enter)})
+        Find(Of TextBox)(till, "TextBox2").Text = text
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Find(Of TextBox)(till, "TextBox2"), {New KeyEventArgs(Keys.Enter)})
         Pump()
     End Sub
 
@@ -120,7 +89,7 @@ Public Class TillTests
             Assert.True(dtg.Fetch("MachineType=" & CInt(MachineType.Ordercomputer)))
             Assert.Equal(2000D, dtg.CashBalance)
             Assert.Equal("Kari", till.mOrder.Employee.Name)
-            Assert.Equal("Kari", Ctl(Of TextBox)(till, "TextBox4").Text)
+            Assert.Equal("Kari", Find(Of TextBox)(till, "TextBox4").Text)
         End Using
     End Sub
 
@@ -145,7 +114,7 @@ Public Class TillTests
             Assert.Equal(180D, till.mOrder.OrderLines(1).Amount)
             Assert.Equal(430D, till.mOrder.Amount)
 
-            Dim grid = Ctl(Of DataGridView)(till, "DataGridView1")
+            Dim grid = Find(Of DataGridView)(till, "DataGridView1")
             grid.CurrentCell = grid.Rows(0).Cells("ArticleNo")
             [Call](till, "Button5_Click", till, EventArgs.Empty)
             Assert.Equal(1, till.mOrder.OrderLines.Count)
@@ -153,10 +122,10 @@ Public Class TillTests
 
             Dim c As New Customer
             Assert.True(c.Fetch("Name='Ola Nordmann'"))
-            Ctl(Of TextBox)(till, "TextBox1").Text = CStr(c.CustomerNo)
-            GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Ctl(Of TextBox)(till, "TextBox1"), {New KeyEventArgs(Keys.Enter)})
+            Find(Of TextBox)(till, "TextBox1").Text = CStr(c.CustomerNo)
+            GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Find(Of TextBox)(till, "TextBox1"), {New KeyEventArgs(Keys.Enter)})
             Assert.Equal(c.ID, till.mOrder.Customer.ID)
-            Assert.Equal("Ola Nordmann", Ctl(Of TextBox)(till, "TextBox3").Text)
+            Assert.Equal("Ola Nordmann", Find(Of TextBox)(till, "TextBox3").Text)
         End Using
     End Sub
 

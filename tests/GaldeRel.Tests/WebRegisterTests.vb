@@ -12,14 +12,6 @@ Imports PCKBO
 ''' </summary>
 Public Class WebRegisterTests
 
-    Private Shared Sub NewDatabase()
-        Dim s = Environment.GetEnvironmentVariable("GALDEREL_TEST_SERVER")
-        Dim cs = If(String.IsNullOrEmpty(s), "Server=127.0.0.1;User=sa;Password=Galderel1!", s) & ";Database=W" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(cs), Database.DataBaseName(cs), Database.UserName(cs), Database.Password(cs))
-        Setup.ResetShared()
-        PCKBO.Convert.CheckDatabase()
-    End Sub
-
     ''' <summary>Vare med 25 % mva (Vat1) og 15 % alternativ mva (Vat2).</summary>
     Private Shared Function NewArticle(ByVal ArticleNo As String, ByVal NetPrice As Decimal) As Article
         Dim v1 As New Vat With {.Name = "Høy", .Percentage = 25}
@@ -52,19 +44,6 @@ Public Class WebRegisterTests
     Private Shared Function OrderOf(ByVal wrapper As Object) As Order
         Return CType(wrapper.GetType.GetProperty("mOrder", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(wrapper), Order)
     End Function
-
-    ''' <summary>Svarer på neste MessageBox (Monos MessageBoxForm) med answer og legger tittelen i shown.</summary>
-    Private Shared Sub AnswerMessageBox(ByVal shown As List(Of String), ByVal answer As DialogResult)
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm")
-                               If f Is Nothing Then Return
-                               t.Stop()
-                               shown.Add(f.Text)
-                               f.DialogResult = answer
-                           End Sub
-        t.Start()
-    End Sub
 
     ''' <summary>
     ''' Kjører action på en egen STA-tråd, som Navigation gjør med kassen: lisensløkken avslutter med
@@ -185,6 +164,40 @@ Public Class WebRegisterTests
                             Assert.Equal(50D, lines(1).Amount)
                         End Using
                     End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Vekten webkassen åpner selv fra oppsettet (WeightPort m.m.) når en vare telles fra vekta. Monos
+    ''' SerialPort kan ikke åpne en pseudoterminal, så vektens stand-in (stubs/Scale) nås på "vert:port".
+    ''' </summary>
+    <Fact>
+    Public Sub An_article_counted_from_the_scale_gets_the_weight_read_from_the_scale_in_the_setup()
+        NewDatabase()
+        Dim a = NewArticle("100", 100)
+        a.CountFromScale = True
+        a.Save()
+        Using scale As New Global.Scale.ScaleDevice With {.Weight = 1.234D}
+            Dim s As New Setup With {.WeightInUse = True, .WeightPort = scale.Port, .WeightCommand = "W", .WeightSendSuffix = "\r", .WeightReceiveTerminator = "\r", .WeightReadTimeout = 2000, .WeightReadRetries = 2}
+            s.Save()
+            ' Som i programmet er kassens tråd ikke den første med skjemaer (Navigations er det).
+            OnStaThread(Sub() WindowsFormsSynchronizationContext.AutoInstall = True)
+            Try
+                OnStaThread(Sub()
+                                Using f As New GaldeRel.WebRegister("about:blank")
+                                    Dim w = CType(CType(f.Controls.Find("WebBrowser1", True)(0), WebBrowser).ObjectForScripting, GaldeRel.WebRegister.OrderWrapper)
+                                    ' Uten svar fra vekta venter ReadWeightForm på inntasting; da lukkes den.
+                                    Dim guard As New Timer With {.Interval = 20000}
+                                    AddHandler guard.Tick, Sub() Application.OpenForms.OfType(Of GaldeRel.ReadWeightForm).FirstOrDefault()?.Close()
+                                    guard.Start()
+                                    Assert.Equal(1.234D, CDec(w.AddOrderLine2b("100", 1)))
+                                    guard.Stop()
+                                    Assert.Equal(154.25D, OrderOf(w).Amount)
+                                End Using
+                            End Sub)
+            Finally
+                Weight.close()
+            End Try
+        End Using
     End Sub
 
     <Fact>

@@ -146,39 +146,4 @@ Public Class WebshopTests
     Private Shared Function Rows(ByVal grid As DataGridView) As Integer
         Return grid.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow)
     End Function
-
-    Private Shared Function Find(Of T As Control)(ByVal f As Control, ByVal name As String) As T
-        Return CType(f.Controls.Find(name, True)(0), T)
-    End Function
-
-    ''' <summary>Kjører action på neste synlige skjema av typen når det vises (modalt).</summary>
-    Private Shared Sub WhenShown(Of TForm As Form)(ByVal action As Action(Of TForm))
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible)
-                               If f Is Nothing Then Return
-                               t.Stop()
-                               t.Dispose()
-                               action(f)
-                           End Sub
-        t.Start()
-    End Sub
-
-    ''' <summary>Svarer på de neste meldingsboksene (Monos MessageBoxForm) i rekkefølge og legger titlene i shown.</summary>
-    Private Shared Sub AnswerMessageBoxes(ByVal shown As List(Of String), ByVal ParamArray answers As DialogResult())
-        Dim t As New Timer With {.Interval = 50}
-        Dim answered As New List(Of Form)
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm" AndAlso Not answered.Contains(x))
-                               If f Is Nothing Then Return
-                               answered.Add(f)
-                               shown.Add(f.Text)
-                               f.DialogResult = answers(answered.Count - 1)
-                               If answered.Count = answers.Length Then
-                                   t.Stop()
-                                   t.Dispose()
-                               End If
-                           End Sub
-        t.Start()
-    End Sub
 End Class
