@@ -87,6 +87,8 @@ Public Class Navigation
         End Try
 
         Dim TheSetup As New Setup
+        ' Første start på en ny database: oppsettet får sin rad (CheckDatabase lager den ikke).
+        If TheSetup.ID = 0 Then TheSetup.DbVersion = Convert.DatabaseVersion.ToString : TheSetup.Save()
         _LicenceRefused = (New Licence).CheckLicence(TheSetup) <> Licence.LicenceState.Valid OrElse
             Not (Licence.VerifyLogin(Database.CurrentDatabase, My.Computer.Name, My.User.Name) OrElse (New Licence).Login(TheSetup))
         If LicenceRefused Then

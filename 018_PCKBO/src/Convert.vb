@@ -30,9 +30,9 @@ Public Class Convert
     End Function
 
     ''' <summary>
-    ''' Oppretter manglende tabeller og kolonner i gjeldende database, sørger for at Setup har
-    ''' sin rad og skriver databaseversjonen. Returnerer meldinger til brukeren (tom når alt gikk
-    ''' greit).
+    ''' Oppretter manglende tabeller og kolonner i gjeldende database og skriver databaseversjonen
+    ''' i Setup-raden (en ny database får raden når programmet først lagrer oppsettet). Returnerer
+    ''' meldinger til brukeren (tom når alt gikk greit).
     ''' </summary>
     Public Shared Function CheckDatabase() As String
         RaiseEvent StatusChanged("Oppdaterer tabeller")
@@ -100,8 +100,8 @@ Public Class Convert
         Database.UpdateTable("BookingAccountMappings", BookingAccountMapping.Columns)
         Database.UpdateTable("ResourceAllocationGroup1s", ResourceAllocationGroup1.Columns)
         Database.UpdateTable("ResourceAllocationGroup2s", ResourceAllocationGroup2.Columns)
-        Database.UpdateTable("ResourceAllocationStatus1s", ResourceAllocationStatus1.Columns)
-        Database.UpdateTable("ResourceAllocationStatus2s", ResourceAllocationStatus2.Columns)
+        Database.UpdateTable("ResourceAllocationStatus1", ResourceAllocationStatus1.Columns)
+        Database.UpdateTable("ResourceAllocationStatus2", ResourceAllocationStatus2.Columns)
         Database.UpdateTable("Resources", Resource.Columns)
         Database.UpdateTable("OrderNotificationPrograms", OrderNotificationProgram.Columns)
         Database.UpdateTable("ValidCustomerArticleGroup2s", ValidCustomerArticleGroup2.Columns)
@@ -146,10 +146,14 @@ Public Class Convert
         Database.UpdateTable("CustomFormats", CustomFormats.Columns)
         Database.UpdateTable("SignatureLogs", SignatureLog.Columns)
         Database.UpdateTable("CustomerDiscounts", CustomerDiscount.Columns)
+        Database.UpdateTable("ButtonMaps", ButtonMapTable.Columns)
+        Database.UpdateTable("MapButtons", ButtonMapTable.ButtonColumns)
+        ' Tabeller i kopilisten til Database.CopyDatabaseWithNoHistory som ingen kode gir kolonner; de får bare nøkkelen.
+        For Each Table In {"PurchaseLists", "PurchaseListItems", "SetupFactoring", "RoundingRules", "PrintFields", "OrderTemplateAutoFields", "VatRules", "ResourceAvailability", "ResourceUnavailability", "OrderLineArticleNoSearchOrders"}
+            Database.UpdateTable(Table, {New ColumnDef(Table.TrimEnd("s"c) & "ID", "int", True, False, String.Empty)})
+        Next
 
-        Dim TheSetup As New Setup
-        TheSetup.DbVersion = DatabaseVersion.ToString
-        TheSetup.Save()
+        Database.SetDbVersion(DatabaseVersion)
         Return String.Empty
     End Function
 

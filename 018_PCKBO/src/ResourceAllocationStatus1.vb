@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports PELLANOR
 
 ''' <summary>
-''' Ressursstatus 1 for ressursreservasjoner (tabellen ResourceAllocationStatus1s).
+''' Ressursstatus 1 for ressursreservasjoner (tabellen ResourceAllocationStatus1).
 ''' </summary>
 <PCKClass("Name", "Name", "Ressursstatus 1", "Ressursstatuser 1")>
 Public Class ResourceAllocationStatus1
@@ -65,7 +65,7 @@ Public Class ResourceAllocationStatus1
 
     Protected Overrides Sub DeleteMe()
         ResetSqlConnection()
-        Using cmd As New SqlCommand("delete from ResourceAllocationStatus1s where ResourceAllocationStatus1ID=@ResourceAllocationStatus1ID", SqlCon)
+        Using cmd As New SqlCommand("delete from ResourceAllocationStatus1 where ResourceAllocationStatus1ID=@ResourceAllocationStatus1ID", SqlCon)
             cmd.Parameters.AddWithValue("ResourceAllocationStatus1ID", mID)
             SqlCon.Open()
             Try
@@ -80,7 +80,7 @@ Public Class ResourceAllocationStatus1
         If SqlReader Is Nothing Then
             ResetSqlConnection()
             SqlCon.Open()
-            Dim cmd As New SqlCommand("select ResourceAllocationStatus1ID, Name from ResourceAllocationStatus1s" & If(String.IsNullOrEmpty(filter), "", " where " & filter) & If(filter IsNot Nothing AndAlso filter.ToLower.Contains("order by"), "", " order by ResourceAllocationStatus1ID"), SqlCon)
+            Dim cmd As New SqlCommand("select ResourceAllocationStatus1ID, Name from ResourceAllocationStatus1" & If(String.IsNullOrEmpty(filter), "", " where " & filter) & If(filter IsNot Nothing AndAlso filter.ToLower.Contains("order by"), "", " order by ResourceAllocationStatus1ID"), SqlCon)
             SqlReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
         End If
         Dim found = SqlReader.Read()
@@ -102,9 +102,9 @@ Public Class ResourceAllocationStatus1
         ResetSqlConnection()
         Using cmd As SqlCommand = SqlCon.CreateCommand
             If mID = 0 Then
-                cmd.CommandText = "insert into ResourceAllocationStatus1s (Name) values (@Name); select cast(scope_identity() as int)"
+                cmd.CommandText = "insert into ResourceAllocationStatus1 (Name) values (@Name); select cast(scope_identity() as int)"
             Else
-                cmd.CommandText = "update ResourceAllocationStatus1s set Name=@Name where ResourceAllocationStatus1ID=@ResourceAllocationStatus1ID; select @ResourceAllocationStatus1ID"
+                cmd.CommandText = "update ResourceAllocationStatus1 set Name=@Name where ResourceAllocationStatus1ID=@ResourceAllocationStatus1ID; select @ResourceAllocationStatus1ID"
             End If
             cmd.Parameters.AddWithValue("ResourceAllocationStatus1ID", mID)
             cmd.Parameters.AddWithValue("Name", If(mName, String.Empty))

@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports PELLANOR
 
 ''' <summary>
-''' Ressursstatus 2 for ressursreservasjoner (tabellen ResourceAllocationStatus2s).
+''' Ressursstatus 2 for ressursreservasjoner (tabellen ResourceAllocationStatus2).
 ''' </summary>
 <PCKClass("Name", "Name", "Ressursstatus 2", "Ressursstatuser 2")>
 Public Class ResourceAllocationStatus2
@@ -65,7 +65,7 @@ Public Class ResourceAllocationStatus2
 
     Protected Overrides Sub DeleteMe()
         ResetSqlConnection()
-        Using cmd As New SqlCommand("delete from ResourceAllocationStatus2s where ResourceAllocationStatus2ID=@ResourceAllocationStatus2ID", SqlCon)
+        Using cmd As New SqlCommand("delete from ResourceAllocationStatus2 where ResourceAllocationStatus2ID=@ResourceAllocationStatus2ID", SqlCon)
             cmd.Parameters.AddWithValue("ResourceAllocationStatus2ID", mID)
             SqlCon.Open()
             Try
@@ -80,7 +80,7 @@ Public Class ResourceAllocationStatus2
         If SqlReader Is Nothing Then
             ResetSqlConnection()
             SqlCon.Open()
-            Dim cmd As New SqlCommand("select ResourceAllocationStatus2ID, Name from ResourceAllocationStatus2s" & If(String.IsNullOrEmpty(filter), "", " where " & filter) & If(filter IsNot Nothing AndAlso filter.ToLower.Contains("order by"), "", " order by ResourceAllocationStatus2ID"), SqlCon)
+            Dim cmd As New SqlCommand("select ResourceAllocationStatus2ID, Name from ResourceAllocationStatus2" & If(String.IsNullOrEmpty(filter), "", " where " & filter) & If(filter IsNot Nothing AndAlso filter.ToLower.Contains("order by"), "", " order by ResourceAllocationStatus2ID"), SqlCon)
             SqlReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
         End If
         Dim found = SqlReader.Read()
@@ -102,9 +102,9 @@ Public Class ResourceAllocationStatus2
         ResetSqlConnection()
         Using cmd As SqlCommand = SqlCon.CreateCommand
             If mID = 0 Then
-                cmd.CommandText = "insert into ResourceAllocationStatus2s (Name) values (@Name); select cast(scope_identity() as int)"
+                cmd.CommandText = "insert into ResourceAllocationStatus2 (Name) values (@Name); select cast(scope_identity() as int)"
             Else
-                cmd.CommandText = "update ResourceAllocationStatus2s set Name=@Name where ResourceAllocationStatus2ID=@ResourceAllocationStatus2ID; select @ResourceAllocationStatus2ID"
+                cmd.CommandText = "update ResourceAllocationStatus2 set Name=@Name where ResourceAllocationStatus2ID=@ResourceAllocationStatus2ID; select @ResourceAllocationStatus2ID"
             End If
             cmd.Parameters.AddWithValue("ResourceAllocationStatus2ID", mID)
             cmd.Parameters.AddWithValue("Name", If(mName, String.Empty))

@@ -1,31 +1,10 @@
-Imports System.Data.SqlClient
+﻿Imports System.Data.SqlClient
 Imports PELLANOR
 
 ''' <summary>
 ''' Programinnstillinger og databaseverktøy: fri spørring, taxfree-oppsett, backup og tilbakelegging.
 ''' </summary>
 Public Class SetupFormTests
-
-    Private Shared Sub NewDatabase()
-        Dim s = Environment.GetEnvironmentVariable("GALDEREL_TEST_SERVER")
-        Dim cs = If(String.IsNullOrEmpty(s), "Server=127.0.0.1;User=sa;Password=Galderel1!", s) & ";Database=U" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(cs), Database.DataBaseName(cs), Database.UserName(cs), Database.Password(cs))
-        PCKBO.Setup.ResetShared()
-        PCKBO.Convert.CheckDatabase()
-    End Sub
-
-    Private Shared Function Control(Of T As Control)(ByVal f As Form, ByVal name As String) As T
-        Return CType(f.Controls.Find(name, True).Single, T)
-    End Function
-
-    Private Shared Function Scalar(ByVal sql As String) As Object
-        Using dbc As New SqlConnection(Database.CurrentDatabase)
-            dbc.Open()
-            Using cmd As New SqlCommand(sql, dbc)
-                Return cmd.ExecuteScalar
-            End Using
-        End Using
-    End Function
 
     ''' <summary>
     ''' Svarer på meldingsbokser mens testen kjører: Ja der det spørres, ellers lukkes de
@@ -43,19 +22,11 @@ Public Class SetupFormTests
         Return t
     End Function
 
-    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
-        Dim until = Now.AddSeconds(10)
-        Do Until condition() OrElse Now > until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-    End Sub
-
     ''' <summary>
     ''' Velger fanene kontrollen ligger på, slik brukeren gjør før hun endrer den.
     ''' </summary>
     Private Shared Function OnTab(Of T As Control)(ByVal f As Form, ByVal name As String) As T
-        Dim c = Control(Of T)(f, name)
+        Dim c = Find(Of T)(f, name)
         Dim p = c.Parent
         Dim pages As New List(Of TabPage)
         While p IsNot Nothing
@@ -91,7 +62,7 @@ Public Class SetupFormTests
                 OnTab(Of CheckBox)(f, "CheckBox37").Checked = True
                 OnTab(Of TextBox)(f, "TextBox88").Text = "K:\Kodabas"
                 OnTab(Of TextBox)(f, "TextBox18").Text = "1000"
-                Control(Of Button)(f, "Button1").PerformClick()
+                Find(Of Button)(f, "Button1").PerformClick()
             End Using
             Dim s As New PCKBO.Setup
             Assert.Equal("Storgata 1", s.VisitingAddress)
@@ -124,7 +95,7 @@ Public Class SetupFormTests
                 f.Show()
                 Pump()
                 OnTab(Of TextBox)(f, "TextBox33").Text = "Ikke lagret"
-                Control(Of Button)(f, "Button2").PerformClick()
+                Find(Of Button)(f, "Button2").PerformClick()
             End Using
         End Using
         Assert.NotEqual("Ikke lagret", New PCKBO.Setup().Name)
@@ -151,10 +122,10 @@ Public Class SetupFormTests
             Using closer = CloseMessageBoxes()
                 Using f As New GaldeRel.ExternalLoginsForm
                     f.Show()
-                    Dim grid1 = Control(Of DataGridView)(f, "DataGridViewRemap1")
-                    Dim grid2 = Control(Of DataGridView)(f, "DataGridViewRemap2")
-                    Dim grid3 = Control(Of DataGridView)(f, "DataGridViewRemap3")
-                    WaitFor(Function() grid2.Rows.Count > 0)
+                    Dim grid1 = Find(Of DataGridView)(f, "DataGridViewRemap1")
+                    Dim grid2 = Find(Of DataGridView)(f, "DataGridViewRemap2")
+                    Dim grid3 = Find(Of DataGridView)(f, "DataGridViewRemap3")
+                    PumpUntil(Function() grid2.Rows.Count > 0)
                     Assert.Equal("1000,demo,db", CStr(grid2.Rows(0).Cells(0).Value))
                     Assert.Equal("2026-01-01T10:00:00 4242 1#Kasse", CStr(grid3.Rows(0).Cells(0).Value))
                     Dim input As New Timer With {.Interval = 50}
@@ -167,9 +138,9 @@ Public Class SetupFormTests
                                                End If
                                            End Sub
                     input.Start()
-                    Control(Of Button)(f, "Button1").PerformClick()
+                    Find(Of Button)(f, "Button1").PerformClick()
                     input.Dispose()
-                    WaitFor(Function() grid1.Rows.Count > 0)
+                    PumpUntil(Function() grid1.Rows.Count > 0)
                     Assert.Equal("ola@example.no", CStr(grid1.Rows(0).Cells(0).Value))
                 End Using
             End Using
@@ -225,11 +196,11 @@ Public Class SetupFormTests
         NewDatabase()
         Using f As New GaldeRel.ConvertToExtraCompanyForm
             f.Show()
-            Control(Of TextBox)(f, "TextBox1").Text = "Datter AS"
-            Control(Of TextBox)(f, "TextBox4").Text = "5003"
-            Control(Of TextBox)(f, "TextBox5").Text = "BERGEN"
-            Control(Of TextBox)(f, "TextBox6").Text = "912345678"
-            Control(Of Button)(f, "Button1").PerformClick()
+            Find(Of TextBox)(f, "TextBox1").Text = "Datter AS"
+            Find(Of TextBox)(f, "TextBox4").Text = "5003"
+            Find(Of TextBox)(f, "TextBox5").Text = "BERGEN"
+            Find(Of TextBox)(f, "TextBox6").Text = "912345678"
+            Find(Of Button)(f, "Button1").PerformClick()
         End Using
         Dim s As New PCKBO.Setup
         Assert.Equal("Datter AS", s.Name)
@@ -249,8 +220,8 @@ Public Class SetupFormTests
         Using closer = CloseMessageBoxes()
             Using f As New GaldeRel.SetupClientForm
                 f.Show()
-                Control(Of TextBox)(f, "TextBox1").Text = folder
-                Control(Of TextBox)(f, "TextBox4").Text = "hk.txt"
+                Find(Of TextBox)(f, "TextBox1").Text = folder
+                Find(Of TextBox)(f, "TextBox4").Text = "hk.txt"
                 Dim favourites = CType(f.Controls.OfType(Of CheckedListBox).Last, CheckedListBox)
                 favourites.SetItemChecked(0, True)
                 f.Controls.OfType(Of Button).Single(Function(b) b.Text = "Importer nå").PerformClick()
@@ -279,16 +250,86 @@ Public Class SetupFormTests
         Assert.Equal(778, sp.EASubscriptionNo)
     End Sub
 
+    ''' <summary>
+    ''' Fri spørring: en SELECT som skrives inn, viser radene i listen; en UPDATE nektes.
+    ''' </summary>
     <Fact>
     Public Sub QueryFormRunsSelect()
         NewDatabase()
+        Dim u1 As New PCKBO.Unit With {.Name = "Stk"}
+        u1.Save()
+        Dim u2 As New PCKBO.Unit With {.Name = "Kg"}
+        u2.Save()
         Using f As New GaldeRel.QueryForm
             f.Show()
-            Control(Of TextBox)(f, "TextBox1").Text = "select count(*) as Antall from Setup"
-            Control(Of Button)(f, "Button1").PerformClick()
-            Dim grid = Control(Of DataGridView)(f, "DataGridView1")
-            Assert.Equal(1, grid.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
-            Assert.Contains("1 rader hentet", Control(Of Label)(f, "Label1").Text)
+            Find(Of TextBox)(f, "TextBox1").Text = "select Name from Units order by Name"
+            Find(Of Button)(f, "Button1").PerformClick()
+            Dim grid = Find(Of DataGridView)(f, "DataGridView1")
+            Assert.Equal({"Kg", "Stk"}, grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(0).Value)).ToArray)
+            Assert.Contains("2 rader hentet", Find(Of Label)(f, "Label1").Text)
+            Dim shown As New List(Of String)
+            AnswerMessageBox(shown)
+            Find(Of TextBox)(f, "TextBox1").Text = "update Units set Name='X'"
+            Find(Of Button)(f, "Button1").PerformClick()
+            Assert.Equal({"kan ikke kjøre update, delete eller insert"}, shown)
+        End Using
+        Assert.Equal(0, CInt(Scalar("select count(*) from Units where Name='X'")))
+    End Sub
+
+    ''' <summary>
+    ''' Ny demodatabase (Button31 under databaseverktøyene): databasen lages på serveren, tabellene
+    ''' settes opp med Convert.CheckDatabase, registrene kopieres uten historikk
+    ''' (CopyDatabaseWithNoHistory), og demofirmaet står i Setup. Programmet fortsetter på databasen
+    ''' det startet med, og knappen gjør ikke noe mer enn dette (ingen import fra en annen base).
+    ''' </summary>
+    <Fact>
+    Public Sub NewDemoDatabaseCopiesTheRegisters()
+        NewDatabase()
+        Dim unit As New PCKBO.Unit With {.Name = "Eske"}
+        unit.Save()
+        Dim original = Database.CurrentDatabase
+        Dim demo = "Demo" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Using closer = CloseMessageBoxes()
+            Using f As New GaldeRel.SetupForm
+                f.Show()
+                Pump()
+                Using input = WhenShown(Of GARSATOR.SmartInput)(Sub(i)
+                                                                     i.Controls.OfType(Of TextBox).Single.Text = demo
+                                                                     i.AcceptButton.PerformClick()
+                                                                 End Sub)
+                    OnTab(Of Button)(f, "Button31").PerformClick()
+                End Using
+                Pump()
+                Assert.Empty(Application.OpenForms.OfType(Of GARSATOR.SelectDatabase))
+            End Using
+        End Using
+        Assert.Equal(original, Database.CurrentDatabase)
+        Assert.True(Database.DbExists(demo))
+        Database.CurrentDatabase = original.Replace(Database.DataBaseName(original), demo)
+        Try
+            Assert.Equal("-= DEMO =-", CStr(Scalar("select Name from Setup")))
+            Assert.Equal(1, CInt(Scalar("select count(*) from Units where Name='Eske'")))
+        Finally
+            Database.CurrentDatabase = original
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Lenken "Hovedkontor" i Admin åpner HqSetup (hovedkontorets liste over butikkene) i en fane,
+    ''' også uten gyldig lisens.
+    ''' </summary>
+    <Fact>
+    Public Sub HqSetupOpensFromTheAdminLink()
+        NewDatabase()
+        Using closer = CloseMessageBoxes()
+            Using f As New GaldeRel.MainFormNew
+                f.Show()
+                Pump()
+                Dim link = Find(Of LinkLabel)(f, "LinkLabel5")
+                GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
+                Pump()
+                Assert.Contains(Application.OpenForms.Cast(Of Form), Function(x) TypeOf x Is GaldeRel.HqSetup)
+            End Using
         End Using
     End Sub
 
@@ -297,14 +338,14 @@ Public Class SetupFormTests
         NewDatabase()
         Using f As New GaldeRel.TaxfreeSetupForm
             f.Show()
-            Control(Of CheckBox)(f, "CheckBox1").Checked = True
-            Control(Of TextBox)(f, "TextBox1").Text = "4711"
-            Control(Of Button)(f, "Button1").PerformClick()
+            Find(Of CheckBox)(f, "CheckBox1").Checked = True
+            Find(Of TextBox)(f, "TextBox1").Text = "4711"
+            Find(Of Button)(f, "Button1").PerformClick()
         End Using
         Assert.True(PCKBO.Taxfree.IsActive)
         Using f As New GaldeRel.TaxfreeSetupForm
             f.Show()
-            Assert.Equal("4711", Control(Of TextBox)(f, "TextBox1").Text)
+            Assert.Equal("4711", Find(Of TextBox)(f, "TextBox1").Text)
         End Using
     End Sub
 

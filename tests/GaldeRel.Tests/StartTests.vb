@@ -39,6 +39,8 @@ Public Class StartTests
             Assert.True(nav.OpenDatabase(cs))
             Assert.Equal(PELLANOR.Database.DataBaseName(cs), PELLANOR.Database.DataBaseName(PELLANOR.Database.CurrentDatabase))
             Assert.True(TableExists("Setup"))
+            ' Første start gir oppsettet sin rad med databaseversjonen.
+            Assert.Equal(PCKBO.Convert.DatabaseVersion, Database.GetDbVersion)
             Assert.True(nav.LicenceRefused)
             Assert.NotNull(GaldeRel.Navigation.SharedItuForm)
 

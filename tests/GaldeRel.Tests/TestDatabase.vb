@@ -16,6 +16,8 @@ Friend Module TestDatabase
         Database.CurrentDatabase = Database.CreateDataBase(Database.ServerName(cs), Database.DataBaseName(cs), Database.UserName(cs), Database.Password(cs))
         PCKBO.Setup.ResetShared()
         PCKBO.Convert.CheckDatabase()
+        ' Som programmets første start (Navigation.OpenDatabase): oppsettet får sin rad.
+        Call New PCKBO.Setup With {.DbVersion = PCKBO.Convert.DatabaseVersion.ToString}.Save()
     End Sub
 
     Friend Function FreePort() As Integer

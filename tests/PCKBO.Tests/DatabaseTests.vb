@@ -3,7 +3,7 @@ Imports PELLANOR
 Public Class DatabaseTests
 
     <Fact>
-    Public Sub CheckDatabase_creates_the_schema_and_the_setup_row()
+    Public Sub CheckDatabase_creates_the_schema_and_writes_the_version()
         Dim cs = CreateCurrentDatabase()
         Assert.False(Convert.MustConvert())
 
@@ -12,8 +12,12 @@ Public Class DatabaseTests
         For Each t In {"Setup", "Users", "WebShops"}
             Assert.True(TableExists(cs, t), t)
         Next
+        ' Raden i Setup lages ikke her (en ny demobase får den ved kopien), men ved programmets
+        ' første start; versjonen skrives i den.
         Dim s As New Setup
-        Assert.True(s.ID > 0)
+        Assert.Equal(0, s.ID)
+        s.Save()
+        Convert.CheckDatabase()
         Assert.Equal(Convert.DatabaseVersion, Database.GetDbVersion)
         ' En ny kjøring på en oppdatert database endrer ingenting og krever ingen bekreftelse.
         Convert.CheckDatabase()

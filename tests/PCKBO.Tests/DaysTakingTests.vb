@@ -45,6 +45,8 @@ Public Class DaysTakingTests
     Private Shared Sub NewDatabase()
         CreateCurrentDatabase()
         Convert.CheckDatabase()
+        ' Som programmets første start: oppsettet får sin rad.
+        Call New Setup().Save()
         NewArticle()
     End Sub
 

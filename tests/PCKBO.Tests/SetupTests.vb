@@ -10,6 +10,8 @@ Public Class SetupTests
     Private Shared Sub NewDatabase()
         CreateCurrentDatabase()
         PCKBO.Convert.CheckDatabase()
+        ' Som programmets første start: oppsettet får sin rad.
+        Call New Setup().Save()
     End Sub
 
     <Fact>
