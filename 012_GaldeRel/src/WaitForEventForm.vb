@@ -10,6 +10,8 @@ Public Class WaitForEventForm
     Private Sub BackgroundWorker1_DoWork(sender As System.Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         ' Runs on a worker thread; the task must not touch form controls.
         mSub.Invoke()
+        ' Under Mono the completion goes to the thread that made the first form, not to this dialog's; the dialog closes through its own handle.
+        BeginInvoke(New MethodInvoker(AddressOf Close))
     End Sub
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
