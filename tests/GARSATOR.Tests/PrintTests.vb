@@ -18,6 +18,8 @@ Public Class PrintTests
         Dim printer As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 9100)
         printer.Start()
         Try
+            ' jobs other tests left in the queue would come first
+            Process.Start("cancel", "-a").WaitForExit()
             Dim job = Threading.Tasks.Task.Run(Function()
                                                     Using c = printer.AcceptTcpClient(), s = c.GetStream(), ms As New IO.MemoryStream
                                                         s.CopyTo(ms)

@@ -12,6 +12,8 @@ Public Class DeliveryTests
         Dim printer As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 9100)
         printer.Start()
         Try
+            ' Jobber andre tester har lagt i køen, kommer ellers først.
+            Process.Start("cancel", "-a").WaitForExit()
             Dim job = Threading.Tasks.Task.Run(Function()
                                                     Using c = printer.AcceptTcpClient(), s = c.GetStream(), ms As New IO.MemoryStream
                                                         s.CopyTo(ms)

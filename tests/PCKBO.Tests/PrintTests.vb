@@ -13,6 +13,8 @@ Public Class PrintTests
         Dim printer As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 9100)
         printer.Start()
         Try
+            ' Jobber andre tester har lagt i køen, kommer ellers først.
+            Process.Start("cancel", "-a").WaitForExit()
             Dim jobs = Threading.Tasks.Task.Run(Function()
                                                      Dim l As New List(Of String)
                                                      For i = 1 To Count
