@@ -113,7 +113,7 @@ Partial Public Class orderform
         Dim text = TextBox2.Text.Trim
         If text = String.Empty Then Return
         TextBox2.Text = String.Empty
-        If text.StartsWith("%%") Then
+        If text.StartsWith("%") Then
             ExecuteCommand(text)
         Else
             AddArticle(text)
@@ -701,8 +701,9 @@ Partial Public Class orderform
     End Sub
 
     ''' <summary>
-    ''' Favorittenes kommandospråk. En kommando uten %%-forstavelse er et varenr (med "antall*").
-    ''' %%d&lt;ordrenr&gt; åpner ordren, %%c&lt;kundenr&gt; setter kunden, %%e&lt;ansattnr&gt; setter
+    ''' Favorittenes kommandospråk. En kommando uten %-forstavelse er et varenr (med "antall*").
+    ''' %K&lt;kundenr&gt; (kundens favoritt og kundeetikett) setter kunden, %Hg[,t] viser favorittgruppe g
+    ''' med fane t (som i PriceCheckForm), %%d&lt;ordrenr&gt; åpner ordren, %%e&lt;ansattnr&gt; setter
     ''' selgeren, %%r&lt;tekst&gt; setter referansen, %%p&lt;pris&gt; og %%a&lt;antall&gt; og
     ''' %%%&lt;rabatt&gt; endrer siste linje, %%n gir ny ordre, %%k parkerer, %%s lagrer
     ''' kredittordre.
@@ -710,7 +711,21 @@ Partial Public Class orderform
     Friend Sub ExecuteCommand(ByVal Command As String)
         If String.IsNullOrWhiteSpace(Command) Then Return
         Command = Command.Trim
-        If Not Command.StartsWith("%%") OrElse Command.Length < 3 Then
+        If Command.StartsWith("%K") Then
+            If Integer.TryParse(Command.Substring(2), Nothing) Then mOrder.Customer.CustomerNo = CInt(Command.Substring(2))
+            Return
+        ElseIf Command.StartsWith("%H") Then
+            Dim gt = Command.Substring(2).Split(","c)
+            Dim group, tab As Integer
+            Integer.TryParse(gt(0), group)
+            If gt.Length > 1 Then Integer.TryParse(gt(1), tab)
+            If group >= 0 AndAlso group <= 20 AndAlso group <> Favourites1.Group Then
+                Favourites1.Group = group
+                Favourites1.Fill()
+            End If
+            Favourites1.SelectTab(tab)
+            Return
+        ElseIf Not Command.StartsWith("%%") OrElse Command.Length < 3 Then
             AddArticle(Command)
             Return
         End If
@@ -723,8 +738,6 @@ Partial Public Class orderform
                     mOrder.Clear()
                     SetOrderId(CInt(arg))
                 End If
-            Case "c"c
-                If Integer.TryParse(arg, Nothing) Then mOrder.Customer.CustomerNo = CInt(arg)
             Case "e"c
                 If Integer.TryParse(arg, Nothing) Then SetEmployee(CInt(arg))
             Case "r"c

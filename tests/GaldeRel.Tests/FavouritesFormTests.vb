@@ -37,4 +37,31 @@ Public Class FavouritesFormTests
             Assert.Equal(1, Cells(f).Where(Function(b) CType(b.Tag, Touch.FavouriteButton).Command <> String.Empty).Count)
         End Using
     End Sub
+
+    ''' <summary>
+    ''' En kommando hentes fra hjelpen (knappen ved kommandofeltet): filteret finner raden på ordene i
+    ''' beskrivelsen, "Legg til" gir favoritten kommandoen, og den lagres med knappen.
+    ''' </summary>
+    <Fact>
+    Public Sub A_command_picked_in_the_help_goes_into_the_favourite()
+        NewDatabase()
+        Using f As New GaldeRel.FavouritesForm
+            f.Show()
+            Pump()
+            Cells(f)(0).PerformClick()
+            Pump()
+            f.Controls("TextBox2").Text = "Kunde"
+            Using help = WhenShown(Of GaldeRel.FavouritesHelpForm)(Sub(h)
+                                                                        Dim grid = Find(Of DataGridView)(h, "DataGridViewRemap1")
+                                                                        Find(Of TextBox)(h, "TextBox1").Text = "setter KUNDEN"
+                                                                        Dim row = grid.Rows.Cast(Of DataGridViewRow).Single(Function(r) r.Visible)
+                                                                        GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(2, row.Index)})
+                                                                    End Sub)
+                CType(f.Controls("Button3"), Button).PerformClick()
+            End Using
+            Assert.Equal("%K", f.Controls("TextBox3").Text)
+            CType(f.Controls("Button6"), Button).PerformClick()
+        End Using
+        Assert.Equal("%K", CStr(Scalar("select Command from Favourites where Text='Kunde'")))
+    End Sub
 End Class

@@ -367,4 +367,77 @@ Public Class SetupFormTests
         Assert.Equal(String.Empty, Database.RestoreDatabase(file))
         Assert.Equal("Før backup", CStr(Scalar("select Name from Setup")))
     End Sub
+
+    ''' <summary>Legger teksten i hver meldingsboks (Monos MessageBoxForm) i texts og svarer OK.</summary>
+    Private Shared Function MessageTexts(ByVal texts As List(Of String)) As Timer
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               Dim m = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm")
+                               If m Is Nothing Then Return
+                               texts.Add(CStr(m.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(m)))
+                               m.DialogResult = DialogResult.OK
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    ''' <summary>
+    ''' Diller-oppsettet: et tomt felt gir sin melding og lagrer ingenting; utfylt lagres ordrevarslingen
+    ''' "Diller" (samme rad ved nytt oppsett), og hver kjøring legger til en favorittside med tre knapper.
+    ''' </summary>
+    <Fact>
+    Public Sub DillerSetupSavesTheNotificationAndAddsAFavouritesPage()
+        NewDatabase()
+        Dim favourites = CInt(Scalar("select count(*) from Favourites"))
+        Dim texts As New List(Of String)
+        Using answer = MessageTexts(texts)
+            Using f As New GaldeRel.SetupDillerForm
+                f.Show()
+                Find(Of TextBox)(f, "ClientId").Text = "klient"
+                Find(Of TextBox)(f, "ClientSecret").Text = "hemmelig"
+                Find(Of TextBox)(f, "WarningEmail").Text = "varsel@butikk.example"
+                Find(Of CheckBox)(f, "UpdateCustomers").Checked = False
+                Find(Of Button)(f, "Button1").PerformClick()
+                Assert.Equal(0, CInt(Scalar("select count(*) from OrderNotificationPrograms")))
+                Assert.Equal(favourites, CInt(Scalar("select count(*) from Favourites")))
+                Find(Of TextBox)(f, "DepartmentID").Text = "7"
+                Find(Of Button)(f, "Button1").PerformClick()
+                Find(Of Button)(f, "Button1").PerformClick()
+            End Using
+        End Using
+        Assert.Equal({"Du må fylle ut Avdeling", "Diller er satt opp!", "Diller er satt opp!"}, texts)
+        Dim headers = System.Convert.ToBase64String(Text.Encoding.UTF8.GetBytes("ClientId: klient" & vbCrLf & "ClientSecret: hemmelig" & vbCrLf & "DepartmentID: 7"))
+        Assert.Equal(1, CInt(Scalar("select count(*) from OrderNotificationPrograms")))
+        Dim program As New PCKBO.OrderNotificationProgram
+        Assert.True(program.Fetch("Name='Diller'"))
+        Assert.Equal(headers, program.Headers)
+        Assert.Equal("varsel@butikk.example", program.Email)
+        Assert.Equal(2, CInt(Scalar("select max(Page) from Favourites where Line=0 and Text='Diller'")))
+        Assert.Equal(3, CInt(Scalar("select count(*) from Favourites where Page=2 and Line=1")))
+        ' Bare Opprett kunder gir 8; "Angi kunde på nytt" legger til 4.
+        Assert.Equal("%%%§§https://pckv2.diller.app/api/pck/|" & headers & "|12", CStr(Scalar("select Command from Favourites where Page=2 and Line=1 and Position=2")))
+    End Sub
+
+    ''' <summary>
+    ''' Slett data (Button6) er tatt ut av bruk: vinduet viser sin melding og lukkes uten å slette noe.
+    ''' </summary>
+    <Fact>
+    Public Sub ResetDataFormOnlyGivesItsNotice()
+        NewDatabase()
+        Call New PCKBO.MainGroup With {.Name = "Sko"}.Save()
+        Dim texts As New List(Of String)
+        Using closer = CloseMessageBoxes()
+            Using f As New GaldeRel.SetupForm
+                f.Show()
+                Pump()
+                closer.Stop()
+                Using answer = MessageTexts(texts)
+                    OnTab(Of Button)(f, "Button6").PerformClick()
+                End Using
+            End Using
+        End Using
+        Assert.Equal({"Denne funksjonen er ikke lenger mulig å benytte"}, texts)
+        Assert.Empty(Application.OpenForms.OfType(Of GaldeRel.ResetDataForm))
+        Assert.Equal(1, CInt(Scalar("select count(*) from MainGroups")))
+    End Sub
 End Class

@@ -187,6 +187,13 @@ Public Class TillTests
             Assert.Equal(2D, till.mOrder.OrderLines(0).Count)
             [Call](till, "ExecuteCommand", "%%rBord 4")
             Assert.Equal("Bord 4", till.mOrder.Reference)
+            ' Kundens favoritt og kundeetiketten gir %K og kundenr; %H bytter favorittgruppe.
+            Dim c As New Customer
+            Assert.True(c.Fetch("Name='Ola Nordmann'"))
+            Scan(till, "%K" & c.CustomerNo)
+            Assert.Equal(c.ID, till.mOrder.Customer.ID)
+            [Call](till, "ExecuteCommand", "%H3")
+            Assert.Equal(3, Find(Of Touch.Favourites)(till, "Favourites1").Group)
             Dim refused = False
             WhenShown(Of Touch.MessageBox)(Sub(f)
                                                refused = True
