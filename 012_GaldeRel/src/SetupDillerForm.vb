@@ -59,7 +59,7 @@ Public Class SetupDillerForm
         Dim s As List(Of String) = New List(Of String) From {$"%%%§https://pckv2.diller.app/api/pck/|{headers}|{commandText}"}
         Dim t = Touch.ShortCuts.GetSpecialButton(Touch.ShortCuts.ButtonType.BonusProgram)
         If Not String.IsNullOrWhiteSpace(t) Then
-            For Each v In t.Split(";")
+            For Each v In Split(t, ";;")
                 ' Existing entries starting with %%%§ are dropped, so the new entry at the head of
                 ' the list replaces them rather than adding a second.
                 If Not v.StartsWith("%%%§") Then s.Add(v)

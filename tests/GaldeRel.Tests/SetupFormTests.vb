@@ -388,6 +388,7 @@ Public Class SetupFormTests
     <Fact>
     Public Sub DillerSetupSavesTheNotificationAndAddsAFavouritesPage()
         NewDatabase()
+        Touch.ShortCuts.SetSpecialButton(Touch.ShortCuts.ButtonType.BonusProgram, "%%%§gammel;;%%a2")
         Dim favourites = CInt(Scalar("select count(*) from Favourites"))
         Dim texts As New List(Of String)
         Using answer = MessageTexts(texts)
@@ -416,6 +417,8 @@ Public Class SetupFormTests
         Assert.Equal(3, CInt(Scalar("select count(*) from Favourites where Page=2 and Line=1")))
         ' Bare Opprett kunder gir 8; "Angi kunde på nytt" legger til 4.
         Assert.Equal("%%%§§https://pckv2.diller.app/api/pck/|" & headers & "|12", CStr(Scalar("select Command from Favourites where Page=2 and Line=1 and Position=2")))
+        ' Diller-knappen står først i bonusprogrammet, de andre kommandoene blir stående.
+        Assert.Equal("%%%§https://pckv2.diller.app/api/pck/|" & headers & "|8;;%%a2", Touch.ShortCuts.GetSpecialButton(Touch.ShortCuts.ButtonType.BonusProgram))
     End Sub
 
     ''' <summary>
