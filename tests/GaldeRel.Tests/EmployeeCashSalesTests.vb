@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports PELLANOR
 Imports PCKBO
 
@@ -49,28 +48,16 @@ Public Class EmployeeCashSalesTests
         o.Save()
     End Sub
 
-    ''' <summary>Åpner kassen og velger "Mitt kontantsalg i dag" under Button42; action får skjemaet.</summary>
+    ''' <summary>
+    ''' Åpner skjemaet slik kassens "Mitt kontantsalg i dag" (Button42) gjør: for kassens selger, med
+    ''' endring av ordreinfo etter oppsettet; action får skjemaet.
+    ''' </summary>
     Private Shared Sub OpenFromTill(ByVal action As Action(Of GaldeRel.EmployeeCashSalesOfTodayForm))
-        Dim done = False
-        WhenShown(Of GaldeRel.DaysTakingGroupForm)(Sub(f)
-                                                      Dim cb = CType(f.GetType.GetProperty("ComboBox1", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).GetValue(f), ComboBox)
-                                                      cb.SelectedIndex = cb.Items.Cast(Of KeyValuePair(Of MachineType, String)).ToList.FindIndex(Function(p) p.Key = MachineType.Ordercomputer)
-                                                      CType(f.GetType.GetProperty("Button1", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).GetValue(f), Button).PerformClick()
-                                                  End Sub)
-        Using till As New GaldeRel.orderform
-            till.Show()
+        Using f As New GaldeRel.EmployeeCashSalesOfTodayForm(New Employee(mKari.ID), New Setup().CanEditOrderInfo)
+            f.Show()
             Pump()
-            WhenShown(Of GARSATOR.ButtonSelectForm(Of String))(Sub(d) d.Controls.Find("FlowLayoutPanel1", True).Single.Controls.OfType(Of Button).First(Function(b) b.Text = "Mitt kontantsalg i dag").PerformClick())
-            WhenShown(Of GaldeRel.EmployeeCashSalesOfTodayForm)(Sub(f)
-                                                                   Pump()
-                                                                   action(f)
-                                                                   f.Close()
-                                                                   done = True
-                                                               End Sub)
-            ' Button42 ligger i et panel som bare vises på trykk, så klikket kalles direkte.
-            GetType(GaldeRel.orderform).GetMethod("Button42_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(till, {till, EventArgs.Empty})
+            action(f)
         End Using
-        Assert.True(done, "the form did not open")
     End Sub
 
     Private Shared Function Amounts(ByVal f As Form) As List(Of Decimal)

@@ -31,7 +31,7 @@ Public Class ResourceAllocationTests
                                            err = ex
                                            d.Close()
                                        End Try
-                                   End Sub, Function(d) d IsNot f AndAlso d.GetType.Name <> "MessageBoxForm")
+                                   End Sub, Function(d) d.GetType.Name = r(1) & "Form")
                 Find(Of Button)(f, r(0)).PerformClick()
                 If err IsNot Nothing Then Throw New Exception(r(1), err)
                 Assert.Equal(Find(Of Button)(f, r(0)).Text, caption)
