@@ -1,4 +1,4 @@
-Public Class IntegratedUnitsForm
+﻿Public Class IntegratedUnitsForm
     Private mVensafe As New PCKBO.Vensafe
 
     Private Sub IntegratedUnitsForm_Load(sender As Object, e As EventArgs) Handles Me.Load
@@ -10,6 +10,12 @@ Public Class IntegratedUnitsForm
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        Me.Validate()
+        For Each c As Control In GroupBox1.Controls
+            For Each b As Binding In c.DataBindings
+                b.WriteValue()
+            Next
+        Next
         mVensafe.Save()
         Me.Close()
     End Sub

@@ -25,6 +25,14 @@ Public Class SetupRemindersForm
   End Sub
 
   Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Me.Validate()
+    For Each g As Control In {GroupBox1, GroupBox2, GroupBox3}
+      For Each c As Control In g.Controls
+        For Each b As Binding In c.DataBindings
+          b.WriteValue()
+        Next
+      Next
+    Next
     ' Nothing is saved and the form stays open while any reminder row fails validation.
     If mReminders.IsValid Then
       mReminders.AcceptChanges()
