@@ -339,7 +339,7 @@ Partial Public Class SetupForm
             Dim S As GARSATOR.Status = New GARSATOR.Status("Laster ned jentenavn fra SSB...")
             Dim WC As System.Net.WebClient = New System.Net.WebClient
             Dim JenteNavn As HashSet(Of String) = New HashSet(Of String)
-            For Each L As String In WC.DownloadString("http://www.ssb.no/eksport/tabell.csv?key=215660").Split(Chr(13))
+            For Each L As String In WC.DownloadString(My.Settings.SsbTableUrl & "?key=215660").Split(Chr(13))
                 Dim P As Integer = InStr(L, ";")
                 ' InStr is one-based, so P > 2 requires at least two characters before the first
                 ' semicolon. Lines without a semicolon give P = 0 and are skipped. For "anna;…", P
@@ -348,7 +348,7 @@ Partial Public Class SetupForm
             Next
             S.DisplayText("Laster ned guttenavn fra SSB...")
             Dim GuttNavn As HashSet(Of String) = New HashSet(Of String)
-            For Each L As String In WC.DownloadString("http://www.ssb.no/eksport/tabell.csv?key=215664").Split(Chr(13))
+            For Each L As String In WC.DownloadString(My.Settings.SsbTableUrl & "?key=215664").Split(Chr(13))
                 Dim P As Integer = InStr(L, ";")
                 If P > 2 Then GuttNavn.Add(L.Substring(0, P - 1).ToLower)
             Next
