@@ -6,6 +6,35 @@ Imports PCKBO
 ''' </summary>
 Public Class SetupFormsTests
 
+    ''' <summary>Velger fanene knappen ligger på og klikker den, som brukeren.</summary>
+    Private Shared Sub ClickOnTab(ByVal f As Form, ByVal name As String)
+        Dim b = Find(Of Button)(f, name)
+        Dim pages As New List(Of TabPage)
+        Dim p = b.Parent
+        While p IsNot Nothing
+            If TypeOf p Is TabPage Then pages.Insert(0, CType(p, TabPage))
+            p = p.Parent
+        End While
+        For Each page In pages
+            CType(page.Parent, TabControl).SelectedTab = page
+            Pump()
+        Next
+        b.PerformClick()
+    End Sub
+
+    ''' <summary>En ny database med en vare "100" til 100 kr + 25 % mva.</summary>
+    Private Shared Sub NewDatabaseWithArticle()
+        NewDatabase()
+        Dim v As New Vat With {.Name = "Høy", .Percentage = 25}
+        v.Save()
+        Dim pg As New PostingGroup
+        pg.Vat1.ID = v.ID
+        pg.Save()
+        Dim a As New Article With {.ArticleNo = "100", .Name = "Vare", .NetPrice = 100}
+        a.PostingGroup.ID = pg.ID
+        a.Save()
+    End Sub
+
     ''' <summary>
     ''' OK tatt med Enter mens feltet ennå har fokus: verdien i feltet lagres også.
     ''' </summary>
@@ -54,12 +83,8 @@ Public Class SetupFormsTests
                                                                listed = True
                                                                d.Close()
                                                            End Sub)
-                Dim b = Find(Of Button)(f, "Button80")
-                Dim page = CType(b.Parent, TabPage)
-                CType(page.Parent, TabControl).SelectedTab = page
-                Pump()
                 Using failed = WhenShown(Of Form)(Sub(m) m.Close(), Function(m) m.GetType.Name = "MessageBoxForm")
-                    b.PerformClick()
+                    ClickOnTab(f, "Button80")
                 End Using
                 Assert.True(listed)
             End Using
@@ -68,5 +93,86 @@ Public Class SetupFormsTests
         Assert.Equal(Gender.Female, genders("Kari Nordmann"))
         Assert.Equal(Gender.Male, genders("Ola Hansen"))
         Assert.Equal(Gender.Unknown, genders("Ukjent Firma AS"))
+    End Sub
+
+    ''' <summary>
+    ''' Katalogen settes i factoringoppsettet (SetupForm, "Factoring"); fakturajournalens valg for
+    ''' elektronisk factoring legger der fakturaen til kunden med factoring, ikke de andres.
+    ''' </summary>
+    <Fact>
+    Public Sub The_invoice_journal_puts_the_factoring_invoices_in_the_factoring_folder()
+        NewDatabaseWithArticle()
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath, "factoring-" & Guid.NewGuid.ToString("N"))
+        Using f As New GaldeRel.SetupForm
+            f.Show()
+            Pump()
+            Dim shown = False
+            WhenShown(Of GaldeRel.SetupFactoringForm)(Sub(d)
+                                                         shown = True
+                                                         Find(Of TextBox)(d, "TextBox1").Text = folder
+                                                         Find(Of Button)(d, "Button3").PerformClick()
+                                                     End Sub)
+            ClickOnTab(f, "Button33")
+            Assert.True(shown)
+        End Using
+        For Each c In {New Customer With {.Name = "Factor Kunde", .AutoNewNo = True, .Factoring = True}, New Customer With {.Name = "Vanlig Kunde", .AutoNewNo = True}}
+            c.Save()
+            Dim o As New Order
+            o.Customer.ID = c.ID
+            o.SetOrderType(OrderType.OrderTemplate)
+            o.AddOrderLine("100", 2)
+            o.InvoiceDate = Now.Date
+            o.DueDate = Now.Date.AddDays(14)
+            o.SetInvoiceNo(If(c.Factoring, 1001, 1002))
+            o.Save()
+        Next
+        Dim messages As New List(Of String)
+        Using f As New GaldeRel.CopyJournalForm
+            f.Show()
+            Pump()
+            Find(Of CheckBox)(f, "CheckBox6").Checked = False
+            Find(Of CheckBox)(f, "CheckBox8").Checked = True
+            AnswerMessageBox(messages)
+            Find(Of Button)(f, "Button2").PerformClick()
+        End Using
+        Dim lines = IO.File.ReadAllLines(IO.Directory.GetFiles(folder).Single)
+        Assert.Equal(1, lines.Length)
+        Assert.StartsWith("1001;", lines(0))
+        Assert.Contains("Factor Kunde", lines(0))
+    End Sub
+
+    ''' <summary>
+    ''' "Importer ordre" leser ordrefilen kassen tar imot og lagrer ordren som kredittordre.
+    ''' </summary>
+    <Fact>
+    Public Sub An_order_is_imported_from_a_file()
+        NewDatabaseWithArticle()
+        Dim c As New Customer With {.Name = "Kari Kunde", .AutoNewNo = True}
+        c.Save()
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath, "ordre-" & Guid.NewGuid.ToString("N") & ".xml")
+        IO.File.WriteAllText(file, "<PurchaseOrders><Order><Customer><CustomerNo>" & c.CustomerNo & "</CustomerNo></Customer>" &
+                             "<OurRef>PO-77</OurRef><Reference>Kari</Reference><OrderLines>" &
+                             "<OrderLine><ArticleNo>100</ArticleNo><Description>Vare</Description><Count>3</Count><Info>Hentes</Info></OrderLine>" &
+                             "</OrderLines></Order></PurchaseOrders>")
+        Dim messages As New List(Of String)
+        Using f As New GaldeRel.SetupForm
+            f.Show()
+            Pump()
+            WhenShown(Of GaldeRel.ImportOrderForm)(Sub(d)
+                                                      Find(Of TextBox)(d, "TextBox1").Text = file
+                                                      AnswerMessageBox(messages)
+                                                      Find(Of Button)(d, "Button3").PerformClick()
+                                                      d.Close()
+                                                  End Sub)
+            ClickOnTab(f, "Button79")
+        End Using
+        Assert.Equal({"Importer ordre"}, messages)
+        Dim o = New PELLANOR.SmartList(Of Order)("OrderType=2").Cast(Of Order).Single
+        Assert.Equal(c.ID, o.Customer.ID)
+        Assert.Equal("PO-77", o.YourRef)
+        Dim l = o.OrderLines.Cast(Of OrderLine).Single
+        Assert.Equal("100", l.ArticleNo)
+        Assert.Equal(3D, l.Count)
+        Assert.Equal("Hentes", l.Info)
     End Sub
 End Class
