@@ -162,6 +162,7 @@ Public Class CopyJournalForm
             End If
         End If
         If CheckBox7.Checked = True Then
+            PrintRemindersForm.MakeInvoices()
             If PrintInvoiceJournal.GenerateElectronicReminders Then
                 MessageBox.Show(PrintInvoiceJournal.Message, String.Empty, MessageBoxButtons.OK, PrintInvoiceJournal.MessageIcon)
             End If

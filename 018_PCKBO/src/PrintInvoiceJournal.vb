@@ -67,11 +67,19 @@ Public Class PrintInvoiceJournal
     End Sub
 
     ''' <summary>
-    ''' Purregrunnlag til inkassoselskap; ingen tjeneste er satt opp for dette.
+    ''' Elektroniske purringer i purreformatet i oppsettet (Setup.ReminderFormat): på e-post går
+    ''' purrebrevene til kundene som har e-post for purring. True når Message skal vises.
     ''' </summary>
     Public Function GenerateElectronicReminders() As Boolean
-        Message = "Elektronisk purregrunnlag er ikke satt opp"
-        MessageIcon = Windows.Forms.MessageBoxIcon.Warning
+        If mSetup.ReminderFormat <> Reminders.ElectronicReminders.ReminderFormat.Email Then
+            Message = If(mSetup.ReminderFormat = Reminders.ElectronicReminders.ReminderFormat.None, "Det er ikke valgt noe purreformat i oppsettet", "Purring som " & mSetup.ReminderFormat.ToString & " er ikke tilgjengelig fra denne maskinen")
+            MessageIcon = Windows.Forms.MessageBoxIcon.Warning
+            Return True
+        End If
+        Dim pr As New PrintReminders
+        Dim n = pr.Email(pr.GetInvoices)
+        Message = n & " purringer er sendt på e-post" & String.Concat(pr.Errors.Select(Function(e) vbCrLf & e))
+        MessageIcon = If(pr.Errors.Count > 0, Windows.Forms.MessageBoxIcon.Warning, Windows.Forms.MessageBoxIcon.Information)
         Return True
     End Function
 

@@ -175,4 +175,45 @@ Public Class SetupFormsTests
         Assert.Equal(3D, l.Count)
         Assert.Equal("Hentes", l.Info)
     End Sub
+
+    ''' <summary>
+    ''' Med purreformat e-post sender fakturajournalens valg for elektroniske purringer purrebrevet
+    ''' til kundens e-post for purring, og fakturaen får purrenummeret.
+    ''' </summary>
+    <Fact>
+    Public Sub The_invoice_journal_sends_the_reminders_by_email()
+        NewDatabaseWithArticle()
+        Call New Setup With {.ReminderFormat = Reminders.ElectronicReminders.ReminderFormat.Email, .DefaultEmail = "butikk@example.no"}.Save()
+        Call New Reminder With {.Name = "Betalingsvarsel 1", .Days = 14}.Save()
+        Dim c As New Customer With {.Name = "Kari Kunde", .AutoNewNo = True, .ReminderEmail = "kari@example.no"}
+        c.Save()
+        Dim o As New Order
+        o.Customer.ID = c.ID
+        o.SetOrderType(OrderType.OrderTemplate)
+        o.AddOrderLine("100", 2)
+        o.InvoiceDate = Now.Date.AddDays(-20)
+        o.DueDate = Now.Date.AddDays(-6)
+        o.SetInvoiceNo(1001)
+        o.Save()
+        Dim drop = IO.Path.Combine(IO.Path.GetTempPath, "purring-" & Guid.NewGuid.ToString("N"))
+        Dim prefix = "http://127.0.0.1:" & FreePort() & "/webservices/"
+        Dim messages As New List(Of String)
+        Using mail As New EmailService.EmailTrackingServer(prefix, drop, "YOUR_ENCRYPTION_KEY")
+            mail.Start()
+            Dim settings = CType(GetType(PELLANOR.Email).Assembly.GetType("PELLANOR.Settings").GetProperty("Default").GetValue(Nothing), Configuration.ApplicationSettingsBase)
+            settings("PELLANOR_no_galderel_webservices_EmailTracking") = prefix & "emailtracking.asmx"
+            Using f As New GaldeRel.CopyJournalForm
+                f.Show()
+                Pump()
+                Find(Of CheckBox)(f, "CheckBox6").Checked = False
+                Find(Of CheckBox)(f, "CheckBox7").Checked = True
+                AnswerMessageBox(messages)
+                Find(Of Button)(f, "Button2").PerformClick()
+            End Using
+        End Using
+        Dim eml = IO.File.ReadAllText(IO.Directory.GetFiles(drop, "*.eml").Single)
+        Assert.Contains("kari@example.no", eml)
+        Assert.Contains("Betalingsvarsel 1", eml)
+        Assert.Equal(1, CInt(Scalar("select LastReminder from Invoices where InvoiceNo=1001")))
+    End Sub
 End Class
