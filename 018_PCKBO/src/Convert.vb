@@ -92,7 +92,6 @@ Public Class Convert
         Database.UpdateTable("SupplierEdis", SupplierEdi.Columns)
         Database.UpdateTable("Reminders", Reminder.Columns)
         Database.UpdateTable("SetupReminders", SetupReminders.Columns)
-        Database.UpdateTable("SetupFactoring", SetupFactoring.Columns)
         Database.UpdateTable("OrderDocuments", OrderDocument.Columns)
         Database.UpdateTable("Taxfree", Taxfree.Columns)
         Database.UpdateTable("Promotions", Promotion.Columns)
@@ -150,7 +149,7 @@ Public Class Convert
         Database.UpdateTable("ButtonMaps", ButtonMapTable.Columns)
         Database.UpdateTable("MapButtons", ButtonMapTable.ButtonColumns)
         ' Tabeller i kopilisten til Database.CopyDatabaseWithNoHistory som ingen kode gir kolonner; de får bare nøkkelen.
-        For Each Table In {"PurchaseLists", "PurchaseListItems", "RoundingRules", "PrintFields", "OrderTemplateAutoFields", "VatRules", "ResourceAvailability", "ResourceUnavailability", "OrderLineArticleNoSearchOrders"}
+        For Each Table In {"PurchaseLists", "PurchaseListItems", "SetupFactoring", "RoundingRules", "PrintFields", "OrderTemplateAutoFields", "VatRules", "ResourceAvailability", "ResourceUnavailability", "OrderLineArticleNoSearchOrders"}
             Database.UpdateTable(Table, {New ColumnDef(Table.TrimEnd("s"c) & "ID", "int", True, False, String.Empty)})
         Next
 

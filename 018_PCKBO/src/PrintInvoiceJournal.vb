@@ -84,28 +84,11 @@ Public Class PrintInvoiceJournal
     End Function
 
     ''' <summary>
-    ''' Fakturaene i journalen til kunder med factoring (Customer.Factoring) lagres som fil i
-    ''' katalogen i factoringoppsettet (SetupFactoring), med kolonnene i fakturaspesifikasjonen.
-    ''' True når Message skal vises.
+    ''' Fakturaer til factoringselskap; ingen tjeneste er satt opp for dette.
     ''' </summary>
     Public Function GenerateElectronicFactoring() As Boolean
-        Dim sf As New SetupFactoring
-        If sf.Path = String.Empty Then
-            Message = "Det er ikke angitt noen katalog for factoring i oppsettet"
-            MessageIcon = Windows.Forms.MessageBoxIcon.Warning
-            Return True
-        End If
-        Dim l = Invoices.Where(Function(i) i(0).GetCustomer.Factoring).ToList
-        Dim file = IO.Path.Combine(sf.Path, "Factoring_" & JournalNo & ".csv")
-        Try
-            IO.Directory.CreateDirectory(sf.Path)
-            IO.File.WriteAllLines(file, l.Select(Function(i) String.Join(";", i(0).InvoiceNo, If(i(0).InvoiceDate, i(0).OrderDate).ToString("yyyy-MM-dd"), i(0).GetCustomer.CustomerNo, i(0).GetCustomer.Name, i.Sum(Function(o) o.Amount).ToString(Globalization.CultureInfo.InvariantCulture))))
-            Message = l.Count & " fakturaer til factoring er lagret i " & file
-            MessageIcon = Windows.Forms.MessageBoxIcon.Information
-        Catch ex As Exception
-            Message = "Kunne ikke lagre " & file & ": " & ex.Message
-            MessageIcon = Windows.Forms.MessageBoxIcon.Error
-        End Try
+        Message = "Elektronisk factoring er ikke satt opp"
+        MessageIcon = Windows.Forms.MessageBoxIcon.Warning
         Return True
     End Function
 End Class

@@ -96,52 +96,6 @@ Public Class SetupFormsTests
     End Sub
 
     ''' <summary>
-    ''' Katalogen settes i factoringoppsettet (SetupForm, "Factoring"); fakturajournalens valg for
-    ''' elektronisk factoring legger der fakturaen til kunden med factoring, ikke de andres.
-    ''' </summary>
-    <Fact>
-    Public Sub The_invoice_journal_puts_the_factoring_invoices_in_the_factoring_folder()
-        NewDatabaseWithArticle()
-        Dim folder = IO.Path.Combine(IO.Path.GetTempPath, "factoring-" & Guid.NewGuid.ToString("N"))
-        Using f As New GaldeRel.SetupForm
-            f.Show()
-            Pump()
-            Dim shown = False
-            WhenShown(Of GaldeRel.SetupFactoringForm)(Sub(d)
-                                                         shown = True
-                                                         Find(Of TextBox)(d, "TextBox1").Text = folder
-                                                         Find(Of Button)(d, "Button3").PerformClick()
-                                                     End Sub)
-            ClickOnTab(f, "Button33")
-            Assert.True(shown)
-        End Using
-        For Each c In {New Customer With {.Name = "Factor Kunde", .AutoNewNo = True, .Factoring = True}, New Customer With {.Name = "Vanlig Kunde", .AutoNewNo = True}}
-            c.Save()
-            Dim o As New Order
-            o.Customer.ID = c.ID
-            o.SetOrderType(OrderType.OrderTemplate)
-            o.AddOrderLine("100", 2)
-            o.InvoiceDate = Now.Date
-            o.DueDate = Now.Date.AddDays(14)
-            o.SetInvoiceNo(If(c.Factoring, 1001, 1002))
-            o.Save()
-        Next
-        Dim messages As New List(Of String)
-        Using f As New GaldeRel.CopyJournalForm
-            f.Show()
-            Pump()
-            Find(Of CheckBox)(f, "CheckBox6").Checked = False
-            Find(Of CheckBox)(f, "CheckBox8").Checked = True
-            AnswerMessageBox(messages)
-            Find(Of Button)(f, "Button2").PerformClick()
-        End Using
-        Dim lines = IO.File.ReadAllLines(IO.Directory.GetFiles(folder).Single)
-        Assert.Equal(1, lines.Length)
-        Assert.StartsWith("1001;", lines(0))
-        Assert.Contains("Factor Kunde", lines(0))
-    End Sub
-
-    ''' <summary>
     ''' "Importer ordre" leser ordrefilen kassen tar imot og lagrer ordren som kredittordre.
     ''' </summary>
     <Fact>

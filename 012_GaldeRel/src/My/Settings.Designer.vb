@@ -565,5 +565,14 @@ Namespace My
             End Get
         End Property
         
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://www.ssb.no/eksport/tabell.csv")>  _
+        Public ReadOnly Property SsbTableUrl() As String
+            Get
+                Return CType(Me("SsbTableUrl"),String)
+            End Get
+        End Property
+        
     End Class
 End Namespace
