@@ -69,7 +69,8 @@ Public Class DaysTakingsForm
             Return
         End If
         Using f As New VerifyCashBalanceForm
-            If f.ShowDialog(Me) = DialogResult.No Then
+            ' Nei uten opptelling lar beholdningen stå; en opptelling gir den nye.
+            If f.ShowDialog(Me) = DialogResult.No AndAlso f.NewBalance > 0 Then
                 DaysTakingGroup.MachineDtg.CashBalance = f.NewBalance
                 DaysTakingGroup.MachineDtg.AcceptChanges()
                 NewDaysTaking()
@@ -111,7 +112,7 @@ Public Class DaysTakingsForm
             Return
         End If
         If MessageBox.Show("Avslutte dagsoppgjøret for " & mDaysTaking.DaysTakingGroup.Name & "?", "Avslutte dagsoppgjør", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then Return
-        Using f As New DaysTakingCommentForm
+        Using f As New DaysTakingCommentForm With {.DaysTaking = mDaysTaking}
             f.ShowDialog(Me)
             mDaysTaking.Comment = f.TextBox1.Text
         End Using
