@@ -146,7 +146,8 @@ Public Class OrderShipment
                 New ColumnDef("TransporterID", "int", False),
                 New ColumnDef("PackageNo", "nvarchar(100)", False, False, "''"),
                 New ColumnDef("Message", "nvarchar(500)", False),
-                New ColumnDef("DateTime", "datetime", False)}
+                New ColumnDef("ShipmentDateTime", "datetime", False),
+                New ColumnDef("JournalNo", "int", False, False, "0")}
         End Get
     End Property
 
@@ -185,7 +186,7 @@ Public Class OrderShipment
         If SqlReader Is Nothing Then
             ResetSqlConnection()
             SqlCon.Open()
-            Dim cmd As New SqlCommand("select OrderShipmentID, OrderID, EmployeeID, TransporterID, PackageNo, Message, DateTime from OrderShipments" & If(String.IsNullOrEmpty(filter), "", " where " & filter) & If(filter IsNot Nothing AndAlso filter.ToLower.Contains("order by"), "", " order by OrderShipmentID"), SqlCon)
+            Dim cmd As New SqlCommand("select OrderShipmentID, OrderID, EmployeeID, TransporterID, PackageNo, Message, ShipmentDateTime from OrderShipments" & If(String.IsNullOrEmpty(filter), "", " where " & filter) & If(filter IsNot Nothing AndAlso filter.ToLower.Contains("order by"), "", " order by OrderShipmentID"), SqlCon)
             SqlReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
         End If
         Dim found = SqlReader.Read()
@@ -216,7 +217,7 @@ Public Class OrderShipment
         ResetSqlConnection()
         Using cmd As SqlCommand = SqlCon.CreateCommand
             If mID = 0 Then
-                cmd.CommandText = "insert into OrderShipments (OrderID, EmployeeID, TransporterID, PackageNo, Message, DateTime) values (@OrderID, @EmployeeID, @TransporterID, @PackageNo, @Message, @DateTime); select cast(scope_identity() as int)"
+                cmd.CommandText = "insert into OrderShipments (OrderID, EmployeeID, TransporterID, PackageNo, Message, ShipmentDateTime) values (@OrderID, @EmployeeID, @TransporterID, @PackageNo, @Message, @DateTime); select cast(scope_identity() as int)"
             Else
                 cmd.CommandText = "update OrderShipments set OrderID=@OrderID, EmployeeID=@EmployeeID, TransporterID=@TransporterID, PackageNo=@PackageNo, Message=@Message where OrderShipmentID=@OrderShipmentID; select @OrderShipmentID"
             End If

@@ -1,0 +1,69 @@
+Imports PELLANOR
+Imports PCKBO
+
+''' <summary>
+''' Journalene fra skjemaene: webjournalen, kopi i CopyJournalForm, kassejournalen med tips og
+''' eksporten til regnskapet (stubs/UniMicro). Forhåndsvisningene lukkes og telles.
+''' </summary>
+Public Class SettlementJournalTests
+
+    ''' <summary>Ny database med mva 25 % (salgskonto 3000, mva-konto 2700) og varen 100.</summary>
+    Private Shared Sub NewDatabase()
+        TestDatabase.NewDatabase()
+        DaysTakingGroup.MatchMachineToDtg()
+        Dim v As New Vat With {.Name = "Mva 25", .Percentage = 25, .SalesAccount = 3000, .AccountSale = 2700}
+        v.Save()
+        Dim pg As New PostingGroup
+        pg.Vat1.ID = v.ID
+        pg.Save()
+        Dim a As New Article With {.ArticleNo = "100", .Name = "Vare 100", .NetPrice = 100}
+        a.PostingGroup.ID = pg.ID
+        a.Save()
+    End Sub
+
+    ''' <summary>Lukker hver forhåndsvisning som vises, og gir teksten i dokumentene.</summary>
+    Private Shared Function ClosePreviews(ByVal texts As List(Of String)) As Timer
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each p In Application.OpenForms.OfType(Of PrintPreviewDialog).Where(Function(x) x.Visible).ToList
+                                   Dim doc As Object = p.Document
+                                   texts.Add(doc.ToText())
+                                   p.Close()
+                               Next
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    ''' <summary>En nettordre på 2 x vare 100 (250 med mva) til Kunde AS, levert.</summary>
+    Private Shared Function DeliveredWebOrder() As Order
+        Dim c As New Customer With {.Name = "Kunde AS"}
+        c.Save()
+        Dim o As New Order
+        o.SetOrderType(OrderType.Webshop)
+        o.Customer.ID = c.ID
+        o.AddOrderLine("100", 2)
+        o.Save()
+        OrderShipment.Deliver(o, 0, String.Empty, String.Empty, 0)
+        Return o
+    End Function
+
+    <Fact>
+    Public Sub WebJournalForm_makes_the_journal_of_the_shipped_web_orders()
+        NewDatabase()
+        Dim o = DeliveredWebOrder()
+        Dim texts As New List(Of String)
+        Dim t = ClosePreviews(texts)
+        Using f As New GaldeRel.WebJournalForm
+            f.Show()
+            Pump()
+            Find(Of CheckBox)(f, "CheckBox2").Checked = True
+            Find(Of Button)(f, "Button1").PerformClick()
+            Assert.Equal("Webjournal nr 1: debet " & 250D.ToString("n2") & ", kredit " & 250D.ToString("n2"), Find(Of Label)(f, "Label3").Text)
+        End Using
+        t.Stop()
+        Assert.Equal(2, texts.Count)
+        Assert.Contains("Webordre " & o.ID & " Kunde AS", texts(1))
+        Assert.Equal(1, CInt(Scalar("select JournalNo from OrderShipments")))
+    End Sub
+End Class
