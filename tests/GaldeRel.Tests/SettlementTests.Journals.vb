@@ -66,4 +66,29 @@ Public Class SettlementJournalTests
         Assert.Contains("Webordre " & o.ID & " Kunde AS", texts(1))
         Assert.Equal(1, CInt(Scalar("select JournalNo from OrderShipments")))
     End Sub
+
+    <Fact>
+    Public Sub CopyJournalForm_is_laid_out_and_copies_a_web_journal_by_its_number()
+        NewDatabase()
+        Dim o = DeliveredWebOrder()
+        Dim j As New PrintWebJournal
+        j.CalculateVouchers(Today, Today, True)
+        Assert.Equal(1, j.JournalNo)
+        Dim texts As New List(Of String)
+        Dim t = ClosePreviews(texts)
+        Using f As New GaldeRel.CopyJournalForm
+            f.Show()
+            Pump()
+            Dim make = Find(Of Button)(f, "Button4")
+            Assert.Equal("Lag kopi", make.Text)
+            Assert.True(make.Parent.ClientRectangle.Contains(make.Bounds), "the button lies outside its group")
+            Assert.Equal("Webjournal", make.Parent.Text)
+            Find(Of TextBox)(f, "TextBox3").Text = "1"
+            make.PerformClick()
+        End Using
+        t.Stop()
+        Assert.Equal(2, texts.Count)
+        Assert.Contains("Webjournal nr 1", texts(1))
+        Assert.Contains("Webordre " & o.ID & " Kunde AS", texts(1))
+    End Sub
 End Class
