@@ -35,7 +35,8 @@ Public Class PrintCashJournal
     End Sub
 
     ''' <summary>
-    ''' Per oppgjør: salget kreditert, betalingene debitert kasse, bank og gavekort, innbetalinger
+    ''' Per oppgjør: salget kreditert, betalingene debitert kasse, bank og gavekort med tipsene og
+    ''' tipsene kreditert tipskontoen, innbetalinger
     ''' debitert kasse, uttak debitert uttakskontoen, kassedifferansen mot differansekontoen og
     ''' resten mot øreavrundingskontoen, så bilaget går opp.
     ''' </summary>
@@ -50,8 +51,9 @@ Public Class PrintCashJournal
             Dim text = "Dagsoppgjør " & no
             Dim start = Vouchers.Count
             AddSales(no, dt, text, d.Orders.SelectMany(Function(o) o.OrderLines.Cast(Of OrderLine)), Compact)
-            Vouchers.Add(no, dt, mSetup.CashAccount, text & " kontant", d.CorrectSalesCash)
-            Vouchers.Add(no, dt, mSetup.StandardAccountingBankAccount, text & " bankkort", d.CardSales)
+            Vouchers.Add(no, dt, mSetup.CashAccount, text & " kontant", d.CorrectSalesCash + d.ExtraAmountCash)
+            Vouchers.Add(no, dt, mSetup.StandardAccountingBankAccount, text & " bankkort", d.CardSales + d.ExtraAmount)
+            Vouchers.Add(no, dt, mSetup.ExtraAccount, text & " tips", -(d.ExtraAmountCash + d.ExtraAmount))
             Vouchers.Add(no, dt, mSetup.GiftAccount, text & " annen betaling", d.OtherPayments)
             Vouchers.Add(no, dt, mSetup.CashAccount, text & " innbetalinger", d.DepositsAmount)
             Vouchers.Add(no, dt, mSetup.BankInterimAccount, text & " innbetalinger", -d.DepositsAmount)

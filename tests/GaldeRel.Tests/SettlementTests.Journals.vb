@@ -11,6 +11,8 @@ Public Class SettlementJournalTests
     Private Shared Sub NewDatabase()
         TestDatabase.NewDatabase()
         DaysTakingGroup.MatchMachineToDtg()
+        DaysTakingGroup.MachineDtg.MachineType = MachineType.Cash_register_with_integrated_cashdrawer
+        DaysTakingGroup.MachineDtg.Save()
         Dim v As New Vat With {.Name = "Mva 25", .Percentage = 25, .SalesAccount = 3000, .AccountSale = 2700}
         v.Save()
         Dim pg As New PostingGroup
@@ -90,5 +92,39 @@ Public Class SettlementJournalTests
         Assert.Equal(2, texts.Count)
         Assert.Contains("Webjournal nr 1", texts(1))
         Assert.Contains("Webordre " & o.ID & " Kunde AS", texts(1))
+    End Sub
+
+    <Fact>
+    Public Sub CashJournalForm_books_the_cash_and_card_tips_and_balances()
+        NewDatabase()
+        Dim s As New Setup With {.CashAccount = 1900, .StandardAccountingBankAccount = 1920, .ExtraAccount = 2990, .RoundingAccount = 7790}
+        s.Save()
+        ' 250 kontant med 10 i tips, 250 med kort med 20 i tips.
+        For Each card In {False, True}
+            Dim o As New Order
+            o.SetOrderType(OrderType.Invoice)
+            o.DaysTakingGroup.ID = DaysTakingGroup.MachineDtg.ID
+            o.AddOrderLine("100", 2)
+            o.CashPayments.Add(If(card, New CashPayment(1, o, 270D, "kort", 0, 20D, String.Empty), New CashPayment(CashPayment.CashPaymentTypeEnum.Cash, 260D, o) With {.Tip = 10D}))
+            o.Save()
+        Next
+        Dim d As New DaysTaking(DaysTakingGroup.MachineDtg)
+        d.Calculate()
+        d.UseCalculatedValues = True
+        Assert.True(d.Close(New Setup))
+        Dim texts As New List(Of String)
+        Dim t = ClosePreviews(texts)
+        Using f As New GaldeRel.CashJournalForm
+            f.Show()
+            Pump()
+            Find(Of CheckBox)(f, "CheckBox2").Checked = True
+            Find(Of Button)(f, "Button1").PerformClick()
+            Assert.Equal("Kassejournal nr 1: debet " & 530D.ToString("n2") & ", kredit " & 530D.ToString("n2"), Find(Of Label)(f, "Label3").Text)
+        End Using
+        t.Stop()
+        Assert.Single(texts)
+        Assert.Contains("1920" & vbTab & "Dagsoppgjør 1 bankkort" & vbTab & 270D.ToString("n2"), texts(0))
+        Assert.Contains("2990" & vbTab & "Dagsoppgjør 1 tips" & vbTab & (-30D).ToString("n2"), texts(0))
+        Assert.DoesNotContain("avrunding", texts(0))
     End Sub
 End Class
