@@ -1,6 +1,6 @@
 ''' <summary>
-''' Eksport av journaler til regnskapssystemet (Setup.AccountingJournalType). Regnskapssystemene
-''' nås ikke herfra; uten regnskapssystem lagres journalen som fil (Setup.AccountingJournalPath).
+''' Eksport av journaler til regnskapssystemet (Setup.AccountingJournalType): UniMicro over sitt
+''' REST-API; uten regnskapssystem lagres journalen som fil (Setup.AccountingJournalPath).
 ''' </summary>
 Public Class ElectronicVouchers
     ''' <summary>
@@ -12,8 +12,8 @@ Public Class ElectronicVouchers
     End Function
 
     ''' <summary>
-    ''' Klient mot UniMicro sitt REST-API (Settings.UniMicroUrl): kobler til med brukernavnet og
-    ''' henter produkter og kunder som JSON.
+    ''' Klient mot UniMicro sitt REST-API (Settings.UniMicroUrl): kobler til med brukernavnet,
+    ''' henter produkter og kunder og fører bilag som JSON.
     ''' </summary>
     Public Class UniMicro
         Private mUserName As String
@@ -71,6 +71,36 @@ Public Class ElectronicVouchers
 
         Public Function GetCustomers() As List(Of Customer)
             Return [Get](Of List(Of Customer))("biz/customers?expand=Info.DefaultPhone,Info.DefaultEmail,Info.InvoiceAddress")
+        End Function
+
+        Public Class JournalEntry
+            Public Property Description As String
+            Public Property DraftLines As List(Of JournalEntryLine)
+        End Class
+
+        Public Class JournalEntryLine
+            Public Property AccountNumber As Integer
+            Public Property Amount As Decimal
+            Public Property Description As String
+            Public Property FinancialDate As String
+        End Class
+
+        ''' <summary>
+        ''' Fører bilagene i UniMicro, ett bilag per bilagsnummer. Svaret er bilagsnumrene UniMicro gir.
+        ''' </summary>
+        Public Function SaveJournalEntries(ByVal Description As String, ByVal Vouchers As Vouchers) As List(Of String)
+            Dim numbers As New List(Of String)
+            For Each v In Vouchers.GroupBy(Function(l) l.VoucherNo)
+                Dim entry As New JournalEntry With {.Description = Description & " bilag " & v.Key,
+                    .DraftLines = v.Select(Function(l) New JournalEntryLine With {.AccountNumber = l.Account, .Amount = l.Amount, .Description = l.Text, .FinancialDate = l.VoucherDate.ToString("yyyy-MM-dd")}).ToList}
+                Dim ms As New IO.MemoryStream
+                Call New Runtime.Serialization.Json.DataContractJsonSerializer(GetType(JournalEntry)).WriteObject(ms, entry)
+                Using wc = NewClient()
+                    wc.Headers.Add(Net.HttpRequestHeader.ContentType, "application/json")
+                    numbers.Add(Text.Encoding.UTF8.GetString(wc.UploadData(Settings.Default.UniMicroUrl & "biz/journalentries", ms.ToArray)).Trim)
+                End Using
+            Next
+            Return numbers
         End Function
 
         Private Function [Get](Of T)(ByVal Path As String) As T

@@ -92,11 +92,23 @@ Public MustInherit Class Journal
     End Sub
 
     ''' <summary>
-    ''' Eksporterer bilagene til regnskapet. Uten regnskapssystem lagres de som semikolonseparert
+    ''' Eksporterer bilagene til regnskapet (UniMicro). Uten regnskapssystem lagres de som semikolonseparert
     ''' fil på journalkatalogen. True når Message skal vises.
     ''' </summary>
     Public Function GenerateElectronicVouchers() As Boolean
-        If mSetup.AccountingJournalType <> AccountingJournalTypeEnum.None Then
+        If mSetup.AccountingJournalType = AccountingJournalTypeEnum.UniMicro Then
+            Try
+                Dim um As New ElectronicVouchers.UniMicro
+                um.Connect(mSetup.AccountingJournalUsername)
+                Dim numbers = um.SaveJournalEntries(Title & " nr " & JournalNo, Vouchers)
+                Message = Title & " nr " & JournalNo & " er ført i UniMicro (bilag " & String.Join(", ", numbers) & ")"
+                MessageIcon = MessageBoxIcon.Information
+            Catch ex As Exception
+                Message = "Eksport til UniMicro feilet: " & ex.Message
+                MessageIcon = MessageBoxIcon.Error
+            End Try
+            Return True
+        ElseIf mSetup.AccountingJournalType <> AccountingJournalTypeEnum.None Then
             Message = "Eksport til " & mSetup.AccountingJournalType.ToString & " er ikke tilgjengelig fra denne maskinen"
             MessageIcon = MessageBoxIcon.Error
             Return True

@@ -4,6 +4,9 @@
 '   GET  biz/products     -> the products as JSON (PartName, Name, Description, ListPrice, PriceExVat, PriceIncVat, Unit)
 '   GET  biz/customers    -> the customers as JSON (CustomerNumber, OrgNumber, Info with DefaultPhone, DefaultEmail,
 '                            InvoiceAddress)
+'   POST biz/journalentries -> body: a journal entry as JSON (Description, DraftLines with AccountNumber, Amount,
+'                            Description, FinancialDate), from a connected user (X-UserName); a balanced entry with an
+'                            account on every line is booked and answered with its number ("1-2026"), else 400
 ' Runs on 127.0.0.1 only. Usage: mono UniMicro.exe [port]   (default 8103, prefix /unimicro/api/)
 Imports System.Net
 
@@ -20,6 +23,22 @@ Public Class Server
 
     ''' <summary>The user names that have connected.</summary>
     Public ReadOnly Property Connected As New Collections.Concurrent.ConcurrentQueue(Of String)
+
+    Public Class JournalEntry
+        Public Property Description As String
+        Public Property DraftLines As List(Of JournalEntryLine)
+        Public Property Number As String
+    End Class
+
+    Public Class JournalEntryLine
+        Public Property AccountNumber As Integer
+        Public Property Amount As Decimal
+        Public Property Description As String
+        Public Property FinancialDate As String
+    End Class
+
+    ''' <summary>The journal entries booked, in order.</summary>
+    Public ReadOnly Property Entries As New Collections.Concurrent.ConcurrentQueue(Of JournalEntry)
 
     Public Sub New(port As Integer)
         mListener.Prefixes.Add("http://127.0.0.1:" & port & "/unimicro/api/")
@@ -59,6 +78,9 @@ Public Class Server
             ElseIf path.EndsWith("/biz/customers") Then
                 answer = Customers
                 ctx.Response.ContentType = "application/json; charset=utf-8"
+            ElseIf path.EndsWith("/biz/journalentries") AndAlso ctx.Request.HttpMethod = "POST" Then
+                answer = Book(body, ctx.Request.Headers("X-UserName"), ctx.Response)
+                ctx.Response.ContentType = "text/plain; charset=utf-8"
             Else
                 ctx.Response.StatusCode = 404
             End If
@@ -68,6 +90,34 @@ Public Class Server
             ctx.Response.Close()
         End While
     End Sub
+
+    ''' <summary>Books a balanced entry with an account on every line, from a connected user; else 401/400.</summary>
+    Private Function Book(body As String, user As String, response As HttpListenerResponse) As String
+        If String.IsNullOrEmpty(user) OrElse Not Connected.Contains(user) Then
+            response.StatusCode = 401
+            Return "Not connected"
+        End If
+        Dim e As JournalEntry
+        Try
+            e = CType(New Runtime.Serialization.Json.DataContractJsonSerializer(GetType(JournalEntry)).ReadObject(New IO.MemoryStream(Text.Encoding.UTF8.GetBytes(body))), JournalEntry)
+        Catch ex As Runtime.Serialization.SerializationException
+            response.StatusCode = 400
+            Return "Invalid journal entry"
+        End Try
+        If e.DraftLines Is Nothing OrElse e.DraftLines.Count = 0 OrElse e.DraftLines.Any(Function(l) l.AccountNumber <= 0) Then
+            response.StatusCode = 400
+            Return "Every line needs an account"
+        End If
+        If e.DraftLines.Sum(Function(l) l.Amount) <> 0 Then
+            response.StatusCode = 400
+            Return "The journal entry does not balance"
+        End If
+        SyncLock Entries
+            e.Number = (Entries.Count + 1) & "-" & Date.Today.Year
+            Entries.Enqueue(e)
+        End SyncLock
+        Return e.Number
+    End Function
 End Class
 
 Public Module Program

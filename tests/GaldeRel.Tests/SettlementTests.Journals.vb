@@ -127,4 +127,44 @@ Public Class SettlementJournalTests
         Assert.Contains("2990" & vbTab & "Dagsoppgjør 1 tips" & vbTab & (-30D).ToString("n2"), texts(0))
         Assert.DoesNotContain("avrunding", texts(0))
     End Sub
+
+    <Fact>
+    Public Sub CashJournalForm_exports_the_journal_to_UniMicro()
+        NewDatabase()
+        Dim s As New Setup With {.CashAccount = 1900, .AccountingJournalType = AccountingJournalTypeEnum.UniMicro, .AccountingJournalUsername = "regnskap"}
+        s.Save()
+        Dim o As New Order
+        o.SetOrderType(OrderType.Invoice)
+        o.DaysTakingGroup.ID = DaysTakingGroup.MachineDtg.ID
+        o.AddOrderLine("100", 2)
+        o.CashPayments.Add(New CashPayment(CashPayment.CashPaymentTypeEnum.Cash, 250D, o))
+        o.Save()
+        Dim d As New DaysTaking(DaysTakingGroup.MachineDtg) With {.UseCalculatedValues = True}
+        Assert.True(d.Close(New Setup))
+        Dim port = FreePort()
+        Dim um As New UniMicro.Server(port)
+        um.Start()
+        PCKBO.Settings.Default("UniMicroUrl") = "http://127.0.0.1:" & port & "/unimicro/api/"
+        Dim shown As New List(Of String)
+        Try
+            Using f As New GaldeRel.CashJournalForm
+                f.Show()
+                Pump()
+                Find(Of CheckBox)(f, "CheckBox2").Checked = True
+                Find(Of CheckBox)(f, "CheckBox4").Checked = True
+                Dim t = ClosePreviews(New List(Of String))
+                AnswerMessageBoxes(shown, DialogResult.OK)
+                Find(Of Button)(f, "Button1").PerformClick()
+                t.Stop()
+            End Using
+        Finally
+            um.Stop()
+        End Try
+        Assert.Equal({"Kassejournal"}, shown)
+        Dim e = Assert.Single(um.Entries)
+        Assert.Equal("1-" & Today.Year, e.Number)
+        Assert.Equal("Kassejournal nr 1 bilag 1", e.Description)
+        Assert.Equal({1900, 2700, 3000}, e.DraftLines.Select(Function(l) l.AccountNumber).OrderBy(Function(a) a))
+        Assert.Equal(250D, e.DraftLines.Single(Function(l) l.AccountNumber = 1900).Amount)
+    End Sub
 End Class
