@@ -95,7 +95,7 @@ Public Class WebshopDeliveredOrdersForm
     Private Sub ProFormaPrint(Item As Object)
         Dim osh = TryCast(Item, OrderShipment)
         ' Items that are not shipments are ignored.
-        If osh IsNot Nothing Then WebProforma.Print(osh, Nothing)
+        If osh IsNot Nothing Then WebProforma.Print(osh, Setup.SharedPrinter)
     End Sub
 
     Private Sub DataGridViewRemap2_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridViewRemap2.CellDoubleClick
