@@ -85,7 +85,7 @@ Public Class ArticleNotInvoicedForm
         ' Index -1 means a header click, which has no order.
         If e.ColumnIndex >= 0 AndAlso e.RowIndex >= 0 Then
             Dim c = CType(CType(sender, GARSATOR.DataGridViewRemap).DataSource, PELLANOR.SmartList(Of PCKBO.Order))
-            Dim f As GaldeRel.orderform = My.Application.OpenForms.Item("OrderForm")
+            Dim f As GaldeRel.orderform = My.Application.OpenForms.Item("orderform")
             If f Is Nothing Then
                 ' No till window is open, so it runs on its own STA thread with its own message
                 ' loop; new threads do not inherit culture, so both are copied.

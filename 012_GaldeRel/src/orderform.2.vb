@@ -8,7 +8,12 @@ Partial Public Class orderform
         If Me.InvokeRequired Then
             Me.Invoke(New MethodInvoker(AddressOf BringMeToFront))
         Else
-            SetForegroundWindow(Me.Handle)
+            ' Without user32 (Mono on X11) the form brings itself to the front.
+            Try
+                SetForegroundWindow(Me.Handle)
+            Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+                Activate()
+            End Try
         End If
     End Sub
 
