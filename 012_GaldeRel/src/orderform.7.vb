@@ -259,7 +259,14 @@ Partial Public Class orderform
     ''' </summary>
     Private Sub mOrder_CountWanted(ByVal sender As Object, ByVal e As CountWantedEventArgs) Handles mOrder.CountWanted
         Dim value As Decimal
-        If AskNumber(If(e.CountType = CountWantedEventArgs.CountTypeEnum.Tare, "Tast inn tara", "Tast inn vekt"), value) AndAlso value >= e.MinCount Then
+        If e.CountType = CountWantedEventArgs.CountTypeEnum.Weight AndAlso mSetup.WeightInUse Then
+            Using frm As New ReadWeightForm With {.MinWeight = e.MinCount}
+                If frm.ShowDialog(Me) = DialogResult.OK AndAlso Decimal.TryParse(frm.TextBox1.Text, value) Then
+                    e.Count = value
+                    e.CountSpecified = True
+                End If
+            End Using
+        ElseIf AskNumber(If(e.CountType = CountWantedEventArgs.CountTypeEnum.Tare, "Tast inn tara", "Tast inn vekt"), value) AndAlso value >= e.MinCount Then
             e.Count = value
             e.CountSpecified = True
         End If
