@@ -1,12 +1,15 @@
 Imports System.IO.Ports
 
 ''' <summary>
-''' Kundedisplayet (to linjer tekst) på serieporten fra programinnstillingene. Init åpner porten
-''' og sender displayets init-streng; Write skriver to linjer fra hjem-posisjonen.
+''' Kundedisplayet (to linjer tekst) på serieporten fra programinnstillingene (eller over TCP når
+''' porten er "vert:port", som vekten). Init åpner porten og sender displayets init-streng; Write
+''' skriver to linjer fra hjem-posisjonen.
 ''' </summary>
 Public Class Display
 
     Private Shared mPort As SerialPort
+    Private Shared mTcp As Net.Sockets.TcpClient
+    Private Shared mStream As IO.Stream
     Private Shared mWidth As Integer = 20
     Private Shared mHome As Byte() = {}
 
@@ -18,12 +21,19 @@ Public Class Display
         If Width > 0 Then mWidth = Width
         mHome = HexToBytes(HomeHex)
         Try
-            mPort = New SerialPort(Port, If(BaudRate > 0, BaudRate, 9600)) With {.Handshake = Handshake}
-            mPort.Open()
+            Dim address = If(Port, String.Empty).Split(":"c)
+            If address.Length = 2 Then
+                mTcp = New Net.Sockets.TcpClient(address(0), CInt(address(1)))
+                mStream = mTcp.GetStream
+            Else
+                mPort = New SerialPort(Port, If(BaudRate > 0, BaudRate, 9600)) With {.Handshake = Handshake}
+                mPort.Open()
+                mStream = mPort.BaseStream
+            End If
             Dim init = HexToBytes(InitHex)
-            If init.Length > 0 Then mPort.Write(init, 0, init.Length)
+            If init.Length > 0 Then mStream.Write(init, 0, init.Length)
         Catch ex As Exception
-            mPort = Nothing
+            close()
         End Try
     End Sub
 
@@ -40,10 +50,11 @@ Public Class Display
     ''' Skriver linjene, kuttet eller fylt til displayets bredde.
     ''' </summary>
     Public Shared Sub Write(ByVal Line1 As String, ByVal Line2 As String)
-        If mPort Is Nothing OrElse Not mPort.IsOpen Then Return
+        If mStream Is Nothing Then Return
         Try
-            If mHome.Length > 0 Then mPort.Write(mHome, 0, mHome.Length)
-            mPort.Write(Fit(Line1).PadRight(mWidth) & Fit(Line2).PadRight(mWidth))
+            If mHome.Length > 0 Then mStream.Write(mHome, 0, mHome.Length)
+            Dim lines = Text.Encoding.GetEncoding(28591).GetBytes(Fit(Line1).PadRight(mWidth) & Fit(Line2).PadRight(mWidth))
+            mStream.Write(lines, 0, lines.Length)
         Catch ex As Exception
         End Try
     End Sub
@@ -64,12 +75,13 @@ Public Class Display
     End Function
 
     Public Shared Sub close()
-        If mPort IsNot Nothing Then
-            Try
-                mPort.Close()
-            Catch ex As Exception
-            End Try
-            mPort = Nothing
-        End If
+        Try
+            If mPort IsNot Nothing Then mPort.Close()
+            If mTcp IsNot Nothing Then mTcp.Close()
+        Catch ex As Exception
+        End Try
+        mPort = Nothing
+        mTcp = Nothing
+        mStream = Nothing
     End Sub
 End Class
