@@ -27,6 +27,12 @@ Public Class OrderCashWithdrawal
 
         Protected Overrides Sub OnPrintPage(e As PrintPageEventArgs)
             MyBase.OnPrintPage(e)
+            ' Mono's libgdiplus places formatted text on a printer page in the wrong units (points for
+            ' hundredths of an inch); the same hundredths given as points scaled by 0.72 come out right.
+            If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso Not PrintController.IsPreview Then
+                e.Graphics.PageUnit = GraphicsUnit.Point
+                e.Graphics.ScaleTransform(0.72F, 0.72F)
+            End If
             ' Keeps a plain-text copy of each printed line so the same receipt can be written to
             ' the log at the end of the page.
             Dim PrintLines = New List(Of String)
@@ -63,16 +69,16 @@ Public Class OrderCashWithdrawal
 
             'Draw company and title
             PrintLines.Add(Setup.Name)
-            e.Graphics.DrawString(Setup.Name, RecFont, Brushes.Black, New RectangleF(B, A, C, RecFont.Height), RecFormat)
+            e.Graphics.DrawString(Setup.Name, RecFont, Brushes.Black, New PointF(B + C / 2, A), RecFormat)
             A = A + RecFont.Height
             PrintLines.Add(Setup.MailingAddress & ", " & Setup.MailingZip & " " & Setup.MailingCity)
-            e.Graphics.DrawString(Setup.MailingAddress & ", " & Setup.MailingZip & " " & Setup.MailingCity, RecFont, Brushes.Black, New RectangleF(B, A, C, RecFont.Height), RecFormat)
+            e.Graphics.DrawString(Setup.MailingAddress & ", " & Setup.MailingZip & " " & Setup.MailingCity, RecFont, Brushes.Black, New PointF(B + C / 2, A), RecFormat)
             A = A + RecFont.Height
             PrintLines.Add("Tlf: " & Setup.Telephone & " Fax: " & Setup.Telefax)
-            e.Graphics.DrawString("Tlf: " & Setup.Telephone & " Fax: " & Setup.Telefax, RecFont, Brushes.Black, New RectangleF(B, A, C, RecFont.Height), RecFormat)
+            e.Graphics.DrawString("Tlf: " & Setup.Telephone & " Fax: " & Setup.Telefax, RecFont, Brushes.Black, New PointF(B + C / 2, A), RecFormat)
             A = A + RecFont.Height
             PrintLines.Add("Org.nr: " & Setup.CompanyNo)
-            e.Graphics.DrawString("Org.nr: " & Setup.CompanyNo, RecFont, Brushes.Black, New RectangleF(B, A, C, RecFont.Height), RecFormat)
+            e.Graphics.DrawString("Org.nr: " & Setup.CompanyNo, RecFont, Brushes.Black, New PointF(B + C / 2, A), RecFormat)
             A = A + RecFont.Height
             PrintLines.Add(StrDup(40, "-"))
             e.Graphics.DrawLine(Pens.Black, B, A, C, A)
@@ -86,10 +92,10 @@ Public Class OrderCashWithdrawal
 
             If CashWithdrawal.GetDeposit() = True Then
                 PrintLines.Add("Innskudd i kasse")
-                e.Graphics.DrawString("Innskudd i kasse", New Font("Arial", 15), Brushes.Black, New RectangleF(B, A, C, New Font("Arial", 15).Height), RecFormat)
+                e.Graphics.DrawString("Innskudd i kasse", New Font("Arial", 15), Brushes.Black, New PointF(B + C / 2, A), RecFormat)
             Else
                 PrintLines.Add("Uttak i kasse")
-                e.Graphics.DrawString("Uttak i kasse", New Font("Arial", 15), Brushes.Black, New RectangleF(B, A, C, New Font("Arial", 15).Height), RecFormat)
+                e.Graphics.DrawString("Uttak i kasse", New Font("Arial", 15), Brushes.Black, New PointF(B + C / 2, A), RecFormat)
             End If
             A = A + New Font("Arial", 15).Height + 10
 

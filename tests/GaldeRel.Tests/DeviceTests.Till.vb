@@ -163,4 +163,33 @@ Partial Public Class DeviceTests
         o.Save()
         Return o
     End Function
+
+    <Fact>
+    Public Sub The_withdrawal_slip_has_its_heading_and_whole_header()
+        NewDatabase()
+        Dim emp As New Employee With {.Name = "Kari Kasse"}
+        emp.Save()
+        Call New Setup With {.CashPrinter = "Fil", .Name = "Galde Handel AS", .MailingAddress = "Storgata 1", .MailingZip = "0155", .MailingCity = "Oslo", .Telephone = "22 33 44 55", .CompanyNo = "987654321"}.Save()
+        Dim job = PrintJob(Sub()
+                               Using f As New GaldeRel.OrderCashWithdrawal
+                                   f.CashWithdrawal.Employee.ID = emp.ID
+                                   f.CashWithdrawal.Amount = 300
+                                   f.CashWithdrawal.Description = "Veksel til banken"
+                                   f.Show()
+                                   Pump()
+                                   Find(Of Button)(f, "Button2").PerformClick()
+                                   Assert.Equal(DialogResult.OK, f.DialogResult)
+                               End Using
+                           End Sub, "%!PS")
+        ' Teksten på arket, lest av Ghostscript (som CUPS har med seg).
+        Dim ps = IO.Path.GetTempFileName
+        IO.File.WriteAllText(ps, job)
+        Dim gs = Process.Start(New ProcessStartInfo("gs", "-q -dNOPAUSE -dBATCH -sDEVICE=txtwrite -sOutputFile=- " & ps) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim text = gs.StandardOutput.ReadToEnd
+        gs.WaitForExit()
+        IO.File.Delete(ps)
+        Assert.Contains("Galde Handel AS", text)
+        Assert.Contains("Org.nr: 987654321", text)
+        Assert.Contains("Uttak i kasse", text)
+    End Sub
 End Class
