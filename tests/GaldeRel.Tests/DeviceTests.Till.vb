@@ -46,9 +46,17 @@ Partial Public Class DeviceTests
     Public Sub The_drawer_that_reports_its_state_starts_the_till_and_its_opening_holds_the_till_till_it_is_shut()
         Using drawer As New Global.CashDrawerStandIn.CashDrawerDevice
             FillTillDatabase(Sub(s) s.OpenCashDrawerHexString = "1B700019FA")
-            ' Maskintypen som foreslås ved første start: kasse med integrert kasseskuff.
+            ' Maskintypen som foreslås ved første start: kasse med integrert kasseskuff. Nekter kassen
+            ' å starte, lukkes meldingen.
+            Dim refused As String = Nothing
+            Dim refusal = WhenShown(Of Touch.MessageBox)(Sub(m)
+                                                             refused = m.Text
+                                                             m.Close()
+                                                         End Sub)
             Using till = OpenTill(MachineType.Invalid)
                 Try
+                    refusal.Stop()
+                    Assert.Null(refused)
                     Assert.True(till.Visible)
                     Assert.Equal(MachineType.Cash_register_with_integrated_cashdrawer, DaysTakingGroup.MachineDtg.MachineType)
                     ' Mens skuffen står åpen, venter kassen i WaitForEventForm; den lukkes når skuffen skyves igjen.
