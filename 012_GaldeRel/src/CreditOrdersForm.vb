@@ -687,7 +687,7 @@ Public Class CreditOrdersForm
             Dim ol As SmartList(Of Order) = CType(CType(sender, DataGridViewRemap).DataSource, SmartList(Of Order))
             ' An open till form may belong to another thread, so calls to it go through Invoke
             ' when required. Unsaved lines at the till block opening another order.
-            Dim ofIsOpen As orderform = My.Application.OpenForms("OrderForm")
+            Dim ofIsOpen As orderform = My.Application.OpenForms("orderform")
             If ofIsOpen Is Nothing Then
                 Dim t As New System.Threading.Thread(AddressOf OpenOrderForm)
                 t.SetApartmentState(System.Threading.ApartmentState.STA)
@@ -789,7 +789,7 @@ Public Class CreditOrdersForm
         Dim dgv As DataGridViewRemap = TabControl1.SelectedTab.Controls("DataGridView1")
         If dgv.CurrentRow IsNot Nothing Then
             Dim ol As SmartList(Of Order) = dgv.DataSource
-            Dim ofIsOpen As orderform = My.Application.OpenForms("OrderForm")
+            Dim ofIsOpen As orderform = My.Application.OpenForms("orderform")
             If ofIsOpen Is Nothing Then
                 Dim t As New System.Threading.Thread(AddressOf OpenOrderForm)
                 t.SetApartmentState(System.Threading.ApartmentState.STA)

@@ -57,4 +57,15 @@ Public NotInheritable Class Settings
             Return CType(Me("UniMicroUrl"), String)
         End Get
     End Property
+
+    ''' <summary>
+    ''' Kasseskuffen som melder om den er åpen eller lukket ("vert:port").
+    ''' </summary>
+    <System.Configuration.ApplicationScopedSettingAttribute(),
+     System.Configuration.DefaultSettingValueAttribute("127.0.0.1:8121")>
+    Public ReadOnly Property CashDrawerPort() As String
+        Get
+            Return CType(Me("CashDrawerPort"), String)
+        End Get
+    End Property
 End Class
