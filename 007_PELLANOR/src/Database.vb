@@ -370,6 +370,20 @@ Public Class Database
             Exit Sub
         End If
 
+        If If(args.FTPAddress, String.Empty).StartsWith("sftp://", StringComparison.OrdinalIgnoreCase) Then
+            ' En sftp://-adresse lastes opp med SSH (StoreFile); katalogen og porten er som for FTP.
+            Worker.ReportProgress(0, "Laster opp backup til SFTP... ")
+            Dim ServerFileName As String = Path.ChangeExtension(Path.GetFileName(args.FileName), ".zip")
+            Dim u As New UriBuilder(args.FTPAddress)
+            If args.FTPPort > 0 Then u.Port = args.FTPPort
+            If args.FTPCatalog <> String.Empty Then u.Path = u.Path.TrimEnd("/"c) & "/" & args.FTPCatalog
+            Using data As New MemoryStream(File.ReadAllBytes(TempZip))
+                StoreFile.CreateFile(u.Uri, ServerFileName, args.FTPUser, args.FTPPassword, data)
+            End Using
+            File.Delete(TempZip)
+            e.Result = "Backup OK. " & vbNewLine & "Backup er lastet opp til SFTP som " & ServerFileName
+            Exit Sub
+        End If
         If args.FTPAddress <> String.Empty Then
             Worker.ReportProgress(0, "Laster opp backup til FTP... ")
             Dim ServerFileName As String = Path.ChangeExtension(Path.GetFileName(args.FileName), ".zip")

@@ -121,6 +121,7 @@ Public Class DaysTakingsForm
         End If
         PCKBO.Log.WriteLog(LogTypeEnum.Debug, My.Computer.Name, My.User.Name, mDaysTaking.ID, 0, String.Empty, 0, 0, "Dagsoppgjør " & mDaysTaking.CashSpecificationNo & " avsluttet", mDaysTaking.Difference, mDaysTaking.DaysTakingGroup.ID, True, Nothing)
         ShowTotals()
+        BackupAfterDaysTaking()
     End Sub
 
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
@@ -131,4 +132,13 @@ Public Class DaysTakingsForm
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
         Close()
     End Sub
+
+#Region " Backup etter dagsoppgjør "
+    ''' <summary>
+    ''' Sender backup dit backupinnstillingene sier når "Backup etter dagsoppgjør" er på.
+    ''' </summary>
+    Private Sub BackupAfterDaysTaking()
+        If mSetup.BackupAfterDaystaking Then SetupForm.SendBackup(mSetup)
+    End Sub
+#End Region
 End Class

@@ -184,7 +184,7 @@ Partial Public Class SetupForm
             End If
         End Using
     End Sub
-    Private Sub Button31_Click(sender As Object, e As EventArgs)
+    Private Sub Button31_Click(sender As Object, e As EventArgs) Handles Button72.Click
         If MessageBox.Show("Denne funksjonen henter inn alle ordre, uttak og innbetalinger fra en annen base" & vbCrLf &
                         "Det vil automatisk taes backup først" & vbCrLf &
                         vbCrLf &

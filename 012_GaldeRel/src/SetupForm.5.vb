@@ -348,7 +348,7 @@ Partial Public Class SetupForm
         End Try
     End Sub
 
-    Private Sub CheckElma()
+    Private Sub CheckElma() Handles Button64.Click
         Dim B As New no.galderel.www.Elma
         B.AuthenticationHeaderValue = New no.galderel.www.AuthenticationHeader
         B.AuthenticationHeaderValue.UserName = "YOUR_USERNAME"

@@ -1,0 +1,228 @@
+Imports PELLANOR
+Imports PCKBO
+
+''' <summary>
+''' SetupForms knapper for backup, vekt, språk, Bestseller og verktøyene på Import-fanen, og backupen
+''' etter dagsoppgjøret.
+''' </summary>
+Public Class SetupButtonsTests
+
+    ''' <summary>
+    ''' Lukker meldingsboksene (OK) og legger tittel og tekst i shown.
+    ''' </summary>
+    Private Shared Function CloseMessageBoxes(ByVal shown As List(Of String)) As Timer
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each m In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm").ToList
+                                   shown.Add(m.Text & ": " & CStr(m.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(m)))
+                                   m.DialogResult = DialogResult.OK
+                               Next
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    ''' <summary>
+    ''' Velger fanene kontrollen ligger på, slik brukeren gjør før hun bruker den.
+    ''' </summary>
+    Private Shared Function OnTab(Of T As Control)(ByVal f As Form, ByVal name As String) As T
+        Dim c = Find(Of T)(f, name)
+        Dim p = c.Parent
+        Dim pages As New List(Of TabPage)
+        While p IsNot Nothing
+            If TypeOf p Is TabPage Then pages.Insert(0, CType(p, TabPage))
+            p = p.Parent
+        End While
+        For Each page In pages
+            CType(page.Parent, TabControl).SelectedTab = page
+            Pump()
+        Next
+        Return c
+    End Function
+
+    Private Shared Function OpenSetupForm() As GaldeRel.SetupForm
+        Dim f As New GaldeRel.SetupForm
+        f.Show()
+        Pump()
+        Return f
+    End Function
+
+    ''' <summary>Backupinnstillingene mot en server; backupfilen legges i en egen mappe.</summary>
+    Private Shared Sub SetBackup(ByVal Server As String, ByVal Port As Integer, ByVal Catalog As String, ByVal User As String, ByVal Password As String)
+        Dim s As New Setup
+        s.BackupPath = IO.Path.Combine(IO.Path.GetTempPath, "backup-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(s.BackupPath)
+        s.BackupEmail = "drift@example.no"
+        s.BackupFTPServer = Server
+        s.BackupFTPPort = Port
+        s.BackupFTPCatalog = Catalog
+        s.BackupFTPUser = User
+        s.BackupFTPPsw = Password
+        s.Save()
+    End Sub
+
+    Private Shared Function WaitForFile(ByVal Folder As String) As String()
+        Dim until = Now.AddMinutes(2)
+        Do
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Loop Until Database.TransferringBackup = False AndAlso IO.Directory.GetFiles(Folder, "*.zip").Length > 0 OrElse Now > until
+        Return IO.Directory.GetFiles(Folder, "*.zip")
+    End Function
+
+    <Fact>
+    Public Sub Send_backup_uploads_the_backup_to_the_FTP_server_of_the_settings()
+        NewDatabase()
+        Dim root = IO.Path.Combine(IO.Path.GetTempPath, "setup-ftp-" & Guid.NewGuid.ToString("N"))
+        Using ftp As New FtpStandIn.FtpServer(root, "galderel", "hemmelig")
+            ftp.Start()
+            IO.Directory.CreateDirectory(IO.Path.Combine(root, "backup"))
+            SetBackup("127.0.0.1", ftp.Port, "backup", "galderel", "hemmelig")
+            Dim shown As New List(Of String)
+            Using closer = CloseMessageBoxes(shown), f = OpenSetupForm()
+                OnTab(Of Button)(f, "Button20").PerformClick()
+                Dim files = WaitForFile(IO.Path.Combine(root, "backup"))
+                Assert.Single(files)
+                PumpUntil(Function() shown.Any(Function(m) m.StartsWith("Backup:")))
+                Assert.Contains(shown, Function(m) m.Contains("lastet opp til FTP"))
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Trenger SFTP-stand-in (stubs/Sftp/start-sftp.sh) og PELLANOR_SFTP = "port;user;password;folder".
+    ''' </summary>
+    <Fact>
+    Public Sub Send_backup_uploads_the_backup_by_SFTP_to_an_sftp_address()
+        Dim cfg = Environment.GetEnvironmentVariable("PELLANOR_SFTP")
+        If String.IsNullOrEmpty(cfg) Then Return
+        Dim p = cfg.Split(";"c)
+        NewDatabase()
+        Dim folder = IO.Path.Combine(p(3), "upload")
+        Dim before = IO.Directory.GetFiles(folder, "*.zip")
+        SetBackup("sftp://127.0.0.1", CInt(p(0)), "upload", p(1), p(2))
+        Dim shown As New List(Of String)
+        Using closer = CloseMessageBoxes(shown), f = OpenSetupForm()
+            OnTab(Of Button)(f, "Button20").PerformClick()
+            PumpUntil(Function() shown.Any(Function(m) m.StartsWith("Backup:")))
+            Assert.Contains(shown, Function(m) m.Contains("lastet opp til SFTP"))
+        End Using
+        Assert.Single(IO.Directory.GetFiles(folder, "*.zip").Except(before))
+    End Sub
+
+    <Fact>
+    Public Sub Closing_the_days_taking_sends_the_backup_when_Backup_after_days_taking_is_on()
+        NewDatabase()
+        DaysTakingGroup.MatchMachineToDtg()
+        DaysTakingGroup.MachineDtg.MachineType = MachineType.Cash_register_with_integrated_cashdrawer
+        DaysTakingGroup.MachineDtg.Save()
+        Dim root = IO.Path.Combine(IO.Path.GetTempPath, "dtg-ftp-" & Guid.NewGuid.ToString("N"))
+        Using ftp As New FtpStandIn.FtpServer(root, "galderel", "hemmelig")
+            ftp.Start()
+            SetBackup("127.0.0.1", ftp.Port, String.Empty, "galderel", "hemmelig")
+            Dim s As New Setup With {.BackupAfterDaystaking = True}
+            s.Save()
+            Dim shown As New List(Of String)
+            Using f As New GaldeRel.DaysTakingsForm
+                f.Show()
+                Pump()
+                AnswerMessageBoxes(shown, DialogResult.Yes)
+                WhenShown(Of GaldeRel.DaysTakingCommentForm)(Sub(c)
+                                                                 Find(Of TextBox)(c, "TextBox1").Text = "Greit"
+                                                                 Find(Of Button)(c, "Button1").PerformClick()
+                                                             End Sub)
+                OnTab(Of Button)(f, "Button3").PerformClick()
+                Assert.Equal(1, f.DaysTaking.CashSpecificationNo)
+                Using closer = CloseMessageBoxes(shown)
+                    Assert.Single(WaitForFile(root))
+                End Using
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Test_vekt_reads_the_weight_from_the_scale_set_in_the_window()
+        NewDatabase()
+        Using scale As New Global.Scale.ScaleDevice With {.Weight = 2.345D}
+            Dim shown As New List(Of String)
+            Using closer = CloseMessageBoxes(shown), f = OpenSetupForm()
+                Try
+                    OnTab(Of TextBox)(f, "TextBox56").Text = scale.Port
+                    OnTab(Of TextBox)(f, "TextBox116").Text = "W"
+                    OnTab(Of TextBox)(f, "TextBox132").Text = "\r"
+                    OnTab(Of TextBox)(f, "TextBox134").Text = "2000"
+                    OnTab(Of Button)(f, "Button42").PerformClick()
+                    PumpUntil(Function() shown.Any(Function(m) m.StartsWith("Test vekt:")))
+                    Assert.Contains(shown, Function(m) m.Contains("Vekten viser " & 2.345D.ToString & " kg"))
+                Finally
+                    Weight.close()
+                End Try
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Velg_kultur_sets_the_culture_the_program_starts_with()
+        NewDatabase()
+        Using closer = CloseMessageBoxes(New List(Of String)), f = OpenSetupForm()
+            WhenShown(Of GARSATOR.SmartInput)(Sub(i)
+                                         i.Controls.OfType(Of TextBox).First.Text = "sv-se"
+                                         CType(i.AcceptButton, Button).PerformClick()
+                                     End Sub)
+            OnTab(Of Button)(f, "Button25").PerformClick()
+            OnTab(Of Button)(f, "Button1").PerformClick()
+        End Using
+        Assert.Equal("sv-SE", New Setup().CultureSpecificLanguage)
+    End Sub
+
+    <Fact>
+    Public Sub Test_tilkobling_logs_in_to_the_Bestseller_server()
+        NewDatabase()
+        Dim root = IO.Path.Combine(IO.Path.GetTempPath, "bestseller-" & Guid.NewGuid.ToString("N"))
+        Using ftp As New FtpStandIn.FtpServer(root, "butikk", "hemmelig")
+            ftp.Start()
+            IO.Directory.CreateDirectory(IO.Path.Combine(root, "ut"))
+            IO.File.WriteAllText(IO.Path.Combine(root, "ut", "varer.csv"), "1;Genser")
+            Dim s As New Setup With {.BestsellerServer = "127.0.0.1", .BestSellerPort = ftp.Port, .BestSellerCatalog = "ut", .BestSellerUsername = "butikk", .BestSellerPassword = "hemmelig"}
+            s.Save()
+            Dim shown As New List(Of String)
+            Using closer = CloseMessageBoxes(shown), f = OpenSetupForm()
+                OnTab(Of Button)(f, "Button43").PerformClick()
+                PumpUntil(Function() shown.Any(Function(m) m.StartsWith("Bestseller:")))
+                Assert.Contains(shown, Function(m) m.Contains("Koblet til 127.0.0.1 (1 filer)"))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub The_tool_buttons_open_their_windows()
+        NewDatabase()
+        Dim tools As New Dictionary(Of String, Type) From {
+            {"Button18", GetType(GaldeRel.DaysTakingGroupsForm)}, {"Button74", GetType(GaldeRel.ImportOpenInvoicesForm)},
+            {"Button73", GetType(GaldeRel.ReadOcrForm)}, {"Button26", GetType(GaldeRel.JoinCustomersForm)},
+            {"Button60", GetType(GaldeRel.UpdateArticlesForm)}, {"Button57", GetType(GaldeRel.ExternalDatabaseForm)},
+            {"Button56", GetType(GaldeRel.ArticleLabelForm)}, {"Button46", GetType(GaldeRel.ComboDiscountsForm)},
+            {"Button51", GetType(GaldeRel.ValidGiftCardsForm)}, {"Button44", GetType(GaldeRel.ITUCardsForm)},
+            {"Button27", GetType(GaldeRel.ArticleNotInvoicedForm)}, {"Button28", GetType(GaldeRel.CommissionsForm)},
+            {"Button21", GetType(GaldeRel.ProductLinesForm)}, {"Button49", GetType(GaldeRel.WaiterMessagesForm)},
+            {"Button35", GetType(GaldeRel.SendSMSForm)}}
+        Dim shown As New List(Of String)
+        Using closer = CloseMessageBoxes(shown), f = OpenSetupForm()
+            For Each t In tools
+                Dim opened As Type = Nothing
+                Dim w As New Timer With {.Interval = 50}
+                AddHandler w.Tick, Sub()
+                                       Dim o = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso x.GetType.Name <> "MessageBoxForm")
+                                       If o Is Nothing Then Return
+                                       w.Stop()
+                                       opened = o.GetType
+                                       o.Close()
+                                   End Sub
+                w.Start()
+                OnTab(Of Button)(f, t.Key).PerformClick()
+                w.Dispose()
+                Assert.True(t.Value Is opened, t.Key & " åpnet " & If(opened Is Nothing, "ingenting", opened.Name) & " " & String.Join(" | ", shown))
+            Next
+        End Using
+    End Sub
+End Class
