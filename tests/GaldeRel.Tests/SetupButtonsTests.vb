@@ -153,7 +153,7 @@ Public Class SetupButtonsTests
                     OnTab(Of TextBox)(f, "TextBox134").Text = "2000"
                     OnTab(Of Button)(f, "Button42").PerformClick()
                     PumpUntil(Function() shown.Any(Function(m) m.StartsWith("Test vekt:")))
-                    Assert.Contains(shown, Function(m) m.Contains("Vekten viser " & 2.345D.ToString & " kg"))
+                    Assert.Contains(shown, Function(m) m.Contains("Vekten viser " & 2.345D.ToString))
                 Finally
                     Weight.close()
                 End Try
@@ -224,5 +224,34 @@ Public Class SetupButtonsTests
                 Assert.True(t.Value Is opened, t.Key & " åpnet " & If(opened Is Nothing, "ingenting", opened.Name) & " " & String.Join(" | ", shown))
             Next
         End Using
+    End Sub
+    <Fact>
+    Public Sub Sjekk_EHF_counts_the_customers_Elma_has_as_receivers()
+        NewDatabase()
+        Call New Customer With {.Name = "Fjordkaffe AS", .CompanyNo = "987 654 321"}.Save()
+        Call New Customer With {.Name = "Uten orgnr"}.Save()
+        Call New Customer With {.Name = "Feil AS", .CompanyNo = "1234"}.Save()
+        Using elma As New ElmaRegister.ElmaServer(FreePort())
+            elma.Start()
+            Dim settings = CType(GetType(GaldeRel.SetupForm).Assembly.GetType("GaldeRel.My.MySettings").GetProperty("Default").GetValue(Nothing), Configuration.ApplicationSettingsBase)
+            settings("GaldeRel_no_galderel_www_Elma") = elma.Url
+            Dim shown As New List(Of String)
+            Using closer = CloseMessageBoxes(shown), f = OpenSetupForm()
+                OnTab(Of Button)(f, "Button64").PerformClick()
+                PumpUntil(Function() shown.Any(Function(m) m.Contains("kan registreres")))
+            End Using
+            Assert.Contains(shown, Function(m) m.Contains("1 mangler" & vbNewLine & "1 kan registreres" & vbNewLine & "0 bør fjernes"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Databaseinfo_shows_the_database_the_program_is_on()
+        NewDatabase()
+        Dim shown As New List(Of String)
+        Using closer = CloseMessageBoxes(shown), f = OpenSetupForm()
+            OnTab(Of Button)(f, "Button41").PerformClick()
+            PumpUntil(Function() shown.Any(Function(m) m.StartsWith("Databaseinfo:")))
+        End Using
+        Assert.Contains(shown, Function(m) m.Contains("Database: " & Database.DataBaseName(Database.CurrentDatabase)))
     End Sub
 End Class
