@@ -190,6 +190,9 @@ Partial Public Class SetupForm
     ''' Sjekker at Kodabas-mappen finnes.
     ''' </summary>
     Private Sub Button23_Click(sender As Object, e As EventArgs) Handles Button23.Click
+        For Each b As Binding In AllBindings(GroupBox16)
+            b.WriteValue()
+        Next
         If Not String.IsNullOrWhiteSpace(Setup.KodabasPath) AndAlso IO.Directory.Exists(Setup.KodabasPath) Then
             MessageBox.Show("Fant " & Setup.KodabasPath & " (" & IO.Directory.GetFiles(Setup.KodabasPath).Length & " filer)", "Kodabas", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Else
@@ -201,6 +204,9 @@ Partial Public Class SetupForm
     ''' Logger inn på Bestseller-serveren (FTP) og leser mappen.
     ''' </summary>
     Private Sub Button43_Click(sender As Object, e As EventArgs) Handles Button43.Click
+        For Each b As Binding In AllBindings(GroupBox13)
+            b.WriteValue()
+        Next
         Dim F As New Ftp With {.Server = Setup.BestsellerServer & If(String.IsNullOrEmpty(Setup.BestSellerCatalog), "", "/" & Setup.BestSellerCatalog), .Port = Setup.BestSellerPort, .User = Setup.BestSellerUsername, .Password = Setup.BestSellerPassword}
         Try
             Dim Files = F.ListDirectory(String.Empty).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)

@@ -254,4 +254,57 @@ Public Class SetupButtonsTests
         End Using
         Assert.Contains(shown, Function(m) m.Contains("Database: " & Database.DataBaseName(Database.CurrentDatabase)))
     End Sub
+    <Fact>
+    Public Sub Test_Kodabas_finds_the_folder_typed_in()
+        NewDatabase()
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath, "kodabas-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+        IO.File.WriteAllText(IO.Path.Combine(folder, "katalog.txt"), "1")
+        Dim shown As New List(Of String)
+        Using closer = CloseMessageBoxes(shown), f = OpenSetupForm()
+            OnTab(Of TextBox)(f, "TextBox88").Text = folder
+            OnTab(Of Button)(f, "Button23").PerformClick()
+            PumpUntil(Function() shown.Any(Function(m) m.StartsWith("Kodabas:")))
+        End Using
+        Assert.Contains(shown, Function(m) m.Contains("Fant " & folder & " (1 filer)"))
+    End Sub
+
+    <Fact>
+    Public Sub SMS_status_shows_the_batch_asked_for()
+        NewDatabase()
+        Call New Setup With {.LicenceNo = "1001", .SMSPassword = "sms-passord"}.Save()
+        Setup.ResetShared()
+        Using sms As New SmsService.SmsServer(FreePort())
+            sms.Start()
+            PCKBO.Settings.Default("SmsServiceUrl") = sms.Url
+            sms.Batches.Add(New SmsService.Batch With {.Id = 7, .LicenceNo = "1001", .Message = "Salg i dag", .Numbers = New List(Of String) From {"+4791234567"}})
+            Dim message As String = Nothing
+            Using closer = CloseMessageBoxes(New List(Of String)), f = OpenSetupForm()
+                WhenShown(Of GARSATOR.SmartInput)(Sub(i)
+                                                      i.Controls.OfType(Of TextBox).First.Text = "7"
+                                                      CType(i.AcceptButton, Button).PerformClick()
+                                                  End Sub)
+                WhenShown(Of GaldeRel.SendSMSResultForm)(Sub(r)
+                                                             message = Find(Of Label)(r, "Label2").Text
+                                                             r.Close()
+                                                         End Sub)
+                OnTab(Of Button)(f, "Button36").PerformClick()
+            End Using
+            Assert.Equal("Salg i dag", message)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Logg_ut_closes_the_admin_window()
+        NewDatabase()
+        Using closer = CloseMessageBoxes(New List(Of String)), admin As New GaldeRel.MainFormNew
+            admin.Show()
+            Pump()
+            Using f = OpenSetupForm()
+                OnTab(Of Button)(f, "Button11").PerformClick()
+                PumpUntil(Function() admin.IsDisposed)
+            End Using
+            Assert.True(admin.IsDisposed)
+        End Using
+    End Sub
 End Class
