@@ -307,4 +307,31 @@ Public Class SetupButtonsTests
             Assert.True(admin.IsDisposed)
         End Using
     End Sub
+    <Fact>
+    Public Sub Bytt_database_opens_the_database_chosen_in_the_start_window()
+        NewDatabase()
+        Dim cs = Database.CurrentDatabase
+        Dim other = "Server=" & Database.ServerName(cs) & ";Database=B" & Guid.NewGuid.ToString("N").Substring(0, 12) & ";User=" & Database.UserName(cs) & ";Password=" & Database.Password(cs)
+        Dim databases = GARSATOR.SelectDatabase.Databases, itu = GaldeRel.Navigation.SharedItuForm
+        Dim nav As New GaldeRel.Navigation
+        Try
+            WhenShown(Of GARSATOR.SelectDatabase)(Sub(d) d.Close())
+            nav.Show()
+            Pump()
+            GARSATOR.SelectDatabase.Databases = New Specialized.StringCollection From {Database.CurrentDatabase, other}
+            Using closer = CloseMessageBoxes(New List(Of String)), f = OpenSetupForm()
+                WhenShown(Of GARSATOR.SelectDatabase)(Sub(d)
+                                                          Find(Of ListBox)(d).Single.SelectedIndex = 1
+                                                          CType(d.AcceptButton, Button).PerformClick()
+                                                      End Sub)
+                OnTab(Of Button)(f, "Button10").PerformClick()
+            End Using
+            Assert.Equal(Database.DataBaseName(other), Database.DataBaseName(Database.CurrentDatabase))
+            Assert.Equal(PCKBO.Convert.DatabaseVersion, Database.GetDbVersion)
+        Finally
+            nav.Dispose()
+            GARSATOR.SelectDatabase.Databases = databases
+            GaldeRel.Navigation.SharedItuForm = itu
+        End Try
+    End Sub
 End Class
