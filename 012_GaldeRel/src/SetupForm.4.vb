@@ -51,7 +51,7 @@ Partial Public Class SetupForm
                 Me.Label183.Visible = True
                 Me.ComboBox35.Visible = True
                 Me.Button12.Visible = False
-                Me.Button40.Visible = False
+                Me.Button40.Visible = True
             Case PCKBO.ITUForm.ItuDriverEnun.Verifone
                 Me.Label16.Visible = True
                 Me.Label16.Text = "Port"
@@ -98,7 +98,7 @@ Partial Public Class SetupForm
                 Me.Label183.Visible = False
                 Me.ComboBox35.Visible = False
                 Me.Button12.Visible = False
-                ' Winpos is the only driver that shows Button40.
+                ' Winpos and PAX (the Connect2T terminal's set-up) show Button40.
                 Me.Button40.Visible = True
             Case PCKBO.ITUForm.ItuDriverEnun.BAXI
                 Me.Label16.Visible = True

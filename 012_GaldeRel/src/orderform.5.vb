@@ -150,6 +150,12 @@ Partial Public Class orderform
                 Case PCKBO.ITUForm.ItuDriverEnun.Pay80
                     sl.Add("Skriv x-rapport på bankterminal")
                     sl.Add("Skriv ut kopi av siste bankterminalkvittering")
+                Case PCKBO.ITUForm.ItuDriverEnun.PAX
+                    sl.Add("Skriv z-rapport på bankterminal")
+                    sl.Add("Skriv ut kopi av siste bankterminalkvittering")
+                Case PCKBO.ITUForm.ItuDriverEnun.BAXI, PCKBO.ITUForm.ItuDriverEnun.Verifone
+                    sl.Add("Skriv x-rapport på bankterminal")
+                    sl.Add("Skriv z-rapport på bankterminal")
             End Select
         End If
         sl.Add("Sjekk firewall")

@@ -2,7 +2,8 @@
 ''' Driveren for BAXI-terminalen (ItuDriverEnun.BAXI) gjennom BAXI-kontrollen (ActiveX-klassen i
 ''' BAXILib), laget med CreateObject og koblet sent. Kontrollen svarer med hendelser:
 ''' OnPrinterText_V2 (kvitteringen), OnStdRsp (svarlinjen med Stan) og OnLocalMode (resultatet,
-''' 0 er godkjent), som avslutter operasjonen.
+''' 0 er godkjent), som avslutter operasjonen. Administrasjonskode 1 er X-rapport, 2 avstemming
+''' (dagens oppgjør, ZPrint); saldoforespørselen (Balance) sjekker gavekort.
 ''' </summary>
 Partial Class ITUForm
 
@@ -31,12 +32,11 @@ Partial Class ITUForm
                 mBaxi = baxi
             End If
         Catch ex As Exception
-            mLastStatus = ex.Message
-            mStatusLabel.Text = mLastStatus
+            EndWithStatus(ex.Message)
             Return
         End Try
         Dim total = CInt(Math.Round(Amount * 100, MidpointRounding.AwayFromZero))
-        Dim purchase = If(PurchaseAmount > 0 AndAlso PurchaseAmount < Amount, CInt(Math.Round(PurchaseAmount * 100, MidpointRounding.AwayFromZero)), total)
+        Dim purchase = PurchaseCents()
         mBaxiReceipt = String.Empty
         mBaxiResponse = String.Empty
         mBaxiResult = -1
@@ -44,23 +44,21 @@ Partial Class ITUForm
         mStatusLabel.Text = mLastStatus
         Dim accepted As Integer
         Select Case Operation
-            Case ItuFormOperationEnum.Purchase
+            Case ItuFormOperationEnum.Purchase, ItuFormOperationEnum.Settlement, ItuFormOperationEnum.CashOutOperation
                 accepted = If(purchase < total, mBaxi.Cashback(total, purchase, "1"), mBaxi.Purchase(total, "1"))
             Case ItuFormOperationEnum.CancelOperation
                 accepted = mBaxi.Reversal(total, "1")
             Case ItuFormOperationEnum.XPrint
                 accepted = mBaxi.Administration(1, "1")
-            Case ItuFormOperationEnum.Settlement, ItuFormOperationEnum.ZPrint
+            Case ItuFormOperationEnum.ZPrint
                 accepted = mBaxi.Administration(2, "1")
+            Case ItuFormOperationEnum.CheckGiftCard
+                accepted = mBaxi.Balance("1")
             Case Else
-                mLastStatus = "Operasjonen støttes ikke av terminalen."
-                mStatusLabel.Text = mLastStatus
+                EndWithStatus("Operasjonen støttes ikke av terminalen.")
                 Return
         End Select
-        If accepted = 0 Then
-            mLastStatus = "Terminalen tok ikke imot forespørselen."
-            mStatusLabel.Text = mLastStatus
-        End If
+        If accepted = 0 Then EndWithStatus("Terminalen tok ikke imot forespørselen.")
     End Sub
 
     Private Sub BaxiOnPrinterText_V2(ByVal text As String)
@@ -84,7 +82,8 @@ Partial Class ITUForm
             mResult = ItuFormResultEnum.Successful
             Dim stan = mBaxiResponse.Split(";"c).FirstOrDefault(Function(p) p.StartsWith("Stan="))
             If stan IsNot Nothing Then mInternalReference = stan.Substring(5)
-            mLastStatus = "Godkjent"
+            If IsPayment() Then mExtra = AskedExtra()
+            mLastStatus = If(Operation = ItuFormOperationEnum.CheckGiftCard, mBaxiResponse, "Godkjent")
             mPrintText = mBaxiReceipt
             mMerchantReceipt = mBaxiReceipt
         Else

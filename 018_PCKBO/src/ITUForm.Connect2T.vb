@@ -23,16 +23,22 @@ Partial Class ITUForm
 
     Private Function Connect2TRequest() As Transaction
         Dim total = CInt(Math.Round(Amount * 100, MidpointRounding.AwayFromZero))
-        Dim purchase = If(PurchaseAmount > 0 AndAlso PurchaseAmount < Amount, CInt(Math.Round(PurchaseAmount * 100, MidpointRounding.AwayFromZero)), total)
+        Dim purchase = PurchaseCents()
         Select Case Operation
-            Case ItuFormOperationEnum.Purchase
+            Case ItuFormOperationEnum.Purchase, ItuFormOperationEnum.Settlement, ItuFormOperationEnum.CashOutOperation
                 Dim sale As New SaleRequest With {.BaseAmount = purchase, .CurrencyCode = "0578", .CashierId = "1", .RegisterId = "1"}
                 If total > purchase Then sale.ExtraAmount = total - purchase
                 Return sale
             Case ItuFormOperationEnum.CancelOperation
                 Return New ReversalRequest With {.OriginalInternalReference = mConnect2TLastReference}
-            Case ItuFormOperationEnum.Settlement, ItuFormOperationEnum.ZPrint
+            Case ItuFormOperationEnum.ZPrint
                 Return New SettleRequest
+            Case ItuFormOperationEnum.PrintLastReceipt
+                Return New GetTransactionRequest With {.OriginalInternalReference = mConnect2TLastReference, .PrintReceipt = True}
+            Case ItuFormOperationEnum.PrintLastTransactions
+                Return New TransactionListRequest With {.PrintReceipt = True}
+            Case ItuFormOperationEnum.PerformSetup
+                Return New InitializeRequest
             Case Else
                 Return Nothing
         End Select
@@ -44,15 +50,13 @@ Partial Class ITUForm
     Private Sub RunConnect2T()
         Dim request = Connect2TRequest()
         If request Is Nothing Then
-            mLastStatus = "Operasjonen støttes ikke av terminalen."
-            mStatusLabel.Text = mLastStatus
+            EndWithStatus("Operasjonen støttes ikke av terminalen.")
             Return
         End If
         Dim address = If(New Setup().ITUComPort, String.Empty).Split(":"c)
         Dim port As Integer
         If address.Length <> 2 OrElse Not Integer.TryParse(address(1), port) Then
-            mLastStatus = "Terminalens adresse (vert:port) mangler i oppsettet."
-            mStatusLabel.Text = mLastStatus
+            EndWithStatus("Terminalens adresse (vert:port) mangler i oppsettet.")
             Return
         End If
         mLastStatus = "Venter på terminalen..."
@@ -101,16 +105,18 @@ Partial Class ITUForm
             mResult = ItuFormResultEnum.NoContact
         ElseIf r.Result.GetValueOrDefault(-1) = 0 AndAlso r.TransactionResult.GetValueOrDefault(0) = 0 Then
             mResult = ItuFormResultEnum.Successful
-            If r.TotalAmount.HasValue AndAlso Operation <> ItuFormOperationEnum.Settlement AndAlso Operation <> ItuFormOperationEnum.ZPrint Then
-                Amount = r.TotalAmount.Value / 100D
-                mExtra = r.ExtraAmount.GetValueOrDefault(0) / 100D
+            If IsPayment() Then
+                Dim asked = AskedExtra()
+                If r.TotalAmount.HasValue Then Amount = r.TotalAmount.Value / 100D
+                mExtra = If(r.ExtraAmount.HasValue, r.ExtraAmount.Value / 100D, asked)
+                mConnect2TLastReference = r.InternalReference
             End If
             mInternalReference = r.InternalReference
-            If Operation = ItuFormOperationEnum.Purchase Then mConnect2TLastReference = r.InternalReference
             If r.VerificationMethod = "S"c Then mVerificationMethod = ITUFormVerificationMethodEnum.Signatur
             mLastStatus = "Godkjent"
+            Dim heading = If(Operation = ItuFormOperationEnum.ZPrint, "AVSTEMMING " & r.SettleReference, If(Operation = ItuFormOperationEnum.PrintLastReceipt, "KOPI", "BANKTERMINAL"))
             mPrintText = If(mConnect2TReceipt <> String.Empty, mConnect2TReceipt,
-                "BANKTERMINAL" & vbCrLf & r.MaskedPAN & vbCrLf & "Ref " & r.InternalReference & vbCrLf &
+                heading & vbCrLf & r.MaskedPAN & vbCrLf & "Ref " & If(r.InternalReferenceList Is Nothing, r.InternalReference, String.Join(" ", r.InternalReferenceList)) & vbCrLf &
                 "Beløp NOK " & (r.TotalAmount.GetValueOrDefault(0) / 100D).ToString("n") & vbCrLf & "GODKJENT")
             mMerchantReceipt = mPrintText
         Else

@@ -2,7 +2,8 @@
 ''' Driveren for Verifone-terminalen (ItuDriverEnun.Verifone) gjennom PayPoint-serveren (COM-klassen i
 ''' PAYPOINTAPILib), laget med CreateObject og koblet sent. Terminalen står på serieporten ITUComPort
 ''' med ITUBaudRate. Forespørselen kjøres i bakgrunnen: OnStatus melder forløpet (2 godkjent,
-''' 3 avvist, 4 avbrutt) og OnReturn avslutter den.
+''' 3 avvist, 4 avbrutt) og OnReturn avslutter den. Betalinger er transaksjonstype 0; X- og Z-rapport er
+''' administrasjonskode 1 og 2 (valgt, som BAXI-kontrollens).
 ''' </summary>
 Partial Class ITUForm
 
@@ -18,9 +19,8 @@ Partial Class ITUForm
     End Function
 
     Private Sub RunPayPoint()
-        If Operation <> ItuFormOperationEnum.Purchase Then
-            mLastStatus = "Operasjonen støttes ikke av terminalen."
-            mStatusLabel.Text = mLastStatus
+        If Not IsPayment() AndAlso Operation <> ItuFormOperationEnum.XPrint AndAlso Operation <> ItuFormOperationEnum.ZPrint Then
+            EndWithStatus("Operasjonen støttes ikke av terminalen.")
             Return
         End If
         Try
@@ -35,19 +35,15 @@ Partial Class ITUForm
                 mPayPoint = pp
             End If
         Catch ex As Exception
-            mLastStatus = ex.Message
-            mStatusLabel.Text = mLastStatus
+            EndWithStatus(ex.Message)
             Return
         End Try
         Dim total = CInt(Math.Round(Amount * 100, MidpointRounding.AwayFromZero))
-        Dim purchase = If(PurchaseAmount > 0 AndAlso PurchaseAmount < Amount, CInt(Math.Round(PurchaseAmount * 100, MidpointRounding.AwayFromZero)), total)
         mPayPointStatus = 0
         mLastStatus = "Venter på terminalen..."
         mStatusLabel.Text = mLastStatus
-        If mPayPoint.startTransaction(0, total, purchase, 0) <> 0 Then
-            mLastStatus = "Terminalen tok ikke imot forespørselen."
-            mStatusLabel.Text = mLastStatus
-        End If
+        Dim started = If(IsPayment(), mPayPoint.startTransaction(0, total, PurchaseCents(), 0), mPayPoint.startAdmin(If(Operation = ItuFormOperationEnum.XPrint, 1, 2)))
+        If started <> 0 Then EndWithStatus("Terminalen tok ikke imot forespørselen.")
     End Sub
 
     Private Sub PayPointOnStatus(ByVal statusType As Short)
@@ -61,8 +57,9 @@ Partial Class ITUForm
     Private Sub FinishPayPoint()
         If mPayPointStatus = 2 Then
             mResult = ItuFormResultEnum.Successful
+            If IsPayment() Then mExtra = AskedExtra()
             mLastStatus = "Godkjent"
-            mPrintText = "BANKTERMINAL" & vbCrLf & "Beløp NOK " & Amount.ToString("n") & vbCrLf & "GODKJENT"
+            mPrintText = If(IsPayment(), "BANKTERMINAL" & vbCrLf & "Beløp NOK " & Amount.ToString("n"), If(Operation = ItuFormOperationEnum.XPrint, "X-RAPPORT", "Z-RAPPORT")) & vbCrLf & "GODKJENT"
             mMerchantReceipt = mPrintText
         Else
             mResult = ItuFormResultEnum.NotApproved

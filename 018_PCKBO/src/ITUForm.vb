@@ -1,7 +1,8 @@
 ''' <summary>
 ''' Den delte dialogen mot integrert betalingsterminal (Navigation.SharedItuForm). Kalleren setter
 ''' Amount/PurchaseAmount og Operation, kaller ShowDialog og leser Result og de andre svarene.
-''' Uten driver for terminalen svarer dialogen NoContact med årsaken i LastStatus.
+''' Uten driver for terminalen, eller for en operasjon terminalen ikke kan, svarer dialogen NoContact
+''' med årsaken i LastStatus (og i dialogen før den lukkes).
 ''' </summary>
 Partial Public Class ITUForm
     Inherits Form
@@ -186,10 +187,45 @@ Partial Public Class ITUForm
             RunPayPoint()
             Return
         End If
-        mLastStatus = "Driver for bankterminal mangler."
-        mStatusLabel.Text = mLastStatus
-        DialogResult = DialogResult.Cancel
+        EndWithStatus("Driver for bankterminal mangler: " & New Setup().ItuDriver.ToString & ".")
     End Sub
+
+    ''' <summary>
+    ''' Avslutter dialogen uten svar fra terminalen: årsaken står i dialogen en liten stund før den lukkes.
+    ''' </summary>
+    Private Sub EndWithStatus(ByVal status As String)
+        mLastStatus = status
+        mStatusLabel.Text = status
+        Dim t As New Timer With {.Interval = 2500}
+        AddHandler t.Tick, Sub()
+                               t.Dispose()
+                               DialogResult = DialogResult.Cancel
+                           End Sub
+        t.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Sann for operasjonene som belaster beløpet (Settlement er oppgjøret av en betaling; dagens
+    ''' oppgjør er ZPrint).
+    ''' </summary>
+    Private Function IsPayment() As Boolean
+        Return Operation = ItuFormOperationEnum.Purchase OrElse Operation = ItuFormOperationEnum.Settlement OrElse Operation = ItuFormOperationEnum.CashOutOperation
+    End Function
+
+    ''' <summary>
+    ''' Kjøpsbeløpet i øre: ved kjøp er Amount utover PurchaseAmount tips; kontantuttak belaster hele beløpet.
+    ''' </summary>
+    Private Function PurchaseCents() As Integer
+        Dim purchase = If(Operation <> ItuFormOperationEnum.CashOutOperation AndAlso PurchaseAmount > 0 AndAlso PurchaseAmount < Amount, PurchaseAmount, Amount)
+        Return CInt(Math.Round(purchase * 100, MidpointRounding.AwayFromZero))
+    End Function
+
+    ''' <summary>
+    ''' Tipset kalleren ba om; det er tipset som er betalt når terminalen ikke melder noe annet.
+    ''' </summary>
+    Private Function AskedExtra() As Decimal
+        Return Amount - PurchaseCents() / 100D
+    End Function
 End Class
 
 ''' <summary>
