@@ -134,6 +134,7 @@ Public Class Article
     Public Sub New()
         Init()
         ResetValues()
+        SetIsValid(False)
     End Sub
 
     Public Sub New(ByVal ID As Integer)
@@ -776,12 +777,12 @@ Public Class Article
     End Property
 
     <PCKAttribute(PropertyType.Native, "", 60, "Begrens tilbudspris")>
-    Public Property LimitOfferPrice As Integer
+    Public Property LimitOfferPrice As LimitOfferPriceEnum
         Get
-            Return GetValue(Of Integer)("LimitOfferPrice")
+            Return CType(GetValue(Of Integer)("LimitOfferPrice"), LimitOfferPriceEnum)
         End Get
-        Set(value As Integer)
-            SetValue("LimitOfferPrice", value)
+        Set(value As LimitOfferPriceEnum)
+            SetValue("LimitOfferPrice", CInt(value))
         End Set
     End Property
 
@@ -1707,7 +1708,10 @@ Public Class Article
                 If Not IsDBNull(SqlReader(i)) Then mValues(c) = SqlReader(i)
                 i += 1
             Next
-            mObjects.Clear()
+            ' Koblingene skjemaet er bundet til beholdes og følger den hentede varen.
+            For Each o In mObjects
+                o.Value.ID = GetValue(Of Integer)(o.Key)
+            Next
             mImage = Nothing
             mImageLoaded = False
             mImageChanged = False

@@ -60,7 +60,10 @@ Public Class CashWithdrawal
             Return mAmount
         End Get
         Set(value As Decimal)
-            If ChangeProperty(mAmount, value) Then OnPropertyChange("Amount")
+            If ChangeProperty(mAmount, value) Then
+                SetIsValid([Error] = String.Empty)
+                OnPropertyChange("Amount")
+            End If
         End Set
     End Property
 
@@ -70,7 +73,10 @@ Public Class CashWithdrawal
             Return mDescription
         End Get
         Set(value As String)
-            If ChangeProperty(mDescription, value) Then OnPropertyChange("Description")
+            If ChangeProperty(mDescription, value) Then
+                SetIsValid([Error] = String.Empty)
+                OnPropertyChange("Description")
+            End If
         End Set
     End Property
 
@@ -145,6 +151,7 @@ Public Class CashWithdrawal
         mDescription = String.Empty
         mInvoiceNo = 0
         mDeposit = False
+        SetIsValid(False)
     End Sub
 
     Protected Overrides Sub DeleteMe()
@@ -180,6 +187,7 @@ Public Class CashWithdrawal
             mDescription = IsNull(SqlReader(5), String.Empty)
             mInvoiceNo = IsNull(SqlReader(6), 0)
             mDeposit = IsNull(SqlReader(7), False)
+            SetIsValid(True)
             SetObjectState(IObjectBase.ObjectStateEnum.Unchanged)
             SetIsChanged(False)
             If oldID <> mID Then OnIdChanged()

@@ -36,6 +36,7 @@ Public Class Employee
     Public Sub New(ByVal Name As String)
         Me.New()
         mName = Name
+        SetIsValid(Not String.IsNullOrWhiteSpace(Name))
     End Sub
 
     Public Overrides Function ToString() As String
@@ -171,6 +172,7 @@ Public Class Employee
 
     Protected Overrides Sub ClearMe()
         mName = String.Empty
+        SetIsValid(False)
         mDepartmentID = 0
         If mDepartment IsNot Nothing Then mDepartment.Clear()
         mPassword = String.Empty

@@ -16,6 +16,7 @@ Public Class PrintDocument
 
     Public Sub New()
         Init()
+        SetIsValid(False)
     End Sub
 
 #Region "Propertys"

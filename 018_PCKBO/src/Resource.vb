@@ -12,6 +12,7 @@ Public Class Resource
 
     Public Sub New()
         Init()
+        SetIsValid(False)
     End Sub
 
     Public Sub New(ByVal ID As Integer)
@@ -25,6 +26,7 @@ Public Class Resource
     Public Sub New(ByVal Name As String)
         Me.New()
         mName = Name
+        SetIsValid(Not String.IsNullOrWhiteSpace(Name))
     End Sub
 
     Public Overrides Function ToString() As String

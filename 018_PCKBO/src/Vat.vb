@@ -21,6 +21,7 @@ Public Class Vat
 
     Public Sub New()
         Init()
+        SetIsValid(False)
     End Sub
 
     Public Sub New(ByVal ID As Integer)
