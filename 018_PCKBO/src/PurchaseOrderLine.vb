@@ -116,7 +116,6 @@ Public Class PurchaseOrderLine
                 sc = e.SizeColorID
             End If
             SetArticle(found.ID, sc)
-            If mRecievePrice = 0 Then mRecievePrice = Article.PurchasePrice
         End Set
     End Property
 
@@ -124,6 +123,8 @@ Public Class PurchaseOrderLine
         mArticleID = ArticleID
         mSizeColorID = SizeColorID
         mArticle = Nothing
+        mPrice = Article.PurchasePrice
+        If mRecievePrice = 0 Then mRecievePrice = mPrice
         SetObjectState(IObjectBase.ObjectStateEnum.Modified)
         SetIsChanged(True)
         OnPropertyChange(String.Empty)

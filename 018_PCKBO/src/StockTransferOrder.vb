@@ -122,8 +122,6 @@ Public Class StockTransferOrder
     <PCKAttribute(PropertyType.Text, "", 200, "Feil", True)>
     Public ReadOnly Property [Error] As String
         Get
-            If mFromLocationID = 0 Then Return "Velg lageret det skal overføres fra"
-            If mToLocationID = 0 Then Return "Velg lageret det skal overføres til"
             If mFromLocationID = mToLocationID Then Return "Fra- og til-lager kan ikke være det samme"
             If mEmployeeID = 0 Then Return "Velg medarbeider"
             If OrderLines.Count = 0 Then Return "Overføringen har ingen linjer"
@@ -295,7 +293,7 @@ Public Class StockTransferOrder
                         For Each move In {(mFromLocationID, -line.Count), (mToLocationID, line.Count)}
                             cmd.Parameters("ArticleID").Value = line.Article.ID
                             cmd.Parameters("SizeColorID").Value = If(line.SizeColorID = 0, CObj(DBNull.Value), line.SizeColorID)
-                            cmd.Parameters("LocationID").Value = move.Item1
+                            cmd.Parameters("LocationID").Value = Order.IdOrNull(move.Item1)
                             cmd.Parameters("Count").Value = move.Item2
                             cmd.Parameters("Average").Value = line.Article.AveragePurchasePrice
                             cmd.Parameters("Price").Value = line.Article.PurchasePrice
