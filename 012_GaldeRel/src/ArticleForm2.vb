@@ -183,14 +183,16 @@ Partial Public Class ArticleForm2
             End If
         Next ie
 
-        ' Rotate270FlipNone turns the picture 90° anticlockwise.
-        Me.Article.Image.RotateFlip(RotateFlipType.Rotate270FlipNone)
+        ' Rotate270FlipNone turns the picture 90° anticlockwise. A copy is turned: libgdiplus frees
+        ' memory twice when an image decoded from a stream and already drawn is turned in place.
+        Dim Rotated As New Bitmap(Me.Article.Image)
+        Rotated.RotateFlip(RotateFlipType.Rotate270FlipNone)
 
         Dim SaveStream As New IO.MemoryStream
         If ImageEncoder Is Nothing Then
-            Me.Article.Image.Save(SaveStream, ImageFormat.Jpeg)
+            Rotated.Save(SaveStream, ImageFormat.Jpeg)
         Else
-            Me.Article.Image.Save(SaveStream, ImageEncoder, Nothing)
+            Rotated.Save(SaveStream, ImageEncoder, Nothing)
         End If
         ' Image.FromStream needs its stream to stay open for as long as the image is used, so
         ' SaveStream is deliberately left undisposed. Assigning a new instance also makes the
@@ -211,14 +213,15 @@ Partial Public Class ArticleForm2
             End If
         Next ie
 
-        ' Rotate90FlipNone turns the picture 90° clockwise.
-        Me.Article.Image.RotateFlip(RotateFlipType.Rotate90FlipNone)
+        ' Rotate90FlipNone turns the picture 90° clockwise (a copy, as in Button22_Click).
+        Dim Rotated As New Bitmap(Me.Article.Image)
+        Rotated.RotateFlip(RotateFlipType.Rotate90FlipNone)
 
         Dim SaveStream As New IO.MemoryStream
         If ImageEncoder Is Nothing Then
-            Me.Article.Image.Save(SaveStream, ImageFormat.Jpeg)
+            Rotated.Save(SaveStream, ImageFormat.Jpeg)
         Else
-            Me.Article.Image.Save(SaveStream, ImageEncoder, Nothing)
+            Rotated.Save(SaveStream, ImageEncoder, Nothing)
         End If
         Me.Article.Image = Image.FromStream(SaveStream, True)
 
@@ -363,16 +366,17 @@ Partial Public Class ArticleForm2
 
     Private Sub Button30_Click(sender As System.Object, e As System.EventArgs) Handles Button30.Click
         If PictureBox2.Image Is Nothing Then Exit Sub
-        ' The image is rotated in place. PictureBox does not notice changes to the image object,
-        ' hence the explicit Refresh.
-        PictureBox2.Image.RotateFlip(RotateFlipType.Rotate270FlipNone)
-        PictureBox2.Refresh()
+        ' A turned copy replaces the image (see Button22_Click).
+        Dim Rotated As New Bitmap(PictureBox2.Image)
+        Rotated.RotateFlip(RotateFlipType.Rotate270FlipNone)
+        PictureBox2.Image = Rotated
     End Sub
 
     Private Sub Button29_Click(sender As System.Object, e As System.EventArgs) Handles Button29.Click
         If PictureBox2.Image Is Nothing Then Exit Sub
-        PictureBox2.Image.RotateFlip(RotateFlipType.Rotate90FlipNone)
-        PictureBox2.Refresh()
+        Dim Rotated As New Bitmap(PictureBox2.Image)
+        Rotated.RotateFlip(RotateFlipType.Rotate90FlipNone)
+        PictureBox2.Image = Rotated
     End Sub
 
     Private Sub Button27_Click(sender As Object, e As EventArgs) Handles Button27.Click
@@ -383,9 +387,7 @@ Partial Public Class ArticleForm2
             ' through the property on failure. The image is then not tied to any colour.
             Integer.TryParse(TextBox68.Text, ai.ColorId)
             ai.Image = PictureBox2.Image
-            ' The picture box is cleared after its image is handed to the article. This way the
-            ' rotate buttons, which change the box's image in place, cannot alter the stored image
-            ' afterwards.
+            ' The picture box is cleared after its image is handed to the article.
             PictureBox2.Image = Nothing
 
         Else
