@@ -120,7 +120,7 @@ Public Class OpenInvoice
 
     Public Sub AcceptChanges()
         ' Existing payments are removed before the invoice is closed and any balance payment is
-        ' added.
+        ' added; after a balance payment the state follows the payments.
         For i As Integer = mInvoice.Payments.Count - 1 To 0 Step -1
             mInvoice.Payments(i).DeleteFromDb()
         Next
@@ -135,6 +135,9 @@ Public Class OpenInvoice
             x.DateTime = Now.Date
             x.PaymentType = PCKBO.InvoicePaymentType.Other
             x.AcceptChanges()
+            mInvoice.SetState(PCKBO.InvoiceState.Open)
+            mInvoice.AcceptChanges()
+            PCKBO.Invoice.CheckState(mInvoice.ID)
         End If
     End Sub
 
