@@ -258,6 +258,7 @@ Public Class BackofficeRulesTests
         o.SetInvoiceNo(1001)
         o.Save()
         Using f As New GaldeRel.ImportOpenInvoicesForm
+            AnswerMessageBox(New List(Of String))
             f.Show()
             Pump()
             Dim rows = CType(Find(Of DataGridView)(f, "DataGridViewRemap1").DataSource, PELLANOR.PCK.BindingList(Of GaldeRel.OpenInvoice))
