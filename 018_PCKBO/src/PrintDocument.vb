@@ -196,7 +196,10 @@ Friend Class PrintLayout
     End Sub
 
     Protected Overrides Sub OnPrintPage(ByVal e As PrintPageEventArgs)
-        e.Graphics.PageUnit = GraphicsUnit.Millimeter
+        ' Med millimeter som sideenhet skriver Mono ingen tekst; siden tegnes i punkter skalert til
+        ' millimeter, og skriften (MakeFont) er i verdensenheter.
+        e.Graphics.PageUnit = GraphicsUnit.Point
+        e.Graphics.ScaleTransform(72 / 25.4F, 72 / 25.4F)
         Dim pageBottom = e.PageBounds.Height * 0.254F
         For Each f In mLayout.Fields
             DrawField(e.Graphics, f, f.GetValue(mItem), 0, 0)
@@ -273,7 +276,7 @@ Friend Class PrintLayout
     End Function
 
     Private Shared Function MakeFont(ByVal f As PrintField) As Font
-        Return New Font(If(String.IsNullOrEmpty(f.FontName), "Arial", f.FontName), If(f.Size > 0, f.Size, 10), f.FontStyle, GraphicsUnit.Point)
+        Return New Font(If(String.IsNullOrEmpty(f.FontName), "Arial", f.FontName), If(f.Size > 0, f.Size, 10) * 25.4F / 72, f.FontStyle, GraphicsUnit.World)
     End Function
 
     Private Shared Sub DrawField(ByVal g As Graphics, ByVal f As PrintField, ByVal Value As Object, ByVal x As Single, ByVal y As Single)
