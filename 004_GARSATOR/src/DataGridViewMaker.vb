@@ -40,7 +40,7 @@ Public Class DataGridViewMaker
                     ' The combo's list is replaced with a freshly created list of the same
                     ' SmartList type. Only SmartList sources are refreshed; enum drop-downs hold
                     ' an Array and are skipped.
-                    Dim ItemList As Object = Activator.CreateInstance(ListType, True)
+                    Dim ItemList As Object = Activator.CreateInstance(ListType, New Object() {True})
                     Dim DisplayProperty As System.ComponentModel.PropertyDescriptor
                     If ItemList.GetDefaultSort <> String.Empty Then
                         DisplayProperty = ItemList.GetItemProperties(Nothing).Find(ItemList.GetDefaultSort, True)
@@ -120,7 +120,9 @@ Public Class DataGridViewMaker
                             If GetType(PELLANOR.IActivePassive).IsAssignableFrom(Columns(i).PropertyType) OrElse Columns(i).PropertyType.GetInterfaces().Any(Function(x As Type) x.IsGenericType AndAlso x.GetGenericTypeDefinition Is GetType(PELLANOR.IActivePassive(Of ))) Then
                                 ItemList = Activator.CreateInstance(GetType(PELLANOR.SmartList(Of )).MakeGenericType(Columns(i).PropertyType), "status=status")
                             Else
-                                ItemList = Activator.CreateInstance(GetType(PELLANOR.SmartList(Of )).MakeGenericType(Columns(i).PropertyType), True)
+                                ' True goes in as a constructor argument (Populate); a bare True
+                                ' would pick CreateInstance(Type, nonPublic) and leave the list empty.
+                                ItemList = Activator.CreateInstance(GetType(PELLANOR.SmartList(Of )).MakeGenericType(Columns(i).PropertyType), New Object() {True})
                             End If
 
 

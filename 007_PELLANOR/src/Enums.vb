@@ -17,12 +17,14 @@ Public Enum PropertyType
     tDecimal = Native
     ''' <summary>Objektets ID (primærnøkkel).</summary>
     Identity = 1
-    ''' <summary>Et annet objekt; egenskapene foldes ut som "Objekt.Egenskap"-kolonner.</summary>
+    ''' <summary>
+    ''' Et annet objekt; egenskapene foldes ut som "Objekt.Egenskap"-kolonner, og rutenettet lar det
+    ''' velges i en nedtrekksliste bundet til "Objekt.ID" (DataGridViewMaker).
+    ''' </summary>
     PCKObject = 2
     ALTALIOObject = PCKObject
     ObjectProperty = PCKObject
-    ''' <summary>Et annet objekt som velges fra en nedtrekksliste.</summary>
-    Reference = 3
+    Reference = PCKObject
     ''' <summary>En underliste som åpnes med en knapp.</summary>
     List = 4
     GenericList = List
