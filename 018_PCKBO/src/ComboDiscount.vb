@@ -8,7 +8,7 @@ Imports PELLANOR
 ''' ValidTo (tom dato = ingen grense); lavest Priority brukes først når en vare er med i flere.
 ''' DiscountLimit er den største rabatten én ordre kan få (0 = ingen grense).
 ''' </summary>
-<PCKClass("Name,ValidFrom,ValidTo,Count,DiscountType,Amount,Article,Priority,DiscountLimit", "Name", "Plukk og miks", "Plukk og miks")>
+<PCKClass("Name,ValidFrom,ValidTo,Count,DiscountType,Amount,Article.ArticleNo,Article.Name,Priority,DiscountLimit", "Name", "Plukk og miks", "Plukk og miks")>
 Public Class ComboDiscount
     Inherits ObjectBase
 
@@ -108,7 +108,7 @@ Public Class ComboDiscount
     ''' <summary>
     ''' Varen rabatten føres på i ordren.
     ''' </summary>
-    <PCKAttribute(PropertyType.PCKObject, "", 150, "Rabattvare")>
+    <PCKAttribute(PropertyType.PCKObject, "", 150, "Rabattvare", False, True)>
     Public ReadOnly Property Article As Article
         Get
             If mArticle Is Nothing Then

@@ -4,7 +4,7 @@ Imports PELLANOR
 ''' <summary>
 ''' En vare som inngår i en plukk og miks-rabatt (tabellen ComboDiscountLines).
 ''' </summary>
-<PCKClass("Article", "", "Plukk og miks-vare", "Plukk og miks-varer")>
+<PCKClass("Article.ArticleNo,Article.Name", "", "Plukk og miks-vare", "Plukk og miks-varer")>
 Public Class ComboDiscountLine
     Inherits ObjectBase
     Implements IChild
@@ -26,7 +26,7 @@ Public Class ComboDiscountLine
     End Sub
 
 #Region "Propertys"
-    <PCKAttribute(PropertyType.PCKObject, "", 200, "Vare")>
+    <PCKAttribute(PropertyType.PCKObject, "", 200, "Vare", False, True)>
     Public ReadOnly Property Article As Article
         Get
             If mArticle Is Nothing Then

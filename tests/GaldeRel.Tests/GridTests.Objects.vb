@@ -49,4 +49,40 @@ Public Class GridObjectTests
         End Using
         Assert.Equal("Kari Kaffe 5.00", CStr(Scalar("select e.Name + ' ' + m.Name + ' ' + cast(c.Percentage as varchar(20)) from Commissions c join Employees e on e.EmployeeID=c.EmployeeID join MainGroups m on m.MainGroupID=c.MainGroupID")))
     End Sub
+    <Fact>
+    Public Sub A_mix_and_match_discount_is_made_in_the_grids_and_given_on_an_order()
+        NewDatabase()
+        Dim vat As New Vat With {.Name = "Høy", .Percentage = 25}
+        vat.Save()
+        Dim pg As New PostingGroup
+        pg.Vat1.ID = vat.ID
+        pg.Save()
+        For Each articleNo In {"901", "902", "999"}
+            Dim a As New Article With {.ArticleNo = articleNo, .Name = "Vare " & articleNo, .NetPrice = If(articleNo = "999", 0D, 40D), .DoNotAskForPrice = True}
+            a.PostingGroup.ID = pg.ID
+            a.Save()
+        Next
+        Using f As New GaldeRel.ComboDiscountsForm
+            f.Show()
+            Pump()
+            Dim g = Find(Of DataGridView)(f, "DataGridViewRemap1")
+            Type(g, g.NewRowIndex, "Name", "2 for 60")
+            Type(g, 0, "Count", "2")
+            Type(g, 0, "Amount", "60")
+            Type(g, 0, "Article.ArticleNo", "999")
+            Assert.Equal("Vare 999", g.Rows(0).Cells("Article.Name").FormattedValue)
+            Dim lines = Find(Of DataGridView)(f, "DataGridViewRemap2")
+            lines.Focus()
+            Type(lines, lines.NewRowIndex, "Article.ArticleNo", "901")
+            Type(lines, lines.NewRowIndex, "Article.ArticleNo", "902")
+            Click(f, "Button1")
+        End Using
+        Assert.Equal(2, CInt(Scalar("select count(*) from ComboDiscountLines l join Articles a on a.ArticleID=l.ArticleID where a.ArticleNo in ('901','902')")))
+        ComboDiscount.SetToRefresh()
+        Dim o As New Order
+        o.AddOrderLine("901", 1)
+        o.AddOrderLine("902", 1)
+        Assert.Equal(60D, o.Amount)
+        Assert.Equal("2 for 60", o.OrderLines.Last.Description)
+    End Sub
 End Class
