@@ -348,6 +348,10 @@ Public Class DataGridViewMaker
                     If Not tempCell.Equals(DataGridView.CurrentCell) Then DataGridView.CurrentCell = tempCell
                 End If
                 propPath.SetValue(currencyManager.Current, propItem.GetValue(SearchForm.SelectedItem))
+                ' Mono gives the committed item no row of its own (the new row stays the last row);
+                ' the open edit is dropped (ending it would write its old text back) and the grid is
+                ' bound anew.
+                If IsMono AndAlso DataGridView.RowCount = currencyManager.Count Then DataGridView.CancelEdit() : currencyManager.Refresh()
             End If
         Catch ex As Exception
             Throw

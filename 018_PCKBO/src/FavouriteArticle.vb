@@ -22,7 +22,7 @@ Public Class FavouriteArticle
         End Get
     End Property
 
-    <PCKAttribute(PropertyType.PCKObject, "", 150, "Vare")>
+    <PCKAttribute(PropertyType.PCKObject, "", 150, "Vare", False, True)>
     Public ReadOnly Property Article As Article
         Get
             Return mArticle

@@ -85,4 +85,33 @@ Public Class GridObjectTests
         Assert.Equal(60D, o.Amount)
         Assert.Equal("2 for 60", o.OrderLines.Last.Description)
     End Sub
+    <Fact>
+    Public Sub F12_finds_the_article_of_a_favourite()
+        NewDatabase()
+        For Each articleNo In {"1001", "1002"}
+            Call New Article With {.ArticleNo = articleNo, .Name = "Vare " & articleNo}.Save()
+        Next
+        Using f As New GaldeRel.FavouriteArticlesForm
+            f.Show()
+            Pump()
+            Dim g = Find(Of DataGridView)(f, "DataGridViewRemap1")
+            g.Focus()
+            g.CurrentCell = g.Rows(g.NewRowIndex).Cells("Article.ArticleNo")
+            Dim searched = False
+            WhenShown(Of GARSATOR.SmartSearch(Of Article))(Sub(s)
+                                                                Dim sg = Find(Of DataGridView)(s, "DataGridView1")
+                                                                sg.CurrentCell = sg.Rows.Cast(Of DataGridViewRow).First(Function(r) CType(r.DataBoundItem, Article).ArticleNo = "1002").Cells(0)
+                                                                Find(Of Button)(s, "OK_Button").PerformClick()
+                                                                searched = True
+                                                            End Sub)
+            ' F12 i cellen (tastetrykket går til redigeringskontrollen).
+            Assert.True(g.BeginEdit(True))
+            GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g.EditingControl, {New KeyEventArgs(Keys.F12)})
+            PumpUntil(Function() searched)
+            Pump()
+            Assert.Equal("Vare 1002", g.Rows(0).Cells("Article.Name").FormattedValue)
+            Click(f, "Button1")
+        End Using
+        Assert.Equal("1002", CStr(Scalar("select a.ArticleNo from FavouriteArticles f join Articles a on a.ArticleID=f.ArticleID")))
+    End Sub
 End Class
