@@ -419,6 +419,19 @@ Public Class DataGridViewMaker
         For Each name As String In Split(DataPropertyNames, ",")
             If name <> String.Empty Then
                 Dim column As PropertyDescriptor = Columns.Find(name, True)
+                ' A dotted name the list does not describe ("OrderLine.ArticleNo") is reached through
+                ' its parent, settable when the parent's PCKAttribute is Editable, and added to the
+                ' list's item properties (where they can be added to) so the grid binds it.
+                If column Is Nothing AndAlso name.Contains(".") AndAlso Not CType(Columns, IList).IsReadOnly Then
+                    column = Columns.Find(name.Split("."c)(0), True)
+                    For Each part As String In name.Split("."c).Skip(1)
+                        If column Is Nothing Then Exit For
+                        Dim parentAttrib As PELLANOR.PCKAttribute = column.Attributes(GetType(PELLANOR.PCKAttribute))
+                        Dim child As PropertyDescriptor = column.GetChildProperties.Find(part, True)
+                        column = If(child Is Nothing, Nothing, New PELLANOR.MyPropertyDescriptor(child, column, parentAttrib Is Nothing OrElse Not parentAttrib.Editable))
+                    Next
+                    If column IsNot Nothing Then Columns.Add(column)
+                End If
                 If Not column Is Nothing Then
                     newColumns.Add(column)
                 End If

@@ -13,7 +13,7 @@ Public Class JoinCustomers
     Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
 
     Private mIndexToKeep As Integer = -1
-    Public ReadOnly Property CustomersToJoin As New BindingList(Of JoinCustomer)
+    Public ReadOnly Property CustomersToJoin As New JoinCustomerList
 
     Public Sub New()
         AddHandler CustomersToJoin.ListChanged, Sub() Changed()
@@ -121,6 +121,16 @@ End Class
 ''' En kunde i listen over kunder som skal slås sammen. Kundenummeret henter kunden.
 ''' </summary>
 Public Class JoinCustomer
+    Implements INotifyPropertyChanged
+
+    ''' <summary>Kunden er hentet eller byttet (listen forteller det videre, så status følger med).</summary>
+    Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
+
+    Public Sub New()
+        AddHandler Customer.IdChanged, Sub() RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(String.Empty))
+    End Sub
+
+    <PCKAttribute(PropertyType.PCKObject, "", 100, "Kunde", False, True)>
     Public ReadOnly Property Customer As New Customer
 
     ''' <summary>Kontantkunden kan ikke slettes ved sammenslåing.</summary>
@@ -150,4 +160,21 @@ Public Class JoinCustomer
             Return String.Join(vbCrLf, {Customer.Name, Customer.MailingAddress, (Customer.MailingZip & " " & Customer.MailingCity).Trim, Customer.Telephone, Customer.Email}.Where(Function(s) Not String.IsNullOrEmpty(s)))
         End Get
     End Property
+End Class
+
+''' <summary>
+''' Kundene som skal slås sammen. Listen beskriver kundens egenskaper som "Customer.CustomerNo" osv.
+''' (PELLANOR sin utfolding av objektegenskaper), så rutenettet kan vise og sette dem.
+''' </summary>
+Public Class JoinCustomerList
+    Inherits BindingList(Of JoinCustomer)
+    Implements ITypedList
+
+    Public Function GetItemProperties(ByVal listAccessors() As PropertyDescriptor) As PropertyDescriptorCollection Implements ITypedList.GetItemProperties
+        Return ObjectBase.GetItemProperties(GetType(JoinCustomer))
+    End Function
+
+    Public Function GetListName(ByVal listAccessors() As PropertyDescriptor) As String Implements ITypedList.GetListName
+        Return String.Empty
+    End Function
 End Class

@@ -114,4 +114,43 @@ Public Class GridObjectTests
         End Using
         Assert.Equal("1002", CStr(Scalar("select a.ArticleNo from FavouriteArticles f join Articles a on a.ArticleID=f.ArticleID")))
     End Sub
+    <Fact>
+    Public Sub Two_customers_typed_in_JoinCustomersForm_are_merged()
+        NewDatabase()
+        Dim keep As New Customer With {.Name = "Kari Kunde", .AutoNewNo = True}
+        keep.Save()
+        Dim other As New Customer With {.Name = "Kari K.", .AutoNewNo = True}
+        other.Save()
+        Dim shown As New List(Of String)
+        Using f As New GaldeRel.JoinCustomersForm
+            f.Show()
+            Pump()
+            Dim g = Find(Of DataGridView)(f, "DataGridViewRemap1")
+            Type(g, g.NewRowIndex, "Customer.CustomerNo", CStr(other.CustomerNo))
+            Type(g, g.NewRowIndex, "Customer.CustomerNo", CStr(keep.CustomerNo))
+            Assert.Equal("Kari Kunde", g.Rows(1).Cells("Customer.Name").FormattedValue)
+            g.CurrentCell = g.Rows(1).Cells("Customer.Name")
+            Pump()
+            AnswerMessageBox(shown)
+            Click(f, "Button1")
+            PumpUntil(Function() shown.Count > 0)
+        End Using
+        Assert.Equal(1, CInt(Scalar("select count(*) from Customers where Name like 'Kari%'")))
+        Assert.Equal("Kari Kunde", CStr(Scalar("select Name from Customers where CustomerID=" & keep.ID)))
+    End Sub
+
+    <Fact>
+    Public Sub The_lines_to_split_show_their_article()
+        NewDatabase()
+        Call New Article With {.ArticleNo = "1001", .Name = "Kaffe", .NetPrice = 20D, .DoNotAskForPrice = True}.Save()
+        Dim o As New Order
+        o.AddOrderLine("1001", 2)
+        Using f As New GaldeRel.SplitCreditOrderForm With {.Order = o}
+            f.Show()
+            Pump()
+            Dim g = Find(Of DataGridView)(f, "DataGridView1")
+            Assert.Equal("1001", g.Rows(0).Cells("OrderLine.ArticleNo").FormattedValue)
+            Assert.Equal("Kaffe", g.Rows(0).Cells("OrderLine.Description").FormattedValue)
+        End Using
+    End Sub
 End Class
