@@ -5,7 +5,7 @@ Imports PELLANOR
 ''' En ordremal (tabellen OrderTemplates): en type kredittordre med egne regler for
 ''' disponibelt lager, fakturering og utskrift av plukkliste og faktura.
 ''' </summary>
-<PCKClass("Name,AffectsAvailability,CanBeInvoiced,ExcludeTurnover,PrintPickingList,PrintInvoice,SortOrder", "SortOrder", "Ordremal", "Ordremaler")>
+<PCKClass("Name,AffectsAvailability,CanBeInvoiced,ExcludeTurnover,PrintPickingList,PrintInvoice,SortOrder", "Name", "Ordremal", "Ordremaler")>
 Public Class OrderTemplate
     Inherits ObjectBase
 

@@ -153,4 +153,25 @@ Public Class GridObjectTests
             Assert.Equal("Kaffe", g.Rows(0).Cells("OrderLine.Description").FormattedValue)
         End Using
     End Sub
+    <Fact>
+    Public Sub A_template_is_chosen_for_a_credit_order_in_its_grid()
+        NewDatabase()
+        Dim c As New Customer With {.Name = "Kari Kunde", .AutoNewNo = True}
+        c.Save()
+        Dim o As New Order
+        o.SetOrderType(OrderType.OrderTemplate)
+        o.Customer.ID = c.ID
+        o.Save()
+        Call New OrderTemplate With {.Name = "Faktura"}.Save()
+        Using f As New GaldeRel.CreditOrdersForm
+            f.Show()
+            Pump()
+            Find(Of CheckBox)(f, "CheckBox1").Checked = True
+            Pump()
+            Dim g = Find(Of DataGridView)(f, "DataGridView1")
+            Choose(g, 0, "OrderTemplate", "Faktura")
+            Click(f, "Button2")
+        End Using
+        Assert.Equal("Faktura", CStr(Scalar("select t.Name from Orders o join OrderTemplates t on t.OrderTemplateID=o.OrderTemplateID where o.OrderID=" & o.ID)))
+    End Sub
 End Class
