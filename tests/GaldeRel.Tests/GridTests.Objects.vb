@@ -174,4 +174,36 @@ Public Class GridObjectTests
         End Using
         Assert.Equal("Faktura", CStr(Scalar("select t.Name from Orders o join OrderTemplates t on t.OrderTemplateID=o.OrderTemplateID where o.OrderID=" & o.ID)))
     End Sub
+    <Fact>
+    Public Sub CustomersForm_shows_the_name_of_the_payment_term()
+        NewDatabase()
+        Dim pt As New PaymentTerm With {.Name = "30 dager"}
+        pt.Save()
+        Dim c As New Customer With {.Name = "Kari Kunde", .AutoNewNo = True}
+        c.PaymentTerm.ID = pt.ID
+        c.Save()
+        Using f As New GaldeRel.CustomersForm
+            f.Show()
+            Pump()
+            Dim g = Find(Of DataGridView)(f, "DataGridView1")
+            Assert.Equal("30 dager", g.Rows(0).Cells("PaymentTerm").FormattedValue)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_valid_article_group_is_chosen_for_a_customer()
+        NewDatabase()
+        Dim c As New Customer With {.Name = "Kari Kunde", .AutoNewNo = True}
+        c.Save()
+        Dim group As New ArticleGroup2 With {.Name = "Kaffe"}
+        group.Save()
+        Using f As New GaldeRel.ValidCustomerArticleGroup2sForm With {.CustomerID = c.ID}
+            f.Show()
+            Pump()
+            Dim g = Find(Of DataGridView)(f, "DataGridView1")
+            Choose(g, g.NewRowIndex, g.Columns(0).Name, "Kaffe")
+            Click(f, "Button2")
+        End Using
+        Assert.Equal(group.ID, CInt(Scalar("select ArticleGroup2ID from ValidCustomerArticleGroup2s where CustomerID=" & c.ID)))
+    End Sub
 End Class
