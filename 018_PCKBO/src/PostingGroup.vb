@@ -5,7 +5,7 @@ Imports PELLANOR
 ''' Bokføringsgruppe (tabellen PostingGroups): navn, kontoene salget føres på og mva-satsene for
 ''' vanlig (Vat1) og alternativ (Vat2) pris. Avgiftsfritt salg føres på FreeAccount med FreeVatCode.
 ''' </summary>
-<PCKClass("Name,Account,Vat1.Name,Account2,Vat2.Name,FreeAccount,FreeVatCode,VatTax", "Name", "Bokføringsgruppe", "Bokføringsgrupper")>
+<PCKClass("Name,Account,Vat1,Account2,Vat2,FreeAccount,FreeVatCode,VatTax", "Name", "Bokføringsgruppe", "Bokføringsgrupper")>
 Public Class PostingGroup
     Inherits ObjectBase
 

@@ -206,4 +206,20 @@ Public Class GridObjectTests
         End Using
         Assert.Equal(group.ID, CInt(Scalar("select ArticleGroup2ID from ValidCustomerArticleGroup2s where CustomerID=" & c.ID)))
     End Sub
+    <Fact>
+    Public Sub A_posting_group_takes_the_vat_chosen_in_its_cell()
+        NewDatabase()
+        Dim vat As New Vat With {.Name = "Høy", .Percentage = 25}
+        vat.Save()
+        Call New PostingGroup With {.Name = "Varer"}.Save()
+        Using f As New GaldeRel.PostingGroupForm
+            f.Show()
+            Pump()
+            Dim g = Find(Of DataGridView)(f, "DataGridViewRemap1")
+            Choose(g, 0, "Vat1", "Høy")
+            Click(f, "Button2")
+            Assert.Equal("Høy", g.Rows(0).Cells("Vat1").FormattedValue)
+        End Using
+        Assert.Equal("Høy", CStr(Scalar("select v.Name from PostingGroups p join Vats v on v.VatID=p.Vat1ID")))
+    End Sub
 End Class
