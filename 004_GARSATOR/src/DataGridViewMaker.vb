@@ -40,7 +40,7 @@ Public Class DataGridViewMaker
                     ' The combo's list is replaced with a freshly created list of the same
                     ' SmartList type. Only SmartList sources are refreshed; enum drop-downs hold
                     ' an Array and are skipped.
-                    Dim ItemList As Object = Activator.CreateInstance(ListType, True)
+                    Dim ItemList As Object = Activator.CreateInstance(ListType, New Object() {True})
                     Dim DisplayProperty As System.ComponentModel.PropertyDescriptor
                     If ItemList.GetDefaultSort <> String.Empty Then
                         DisplayProperty = ItemList.GetItemProperties(Nothing).Find(ItemList.GetDefaultSort, True)
@@ -120,7 +120,9 @@ Public Class DataGridViewMaker
                             If GetType(PELLANOR.IActivePassive).IsAssignableFrom(Columns(i).PropertyType) OrElse Columns(i).PropertyType.GetInterfaces().Any(Function(x As Type) x.IsGenericType AndAlso x.GetGenericTypeDefinition Is GetType(PELLANOR.IActivePassive(Of ))) Then
                                 ItemList = Activator.CreateInstance(GetType(PELLANOR.SmartList(Of )).MakeGenericType(Columns(i).PropertyType), "status=status")
                             Else
-                                ItemList = Activator.CreateInstance(GetType(PELLANOR.SmartList(Of )).MakeGenericType(Columns(i).PropertyType), True)
+                                ' True goes in as a constructor argument (Populate); a bare True
+                                ' would pick CreateInstance(Type, nonPublic) and leave the list empty.
+                                ItemList = Activator.CreateInstance(GetType(PELLANOR.SmartList(Of )).MakeGenericType(Columns(i).PropertyType), New Object() {True})
                             End If
 
 
@@ -346,6 +348,10 @@ Public Class DataGridViewMaker
                     If Not tempCell.Equals(DataGridView.CurrentCell) Then DataGridView.CurrentCell = tempCell
                 End If
                 propPath.SetValue(currencyManager.Current, propItem.GetValue(SearchForm.SelectedItem))
+                ' Mono gives the committed item no row of its own (the new row stays the last row);
+                ' the open edit is dropped (ending it would write its old text back) and the grid is
+                ' bound anew.
+                If IsMono AndAlso DataGridView.RowCount = currencyManager.Count Then DataGridView.CancelEdit() : currencyManager.Refresh()
             End If
         Catch ex As Exception
             Throw
@@ -413,6 +419,19 @@ Public Class DataGridViewMaker
         For Each name As String In Split(DataPropertyNames, ",")
             If name <> String.Empty Then
                 Dim column As PropertyDescriptor = Columns.Find(name, True)
+                ' A dotted name the list does not describe ("OrderLine.ArticleNo") is reached through
+                ' its parent, settable when the parent's PCKAttribute is Editable, and added to the
+                ' list's item properties (where they can be added to) so the grid binds it.
+                If column Is Nothing AndAlso name.Contains(".") AndAlso Not CType(Columns, IList).IsReadOnly Then
+                    column = Columns.Find(name.Split("."c)(0), True)
+                    For Each part As String In name.Split("."c).Skip(1)
+                        If column Is Nothing Then Exit For
+                        Dim parentAttrib As PELLANOR.PCKAttribute = column.Attributes(GetType(PELLANOR.PCKAttribute))
+                        Dim child As PropertyDescriptor = column.GetChildProperties.Find(part, True)
+                        column = If(child Is Nothing, Nothing, New PELLANOR.MyPropertyDescriptor(child, column, parentAttrib Is Nothing OrElse Not parentAttrib.Editable))
+                    Next
+                    If column IsNot Nothing Then Columns.Add(column)
+                End If
                 If Not column Is Nothing Then
                     newColumns.Add(column)
                 End If
