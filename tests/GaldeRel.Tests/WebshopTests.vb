@@ -32,10 +32,14 @@ Public Class WebshopTests
     Public Sub A_shop_is_created_and_activated_from_WebshopCreateForm()
         Using shop = NewShop(False)
             Dim shown As New List(Of String)
+            ' Som programmets start gjør der WebView2-motoren mangler (her: under Mono).
+            Dim missing = CType(Activator.CreateInstance(GetType(GaldeRel.Navigation).Assembly.GetType("GaldeRel.My.MyApplication+WebView2Missing", True), True), IMessageFilter)
+            Application.AddMessageFilter(missing)
             Using f As New GaldeRel.WebshopCreateForm
-                ' WebView2 har ingen motor under Mono; skjult som når navigeringen feiler.
-                Find(Of Control)(f, "WebView21").Hide()
                 f.Show()
+                ' Nettleseren skjules ved første maling, som når siden ikke kan vises.
+                PumpUntil(Function() Not Find(Of Control)(f, "WebView21").Visible)
+                Assert.False(Find(Of Control)(f, "WebView21").Visible)
                 AnswerMessageBoxes(shown, DialogResult.Yes, DialogResult.OK)
                 WhenShown(Of PCKBO.InputBox)(Sub(i)
                                                  i.Controls.OfType(Of TextBox).First.Text = "butikk@example.no"
@@ -43,6 +47,7 @@ Public Class WebshopTests
                                              End Sub)
                 Find(Of Button)(f, "Button2").PerformClick()
             End Using
+            Application.RemoveMessageFilter(missing)
             Assert.Equal({"Opprette nettbutikk", "Nettbutikk opprettet"}, shown)
             Assert.Equal("butikk@example.no", shop.Shops(Setup.SharedLicenceNo))
             Dim w As New WebShop

@@ -1,4 +1,4 @@
-Imports System.Net.WebRequestMethods
+﻿Imports System.Net.WebRequestMethods
 Imports System.IO
 Imports System.Configuration
 Imports Microsoft.Win32
@@ -200,6 +200,9 @@ Namespace My
 
             End Try
 
+            ' Uten motoren vises skjemaene med WebView2 som når siden ikke kan vises: nettleseren skjules.
+            If Not isInstalled Then System.Windows.Forms.Application.AddMessageFilter(New WebView2Missing)
+
             If Not isInstalled AndAlso My.Computer.Network.IsAvailable Then
                 Dim wc As New System.Net.WebClient()
                 AddHandler wc.DownloadFileCompleted, AddressOf WebViewDownloadComplete
@@ -211,6 +214,22 @@ Namespace My
 
 
         End Sub
+
+        ''' <summary>
+        ''' Skjuler en WebView2 ved dens første maling (WM_PAINT), før kontrollen maler selv gjennom
+        ''' motoren som mangler. Filteret gjelder alle trådenes meldingsløkker.
+        ''' </summary>
+        Private Class WebView2Missing
+            Implements IMessageFilter
+
+            Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+                If m.Msg <> &HF Then Return False
+                Dim view = TryCast(Control.FromHandle(m.HWnd), Microsoft.Web.WebView2.WinForms.WebView2)
+                If view Is Nothing Then Return False
+                view.Hide()
+                Return True
+            End Function
+        End Class
 
         Private Sub WebViewDownloadComplete(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
             If e.Error Is Nothing AndAlso Not e.Cancelled Then
