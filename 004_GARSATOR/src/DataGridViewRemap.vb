@@ -265,16 +265,23 @@ Public Class DataGridViewRemap
         If IsMono AndAlso DataSource IsNot Nothing AndAlso CurrentCell IsNot Nothing AndAlso CurrentCell.RowIndex = NewRowIndex AndAlso RowCount = mCurrencyManager.Count Then mCurrencyManager.CancelCurrentEdit()
     End Sub
 
+    Private mUserRemove As Boolean
+
     ''' <summary>
     ''' Deleting the row above the new row takes Mono into the new row without an item for it; the
-    ''' cell goes in again, as the user does, and gets one.
+    ''' cell goes in again, as the user does, and gets one. An item the program takes out of the
+    ''' list leaves the cell on the row above, as the currency manager's position does in .NET.
     ''' </summary>
     Protected Overrides Sub OnRowsRemoved(e As DataGridViewRowsRemovedEventArgs)
         MyBase.OnRowsRemoved(e)
         If IsMono AndAlso DataSource IsNot Nothing AndAlso Not mCellTarget.HasValue AndAlso CurrentCell IsNot Nothing AndAlso CurrentCell.RowIndex = NewRowIndex AndAlso RowCount - 1 = mCurrencyManager.Count Then
             Dim column = CurrentCell.ColumnIndex
             CurrentCell = Nothing
-            CurrentCell = Rows(NewRowIndex).Cells(column)
+            If mUserRemove Then
+                CurrentCell = Rows(NewRowIndex).Cells(column)
+            ElseIf NewRowIndex > 0 Then
+                CurrentCell = Rows(NewRowIndex - 1).Cells(column)
+            End If
         End If
     End Sub
 
@@ -292,8 +299,14 @@ Public Class DataGridViewRemap
             MyBase.New(grid)
         End Sub
         Public Overrides Sub Remove(row As DataGridViewRow)
-            Dim cm = CType(DataGridView, DataGridViewRemap).mCurrencyManager
-            If cm IsNot Nothing AndAlso Not row.IsNewRow AndAlso row.Index < cm.Count Then cm.RemoveAt(row.Index) Else MyBase.Remove(row)
+            Dim grid = CType(DataGridView, DataGridViewRemap)
+            Dim cm = grid.mCurrencyManager
+            grid.mUserRemove = True
+            Try
+                If cm IsNot Nothing AndAlso Not row.IsNewRow AndAlso row.Index < cm.Count Then cm.RemoveAt(row.Index) Else MyBase.Remove(row)
+            Finally
+                grid.mUserRemove = False
+            End Try
         End Sub
     End Class
 
