@@ -214,6 +214,12 @@ Public Class DataGridViewRemap
                 Catch ex As Exception
                 End Try
             End If
+        ElseIf IsMono AndAlso e.ListChangedType >= ListChangedType.PropertyDescriptorAdded AndAlso e.ListChangedType <= ListChangedType.PropertyDescriptorChanged Then
+            ' Mono's grid keeps the columns it found when bound (none in a table bound before it is
+            ' loaded) and shows empty cells; binding again finds the list's new columns.
+            Dim source = DataSource
+            DataSource = Nothing
+            DataSource = source
         End If
     End Sub
 

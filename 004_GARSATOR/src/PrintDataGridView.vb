@@ -214,6 +214,13 @@ Public Class PrintDataGridView
         mCurrentPageBreaks = New List(Of Integer)(mPageBreaks)
     End Sub
     Private Sub mPrintDocument_PrintPage(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs) Handles mPrintDocument.PrintPage
+        ' Mono's libgdiplus lays out and clips text boxes on a printer page in the wrong units
+        ' (hundredths of an inch) and then draws no more text; the same hundredths given as points
+        ' scaled by 0.72 come out right.
+        If IsMono AndAlso Not DirectCast(sender, PrintDocument).PrintController.IsPreview Then
+            e.Graphics.PageUnit = GraphicsUnit.Point
+            e.Graphics.ScaleTransform(0.72F, 0.72F)
+        End If
         ' Under a preview controller the graphics start at the paper edge, so the hard margins are
         ' added to place the page images, which are also used for the PDF, where the printer would
         ' put them.
