@@ -36,6 +36,34 @@ Partial Public Class CustomerFormTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CreditNotesForm_prints_its_list_of_credit_notes()
+        NewDatabase()
+        Dim a As New Article With {.ArticleNo = "100", .Name = "Vare", .NetPrice = 100}
+        a.Save()
+        Dim c As New Customer With {.Name = "Kari Nordmann", .AutoNewNo = True}
+        c.Save()
+        Dim note As New Order
+        note.Customer.ID = c.ID
+        note.SetOrderType(OrderType.Normal)
+        note.AddOrderLine("100", 1)
+        note.RefundNote = True
+        note.InvoiceDate = Date.Now.AddDays(-1)
+        note.Save()
+        Using f As New GaldeRel.CreditNotesForm
+            f.Show()
+            Find(Of Button)(f, "Button1").PerformClick()
+            Dim job = PrintJob(Sub()
+                                   WhenShown(Of Form)(Sub(d) d.AcceptButton.PerformClick(), Function(d) d.GetType.FullName = "System.Windows.Forms.CommonDialog+DialogForm")
+                                   Find(Of Button)(f, "Button7").PerformClick()
+                               End Sub)
+            Dim text = AsText(job)
+            Assert.Contains("Tilgodelapp-liste", text)
+            Assert.Contains("Kari Nordmann", text)
+            Assert.Contains((100D).ToString("n"), text)
+        End Using
+    End Sub
+
     ''' <summary>Teksten i en PostScript-jobb (Ghostscripts ps2ascii).</summary>
     Friend Shared Function AsText(ByVal job As String) As String
         Dim ps = IO.Path.GetTempFileName
