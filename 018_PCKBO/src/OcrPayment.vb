@@ -135,6 +135,7 @@ Public Class OcrPayment
         End Get
     End Property
 
+    <PCKAttribute(PropertyType.List, "", 100, "Ordrer", True)>
     Public ReadOnly Property Orders As SmartList(Of Order)
         Get
             Return If(mInvoice.ID > 0, mInvoice.Orders, New SmartList(Of Order))

@@ -351,6 +351,7 @@ Public Class Order
         End Set
     End Property
 
+    <PCKAttribute(PropertyType.Text, "", 120, "Leveringsnavn")>
     Public Property DeliveryName As String
         Get
             Return mDeliveryName
@@ -387,6 +388,7 @@ Public Class Order
         End Set
     End Property
 
+    <PCKAttribute(PropertyType.Text, "", 100, "Leveringssted")>
     Public Property DeliveryCity As String
         Get
             Return mDeliveryCity

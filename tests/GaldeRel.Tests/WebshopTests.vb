@@ -79,6 +79,7 @@ Public Class WebshopTests
                 Find(Of Button)(f, "Button1").PerformClick()
                 Dim grid = Find(Of DataGridView)(f, "DataGridViewRemap1")
                 Assert.Equal(2, Rows(grid))
+                Assert.Equal({"Leveringsnavn", "Leveringssted"}, {grid.Columns("DeliveryName").HeaderText, grid.Columns("DeliveryCity").HeaderText})
                 ' Den andre av to ordrer leveres: Monos CurrencyManager kaster når en liste med underliste (OrderLines) fylles tom.
                 grid.CurrentCell = grid.Rows(1).Cells(0)
                 WhenShown(Of GaldeRel.WebshopDeliveryForm)(Sub(d)
