@@ -214,6 +214,12 @@ Public Class DataGridViewRemap
                 Catch ex As Exception
                 End Try
             End If
+        ElseIf IsMono AndAlso e.ListChangedType >= ListChangedType.PropertyDescriptorAdded AndAlso e.ListChangedType <= ListChangedType.PropertyDescriptorChanged Then
+            ' Mono's grid keeps the columns it found when bound (none in a table bound before it is
+            ' loaded) and shows empty cells; binding again finds the list's new columns.
+            Dim source = DataSource
+            DataSource = Nothing
+            DataSource = source
         End If
     End Sub
 
@@ -265,16 +271,23 @@ Public Class DataGridViewRemap
         If IsMono AndAlso DataSource IsNot Nothing AndAlso CurrentCell IsNot Nothing AndAlso CurrentCell.RowIndex = NewRowIndex AndAlso RowCount = mCurrencyManager.Count Then mCurrencyManager.CancelCurrentEdit()
     End Sub
 
+    Private mUserRemove As Boolean
+
     ''' <summary>
     ''' Deleting the row above the new row takes Mono into the new row without an item for it; the
-    ''' cell goes in again, as the user does, and gets one.
+    ''' cell goes in again, as the user does, and gets one. An item the program takes out of the
+    ''' list leaves the cell on the row above, as the currency manager's position does in .NET.
     ''' </summary>
     Protected Overrides Sub OnRowsRemoved(e As DataGridViewRowsRemovedEventArgs)
         MyBase.OnRowsRemoved(e)
         If IsMono AndAlso DataSource IsNot Nothing AndAlso Not mCellTarget.HasValue AndAlso CurrentCell IsNot Nothing AndAlso CurrentCell.RowIndex = NewRowIndex AndAlso RowCount - 1 = mCurrencyManager.Count Then
             Dim column = CurrentCell.ColumnIndex
             CurrentCell = Nothing
-            CurrentCell = Rows(NewRowIndex).Cells(column)
+            If mUserRemove Then
+                CurrentCell = Rows(NewRowIndex).Cells(column)
+            ElseIf NewRowIndex > 0 Then
+                CurrentCell = Rows(NewRowIndex - 1).Cells(column)
+            End If
         End If
     End Sub
 
@@ -292,8 +305,14 @@ Public Class DataGridViewRemap
             MyBase.New(grid)
         End Sub
         Public Overrides Sub Remove(row As DataGridViewRow)
-            Dim cm = CType(DataGridView, DataGridViewRemap).mCurrencyManager
-            If cm IsNot Nothing AndAlso Not row.IsNewRow AndAlso row.Index < cm.Count Then cm.RemoveAt(row.Index) Else MyBase.Remove(row)
+            Dim grid = CType(DataGridView, DataGridViewRemap)
+            Dim cm = grid.mCurrencyManager
+            grid.mUserRemove = True
+            Try
+                If cm IsNot Nothing AndAlso Not row.IsNewRow AndAlso row.Index < cm.Count Then cm.RemoveAt(row.Index) Else MyBase.Remove(row)
+            Finally
+                grid.mUserRemove = False
+            End Try
         End Sub
     End Class
 
