@@ -208,7 +208,7 @@ Public Class Article
     ''' Varenummeret. Finnes en annen vare med nummeret, hentes den; ellers får denne (nye) varen
     ''' nummeret. For en kobling (DenyCreate) blir varen tom når nummeret ikke finnes.
     ''' </summary>
-    <PCKAttribute(PropertyType.Text, "", 80, "Varenr")>
+    <PCKAttribute(PropertyType.Search, "", 80, "Varenr")>
     Public Property ArticleNo As String
         Get
             Return GetValue(Of String)("ArticleNo")

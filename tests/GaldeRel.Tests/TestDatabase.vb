@@ -48,7 +48,9 @@ Friend Module TestDatabase
     ''' </summary>
     Friend Function WhenShown(Of TForm As Form)(ByVal action As Action(Of TForm), Optional ByVal where As Func(Of TForm, Boolean) = Nothing) As Timer
         Dim t As New Timer With {.Interval = 50}
+        Dim test = Database.CurrentDatabase
         AddHandler t.Tick, Sub()
+                               If Ended(t, test) Then Return
                                Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible AndAlso (where Is Nothing OrElse where(x)))
                                If f Is Nothing Then Return
                                t.Stop()
@@ -63,7 +65,9 @@ Friend Module TestDatabase
     Friend Sub AnswerMessageBoxes(ByVal shown As List(Of String), ByVal ParamArray answers As DialogResult())
         Dim t As New Timer With {.Interval = 50}
         Dim answered As New List(Of Form)
+        Dim test = Database.CurrentDatabase
         AddHandler t.Tick, Sub()
+                               If Ended(t, test) Then Return
                                Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm" AndAlso Not answered.Contains(x))
                                If f Is Nothing Then Return
                                answered.Add(f)
@@ -76,6 +80,17 @@ Friend Module TestDatabase
                            End Sub
         t.Start()
     End Sub
+
+    ''' <summary>
+    ''' Sant (og timeren stoppes) når testen som satte den er over: en senere test har laget sin egen
+    ''' database. Ellers svarer en test som sluttet før skjemaet kom, på neste tests skjemaer.
+    ''' </summary>
+    Private Function Ended(ByVal t As Timer, ByVal test As String) As Boolean
+        If Database.CurrentDatabase = test Then Return False
+        t.Stop()
+        t.Dispose()
+        Return True
+    End Function
 
     ''' <summary>Svarer answer (OK) på neste MessageBox og legger tittelen i shown.</summary>
     Friend Sub AnswerMessageBox(ByVal shown As List(Of String), Optional ByVal answer As DialogResult = DialogResult.OK)
