@@ -14,7 +14,7 @@ Public Class DevicesTests
             f.Operation = ItuFormOperationEnum.Purchase
             f.ShowDialog()
             Assert.Equal(ItuFormResultEnum.NoContact, f.Result)
-            Assert.Equal("Driver for bankterminal mangler.", f.LastStatus)
+            Assert.Equal("Driver for bankterminal mangler: Nets.", f.LastStatus)
             Assert.Equal(String.Empty, f.PrintText)
             Assert.False(f.Visible)
         End Using
