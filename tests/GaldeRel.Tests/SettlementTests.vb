@@ -204,7 +204,7 @@ Public Class SettlementTests
         Assert.Equal({"Første gangs generering"}, shown)
         Dim inv As New Invoice
         Assert.True(inv.Fetch("InvoiceNo=" & no))
-        Assert.Equal(InvoiceState.ManuallyClosed, inv.State)
+        Assert.Equal(InvoiceState.PartlyPaid, inv.State)
         Assert.Equal(150D, inv.PaidAmount)
         Assert.Single(New SmartList(Of Invoice)(True))
     End Sub

@@ -2,8 +2,8 @@ Imports PELLANOR
 Imports PCKBO
 
 ''' <summary>
-''' Proforma for en levert nettordre går til skriveren i oppsettet: en egen CUPS-kø ("Proforma") mot en
-''' port testen lytter på, ikke standardskriveren.
+''' Proforma for en levert nettordre går til skriveren i oppsettet: CUPS-køen "Proforma" (.ci/run lager den
+''' før testene, da Mono leser kølisten én gang) settes mot en port testen lytter på, ikke standardskriveren.
 ''' </summary>
 Public Class WebshopProformaTests
 
@@ -47,7 +47,6 @@ Public Class WebshopProformaTests
             Assert.StartsWith("%!PS", job.Result)
         Finally
             printer.Stop()
-            Process.Start("lpadmin", "-x Proforma").WaitForExit()
         End Try
     End Sub
 End Class
