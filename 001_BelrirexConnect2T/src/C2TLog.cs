@@ -120,9 +120,18 @@ namespace Belrirex.Connect2T
                             Thread.CurrentThread.CurrentCulture = new CultureInfo("sv-SE");
 
                             // One file per day; with the culture set here the short date is
-                            // formatted the same on every host.
-                            File.AppendAllText(LocalLogPath + _LogPrefix + DateTime.Now.ToShortDateString() + ".txt",
-                                               message);
+                            // formatted the same on every host. A write that fails (the file is
+                            // held by another connection's log thread) loses that line, not the
+                            // log thread that Stop waits on.
+                            try
+                            {
+                                File.AppendAllText(LocalLogPath + _LogPrefix + DateTime.Now.ToShortDateString() + ".txt",
+                                                   message);
+                            }
+                            catch (IOException e)
+                            {
+                                _LogError = "LogHandler Exception: " + e.Message.ToString();
+                            }
 
                             //Reset Culture
                             Thread.CurrentThread.CurrentCulture = x;
