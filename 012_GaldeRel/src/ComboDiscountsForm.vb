@@ -35,4 +35,19 @@ Public Class ComboDiscountsForm
     Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button2.Click
         Me.Close()
     End Sub
+
+    Private Sub DataGridViewRemap1_CellFormatting(ByVal sender As Object, ByVal e As DataGridViewCellFormattingEventArgs) Handles DataGridViewRemap1.CellFormatting
+        ' Tom dato i Gyldig fra/til er ingen grense, og vises tom.
+        If TypeOf e.Value Is Date AndAlso CDate(e.Value) = Date.MinValue Then
+            e.Value = String.Empty
+            e.FormattingApplied = True
+        End If
+    End Sub
+
+    Private Sub DataGridViewRemap1_CellParsing(ByVal sender As Object, ByVal e As DataGridViewCellParsingEventArgs) Handles DataGridViewRemap1.CellParsing
+        If e.DesiredType Is GetType(Date) AndAlso String.IsNullOrWhiteSpace(CStr(e.Value)) Then
+            e.Value = Date.MinValue
+            e.ParsingApplied = True
+        End If
+    End Sub
 End Class

@@ -71,6 +71,11 @@ Public Class GridObjectTests
             Type(g, 0, "Amount", "60")
             Type(g, 0, "Article.ArticleNo", "999")
             Assert.Equal("Vare 999", g.Rows(0).Cells("Article.Name").FormattedValue)
+            ' Tom dato er ingen grense: den vises tom og kan tømmes igjen.
+            Assert.Equal("", g.Rows(0).Cells("ValidFrom").FormattedValue)
+            Type(g, 0, "ValidTo", New Date(2099, 12, 31).ToShortDateString)
+            Type(g, 0, "ValidFrom", Date.Today.ToShortDateString)
+            Type(g, 0, "ValidFrom", "")
             Dim lines = Find(Of DataGridView)(f, "DataGridViewRemap2")
             lines.Focus()
             Type(lines, lines.NewRowIndex, "Article.ArticleNo", "901")
@@ -78,6 +83,8 @@ Public Class GridObjectTests
             Click(f, "Button1")
         End Using
         Assert.Equal(2, CInt(Scalar("select count(*) from ComboDiscountLines l join Articles a on a.ArticleID=l.ArticleID where a.ArticleNo in ('901','902')")))
+        Assert.Equal(New Date(2099, 12, 31), CDate(Scalar("select ValidTo from ComboDiscounts")))
+        Assert.True(IsDBNull(Scalar("select ValidFrom from ComboDiscounts")))
         ComboDiscount.SetToRefresh()
         Dim o As New Order
         o.AddOrderLine("901", 1)
