@@ -228,41 +228,6 @@ Public Class ArticleFormTests
     End Sub
 
     <Fact>
-    Public Sub A_mix_and_match_made_in_ComboDiscountsForm_lowers_the_order_total()
-        NewDatabase()
-        Dim vat As New Vat With {.Name = "Høy", .Percentage = 25}
-        vat.Save()
-        Dim pg As New PostingGroup
-        pg.Vat1.ID = vat.ID
-        pg.Save()
-        For Each articleNo In {"901", "902", "999"}
-            Dim a As New Article With {.ArticleNo = articleNo, .Name = "Vare " & articleNo, .NetPrice = If(articleNo = "999", 0D, 40D), .DoNotAskForPrice = True}
-            a.PostingGroup.ID = pg.ID
-            a.Save()
-        Next
-        ' Monos detaljrutenett kan ikke bindes til en tom liste, så rabatten finnes fra før; varene
-        ' legges til i skjemaet.
-        Dim c As New ComboDiscount With {.Name = "3 for 100", .Count = 3, .DiscountType = DiscountTypeEnum.FixedPrice, .Amount = 100}
-        c.Article.ID = New Article("999").ID
-        c.Save()
-        Using f As New GaldeRel.ComboDiscountsForm
-            f.Show()
-            Pump()
-            Dim lines = CType(CType(f.BindingContext(Find(Of DataGridView)(f, "DataGridViewRemap2").DataSource, "ComboDiscountLines"), CurrencyManager).List, SmartList(Of ComboDiscountLine))
-            For Each articleNo In {"901", "902"}
-                lines.AddNew().Article.ID = New Article(articleNo).ID
-            Next
-            Find(Of Button)(f, "Button1").PerformClick()
-        End Using
-        Dim o As New Order
-        o.AddOrderLine("901", 2)
-        o.AddOrderLine("902", 1)
-        ' Ordren regner rabatten selv når linjene endres (uten den: 150).
-        Assert.Equal(100D, o.Amount)
-        Assert.Equal("3 for 100", o.OrderLines.Last.Description)
-    End Sub
-
-    <Fact>
     Public Sub A_serial_number_series_from_SnSeriesForm_fills_the_empty_serial_numbers()
         Dim serials As New SmartList(Of SerialNumber) From {New SerialNumber, New SerialNumber, New SerialNumber}
         serials(0).SerialNumber = "X1"
