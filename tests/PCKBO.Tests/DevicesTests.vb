@@ -8,6 +8,10 @@ Public Class DevicesTests
     ''' </summary>
     <Fact>
     Public Sub ItuForm_WithoutDriver_AnswersNoContactWithTheReason()
+        ' Oppsettet i en ny database: driveren Nets, som ikke har noe bibliotek her.
+        CreateCurrentDatabase()
+        PCKBO.Convert.CheckDatabase()
+        Call New Setup().Save()
         Using f As New ITUForm
             f.Amount = 250D
             f.PurchaseAmount = 250D
