@@ -258,7 +258,9 @@ namespace Connect2TTerminal
             volatile byte _lastLinkReply;
             readonly BlockingCollection<Apdu> _requests = new BlockingCollection<Apdu>();
             readonly BlockingCollection<Apdu> _replies = new BlockingCollection<Apdu>();
-            readonly int[] _outSeq = { 999, 999 }, _inSeq = { -1, -1 };
+            // Data frames are numbered from 0: the register takes 999 as new every time, so a resent first
+            // answer numbered 999 would reach it twice.
+            readonly int[] _outSeq = { 0, 0 }, _inSeq = { -1, -1 };
             volatile bool _cancelled;
             string _version = "021000";
             public volatile bool Alive = true;

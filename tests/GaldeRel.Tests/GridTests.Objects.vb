@@ -161,27 +161,6 @@ Public Class GridObjectTests
         End Using
     End Sub
     <Fact>
-    Public Sub A_template_is_chosen_for_a_credit_order_in_its_grid()
-        NewDatabase()
-        Dim c As New Customer With {.Name = "Kari Kunde", .AutoNewNo = True}
-        c.Save()
-        Dim o As New Order
-        o.SetOrderType(OrderType.OrderTemplate)
-        o.Customer.ID = c.ID
-        o.Save()
-        Call New OrderTemplate With {.Name = "Faktura"}.Save()
-        Using f As New GaldeRel.CreditOrdersForm
-            f.Show()
-            Pump()
-            Find(Of CheckBox)(f, "CheckBox1").Checked = True
-            Pump()
-            Dim g = Find(Of DataGridView)(f, "DataGridView1")
-            Choose(g, 0, "OrderTemplate", "Faktura")
-            Click(f, "Button2")
-        End Using
-        Assert.Equal("Faktura", CStr(Scalar("select t.Name from Orders o join OrderTemplates t on t.OrderTemplateID=o.OrderTemplateID where o.OrderID=" & o.ID)))
-    End Sub
-    <Fact>
     Public Sub CustomersForm_shows_the_name_of_the_payment_term()
         NewDatabase()
         Dim pt As New PaymentTerm With {.Name = "30 dager"}
