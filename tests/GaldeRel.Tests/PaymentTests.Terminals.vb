@@ -105,25 +105,16 @@ Public Class PaymentTerminalTests
     Public Sub WebRegister2_charges_its_card_sale_with_card_number_and_reference()
         NewDatabase()
         Using t = Terminal()
-            Dim err As Exception = Nothing
             Dim shown As New List(Of String)
-            Dim th As New Threading.Thread(Sub()
-                                               Try
-                                                   Using f As New GaldeRel.WebRegister2("about:blank")
-                                                       Dim w = CType(CType(f.Controls.Find("WebBrowser1", True)(0), WebBrowser).ObjectForScripting, GaldeRel.WebRegister2.OrderWrapper)
-                                                       Assert.True(w.AddOrderLine("100"), w.LastError)
-                                                       ' Lisensløkken etter salget spør (ingen innlogging); Avbryt avslutter tråden.
-                                                       AnswerMessageBox(shown, DialogResult.Cancel)
-                                                       Assert.True(w.Pay(), w.LastError)
-                                                   End Using
-                                               Catch ex As Exception
-                                                   err = ex
-                                               End Try
-                                           End Sub)
-            th.SetApartmentState(Threading.ApartmentState.STA)
-            th.Start()
-            th.Join()
-            If err IsNot Nothing Then Throw New Exception(err.Message, err)
+            OnStaThread(Sub()
+                            Using f As New GaldeRel.WebRegister2("about:blank")
+                                Dim w = CType(CType(f.Controls.Find("WebBrowser1", True)(0), WebBrowser).ObjectForScripting, GaldeRel.WebRegister2.OrderWrapper)
+                                Assert.True(w.AddOrderLine("100"), w.LastError)
+                                ' Lisensløkken etter salget spør (ingen innlogging); Avbryt avslutter programmet.
+                                AnswerMessageBox(shown, DialogResult.Cancel)
+                                Assert.True(w.Pay(), w.LastError)
+                            End Using
+                        End Sub)
             Assert.Equal({"Ugyldig bruker"}, shown)
         End Using
         Dim saved As New Order

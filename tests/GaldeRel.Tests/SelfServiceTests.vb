@@ -22,22 +22,6 @@ Public Class SelfServiceTests
         a.Save()
     End Sub
 
-    ''' <summary>Kjører action på en egen STA-tråd, som Navigation gjør med kassen (lisensløkken kaller Application.Exit).</summary>
-    Private Shared Sub OnStaThread(ByVal action As Action)
-        Dim err As Exception = Nothing
-        Dim th As New Threading.Thread(Sub()
-                                           Try
-                                               action()
-                                           Catch ex As Exception
-                                               err = ex
-                                           End Try
-                                       End Sub)
-        th.SetApartmentState(Threading.ApartmentState.STA)
-        th.Start()
-        th.Join()
-        If err IsNot Nothing Then Throw New Exception(err.Message, err)
-    End Sub
-
     ''' <summary>Skjemaet slik Navigation.OpenOrderForm lager det.</summary>
     Private Shared Function OpenForm() As Form
         Dim f = CType(Activator.CreateInstance(GetType(GaldeRel.Navigation).Assembly.GetType("GaldeRel.SelfServiceOrderForm", True, True)), Form)

@@ -28,6 +28,31 @@ Friend Module TestDatabase
         Return port
     End Function
 
+    ''' <summary>
+    ''' Kjører action på en egen STA-tråd, som Navigation gjør med kassen. Lisensløkken der avslutter med
+    ''' Application.Exit; under Mono ender da det neste modale vinduet på testenes tråd straks (Cancel), så
+    ''' et tomt modalt vindu tar imot det før neste test.
+    ''' </summary>
+    Friend Sub OnStaThread(ByVal action As Action)
+        Dim err As Exception = Nothing
+        Dim th As New Threading.Thread(Sub()
+                                           Try
+                                               action()
+                                           Catch ex As Exception
+                                               err = ex
+                                           End Try
+                                       End Sub)
+        th.SetApartmentState(Threading.ApartmentState.STA)
+        th.Start()
+        th.Join()
+        Using f As New Form With {.ShowInTaskbar = False}, t As New Timer With {.Interval = 50}
+            AddHandler t.Tick, Sub() f.Close()
+            t.Start()
+            f.ShowDialog()
+        End Using
+        If err IsNot Nothing Then Throw New Exception(err.Message, err)
+    End Sub
+
     Friend Sub Pump()
         For i = 1 To 5
             Application.DoEvents()

@@ -45,25 +45,6 @@ Public Class WebRegisterTests
         Return CType(wrapper.GetType.GetProperty("mOrder", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(wrapper), Order)
     End Function
 
-    ''' <summary>
-    ''' Kjører action på en egen STA-tråd, som Navigation gjør med kassen: lisensløkken avslutter med
-    ''' Application.Exit, og den skal ikke nå testenes egen tråd.
-    ''' </summary>
-    Private Shared Sub OnStaThread(ByVal action As Action)
-        Dim err As Exception = Nothing
-        Dim th As New Threading.Thread(Sub()
-                                           Try
-                                               action()
-                                           Catch ex As Exception
-                                               err = ex
-                                           End Try
-                                       End Sub)
-        th.SetApartmentState(Threading.ApartmentState.STA)
-        th.Start()
-        th.Join()
-        If err IsNot Nothing Then Throw New Exception(err.Message, err)
-    End Sub
-
     <Fact>
     Public Sub The_web_register_opened_as_Navigation_does_sells_by_card_and_saves_a_signed_order_with_its_receipt()
         NewDatabase()
