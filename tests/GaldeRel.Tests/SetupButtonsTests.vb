@@ -214,7 +214,7 @@ Public Class SetupButtonsTests
                 AddHandler w.Tick, Sub()
                                        Dim o = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso x.GetType.Name <> "MessageBoxForm")
                                        If o Is Nothing Then Return
-                                       w.Stop()
+                                       ' Lukkes til den er borte: en Close mens vinduet ennå lastes (bak en melding), tar Mono ikke.
                                        opened = o.GetType
                                        o.Close()
                                    End Sub
