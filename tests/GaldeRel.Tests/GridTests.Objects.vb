@@ -7,17 +7,6 @@ Imports PCKBO
 ''' </summary>
 Public Class GridObjectTests
 
-    ''' <summary>Velger teksten i cellens nedtrekksliste og avslutter redigeringen.</summary>
-    Private Shared Sub Choose(ByVal dgv As DataGridView, ByVal row As Integer, ByVal column As String, ByVal text As String)
-        dgv.CurrentCell = dgv.Rows(row).Cells(column)
-        Assert.True(dgv.BeginEdit(True))
-        Dim cb = CType(dgv.EditingControl, ComboBox)
-        cb.SelectedIndex = cb.FindStringExact(text)
-        Assert.NotEqual(-1, cb.SelectedIndex)
-        dgv.NotifyCurrentCellDirty(True)
-        Assert.True(dgv.EndEdit())
-    End Sub
-
     ''' <summary>Skriver i cellen: begynn redigering, skriv, avslutt.</summary>
     Private Shared Sub Type(ByVal dgv As DataGridView, ByVal row As Integer, ByVal column As String, ByVal text As String)
         dgv.CurrentCell = dgv.Rows(row).Cells(column)

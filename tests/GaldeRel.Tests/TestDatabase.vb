@@ -53,6 +53,17 @@ Friend Module TestDatabase
         If err IsNot Nothing Then Throw New Exception(err.Message, err)
     End Sub
 
+    ''' <summary>Velger teksten i cellens nedtrekksliste og avslutter redigeringen.</summary>
+    Friend Sub Choose(ByVal dgv As DataGridView, ByVal row As Integer, ByVal column As String, ByVal text As String)
+        dgv.CurrentCell = dgv.Rows(row).Cells(column)
+        Assert.True(dgv.BeginEdit(True))
+        Dim cb = CType(dgv.EditingControl, ComboBox)
+        cb.SelectedIndex = cb.FindStringExact(text)
+        Assert.NotEqual(-1, cb.SelectedIndex)
+        dgv.NotifyCurrentCellDirty(True)
+        Assert.True(dgv.EndEdit())
+    End Sub
+
     Friend Sub Pump()
         For i = 1 To 5
             Application.DoEvents()
