@@ -236,8 +236,15 @@ Partial Public Class SetupForm
         ShowForm(New JoinCustomersForm)
     End Sub
 
+    ''' <summary>
+    ''' Oppdaterer de aktive varene fra de eksterne databasene; skjemaet lagrer ikke selv, så de endrede varene lagres her.
+    ''' </summary>
     Private Sub Button60_Click(sender As Object, e As EventArgs) Handles Button60.Click
-        ShowForm(New UpdateArticlesForm)
+        Dim Articles As New SmartList(Of Article)(True)
+        Using F As New UpdateArticlesForm With {.ExternalDatabases = New SmartList(Of ExternalDatabase)(True), .Articles = Articles.ToList}
+            F.ShowDialog()
+            If F.ArticlesChanged Then Articles.AcceptChanges()
+        End Using
     End Sub
 
     Private Sub Button57_Click(sender As Object, e As EventArgs) Handles Button57.Click

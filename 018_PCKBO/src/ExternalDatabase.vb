@@ -32,13 +32,14 @@ Public Class ExternalDatabase
     ''' Feltene UpdateArticles kan oppdatere.
     ''' </summary>
     <Flags>
+    <ComponentModel.TypeConverter(GetType(PCKBOEnumConverter))>
     Public Enum UpdatableFields
-        None = 0
-        Name = 1
-        SalesPrice = 2
-        PurchasePrice = 4
-        SupplierArticleNo = 8
-        Description = 16
+        <PCKBO(PropertyType.Text, "", 0, "Ingen")> None = 0
+        <PCKBO(PropertyType.Text, "", 0, "Navn")> Name = 1
+        <PCKBO(PropertyType.Text, "", 0, "Salgspris")> SalesPrice = 2
+        <PCKBO(PropertyType.Text, "", 0, "Innpris")> PurchasePrice = 4
+        <PCKBO(PropertyType.Text, "", 0, "Lev. varenr")> SupplierArticleNo = 8
+        <PCKBO(PropertyType.Text, "", 0, "Beskrivelse")> Description = 16
     End Enum
 
     ''' <summary>
@@ -63,6 +64,7 @@ Public Class ExternalDatabase
 
     Public Sub New()
         Init()
+        SetIsValid(False)
     End Sub
 
 #Region "Propertys"

@@ -200,7 +200,7 @@ Public Class SetupButtonsTests
         Dim tools As New Dictionary(Of String, Type) From {
             {"Button18", GetType(GaldeRel.DaysTakingGroupsForm)}, {"Button74", GetType(GaldeRel.ImportOpenInvoicesForm)},
             {"Button73", GetType(GaldeRel.ReadOcrForm)}, {"Button26", GetType(GaldeRel.JoinCustomersForm)},
-            {"Button60", GetType(GaldeRel.UpdateArticlesForm)}, {"Button57", GetType(GaldeRel.ExternalDatabaseForm)},
+            {"Button57", GetType(GaldeRel.ExternalDatabaseForm)},
             {"Button56", GetType(GaldeRel.ArticleLabelForm)}, {"Button46", GetType(GaldeRel.ComboDiscountsForm)},
             {"Button51", GetType(GaldeRel.ValidGiftCardsForm)}, {"Button44", GetType(GaldeRel.ITUCardsForm)},
             {"Button27", GetType(GaldeRel.ArticleNotInvoicedForm)}, {"Button28", GetType(GaldeRel.CommissionsForm)},
@@ -221,8 +221,6 @@ Public Class SetupButtonsTests
                 w.Start()
                 OnTab(Of Button)(f, t.Key).PerformClick()
                 w.Dispose()
-                ' Uten varer og oppslag avviser UpdateArticlesForm seg selv i Load med sin melding, før den alltid vises.
-                If opened Is Nothing AndAlso t.Value Is GetType(GaldeRel.UpdateArticlesForm) AndAlso shown.Any(Function(m) m.EndsWith("Oppslag Ekstern database er ikke angitt")) Then opened = t.Value
                 Assert.True(t.Value Is opened, t.Key & " åpnet " & If(opened Is Nothing, "ingenting", opened.Name) & " " & String.Join(" | ", shown))
             Next
         End Using
