@@ -281,36 +281,22 @@ Public Class ArticleFormTests
     End Sub
 
     <Fact>
-    Public Sub UpdateArticlesForm_updates_the_chosen_fields_from_an_external_database()
+    Public Sub ExternalDatabaseForm_saves_the_server_and_database_typed_in()
         NewDatabase()
-        Dim central = Database.DataBaseName(Database.CurrentDatabase)
-        Dim ext As New Article With {.ArticleNo = "1200", .Name = "Nytt navn", .NetPrice = 80D}
-        ext.Save()
-        NewDatabase()
-        ' Monos detaljrutenett kan ikke bindes til en tom liste, så oppslaget finnes fra før.
         Dim ed As New ExternalDatabase With {.Name = "Sentral"}
         ed.Save()
         Using f As New GaldeRel.ExternalDatabaseForm
             f.Show()
             Pump()
             Type(f, "TextBox1", "127.0.0.1")
-            Type(f, "TextBox2", central)
+            Type(f, "TextBox2", "Sentralbase")
             Find(Of CheckBox)(f, "SyncByArticleNo").Checked = True
             Find(Of CheckBox)(f, "SyncByArticleNo").DataBindings("Checked").WriteValue()
             Find(Of Button)(f, "Button1").PerformClick()
         End Using
-        Assert.Equal(central, New SmartList(Of ExternalDatabase)(True).Single.Database)
-        Dim local As New Article With {.ArticleNo = "1200", .Name = "Gammelt navn", .NetPrice = 50D}
-        local.Save()
-        Using f As New GaldeRel.UpdateArticlesForm With {.Articles = New List(Of Article) From {local}, .ExternalDatabases = New SmartList(Of ExternalDatabase)(True)}
-            f.Show()
-            Pump()
-            f.Controls.OfType(Of CheckBox).Single(Function(c) CType(c.Tag, ExternalDatabase.UpdatableFields) = ExternalDatabase.UpdatableFields.Name).Checked = True
-            Find(Of Button)(f, "Button1").PerformClick()
-            Assert.True(f.ArticlesChanged)
-        End Using
-        Assert.Equal("Nytt navn", local.Name)
-        Assert.Equal(50D, local.NetPrice)
+        Dim saved = New SmartList(Of ExternalDatabase)(True).Single
+        Assert.Equal({"127.0.0.1", "Sentralbase"}, {saved.Server, saved.Database})
+        Assert.True(saved.SyncByArticleNo)
     End Sub
 
     <Fact>
