@@ -283,12 +283,12 @@ Partial Public Class orderform
 
     Private Sub mOrder_SerialNumbersWanted(ByVal sender As Object) Handles mOrder.SerialNumbersWanted
         Dim ol = CType(sender, OrderLine)
-        For i = ol.SerialNumbers.Count + 1 To CInt(Math.Ceiling(Math.Abs(ol.Count)))
+        ' Linjen har én rad per enhet; de tomme spørres etter.
+        For i = 1 To ol.SerialNumbers.Count
+            If ol.SerialNumbers(i - 1).SerialNumber <> String.Empty Then Continue For
             Using ti As New Touch.TouchInput(String.Format("Serienr {0} for {1}", i, ol.Description), "Serienr", Nothing, Nothing)
                 If ti.ShowDialog(Me) <> DialogResult.OK OrElse ti.Controls("Answer").Text.Trim = String.Empty Then Exit For
-                Dim sn As New SerialNumber
-                sn.SerialNumber = ti.Controls("Answer").Text.Trim
-                ol.SerialNumbers.Add(sn)
+                ol.SerialNumbers(i - 1).SerialNumber = ti.Controls("Answer").Text.Trim
             End Using
         Next
     End Sub
@@ -615,6 +615,7 @@ Partial Public Class orderform
     ''' </summary>
     Friend Function SaveCashOrder() As Integer
         mOrder.SetOrderType(OrderType.Normal)
+        mOrder.InvoiceDate = Date.Now
         mOrder.Save()
         Dim id = mOrder.ID
         If Not String.IsNullOrEmpty(mSetup.CashPrinter) Then

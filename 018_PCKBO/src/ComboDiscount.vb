@@ -242,6 +242,8 @@ Public Class ComboDiscount
                 discount = Math.Round(discount, 2, MidpointRounding.AwayFromZero)
                 If discount <= 0 Then Continue For
                 Dim line As New OrderLine(Order)
+                ' Linjens pris er rabatten (settes under), så rabattvaren uten pris spør ikke etter pris.
+                AddHandler line.PriceWanted, Sub() Return
                 line.ArticleNo = c.Article.ArticleNo
                 line.SetCount(1, True)
                 line.SetNetPrice(-discount / (1 + line.VatPercentage / 100), OLPriceType.PerLine)

@@ -116,7 +116,7 @@ Partial Class ITUForm
             mLastStatus = "Godkjent"
             Dim heading = If(Operation = ItuFormOperationEnum.ZPrint, "AVSTEMMING " & r.SettleReference, If(Operation = ItuFormOperationEnum.PrintLastReceipt, "KOPI", "BANKTERMINAL"))
             mPrintText = If(mConnect2TReceipt <> String.Empty, mConnect2TReceipt,
-                heading & vbCrLf & r.MaskedPAN & vbCrLf & "Ref " & If(r.InternalReferenceList Is Nothing, r.InternalReference, String.Join(" ", r.InternalReferenceList)) & vbCrLf &
+                heading & vbCrLf & r.MaskedPAN & vbCrLf & "Ref " & If(r.InternalReferenceList Is Nothing OrElse r.InternalReferenceList.Count = 0, r.InternalReference, String.Join(" ", r.InternalReferenceList)) & vbCrLf &
                 "Beløp NOK " & (r.TotalAmount.GetValueOrDefault(0) / 100D).ToString("n") & vbCrLf & "GODKJENT")
             mMerchantReceipt = mPrintText
         Else
