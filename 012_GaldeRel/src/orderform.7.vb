@@ -621,6 +621,8 @@ Partial Public Class orderform
         If Not String.IsNullOrEmpty(mSetup.CashPrinter) Then
             Try
                 Dim pco As New PrintCashOrder With {.Order = New Order(id)}
+                ' Kortterminalens kvittering ligger bare på ordren i kassen.
+                pco.Order.AddRecieptText(mOrder.RecieptText)
                 pco.Print(mSetup.CashPrinter, False)
             Catch ex As Exception
                 ShowBox(ex.Message, "Kvitteringen ble ikke skrevet ut", False)

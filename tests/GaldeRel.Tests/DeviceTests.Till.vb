@@ -189,13 +189,7 @@ Partial Public Class DeviceTests
                                    Assert.Equal(DialogResult.OK, f.DialogResult)
                                End Using
                            End Sub, "%!PS")
-        ' Teksten på arket, lest av Ghostscript (som CUPS har med seg).
-        Dim ps = IO.Path.GetTempFileName
-        IO.File.WriteAllText(ps, job)
-        Dim gs = Process.Start(New ProcessStartInfo("gs", "-q -dNOPAUSE -dBATCH -sDEVICE=txtwrite -sOutputFile=- " & ps) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Dim text = gs.StandardOutput.ReadToEnd
-        gs.WaitForExit()
-        IO.File.Delete(ps)
+        Dim text = PageText(job)
         Assert.Contains("Galde Handel AS", text)
         Assert.Contains("Org.nr: 987654321", text)
         Assert.Contains("Uttak i kasse", text)

@@ -192,4 +192,15 @@ Friend Module TestDatabase
             printer.Stop()
         End Try
     End Function
+
+    ''' <summary>Teksten på arket i en PostScript-jobb, lest av Ghostscript (som CUPS har med seg).</summary>
+    Friend Function PageText(ByVal job As String) As String
+        Dim ps = IO.Path.GetTempFileName
+        IO.File.WriteAllText(ps, job)
+        Dim gs = Process.Start(New ProcessStartInfo("gs", "-q -dNOPAUSE -dBATCH -sDEVICE=txtwrite -sOutputFile=- " & ps) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim text = gs.StandardOutput.ReadToEnd
+        gs.WaitForExit()
+        IO.File.Delete(ps)
+        Return text
+    End Function
 End Module

@@ -104,19 +104,22 @@ Partial Public Class TillTests
     <Fact>
     Public Sub A_card_sale_at_the_till_has_the_terminals_reference_on_its_slip()
         FillDatabase()
-        Dim id As Integer
+        Dim id As Integer, job As String = Nothing
         Using t As New Connect2TTerminal.Terminal()
-            Call New Setup With {.ITUInUse = True, .ItuDriver = ITUForm.ItuDriverEnun.PAX, .ItuProtocol = ITUForm.ProtocolEnum.Connect2T, .ITUComPort = "127.0.0.1:" & t.Port}.Save()
+            Call New Setup With {.ITUInUse = True, .ItuDriver = ITUForm.ItuDriverEnun.PAX, .ItuProtocol = ITUForm.ProtocolEnum.Connect2T, .ITUComPort = "127.0.0.1:" & t.Port, .CashPrinter = "Fil"}.Save()
             GaldeRel.Navigation.SharedItuForm = New ITUForm
-            Using till = OpenTill()
-                Scan(till, "100")
-                Pay(till, "Button3", "Button10")
-                id = Field(Of Integer)(till, "mLastOrderSpecId")
-            End Using
+            job = PrintJob(Sub()
+                               Using till = OpenTill()
+                                   Scan(till, "100")
+                                   Pay(till, "Button3", "Button10")
+                                   id = Field(Of Integer)(till, "mLastOrderSpecId")
+                               End Using
+                           End Sub, "%!PS")
         End Using
         Dim card = New Order(id).CashPayments.Single
         Assert.False(String.IsNullOrEmpty(card.IntRef))
-        Assert.Contains("Ref " & card.IntRef & vbCrLf, GaldeRel.Navigation.SharedItuForm.PrintText)
+        ' Kvitteringen fra kasseskriveren har terminalens kvittering med referansen.
+        Assert.Contains("Ref " & card.IntRef, PageText(job))
     End Sub
 
     <Fact>
