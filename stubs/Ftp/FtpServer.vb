@@ -57,6 +57,9 @@ Public Class FtpServer
 
     Private Sub Session(client As TcpClient)
         Using client
+            ' A reply is written as its text and then its line end; without NoDelay the line end waits for the
+            ' client's delayed ACK, some 40 ms a reply (0.8 s of a backup's upload).
+            client.NoDelay = True
             Dim s = client.GetStream()
             Dim r As New StreamReader(s, Encoding.UTF8)
             Dim w As New StreamWriter(s, New UTF8Encoding(False)) With {.NewLine = vbCrLf, .AutoFlush = True}

@@ -49,6 +49,7 @@ Public Class SetupButtonsTests
 
     ''' <summary>Backupinnstillingene mot en server; backupfilen legges i en egen mappe.</summary>
     Private Shared Sub SetBackup(ByVal Server As String, ByVal Port As Integer, ByVal Catalog As String, ByVal User As String, ByVal Password As String)
+        Assert.False(Database.TransferringBackup, "En backup fra en tidligere test er fortsatt på vei")
         Dim s As New Setup
         s.BackupPath = IO.Path.Combine(IO.Path.GetTempPath, "backup-" & Guid.NewGuid.ToString("N"))
         IO.Directory.CreateDirectory(s.BackupPath)
@@ -61,12 +62,18 @@ Public Class SetupButtonsTests
         s.Save()
     End Sub
 
+    ''' <summary>
+    ''' Venter til backupen testen startet, er ferdig, sendt eller feilet, så ingen backup er på vei når
+    ''' neste test begynner (PELLANOR prøver en FTP-feil på nytt 11 ganger med 30 s mellom). Backupfilene i
+    ''' mappen tilbake.
+    ''' </summary>
     Private Shared Function WaitForFile(ByVal Folder As String) As String()
-        Dim until = Now.AddMinutes(2)
-        Do
+        Dim until = Now.AddMinutes(6)
+        Do While Database.TransferringBackup AndAlso Now < until
             Application.DoEvents()
             Threading.Thread.Sleep(50)
-        Loop Until Database.TransferringBackup = False AndAlso IO.Directory.GetFiles(Folder, "*.zip").Length > 0 OrElse Now > until
+        Loop
+        Assert.False(Database.TransferringBackup, "Backupen ble ikke ferdig")
         Return IO.Directory.GetFiles(Folder, "*.zip")
     End Function
 
@@ -80,8 +87,12 @@ Public Class SetupButtonsTests
             SetBackup("127.0.0.1", ftp.Port, "backup", "galderel", "hemmelig")
             Dim shown As New List(Of String)
             Using closer = CloseMessageBoxes(shown), f = OpenSetupForm()
-                OnTab(Of Button)(f, "Button20").PerformClick()
-                Dim files = WaitForFile(IO.Path.Combine(root, "backup"))
+                Dim files As String()
+                Try
+                    OnTab(Of Button)(f, "Button20").PerformClick()
+                Finally
+                    files = WaitForFile(IO.Path.Combine(root, "backup"))
+                End Try
                 Assert.Single(files)
                 PumpUntil(Function() shown.Any(Function(m) m.StartsWith("Backup:")))
                 Assert.Contains(shown, Function(m) m.Contains("lastet opp til FTP"))
@@ -103,7 +114,11 @@ Public Class SetupButtonsTests
         SetBackup("sftp://127.0.0.1", CInt(p(0)), "upload", p(1), p(2))
         Dim shown As New List(Of String)
         Using closer = CloseMessageBoxes(shown), f = OpenSetupForm()
-            OnTab(Of Button)(f, "Button20").PerformClick()
+            Try
+                OnTab(Of Button)(f, "Button20").PerformClick()
+            Finally
+                WaitForFile(folder)
+            End Try
             PumpUntil(Function() shown.Any(Function(m) m.StartsWith("Backup:")))
             Assert.Contains(shown, Function(m) m.Contains("lastet opp til SFTP"))
         End Using
@@ -122,20 +137,24 @@ Public Class SetupButtonsTests
             SetBackup("127.0.0.1", ftp.Port, String.Empty, "galderel", "hemmelig")
             Dim s As New Setup With {.BackupAfterDaystaking = True}
             s.Save()
+            ' Ja på spørsmålet om å avslutte, OK på backupens melding (sendt, feilet eller en annen på vei).
             Dim shown As New List(Of String)
+            AnswerMessageBoxes(shown, DialogResult.Yes, DialogResult.OK)
+            WhenShown(Of GaldeRel.DaysTakingCommentForm)(Sub(c)
+                                                             Find(Of TextBox)(c, "TextBox1").Text = "Greit"
+                                                             Find(Of Button)(c, "Button1").PerformClick()
+                                                         End Sub)
             Using f As New GaldeRel.DaysTakingsForm
                 f.Show()
                 Pump()
-                AnswerMessageBoxes(shown, DialogResult.Yes)
-                WhenShown(Of GaldeRel.DaysTakingCommentForm)(Sub(c)
-                                                                 Find(Of TextBox)(c, "TextBox1").Text = "Greit"
-                                                                 Find(Of Button)(c, "Button1").PerformClick()
-                                                             End Sub)
-                OnTab(Of Button)(f, "Button3").PerformClick()
-                Assert.Equal(1, f.DaysTaking.CashSpecificationNo)
-                Using closer = CloseMessageBoxes(shown)
-                    Assert.Single(WaitForFile(root))
-                End Using
+                Dim files As String()
+                Try
+                    OnTab(Of Button)(f, "Button3").PerformClick()
+                    Assert.Equal(1, f.DaysTaking.CashSpecificationNo)
+                Finally
+                    files = WaitForFile(root)
+                End Try
+                Assert.Single(files)
             End Using
         End Using
     End Sub

@@ -125,7 +125,7 @@ Public Class SetupFormTests
                     Dim grid1 = Find(Of DataGridView)(f, "DataGridViewRemap1")
                     Dim grid2 = Find(Of DataGridView)(f, "DataGridViewRemap2")
                     Dim grid3 = Find(Of DataGridView)(f, "DataGridViewRemap3")
-                    PumpUntil(Function() grid2.Rows.Count > 0)
+                    PumpUntil(Function() grid2.Rows.Count > 0 AndAlso grid3.Rows.Count > 0)
                     Assert.Equal("1000,demo,db", CStr(grid2.Rows(0).Cells(0).Value))
                     Assert.Equal("2026-01-01T10:00:00 4242 1#Kasse", CStr(grid3.Rows(0).Cells(0).Value))
                     Dim input As New Timer With {.Interval = 50}
