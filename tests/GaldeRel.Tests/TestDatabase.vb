@@ -9,6 +9,10 @@ Imports PELLANOR
 Friend Module TestDatabase
 
     Friend Sub NewDatabase()
+        ' Monos WindowsFormsSynchronizationContext sender alle svar (BackgroundWorker, WebClient) til én kontroll, laget
+        ' på tråden som først bruker klassen. Det skal være testenes tråd, som Navigations i programmet, ikke en
+        ' STA-tråd som slutter: da kommer ingen senere tests svar fram.
+        WindowsFormsSynchronizationContext.AutoInstall = True
         ' Forrige tests tilkoblinger lukkes, ellers holder hver testdatabase sine åpne til prosessen slutter.
         Data.SqlClient.SqlConnection.ClearAllPools()
         Dim s = Environment.GetEnvironmentVariable("GALDEREL_TEST_SERVER")

@@ -160,8 +160,6 @@ Public Class WebRegisterTests
         Using scale As New Global.Scale.ScaleDevice With {.Weight = 1.234D}
             Dim s As New Setup With {.WeightInUse = True, .WeightPort = scale.Port, .WeightCommand = "W", .WeightSendSuffix = "\r", .WeightReceiveTerminator = "\r", .WeightReadTimeout = 2000, .WeightReadRetries = 2}
             s.Save()
-            ' Som i programmet er kassens tråd ikke den første med skjemaer (Navigations er det).
-            OnStaThread(Sub() WindowsFormsSynchronizationContext.AutoInstall = True)
             Try
                 OnStaThread(Sub()
                                 Using f As New GaldeRel.WebRegister("about:blank")
