@@ -31,6 +31,7 @@ Public Class DaysTakingCommentForm
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+        DaysTaking.Comment = TextBox1.Text
         Dim printer As New PCKBO.PrintDaysTaking With {
             .DaysTaking = DaysTaking
             }

@@ -31,6 +31,10 @@ Public Class ImportOrderForm
     End Sub
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
+        If Not IO.File.Exists(TextBox1.Text) Then
+            MessageBox.Show("Finner ikke filen " & TextBox1.Text, "Finner ikke ordrefil", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
         Dim xDoc As New System.Xml.XmlDocument
         xDoc.XmlResolver = Nothing
         xDoc.Load(TextBox1.Text)

@@ -9,7 +9,7 @@ Imports PELLANOR
 Public Class HandheldOrder
     Inherits ObjectBase
 
-    Private mOrderType As Integer
+    Private mOrderType As HandheldOrderTypeEnum
     Private mStatus As HandHeldStockOrderStatusEnum
     Private mOrderDate As Date
     Private mOrderLines As SmartList(Of HandheldOrderLine)
@@ -30,14 +30,14 @@ Public Class HandheldOrder
     End Property
 
     ''' <summary>
-    ''' HandheldOrderTypeEnum, eller ordretypen for varemottak.
+    ''' Bestilling, lageroverføring eller varemottak.
     ''' </summary>
     <PCKAttribute(PropertyType.Native, "", 60, "Type")>
-    Public Property OrderType As Integer
+    Public Property OrderType As HandheldOrderTypeEnum
         Get
             Return mOrderType
         End Get
-        Set(value As Integer)
+        Set(value As HandheldOrderTypeEnum)
             If ChangeProperty(mOrderType, value) Then OnPropertyChange("OrderType")
         End Set
     End Property
@@ -152,7 +152,7 @@ Public Class HandheldOrder
                 cmd.CommandText = "update HandheldOrders set OrderType=@OrderType, Status=@Status, OrderDate=@OrderDate where HandheldOrderID=@HandheldOrderID; select @HandheldOrderID"
             End If
             cmd.Parameters.AddWithValue("HandheldOrderID", mID)
-            cmd.Parameters.AddWithValue("OrderType", mOrderType)
+            cmd.Parameters.AddWithValue("OrderType", CInt(mOrderType))
             cmd.Parameters.AddWithValue("Status", CInt(mStatus))
             cmd.Parameters.AddWithValue("OrderDate", mOrderDate)
             SqlCon.Open()

@@ -86,6 +86,7 @@ Public Class Invoice
     ''' <summary>
     ''' Kredittordrene med fakturanummeret.
     ''' </summary>
+    <PCKAttribute(PropertyType.List, "", 100, "Ordrer", True)>
     Public ReadOnly Property Orders As SmartList(Of Order)
         Get
             If mOrders Is Nothing Then mOrders = New SmartList(Of Order)("OrderType=" & CInt(OrderType.OrderTemplate) & " and InvoiceNo=" & mInvoiceNo & " order by OrderID")
@@ -103,6 +104,7 @@ Public Class Invoice
         End Get
     End Property
 
+    <PCKAttribute(PropertyType.List, "", 100, "Innbetalinger", True)>
     Public ReadOnly Property Payments As SmartList(Of InvoicePayment)
         Get
             If mPayments Is Nothing Then mPayments = New SmartList(Of InvoicePayment)(Me, mID > 0)

@@ -134,6 +134,7 @@ Public Class JoinCustomer
     Public ReadOnly Property Customer As New Customer
 
     ''' <summary>Kontantkunden kan ikke slettes ved sammenslåing.</summary>
+    <PCKAttribute(PropertyType.Native, "", 80, "Kan ikke slettes", True)>
     Public ReadOnly Property CannotRemove As Boolean
         Get
             Return Customer.ID > 0 AndAlso Customer.CustomerNo = New Setup().CashCustomer

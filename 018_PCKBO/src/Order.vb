@@ -419,6 +419,7 @@ Public Class Order
         End Set
     End Property
 
+    <PCKAttribute(PropertyType.List, "", 100, "Ordrelinjer", True)>
     Public ReadOnly Property OrderLines As SmartList(Of OrderLine)
         Get
             If mOrderLines Is Nothing Then
@@ -547,6 +548,7 @@ Public Class Order
     ''' <summary>
     ''' Hva som står igjen på en tilgodelapp: beløpet minus det som er betalt med den.
     ''' </summary>
+    <PCKAttribute(PropertyType.Native, "n2", 80, "Restbeløp", True)>
     Public ReadOnly Property RefundAmount As Decimal
         Get
             If Not mRefundNote Then Return 0

@@ -38,5 +38,6 @@ Public Class SettlementCloseTests
         End Using
         Assert.Equal({"Avslutte dagsoppgjør"}, shown)
         Assert.Contains("Inngående beholdning" & vbTab & 1000D.ToString("n2"), printed)
+        Assert.Contains("Kommentar: Greit", printed)
     End Sub
 End Class
