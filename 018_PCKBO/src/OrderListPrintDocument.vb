@@ -41,7 +41,7 @@ Public Class OrderListPrintDocument
 
     Protected Overrides Sub OnPrintPage(ByVal e As PrintPageEventArgs)
         MyBase.OnPrintPage(e)
-        mLines.DrawPage(e)
+        mLines.DrawPage(e, PrintController.IsPreview)
     End Sub
 
     ''' <summary>

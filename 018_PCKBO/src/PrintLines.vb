@@ -116,7 +116,7 @@ Friend Class PrintLines
 
     Protected Overrides Sub OnPrintPage(ByVal e As PrintPageEventArgs)
         MyBase.OnPrintPage(e)
-        DrawPage(e)
+        DrawPage(e, PrintController.IsPreview)
     End Sub
 
     ''' <summary>
@@ -129,12 +129,16 @@ Friend Class PrintLines
     ''' <summary>
     ''' Tegner neste side av linjene.
     ''' </summary>
-    Friend Sub DrawPage(ByVal e As PrintPageEventArgs)
+    Friend Sub DrawPage(ByVal e As PrintPageEventArgs, ByVal Preview As Boolean)
         ' Alt tegnes i punkter (marginene er i hundredels tommer); da står tekst og streker likt
-        ' også der skriveren regner tekst i punkter (Mono).
-        e.Graphics.PageUnit = GraphicsUnit.Point
+        ' også der skriveren regner tekst i punkter (Mono). Forhåndsvisningen tegnes i sine egne
+        ' enheter: i punkter der viser Mono ikke tekst i et rektangel.
         Dim m As Rectangle = e.MarginBounds
-        Dim area As New RectangleF(m.Left * 0.72F, m.Top * 0.72F, m.Width * 0.72F, m.Height * 0.72F)
+        Dim area As RectangleF = m
+        If Not Preview Then
+            e.Graphics.PageUnit = GraphicsUnit.Point
+            area = New RectangleF(m.Left * 0.72F, m.Top * 0.72F, m.Width * 0.72F, m.Height * 0.72F)
+        End If
         Dim y = area.Top
         Do While mNext < mLines.Count
             Dim l = mLines(mNext)

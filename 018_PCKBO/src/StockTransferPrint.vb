@@ -34,6 +34,6 @@ Public Class StockTransferPrint
 
     Protected Overrides Sub OnPrintPage(ByVal e As PrintPageEventArgs)
         MyBase.OnPrintPage(e)
-        mLines.DrawPage(e)
+        mLines.DrawPage(e, PrintController.IsPreview)
     End Sub
 End Class
