@@ -347,11 +347,15 @@ Public Class DataGridViewMaker
                     currencyManager.EndCurrentEdit()
                     If Not tempCell.Equals(DataGridView.CurrentCell) Then DataGridView.CurrentCell = tempCell
                 End If
-                propPath.SetValue(currencyManager.Current, propItem.GetValue(SearchForm.SelectedItem))
+                ' The open edit is dropped first: ending it would write its old text back, and Mono
+                ' ends it when the change resets the list (an empty number is then an error). Mono's
+                ' CancelEdit goes on into the new row, so the item is taken before it.
+                Dim item As Object = currencyManager.Current
+                If IsMono Then DataGridView.CancelEdit()
+                propPath.SetValue(item, propItem.GetValue(SearchForm.SelectedItem))
                 ' Mono gives the committed item no row of its own (the new row stays the last row);
-                ' the open edit is dropped (ending it would write its old text back) and the grid is
-                ' bound anew.
-                If IsMono AndAlso DataGridView.RowCount = currencyManager.Count Then DataGridView.CancelEdit() : currencyManager.Refresh()
+                ' the grid is bound anew.
+                If IsMono AndAlso DataGridView.RowCount = currencyManager.Count Then currencyManager.Refresh()
             End If
         Catch ex As Exception
             Throw

@@ -434,7 +434,7 @@ Public Class DataGridViewRemap
         Select Case keyData And Keys.KeyCode
             Case Keys.Enter
                 If ControlToFocusOnEnter Is Nothing Then
-                    If ProcessCustomEnterKey(keyData) Then
+                    If ProcessCustomEnterKey(keyData) OrElse MonoTabFromNewRow(keyData) Then
                         Return True
                     Else
                         ' This falls back to Tab and keeps the modifiers, so Shift+Enter acts as
@@ -447,9 +447,24 @@ Public Class DataGridViewRemap
                     End If
                     Return True
                 End If
+            Case Keys.Tab
+                Return (Not StandardTab AndAlso MonoTabFromNewRow(keyData)) OrElse MyBase.ProcessDialogKey(keyData)
             Case Else
                 Return MyBase.ProcessDialogKey(keyData)
         End Select
+    End Function
+
+    ''' <summary>
+    ''' Mono adds the row after the new row only when the new row's item is committed, so Tab (and
+    ''' Enter taken as Tab) in the last cell of the new row being typed in finds no cell to go to and
+    ''' leaves the grid, which then takes no more typing. The edit ends and the cell stays in the
+    ''' grid.
+    ''' </summary>
+    Private Function MonoTabFromNewRow(ByVal keyData As Keys) As Boolean
+        If Not IsMono OrElse (keyData And Keys.Shift) = Keys.Shift OrElse CurrentCell Is Nothing OrElse CurrentCellAddress.Y <> NewRowIndex OrElse Not IsCurrentCellInEditMode Then Return False
+        If Columns.NextColumn(Columns(CurrentCellAddress.X), DataGridViewElementStates.Visible, DataGridViewElementStates.None) IsNot Nothing Then Return False
+        EndEdit()
+        Return True
     End Function
 
     ''' <summary>

@@ -8,7 +8,7 @@ Public Class ResourcesForm
     Inherits System.Windows.Forms.Form
 
     Private mResources As SmartList(Of Resource)
-    Friend ReadOnly DataGridView1 As New DataGridView With {.Name = "DataGridView1", .Dock = DockStyle.Fill}
+    Friend ReadOnly DataGridView1 As New GARSATOR.DataGridViewRemap With {.Name = "DataGridView1", .Dock = DockStyle.Fill}
     Private ReadOnly Panel1 As New Panel With {.Dock = DockStyle.Bottom, .Height = 40}
     Private WithEvents Button1 As New Button With {.Name = "Button1", .Text = "OK", .Left = 8, .Top = 8}
     Private WithEvents Button2 As New Button With {.Name = "Button2", .Text = "Avbryt", .Left = 90, .Top = 8}
@@ -27,6 +27,8 @@ Public Class ResourcesForm
         DataGridView1.AutoGenerateColumns = False
         DataGridView1.DataSource = mResources
         GARSATOR.DataGridViewMaker.GenerateColumns("ID,Name", DataGridView1)
+        ' Ressursnummeret vises, men settes av databasen.
+        If DataGridView1.Columns.Contains("ID") Then DataGridView1.Columns("ID").ReadOnly = True
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click

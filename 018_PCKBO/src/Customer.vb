@@ -110,7 +110,7 @@ Public Class Customer
     ''' Et nummer som finnes henter den kunden. Ellers får denne kunden nummeret, bortsett fra når
     ''' nye kunder er nektet (DenyCreate): da er det en feil.
     ''' </summary>
-    <PCKAttribute(PropertyType.Native, "", 60, "Kundenr")>
+    <PCKAttribute(PropertyType.Search, "", 60, "Kundenr")>
     Public Property CustomerNo As Integer
         Get
             Return mCustomerNo

@@ -13,6 +13,15 @@ Public Class FavouriteArticle
 
     Public Sub New()
         Init()
+        SetIsValid(False)
+        AddHandler mArticle.IdChanged, AddressOf ArticleIdChanged
+    End Sub
+
+    ''' <summary>
+    ''' En favoritt må ha en vare.
+    ''' </summary>
+    Private Sub ArticleIdChanged(ByVal sender As Object, ByVal e As IdChangedEventArgs)
+        SetIsValid(mArticle.ID > 0)
     End Sub
 
     <PCKAttribute(PropertyType.PCKObject, "", 150, "Ansatt")>

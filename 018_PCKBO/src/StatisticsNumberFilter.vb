@@ -18,6 +18,13 @@ Public Class StatisticsNumberFilter
 
     Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
 
+    ''' <summary>
+    ''' Monos databinding lytter bare på &lt;Egenskap&gt;Changed-hendelser, ikke på PropertyChanged
+    ''' (tallfilterskjermbildet binder CompareOperator og Value, og Nullstill setter dem tilbake).
+    ''' </summary>
+    Public Event CompareOperatorChanged As EventHandler
+    Public Event ValueChanged As EventHandler
+
     Public Sub New(ByVal ValueType As Type, ByVal Name As String, ByVal SqlName As String)
         mValueType = ValueType
         mName = Name
@@ -38,6 +45,7 @@ Public Class StatisticsNumberFilter
             If mCompareOperator <> value Then
                 mCompareOperator = value
                 RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs("CompareOperator"))
+                RaiseEvent CompareOperatorChanged(Me, EventArgs.Empty)
             End If
         End Set
     End Property
@@ -51,6 +59,7 @@ Public Class StatisticsNumberFilter
             If mValue <> value Then
                 mValue = value
                 RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs("Value"))
+                RaiseEvent ValueChanged(Me, EventArgs.Empty)
             End If
         End Set
     End Property
