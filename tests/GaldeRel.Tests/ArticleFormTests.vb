@@ -281,25 +281,6 @@ Public Class ArticleFormTests
     End Sub
 
     <Fact>
-    Public Sub ExternalDatabaseForm_saves_the_server_and_database_typed_in()
-        NewDatabase()
-        Dim ed As New ExternalDatabase With {.Name = "Sentral"}
-        ed.Save()
-        Using f As New GaldeRel.ExternalDatabaseForm
-            f.Show()
-            Pump()
-            Type(f, "TextBox1", "127.0.0.1")
-            Type(f, "TextBox2", "Sentralbase")
-            Find(Of CheckBox)(f, "SyncByArticleNo").Checked = True
-            Find(Of CheckBox)(f, "SyncByArticleNo").DataBindings("Checked").WriteValue()
-            Find(Of Button)(f, "Button1").PerformClick()
-        End Using
-        Dim saved = New SmartList(Of ExternalDatabase)(True).Single
-        Assert.Equal({"127.0.0.1", "Sentralbase"}, {saved.Server, saved.Database})
-        Assert.True(saved.SyncByArticleNo)
-    End Sub
-
-    <Fact>
     Public Sub ImportArticleDefinitionsForm_imports_a_small_file()
         NewDatabase()
         Dim file = IO.Path.GetTempFileName

@@ -138,7 +138,7 @@ Public Class StatisticsTests
     End Sub
 
     <Fact>
-    Public Sub The_number_filter_keeps_only_lines_with_two_or_more()
+    Public Sub The_number_filter_keeps_only_lines_with_two_or_more_until_Nullstill()
         NewDatabaseWithSales()
         Using f As New GaldeRel.StatisticsForm
             f.Show()
@@ -159,6 +159,25 @@ Public Class StatisticsTests
             Dim counts = Rows(f, 1)
             Assert.Equal(2D, counts("Kari"))
             Assert.False(counts.ContainsKey("Ola"))
+
+            ' Tallfilter -> Nullstill -> OK: feltene står tomme, knappen er ikke lenger rød, og resultatet er ufiltrert.
+            Dim shownOperator As Object = Nothing, shownValue As String = Nothing
+            WhenShown(Of GaldeRel.StatisticsNumberFiltersForm)(Sub(n)
+                                                                   Dim panel = Find(Of Panel)(n, "Panel1")
+                                                                   Find(Of Button)(n, "Button2").PerformClick()
+                                                                   shownOperator = panel.Controls.OfType(Of ComboBox).First.SelectedItem
+                                                                   shownValue = panel.Controls.OfType(Of TextBox).First.Text
+                                                                   Find(Of Button)(n, "Button1").Focus()
+                                                                   Find(Of Button)(n, "Button1").PerformClick()
+                                                               End Sub, Modal)
+            Find(Of Button)(f, "Button18").PerformClick()
+            Assert.Equal(CompareOperator.Equal, shownOperator)
+            Assert.Equal("", shownValue)
+            Assert.NotEqual(Drawing.Color.Red, Find(Of Button)(f, "Button18").ForeColor)
+            Find(Of Button)(f, "Button1").PerformClick()
+            counts = Rows(f, 1)
+            Assert.Equal(2D, counts("Kari"))
+            Assert.Equal(2D, counts("Ola"))
         End Using
     End Sub
 
