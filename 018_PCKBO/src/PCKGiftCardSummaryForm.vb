@@ -1,5 +1,5 @@
 ''' <summary>
-''' Oversikt over et gavekort etter bruk: opprinnelig beløp, saldo før, brukt nå og saldo etter.
+''' Oversikt over et gavekort etter bruk: opprinnelig beløp, brukt tidligere, brukt nå og saldo etter.
 ''' Med en grense (threshold) over null er resten under grensen, og dialogen spør om resten skal
 ''' brukes også (OK = bruk resten).
 ''' </summary>
@@ -15,7 +15,7 @@ Public Class PCKGiftCardSummaryForm
         ClientSize = New Drawing.Size(340, If(threshold > 0, 230, 200))
         Dim y = 12
         For Each row In {({"Gavekort nr.", giftCardNo}), ({"Opprinnelig beløp", initialAmount.ToString("n")}),
-                         ({"Saldo før", previousAmount.ToString("n")}), ({"Brukt nå", amount.ToString("n")}),
+                         ({"Brukt tidligere", previousAmount.ToString("n")}), ({"Brukt nå", amount.ToString("n")}),
                          ({"Saldo etter", currentAmount.ToString("n")})}
             Controls.Add(New Label With {.Text = row(0), .Location = New Point(12, y), .Size = New Drawing.Size(150, 22)})
             Controls.Add(New Label With {.Text = row(1), .Location = New Point(170, y), .Size = New Drawing.Size(155, 22), .TextAlign = ContentAlignment.MiddleRight})

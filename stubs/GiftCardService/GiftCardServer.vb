@@ -2,7 +2,8 @@
 ' dialog, GiftCardsForm, CreditNotesForm, the web registers) reaches through the PCKBO proxy
 ' no.galderel.GaldeRelGiftCard.GaldeRelGiftCard (SOAP 1.1, namespace https://GaldeRel.no/WebServices/GiftCard).
 ' Balances are kept in memory per licence: Sale activates a card, Use draws at most its balance,
-' CancelUse puts a use back (once), CheckBalance tells the balance; Issue makes a credit note of an
+' CancelUse puts a use back (once), CheckBalance tells the balance; the answer to a use or a cancelled use gives
+' as PreviousAmount what was used of the card before that call; Issue makes a credit note of an
 ' order, UseCreditNote uses it once, CancelCreditNoteUse reopens it (or takes back an unused one).
 ' Every answer has Result (0 = done) and ErrorMessage. The proxy's URL is the PCKBO setting GiftCardServiceUrl.
 ' Usage: mono GiftCardService.exe [port]   (default 8093, prefix /giftcard/)
@@ -149,7 +150,7 @@ Public Class GiftCardServer
 
     Private Shared Function UseAnswer(res As XElement, u As CardUse) As XElement
         Return Ok(res, New XElement(Ns + "ID", u.Id), New XElement(Ns + "GiftCardNo", u.Card.No), Amount("InitialAmount", u.Card.Initial),
-                  Amount("PreviousAmount", u.Card.Balance + If(u.Cancelled, -u.Amount, u.Amount)), Amount("Amount", u.Amount), Amount("CurrentAmount", u.Card.Balance))
+                  Amount("PreviousAmount", u.Card.Initial - u.Card.Balance - If(u.Cancelled, -u.Amount, u.Amount)), Amount("Amount", u.Amount), Amount("CurrentAmount", u.Card.Balance))
     End Function
 
     Private Shared Function Amount(name As String, value As Decimal) As XElement

@@ -230,17 +230,18 @@ Public Class PaymentTests
             Dim gc As New PCKBO.no.galderel.GaldeRelGiftCard.GaldeRelGiftCard
             Assert.Equal(0, gc.Sale("1001", "777", 500, "kasse", "nøkkel").Result)
             Dim o = NewOrder("100", 2)
-            Dim rest As String = Nothing
+            Dim rows As String() = Nothing
             Using f = Open(o)
                 Find(Of TextBox)(f, "TextBox1").Text = "200"
                 WhenShown(Of PCKGiftCardSummaryForm)(Sub(g)
-                                                         rest = g.Controls.OfType(Of Label).Last.Text
+                                                         rows = g.Controls.OfType(Of Label).Select(Function(l) l.Text).ToArray
                                                          g.Close()
                                                      End Sub)
                 [Call](f, "PayByGiftCard", "777", 200D)
                 Assert.Equal(200D, o.CashPayments.Single.Amount)
             End Using
-            Assert.Equal((300D).ToString("n"), rest)
+            ' Opprinnelig beløp = brukt tidligere + brukt nå + saldo etter.
+            Assert.Equal({"Opprinnelig beløp", (500D).ToString("n"), "Brukt tidligere", (0D).ToString("n"), "Brukt nå", (200D).ToString("n"), "Saldo etter", (300D).ToString("n")}, rows.Skip(2))
             Assert.Equal(300D, gc.CheckBalance("1001", "777", "kasse", "nøkkel").CurrentAmount)
             ' Et kort som ikke er solgt, gir ingen betaling.
             Using f = Open(NewOrder("100", 1))

@@ -54,9 +54,14 @@ Partial Public Class TillTests
             Assert.Equal(0, till.mOrder.OrderLines.Count)
 
             Scan(till, "100")
-            WhenShown(Of PCKGiftCardSummaryForm)(Sub(g) g.Close())
+            Dim rows As String() = Nothing
+            WhenShown(Of PCKGiftCardSummaryForm)(Sub(g)
+                                                     rows = g.Controls.OfType(Of Label).Select(Function(l) l.Text).ToArray
+                                                     g.Close()
+                                                 End Sub)
             Pay(till, "Button2", "Button10")
             Assert.Equal(0, till.mOrder.OrderLines.Count)
+            Assert.Equal({"Opprinnelig beløp", (500D).ToString("n"), "Brukt tidligere", (0D).ToString("n"), "Brukt nå", (125D).ToString("n"), "Saldo etter", (375D).ToString("n")}, rows.Skip(2))
         End Using
         Using f As New GaldeRel.GiftCardsForm
             f.Show()

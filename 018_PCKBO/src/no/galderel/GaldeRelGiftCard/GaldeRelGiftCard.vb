@@ -106,7 +106,7 @@ Namespace no.galderel.GaldeRelGiftCard
     End Class
 
     ''' <summary>
-    ''' Svaret på en bruk av et gavekort: beløpet som ble trukket og saldoene rundt det.
+    ''' Svaret på en bruk av et gavekort: beløpet som ble trukket, det som var brukt av kortet før (PreviousAmount) og saldoen etter.
     ''' </summary>
     Public Class GiftCardUse
         Public Property Result As Integer
