@@ -79,10 +79,10 @@ namespace Belrirex.Connect2T
                             SendACK(message);
                             _LinkLayerApp.EnterState(DataElements.State.ACK);
                         }
-                        else if (messageType == 50)
+                        else if (messageType == 50 && SeqOut(message))
                         {
-                            // Type 50 is accepted without a sequence check and completes the
-                            // current outgoing message.
+                            // Type 50 carrying the current outgoing message's sequence number
+                            // completes that message.
                             MessageDelivered();
                             IncrementOutSeq(_LinkLayerApp.OutputMessage);
                             _LinkLayerApp.OutputQueue.Remove(_LinkLayerApp.OutputMessage);
@@ -101,6 +101,7 @@ namespace Belrirex.Connect2T
                             {
                                 MessageNotDelivered();
                                 IncrementOutSeq(_LinkLayerApp.OutputMessage);
+                                _LinkLayerApp.OutputQueue.Remove(_LinkLayerApp.OutputMessage);
                                 _LinkLayerApp.EnterState(DataElements.State.IDLE);
                             }
                         }

@@ -1,4 +1,8 @@
+using System.Collections.Generic;
 using System.Linq;
+using System.Net;
+using System.Net.Sockets;
+using System.Threading;
 using Belrirex.Connect2T;
 using Connect2TTerminal;
 using Xunit;
@@ -52,6 +56,56 @@ namespace BelrirexConnect2T.Tests
                 Assert.Contains("Failed to send message", errors);
                 Assert.Equal(6, rig.SeqsOf(0).Length);
             }
+        }
+
+        [Fact]
+        public void Request_given_up_after_repeated_naks_is_not_sent_again()
+        {
+            using (var rig = new Rig())
+            {
+                rig.WaitLinkUp();
+                rig.Terminal.NakNext = 6;
+                rig.Connection.SendRequest(new SaleRequest { BaseAmount = 100, CurrencyCode = "0578" });
+                Assert.Equal("Failed to send message", rig.NextError());
+                Thread.Sleep(1000);
+                Assert.Equal(6, rig.SeqsOf(0).Length);
+            }
+        }
+
+        [Fact]
+        public void Late_ack_of_the_ping_does_not_count_for_the_request()
+        {
+            var listener = new TcpListener(IPAddress.Loopback, 0);
+            listener.Start();
+            using (var c = new Connection("127.0.0.1", ((IPEndPoint)listener.LocalEndpoint).Port, (s, e) => { }, (s, e) => { }, (s, e) => { }))
+            using (var peer = listener.AcceptTcpClient())
+            {
+                var stream = peer.GetStream();
+                stream.ReadTimeout = 3000;
+                Frame Next()
+                {
+                    var buf = new List<byte>();
+                    int b;
+                    while ((b = stream.ReadByte()) != Frame.ETX) buf.Add(checked((byte)b));
+                    buf.Add(Frame.ETX);
+                    return Frame.Parse(buf.ToArray(), 0x12, 0x11);
+                }
+                void Ack(int seq)
+                {
+                    byte[] raw = new Frame { Version = "021000", Endpoint = 0, Seq = seq, Type = Frame.Ack }.Build(0x12, 0x11);
+                    stream.Write(raw, 0, raw.Length);
+                }
+                Assert.Equal(Frame.Ping, Next().Type);
+                Ack(999);
+                c.SendRequest(new SaleRequest { BaseAmount = 100, CurrencyCode = "0578" });
+                Assert.Equal(0, Next().Seq);
+                Ack(999);
+                // The ACK for sequence 999 is not the sale's, so the sale is resent when its own does not come.
+                var resent = Next();
+                Assert.Equal(Frame.Data, resent.Type);
+                Assert.Equal(0, resent.Seq);
+            }
+            listener.Stop();
         }
     }
 }
