@@ -144,9 +144,11 @@ namespace Belrirex.Connect2T
             bool returnValue = true;
             try
             {
-                // ReadByte returns -1 at end of stream, and the cast turns that into 255 instead
-                // of signalling a failure.
-                data = (byte)ServerStream.ReadByte();
+                // ReadByte returns -1 at end of stream, which is reported as a failure.
+                int value = ServerStream.ReadByte();
+                if (value < 0)
+                    return false;
+                data = (byte)value;
             }
             catch (System.TimeoutException te)
             {
