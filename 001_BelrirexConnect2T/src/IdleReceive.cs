@@ -70,14 +70,17 @@ namespace Belrirex.Connect2T
 				else if (MessageTimeout() || CharacterTimeout())
 				{
 					Log("IdleReceive.MessageTimeout");
-					_LinkLayerApp.EnterState(State.IDLE);
-				}
-				else if (_LinkLayerApp.OutputQueue.Count > 0)
-				{
-					_LinkLayerApp.Retries = 0;
-					_LinkLayerApp.SendMessage();
-					ResetAckTimer();
-					_LinkLayerApp.EnterState(State.ACK);
+					if (_LinkLayerApp.OutputQueue.Count > 0)
+					{
+						_LinkLayerApp.Retries = 0;
+						_LinkLayerApp.SendMessage();
+						ResetAckTimer();
+						_LinkLayerApp.EnterState(State.ACK);
+					}
+					else
+					{
+						_LinkLayerApp.EnterState(State.IDLE);
+					}
 				}
 				else
 				{
