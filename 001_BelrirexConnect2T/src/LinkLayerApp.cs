@@ -168,7 +168,7 @@ namespace Belrirex.Connect2T
 
             while (Operation)
             {
-                while (!Connection)
+                while (!Connection && Operation)
                 {
                     Connection = Conn.Open();
                     Thread.Sleep(1000);
