@@ -257,7 +257,10 @@ namespace Belrirex.Connect2T
                 }
                 else
                 {
-                    System.Threading.ThreadPool.QueueUserWorkItem(SendErrorMessage, Msg);
+                    // The text is copied now, as the next request clears the shared message.
+                    ECRMessage ErrMsg = new ECRMessage(GetProtocolVersion(), Logger);
+                    ErrMsg.Set(DataElements.Field.Message, Msg.Get(DataElements.Field.Message).ToString());
+                    System.Threading.ThreadPool.QueueUserWorkItem(SendErrorMessage, ErrMsg);
                 }
             }
             catch (Exception e)
@@ -273,34 +276,43 @@ namespace Belrirex.Connect2T
         /// <param name="Parameters">Transaction class with parameters</param>
         public void SendRequest(Transaction Parameters)
         {
-            try
+            lock (Message)
             {
+                try
+                {
 
-                // Clear drops the fields of the previous request before the new transaction writes
-                // its own.
-                Message.Clear();
-                Message.Type = Parameters.MessageType;
-                if (Parameters.ValidateAndSet(Message))
-                {
-                    // A key set on the connection replaces any IntegrationKey the transaction put
-                    // into the message.
-                    if (_IntegrationKey != string.Empty)
+                    // Clear drops the fields of the previous request before the new transaction writes
+                    // its own.
+                    Message.Clear();
+                    Message.Type = Parameters.MessageType;
+                    if (Parameters.ValidateAndSet(Message))
                     {
-                        Message.Replace(DataElements.Field.IntegrationKey, new ECRData((int)DataElements.Type.TypeString, _IntegrationKey));
+                        // A key set on the connection replaces any IntegrationKey the transaction put
+                        // into the message.
+                        if (_IntegrationKey != string.Empty)
+                        {
+                            Message.Replace(DataElements.Field.IntegrationKey, new ECRData((int)DataElements.Type.TypeString, _IntegrationKey));
+                        }
+                        SendMessage(Message);
                     }
-                    SendMessage(Message);
+                    else
+                    {
+                        // Validation failed, so nothing is sent. The Error handler runs later on a
+                        // thread-pool thread, after SendRequest has returned.
+                        ECRMessage ErrMsg = new ECRMessage(GetProtocolVersion(), Logger);
+                        object ErrText = Message.Get(DataElements.Field.Message);
+                        if (ErrText != null)
+                        {
+                            ErrMsg.Set(DataElements.Field.Message, ErrText.ToString());
+                        }
+                        System.Threading.ThreadPool.QueueUserWorkItem(SendErrorMessage, ErrMsg);
+                    }
                 }
-                else
+                catch (Exception e)
                 {
-                    // Validation failed, so nothing is sent. The Error handler runs later on a
-                    // thread-pool thread, after SendRequest has returned.
-                    System.Threading.ThreadPool.QueueUserWorkItem(SendErrorMessage, Message);
+                    Logger.Log("Connect2T.SendRequest: " + e.Message.ToString());
+                    throw;
                 }
-            }
-            catch (Exception e)
-            {
-                Logger.Log("Connect2T.SendRequest: " + e.Message.ToString());
-                throw;
             }
         }
 
