@@ -50,6 +50,13 @@ namespace MessageToolkit.Tests
         }
 
         [Fact]
+        public void DateTimeString_RoundTrips()
+        {
+            var d = new DateTime(2031, 5, 7, 8, 9, 10);
+            Assert.Equal(d, Misc.StringToDateTime(Misc.DateTimeToString(d)));
+        }
+
+        [Fact]
         public void IniHandler_ReadsEntriesBesideAssembly()
         {
             string dir = Path.GetDirectoryName(typeof(IniHandler).Assembly.Location);

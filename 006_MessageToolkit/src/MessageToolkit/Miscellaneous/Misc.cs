@@ -273,9 +273,9 @@ namespace MessageToolkit.Miscellaneous
         public static DateTime StringToDateTime(string d)
         {
             // Expects the fixed layout "YY-MM-DD HH:mm:ss" that DateTimeToString writes, and
-            // separators are not checked. The two-digit year is used as is, so "07" becomes year
-            // 7.
-            int YY = Convert.ToInt32(d.Substring(0, 2));
+            // separators are not checked. The two-digit year is read as a year of this century,
+            // so "07" becomes year 2007.
+            int YY = 2000 + Convert.ToInt32(d.Substring(0, 2));
             int MM = Convert.ToInt32(d.Substring(3, 2));
             int DD = Convert.ToInt32(d.Substring(6, 2));
             int HH = Convert.ToInt32(d.Substring(9, 2));
