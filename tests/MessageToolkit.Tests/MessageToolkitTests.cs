@@ -57,6 +57,15 @@ namespace MessageToolkit.Tests
         }
 
         [Fact]
+        public void XmlUtils_AddNodeKeepsChildren_RemoveEmptySkipsDeclaration()
+        {
+            var xml = XmlUtils.XmlFromString("<?xml version=\"1.0\"?><Default><Dummy/></Default>");
+            XmlUtils.AddNode(xml, "/Default", XmlUtils.XmlFromString("<Item><Amount>100</Amount></Item>").DocumentElement);
+            XmlUtils.RemoveAllEmptyElements(xml);
+            Assert.Equal("<Default><Item><Amount>100</Amount></Item></Default>", xml.DocumentElement.OuterXml);
+        }
+
+        [Fact]
         public void IniHandler_ReadsEntriesBesideAssembly()
         {
             string dir = Path.GetDirectoryName(typeof(IniHandler).Assembly.Location);

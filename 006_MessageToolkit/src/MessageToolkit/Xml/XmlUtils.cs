@@ -190,8 +190,8 @@ namespace MessageToolkit.Xml
 		public static XmlDocument AddNode(XmlDocument xml, string xpathParentNodeName, XmlNode newNode)
 		{
 			XmlNode parentNode = xml.SelectSingleNode(xpathParentNodeName);
-			// A shallow import keeps the node and its attributes but drops its children.
-			XmlNode importedNode = xml.ImportNode(newNode, false);
+			// A deep import keeps the node, its attributes and its children.
+			XmlNode importedNode = xml.ImportNode(newNode, true);
 			// The parent XPath must match. Otherwise parentNode is null and this call throws.
 			parentNode.AppendChild(importedNode);
 			return xml;
@@ -235,8 +235,8 @@ namespace MessageToolkit.Xml
 				// continues after a removal.
 				node = node.NextSibling;
 
-				// Text nodes and elements carrying attributes are kept even when empty.
-				if (XmlNodeType.Text != nextNode.NodeType &&
+				// Only elements are removed. Those carrying attributes are kept even when empty.
+				if (XmlNodeType.Element == nextNode.NodeType &&
 					string.Empty == nextNode.InnerXml &&
 					nextNode.Attributes.Count == 0)
 				{
