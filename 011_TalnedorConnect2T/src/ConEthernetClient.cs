@@ -117,9 +117,17 @@ namespace Talnedor.Connect2T
             bool status=true;
             try
             {
-                // ReadByte returns -1 at end of stream, which the cast turns into 255 while still
-                // reporting success.
-                data = (byte)ServerStream.ReadByte();
+                // ReadByte returns -1 at end of stream, which is reported as a failed read.
+                int value = ServerStream.ReadByte();
+                if (value < 0)
+                {
+                    _LinkLayerApp.Log("Unable to read data! Connection closed by peer.");
+                    status = false;
+                }
+                else
+                {
+                    data = (byte)value;
+                }
             }
             catch (TimeoutException exp)
             {
