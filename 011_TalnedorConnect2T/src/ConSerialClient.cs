@@ -100,8 +100,14 @@ namespace Talnedor.Connect2T
             // Shares the lock with ReadByte, so a write and a read never use the port at the same
             // moment.
             _Lock.WaitOne();
-            _SerialPort.Write(data, 0, data.Length);
-            _Lock.ReleaseMutex();
+            try
+            {
+                _SerialPort.Write(data, 0, data.Length);
+            }
+            finally
+            {
+                _Lock.ReleaseMutex();
+            }
         }
 
         /// <summary>
@@ -120,12 +126,17 @@ namespace Talnedor.Connect2T
 
             // SerialPort.Read blocks until data arrives or the port's read timeout expires. A zero
             // count means no byte was read.
-            if (_SerialPort.Read(b, offset, length) == 0)
-                blnMessageRead = false;
-            else
-                dataByte = b[0];
-
-            _Lock.ReleaseMutex();
+            try
+            {
+                if (_SerialPort.Read(b, offset, length) == 0)
+                    blnMessageRead = false;
+                else
+                    dataByte = b[0];
+            }
+            finally
+            {
+                _Lock.ReleaseMutex();
+            }
             return blnMessageRead;
         }
     }
