@@ -380,6 +380,15 @@ namespace Talnedor.Connect2T
             }
         }
 
+        private ECRMessage CopyErrorText(ECRMessage Msg)
+        {
+            ECRMessage Copy = new ECRMessage(GetProtocolVersion());
+            var text = Msg.Get(DataElements.Field.Message);
+            if (text != null)
+                Copy.Set(DataElements.Field.Message, text.ToString());
+            return Copy;
+        }
+
         private void SendMessage(ECRMessage Msg)
         {
             try
@@ -394,7 +403,7 @@ namespace Talnedor.Connect2T
                 {
                     // Error callbacks run on the thread pool so the caller does not re-enter its
                     // own handler synchronously.
-                    ThreadPool.QueueUserWorkItem(new WaitCallback(SendErrorMessage), Msg);
+                    ThreadPool.QueueUserWorkItem(new WaitCallback(SendErrorMessage), CopyErrorText(Msg));
                 }
             }
             catch (Exception ex)
@@ -431,7 +440,7 @@ namespace Talnedor.Connect2T
                 {
                     // Without a Message field SendErrorMessage raises nothing, so a failed
                     // validation with no text is silent.
-                    ThreadPool.QueueUserWorkItem(new WaitCallback(SendErrorMessage), Message);
+                    ThreadPool.QueueUserWorkItem(new WaitCallback(SendErrorMessage), CopyErrorText(Message));
                 }
             }
             catch (Exception ex) // E.g. index out of bounds.
