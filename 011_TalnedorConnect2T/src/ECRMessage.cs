@@ -270,6 +270,8 @@ namespace Talnedor.Connect2T
                         return false;
                         
                 }
+                if (ErrorMessage != null && ErrorMessage.StartsWith("Aborting", StringComparison.Ordinal))
+                    return false;
             }
             // Any remaining message, even a "Warning:" one from the last element, makes the whole
             // parse fail.

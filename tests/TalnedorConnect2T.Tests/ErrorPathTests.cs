@@ -32,10 +32,21 @@ namespace TalnedorConnect2T.Tests
         {
             using (var rig = new Rig())
             {
-                // This library reports the check of the message's last element, so the wrong field goes last.
+                // This library reports a warning only from the message's last element, so the wrong field goes last.
                 rig.Terminal.BeforeSend = a => { if (a.Type == 1) { a.Elements.RemoveAll(e => e.Key == field); a.SetStr(field, content); } };
                 rig.Connection.SendRequest(new SaleRequest { BaseAmount = 100, CurrencyCode = "0578" });
                 Assert.Contains(text, rig.NextError());
+            }
+        }
+
+        [Fact]
+        public void Unreadable_field_before_the_last_one_reaches_the_error_callback()
+        {
+            using (var rig = new Rig())
+            {
+                rig.Terminal.BeforeSend = a => { if (a.Type == 1) a.SetStr(Terminal.InternalReference, "12AB56"); };
+                rig.Connection.SendRequest(new SaleRequest { BaseAmount = 100, CurrencyCode = "0578" });
+                Assert.Contains("InternalReference", rig.NextError());
             }
         }
 
