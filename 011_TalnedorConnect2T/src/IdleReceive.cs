@@ -90,20 +90,10 @@ namespace Talnedor.Connect2T
                     Log( "IdleReceive.MessageTimeout" );
                     _LinkLayerApp.EnterState( DataElements.State.IDLE );
                 }
-                else if ( _LinkLayerApp.OutputQueue.Count > 0 )	// If there is something in the sendqueue, send it
-                {
-                    // Transmit
-                    _LinkLayerApp.Retries = 0;
-                    // Only a pending outgoing message is sent from this state; it is sent after
-                    // the receive checks above, so a frame that is arriving takes precedence.
-                    _LinkLayerApp.SendMessage();
-                    ResetAckTimer();
-                    _LinkLayerApp.EnterState( DataElements.State.ACK );
-                }
                 else
                 {
-                    // With no data, no timeout and nothing to send, the state stays on receive and
-                    // the loop polls again.
+                    // With no ETX and no timeout, the state stays on receive and the loop polls
+                    // again; a queued outgoing message is sent from IDLE once the frame has ended.
                     _LinkLayerApp.EnterState( DataElements.State.IDLEREC );
                 }
             }
