@@ -290,8 +290,15 @@ namespace Talnedor.Connect2T
                         if ( message != null )
                         {
                             // The daily file name uses the short date format of the current
-                            // culture, so a new file starts each day.
-                            File.AppendAllText( LocalLogPath + _LogPrefix + DateTime.Now.Date.ToShortDateString() + ".txt", message );
+                            // culture, with path separators replaced, so a new file starts each day.
+                            try
+                            {
+                                File.AppendAllText( LocalLogPath + _LogPrefix + DateTime.Now.Date.ToShortDateString().Replace( '/', '-' ).Replace( '\\', '-' ) + ".txt", message );
+                            }
+                            catch ( Exception ex )
+                            {
+                                _LogError = "LogHandler Exception: " + ex.Message.ToString();
+                            }
                         }
                     }
                     Thread.Sleep( 80 );
