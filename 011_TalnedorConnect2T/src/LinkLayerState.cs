@@ -360,7 +360,7 @@ namespace Talnedor.Connect2T
                             SendACK(Msg);
                             _LinkLayerApp.EnterState(DataElements.State.ACK);
                         }
-                        else if (MessageType == 50) // ACK
+                        else if (MessageType == 50 && SeqOut(Msg)) // ACK
                         {
                             // An ACK ends the exchange: the queued message is removed so IdleWait
                             // does not send it again.
@@ -382,6 +382,7 @@ namespace Talnedor.Connect2T
                             {
                                 MessageNotDelivered();
                                 IncrementOutSeq(_LinkLayerApp.OutputMessage);
+                                _LinkLayerApp.OutputQueue.Remove(_LinkLayerApp.OutputMessage);
                                 _LinkLayerApp.EnterState(DataElements.State.IDLE);
                             }
                         }

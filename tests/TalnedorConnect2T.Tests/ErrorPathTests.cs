@@ -1,4 +1,5 @@
 using System.Linq;
+using System.Threading;
 using Talnedor.Connect2T;
 using Connect2TTerminal;
 using Xunit;
@@ -47,6 +48,19 @@ namespace TalnedorConnect2T.Tests
                 rig.Terminal.BeforeSend = a => { if (a.Type == 1) a.SetStr(Terminal.InternalReference, "12AB56"); };
                 rig.Connection.SendRequest(new SaleRequest { BaseAmount = 100, CurrencyCode = "0578" });
                 Assert.Contains("InternalReference", rig.NextError());
+            }
+        }
+
+        [Fact]
+        public void Request_refused_past_the_retry_limit_is_reported_and_not_sent_again()
+        {
+            using (var rig = new Rig())
+            {
+                rig.Terminal.NakNext = 6;
+                rig.Connection.SendRequest(new SaleRequest { BaseAmount = 100, CurrencyCode = "0578" });
+                Assert.Equal("Failed to send message", rig.NextError());
+                Thread.Sleep(1000);
+                Assert.Equal(6, rig.SeqsOf(0).Length);
             }
         }
 
