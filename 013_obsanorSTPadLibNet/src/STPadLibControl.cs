@@ -172,10 +172,9 @@ namespace obsanor.STPadLibNet
 			GetSTPadCtrl()->LeaveCriticalSection();
 			if (num2 < 0)
 			{
-				// The exception built here is not thrown, unlike in DeviceOpen, DeviceClose and
-				// DisplayErase, so a negative result from erasing has no visible effect on the
-				// caller.
-				GetSTPadLib().CreateException(num2);
+				// As in DeviceOpen, DeviceClose and DisplayErase, a negative result from erasing
+				// is thrown to the caller.
+				throw GetSTPadLib().CreateException(num2);
 			}
 		}
 
