@@ -81,14 +81,15 @@ namespace VALSATRA.SeldeTec.ApiClient.Models
         {
             get
             {
-                // A missing or non-numeric month or year gives MinValue, so an unparsable card
-                // reads as already expired.
+                // A missing or non-numeric month or year, or a month outside 1-12 or a year outside
+                // 1-9999, gives MinValue, so such a card reads as already expired.
                 int year, month;
                 if (int.TryParse(ExpiryYear, out year) &&
-                    int.TryParse(ExpiryMonth, out month))
+                    int.TryParse(ExpiryMonth, out month) &&
+                    month >= 1 && month <= 12 && year >= 1 && year <= 9999)
                 {
-                    // A month outside 1-12 or a year outside 1-9999 makes DaysInMonth throw
-                    // ArgumentOutOfRangeException; TryParse does not guard against that.
+                    // The range checks above keep DaysInMonth from throwing
+                    // ArgumentOutOfRangeException, which TryParse does not guard against.
                     var daysInMonth = DateTime.DaysInMonth(year, month);
                     return new DateTimeOffset(year, month, daysInMonth, 23, 59, 59, TimeSpan.Zero);
                 }
