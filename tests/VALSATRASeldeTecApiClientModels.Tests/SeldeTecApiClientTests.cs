@@ -62,6 +62,16 @@ namespace VALSATRASeldeTecApiClientModels.Tests
         }
 
         [Fact]
+        public void FailedRefresh_ReturnsFailureAndSignsOut()
+        {
+            server.TokenLifetimeSeconds = 30;
+            client.SignIn();
+            server.Dispose();
+            Assert.False(client.InitiateCardPaymentTransaction(Payment(100m)).IsSuccess);
+            Assert.False(client.SignedIn);
+        }
+
+        [Fact]
         public void StartCardPayment_IsKeptPending()
         {
             client.SignIn("kasse1", "1234");

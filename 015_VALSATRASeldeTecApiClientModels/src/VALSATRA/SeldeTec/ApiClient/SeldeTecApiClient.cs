@@ -344,9 +344,9 @@ namespace VALSATRA.SeldeTec.ApiClient
         }
 
         /// <summary>
-        /// The refresh result is ignored. If the refresh fails, AuthToken becomes null and the next
-        /// line throws NullReferenceException, so callers check SignedIn first, which narrows but
-        /// does not remove this case.
+        /// The refresh result is ignored. If the refresh fails, AuthToken becomes null and the client
+        /// is built without an authorization header, so the request fails and the caller returns a
+        /// failure.
         /// </summary>
         private RestSharp.RestClient CreateRestClient()
         {
@@ -354,7 +354,8 @@ namespace VALSATRA.SeldeTec.ApiClient
             var client = new RestClient(_serverUrl);
             // The header is fixed when the client is built, so build a new client for each request
             // rather than keeping one.
-            client.Authenticator = new RestSharp.Authenticators.OAuth2AuthorizationRequestHeaderAuthenticator(AuthToken.AccessToken, AuthToken.TokenType);
+            if (AuthToken != null)
+                client.Authenticator = new RestSharp.Authenticators.OAuth2AuthorizationRequestHeaderAuthenticator(AuthToken.AccessToken, AuthToken.TokenType);
             return client;
         }
 
