@@ -150,13 +150,21 @@ namespace VALSATRA.EZPosSDK
         /// </summary>
         static public void Dispose()
         {
-            // State is reset only inside the disconnect callback, and regardless of any disconnect
-            // error.
+            // Without a terminal client (never initialized, sign-in failed or already disposed) the
+            // state is reset at once; otherwise inside the disconnect callback, regardless of any
+            // disconnect error.
+            if (posClient == null)
+            {
+                apiClient?.SingOut();
+                apiClient = null;
+                Initialized = false;
+                return;
+            }
             posClient.Disconnect(error =>
             {
                 posClient = null;
                 devices = null;
-                apiClient.SingOut();
+                apiClient?.SingOut();
                 apiClient = null;
                 Initialized = false;
 
@@ -190,7 +198,8 @@ namespace VALSATRA.EZPosSDK
         /// <param name="completedCallback"></param>
         static public void ChargeCard(decimal amount, string currencyCode, string userReference, string cardReaderIdentifier, Action<string> statusCallback, Action<ValueResult<Transaction>> completedCallback)
         {
-            if (!Initialized)
+            // A failed token refresh signs the back-end client out and clears its merchant info.
+            if (!Initialized || !apiClient.SignedIn)
             {
                 completedCallback(ValueResult<Transaction>.CreateFailure("Not initialized"));
                 return;

@@ -173,5 +173,13 @@ namespace VALSATRAEZPosSDK.Tests
             Assert.False(PosSDK.Initialized);
             Assert.Equal("Not initialized", Charge(100m).Message);
         }
+
+        [Fact]
+        public void Dispose_AfterFailedSignIn()
+        {
+            Assert.False(Wait<ValueResult<MerchantUser>>(cb => PosSDK.Initialize(Environment.AlphaTest, "kasse1", "feil", cb)).IsSuccess);
+            PosSDK.Dispose();
+            Assert.False(PosSDK.Initialized);
+        }
     }
 }
