@@ -2,7 +2,7 @@ Imports PELLANOR
 Imports PCKBO
 
 ''' <summary>
-''' Bakkontoret brukt som en ny bruker gjør (issue 29): tomme objekter, innpriser, varemottak og
+''' Bakkontoret brukt som en ny bruker gjør: tomme objekter, innpriser, varemottak og
 ''' lageroverføring, varekortets begrensninger, bilde og følgevare, og åpne fakturaer fra regnskapet.
 ''' </summary>
 Public Class BackofficeRulesTests

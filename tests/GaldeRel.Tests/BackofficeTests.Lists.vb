@@ -1,7 +1,7 @@
 Imports PCKBO
 
 ''' <summary>
-''' Listene i bakkontoret (issue 36): kolonnene skjemaene navngir har norske overskrifter, underlister
+''' Listene i bakkontoret: kolonnene skjemaene navngir har norske overskrifter, underlister
 ''' er knapper og håndterminalordrenes type vises med navn; en feilskrevet ordrefil får sin melding.
 ''' </summary>
 Partial Public Class BackofficeTests

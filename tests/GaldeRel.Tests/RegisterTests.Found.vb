@@ -2,7 +2,7 @@ Imports PELLANOR
 Imports PCKBO
 
 ''' <summary>
-''' Det en ny bruker fant i registrene (issue 36): ressurser navngitt i ny-raden, en tom favorittvare,
+''' Det en ny bruker fant i registrene: ressurser navngitt i ny-raden, en tom favorittvare,
 ''' F12 i kundesammenslåingen.
 ''' </summary>
 Partial Public Class RegisterTests

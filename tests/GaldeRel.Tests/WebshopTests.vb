@@ -2,7 +2,7 @@ Imports PELLANOR
 Imports PCKBO
 
 ''' <summary>
-''' Nettbutikken (issue 23) mot stand-in i stubs/WebShopService: oppretting fra WebshopCreateForm,
+''' Nettbutikken mot stand-in i stubs/WebShopService: oppretting fra WebshopCreateForm,
 ''' en nettordre hentes i WebshopOrdersForm, leveres med transportør og kollinr., vises som levert og
 ''' returneres, en kredittsøker godkjennes, og køen sender en endret saldo. Skjemaene bak lisensen
 ''' åpnes direkte.
