@@ -128,7 +128,7 @@ namespace Belrirex.Connect2T
                                 File.AppendAllText(LocalLogPath + _LogPrefix + DateTime.Now.ToShortDateString() + ".txt",
                                                    message);
                             }
-                            catch (IOException e)
+                            catch (Exception e)
                             {
                                 _LogError = "LogHandler Exception: " + e.Message.ToString();
                             }
