@@ -35,54 +35,54 @@ namespace obsanor.STPadLibNet
 		public event DeviceDisconnectedEventHandler DeviceDisconnected;
 
 
-		protected void raise_DeviceDisconnected(object value0, DeviceDisconnectedEventArgs value1)
+		protected void raise_DeviceDisconnected(object sender, DeviceDisconnectedEventArgs e)
 		{
-			DeviceDisconnectedEventHandler e = DeviceDisconnected;
-			if (e != null)
-				e(value0, value1);
+			DeviceDisconnectedEventHandler handler = DeviceDisconnected;
+			if (handler != null)
+				handler(sender, e);
 		}
 
 		[Category("STPadLibControl"), Description("Called as soon as the user lifts the pen off a hotspot.")]
 		public event SensorHotSpotPressedEventHandler SensorHotSpotPressed;
 
 
-		protected void raise_SensorHotSpotPressed(object value0, SensorHotSpotPressedEventArgs value1)
+		protected void raise_SensorHotSpotPressed(object sender, SensorHotSpotPressedEventArgs e)
 		{
-			SensorHotSpotPressedEventHandler e = SensorHotSpotPressed;
-			if (e != null)
-				e(value0, value1);
+			SensorHotSpotPressedEventHandler handler = SensorHotSpotPressed;
+			if (handler != null)
+				handler(sender, e);
 		}
 
 		[Category("STPadLibControl"), Description("Called as soon as the timer started with SensorStartTimer() has expired.")]
 		public event SensorTimeoutOccuredEventHandler SensorTimeoutOccured;
 
 
-		protected void raise_SensorTimeoutOccured(object value0, SensorTimeoutOccuredEventArgs value1)
+		protected void raise_SensorTimeoutOccured(object sender, SensorTimeoutOccuredEventArgs e)
 		{
-			SensorTimeoutOccuredEventHandler e = SensorTimeoutOccured;
-			if (e != null)
-				e(value0, value1);
+			SensorTimeoutOccuredEventHandler handler = SensorTimeoutOccured;
+			if (handler != null)
+				handler(sender, e);
 		}
 
 		[Category("STPadLibControl"), Description("Called as soon as the scroll position of the display contents has changed.")]
 		public event DisplayScrollPosChangedEventHandler DisplayScrollPosChanged;
 
 
-		protected void raise_DisplayScrollPosChanged(object value0, DisplayScrollPosChangedEventArgs value1)
+		protected void raise_DisplayScrollPosChanged(object sender, DisplayScrollPosChangedEventArgs e)
 		{
-			DisplayScrollPosChangedEventHandler e = DisplayScrollPosChanged;
-			if (e != null)
-				e(value0, value1);
+			DisplayScrollPosChangedEventHandler handler = DisplayScrollPosChanged;
+			if (handler != null)
+				handler(sender, e);
 		}
 
 		[Category("STPadLibControl"), Description("Called when signature data is received from the pad.")]
 		public event SignatureDataReceivedEventHandler SignatureDataReceived;
 
-		protected void raise_SignatureDataReceived(object value0, SignatureDataReceivedEventArgs value1)
+		protected void raise_SignatureDataReceived(object sender, SignatureDataReceivedEventArgs e)
 		{
-			SignatureDataReceivedEventHandler e = SignatureDataReceived;
-			if (e != null)
-				e(value0, value1);
+			SignatureDataReceivedEventHandler handler = SignatureDataReceived;
+			if (handler != null)
+				handler(sender, e);
 		}
 #pragma warning restore 67
 
@@ -168,13 +168,13 @@ namespace obsanor.STPadLibNet
 			// Native control calls in this file are bracketed by the control's critical section. A
 			// negative return value is a library error code.
 			GetSTPadCtrl()->EnterCriticalSection();
-			int num2 = GetSTPadCtrl()->STPadCtrlErase();
+			int result = GetSTPadCtrl()->STPadCtrlErase();
 			GetSTPadCtrl()->LeaveCriticalSection();
-			if (num2 < 0)
+			if (result < 0)
 			{
 				// As in DeviceOpen, DeviceClose and DisplayErase, a negative result from erasing
 				// is thrown to the caller.
-				throw GetSTPadLib().CreateException(num2);
+				throw GetSTPadLib().CreateException(result);
 			}
 		}
 
@@ -386,11 +386,11 @@ namespace obsanor.STPadLibNet
 		public unsafe void DeviceOpen(int index, [MarshalAs(UnmanagedType.U1)] bool eraseDisplay)
 		{
 			GetSTPadCtrl()->EnterCriticalSection();
-			int num2 = GetSTPadCtrl()->STPadCtrlDeviceOpen(index, (eraseDisplay ? 1U : 0U), 0);
+			int result = GetSTPadCtrl()->STPadCtrlDeviceOpen(index, (eraseDisplay ? 1U : 0U), 0);
 			GetSTPadCtrl()->LeaveCriticalSection();
-			if (num2 < 0)
+			if (result < 0)
 			{
-				throw GetSTPadLib().CreateException(num2);
+				throw GetSTPadLib().CreateException(result);
 			}
 		}
 
@@ -405,11 +405,11 @@ namespace obsanor.STPadLibNet
 		public unsafe void DeviceClose(int index)
 		{
 			GetSTPadCtrl()->EnterCriticalSection();
-			int num2 = GetSTPadCtrl()->STPadCtrlDeviceClose(index);
+			int result = GetSTPadCtrl()->STPadCtrlDeviceClose(index);
 			GetSTPadCtrl()->LeaveCriticalSection();
-			if (num2 < 0)
+			if (result < 0)
 			{
-				throw GetSTPadLib().CreateException(num2);
+				throw GetSTPadLib().CreateException(result);
 			}
 		}
 
@@ -500,11 +500,11 @@ namespace obsanor.STPadLibNet
 			// This erase goes through the native control, whereas DisplayEraseRect forwards to the
 			// library. Failures here are thrown.
 			GetSTPadCtrl()->EnterCriticalSection();
-			int num2 = GetSTPadCtrl()->STPadCtrlDisplayErase();
+			int result = GetSTPadCtrl()->STPadCtrlDisplayErase();
 			GetSTPadCtrl()->LeaveCriticalSection();
-			if (num2 < 0)
+			if (result < 0)
 			{
-				throw GetSTPadLib().CreateException(num2);
+				throw GetSTPadLib().CreateException(result);
 			}
 		}
 
@@ -856,24 +856,24 @@ namespace obsanor.STPadLibNet
 			GetSTPadCtrl()->EnterCriticalSection();
 			// Confirming goes through the native control so that the window and the pad finish
 			// together. Non-negative results are returned as they are.
-			int num2 = GetSTPadCtrl()->STPadCtrlSignConfirm();
+			int result = GetSTPadCtrl()->STPadCtrlSignConfirm();
 			GetSTPadCtrl()->LeaveCriticalSection();
-			if (num2 < 0)
+			if (result < 0)
 			{
-				throw GetSTPadLib().CreateException(num2);
+				throw GetSTPadLib().CreateException(result);
 			}
-			return num2;
+			return result;
 		}
 
 
 		public unsafe void SignatureCancel(EraseOption erase)
 		{
 			GetSTPadCtrl()->EnterCriticalSection();
-			int num2 = GetSTPadCtrl()->STPadCtrlSignCancel((CSTPad.eraseOption)erase);
+			int result = GetSTPadCtrl()->STPadCtrlSignCancel((CSTPad.eraseOption)erase);
 			GetSTPadCtrl()->LeaveCriticalSection();
-			if (num2 < 0)
+			if (result < 0)
 			{
-				throw GetSTPadLib().CreateException(num2);
+				throw GetSTPadLib().CreateException(result);
 			}
 		}
 
@@ -1327,9 +1327,9 @@ namespace obsanor.STPadLibNet
 								}
 							case CSTPadCtrl.cursor.SIG_MLUPA:
 								{
-									IntPtr hINSTANCE2 = Marshal.GetHINSTANCE(GetType().Module);
-									IntPtr handle2 = LoadCursorW(hINSTANCE2, (IntPtr)101);
-									Cursor = new Cursor(handle2);
+									IntPtr hINSTANCE = Marshal.GetHINSTANCE(GetType().Module);
+									IntPtr handle = LoadCursorW(hINSTANCE, (IntPtr)101);
+									Cursor = new Cursor(handle);
 									return;
 								}
 							default:
@@ -1376,9 +1376,9 @@ namespace obsanor.STPadLibNet
 								}
 							case CSTPadCtrl.cursor.SIG_MLUPA:
 								{
-									IntPtr hINSTANCE2 = Marshal.GetHINSTANCE(GetType().Module);
-									IntPtr handle2 = LoadCursorW(hINSTANCE2, (IntPtr)101);
-									Cursor = new Cursor(handle2);
+									IntPtr hINSTANCE = Marshal.GetHINSTANCE(GetType().Module);
+									IntPtr handle = LoadCursorW(hINSTANCE, (IntPtr)101);
+									Cursor = new Cursor(handle);
 									return;
 								}
 							default:
@@ -1439,9 +1439,7 @@ namespace obsanor.STPadLibNet
 					{
 						IntPtr handle = Handle;
 						GetSTPadCtrl()->SetParent((HWND__*)handle.ToPointer());
-						Size size = Size;
-						Size size2 = Size;
-						GetSTPadCtrl()->SetWindowSize(size2.Width, size.Height, true, false);
+						GetSTPadCtrl()->SetWindowSize(Size.Width, Size.Height, true, false);
 					}
 					finally
 					{
