@@ -203,7 +203,7 @@ namespace Talnedor.Connect2T
 
             while ( Operation )
             {
-                while ( !Connection )
+                while ( !Connection && Operation )
                 {
                     // This retries once a second until Open returns true; Stop clears Connection
                     // and Operation, which ends both loops.

@@ -1,4 +1,6 @@
 using System.Linq;
+using System.Net;
+using System.Net.Sockets;
 using System.Threading;
 using Talnedor.Connect2T;
 using Connect2TTerminal;
@@ -61,6 +63,26 @@ namespace TalnedorConnect2T.Tests
                 Assert.Equal("Failed to send message", rig.NextError());
                 Thread.Sleep(1000);
                 Assert.Equal(6, rig.SeqsOf(0).Length);
+            }
+        }
+
+        [Fact]
+        public void Dispose_ends_the_reconnect_attempts_after_the_terminal_is_gone()
+        {
+            using (var rig = new Rig())
+            {
+                int port = rig.Terminal.Port;
+                rig.Terminal.Dispose();
+                rig.Connection.SendRequest(new SaleRequest { BaseAmount = 100, CurrencyCode = "0578" });
+                while (rig.NextError() != "Network Connection Failure") { }
+                rig.Connection.Dispose();
+                var terminalBack = new TcpListener(IPAddress.Loopback, port);
+                terminalBack.Server.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, true);
+                terminalBack.Start();
+                Thread.Sleep(2500);
+                bool reconnected = rig.Connection.ConnectionStatus;
+                terminalBack.Stop();
+                Assert.False(reconnected);
             }
         }
 
