@@ -244,6 +244,15 @@ namespace Belrirex.Connect2T
             }
         }
 
+        private ECRMessage CopyErrorText(ECRMessage Msg)
+        {
+            ECRMessage Copy = new ECRMessage(GetProtocolVersion(), Logger);
+            object text = Msg.Get(DataElements.Field.Message);
+            if (text != null)
+                Copy.Set(DataElements.Field.Message, text.ToString());
+            return Copy;
+        }
+
         private void SendMessage(ECRMessage Msg)
         {
             try
@@ -258,9 +267,7 @@ namespace Belrirex.Connect2T
                 else
                 {
                     // The text is copied now, as the next request clears the shared message.
-                    ECRMessage ErrMsg = new ECRMessage(GetProtocolVersion(), Logger);
-                    ErrMsg.Set(DataElements.Field.Message, Msg.Get(DataElements.Field.Message).ToString());
-                    System.Threading.ThreadPool.QueueUserWorkItem(SendErrorMessage, ErrMsg);
+                    System.Threading.ThreadPool.QueueUserWorkItem(SendErrorMessage, CopyErrorText(Msg));
                 }
             }
             catch (Exception e)
@@ -299,13 +306,7 @@ namespace Belrirex.Connect2T
                     {
                         // Validation failed, so nothing is sent. The Error handler runs later on a
                         // thread-pool thread, after SendRequest has returned.
-                        ECRMessage ErrMsg = new ECRMessage(GetProtocolVersion(), Logger);
-                        object ErrText = Message.Get(DataElements.Field.Message);
-                        if (ErrText != null)
-                        {
-                            ErrMsg.Set(DataElements.Field.Message, ErrText.ToString());
-                        }
-                        System.Threading.ThreadPool.QueueUserWorkItem(SendErrorMessage, ErrMsg);
+                        System.Threading.ThreadPool.QueueUserWorkItem(SendErrorMessage, CopyErrorText(Message));
                     }
                 }
                 catch (Exception e)
@@ -555,9 +556,8 @@ namespace Belrirex.Connect2T
                     // line.
                     if (Msg.Get(DataElements.Field.Message) != null)
                     {
-                        // The text is read when the work item runs, not when it was queued. Only
-                        // the text is copied into a fresh message, so the handler sees no request
-                        // fields.
+                        // Only the text is copied into a fresh message, so the handler sees no
+                        // request fields.
                         string temp = Msg.Get(DataElements.Field.Message).ToString();
                         ECRMessage NewMsg = new ECRMessage(GetProtocolVersion(), Logger);
                         NewMsg.Set(DataElements.Field.Message, temp);
