@@ -15,7 +15,7 @@ Public Class ArticleFormTests
         Dim shown As String = Nothing
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms
+                               For Each f As Form In OpenForms()
                                    If f.Visible AndAlso f.Modal Then
                                        shown = f.Text & ": " & String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text))
                                        t.Stop()

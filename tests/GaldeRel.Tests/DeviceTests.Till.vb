@@ -158,7 +158,7 @@ Partial Public Class DeviceTests
                 GetType(DataGridView).GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(0, 0)})
                 PumpUntil(Function() till.mOrder.ID = o.ID)
                 Assert.Equal(o.ID, till.mOrder.ID)
-                Assert.Single(Application.OpenForms.OfType(Of GaldeRel.orderform))
+                Assert.Single(OpenForms().OfType(Of GaldeRel.orderform))
             End Using
         End Using
     End Sub

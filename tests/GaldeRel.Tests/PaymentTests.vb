@@ -352,10 +352,10 @@ Public Class PaymentTests
             Pump()
             f.Controls.OfType(Of TextBox).Single.Text = "100"
             ' Betalingsbildet som forskuddet åpner (ikke et som står igjen fra en annen test).
-            Dim before = Application.OpenForms.OfType(Of GaldeRel.CashOrderPaymentForm).ToList
+            Dim before = OpenForms().OfType(Of GaldeRel.CashOrderPaymentForm).ToList
             Dim t As New Timer With {.Interval = 50}
             AddHandler t.Tick, Sub()
-                                   Dim p = Application.OpenForms.OfType(Of GaldeRel.CashOrderPaymentForm).FirstOrDefault(Function(x) x.Visible AndAlso Not before.Contains(x))
+                                   Dim p = OpenForms().OfType(Of GaldeRel.CashOrderPaymentForm).FirstOrDefault(Function(x) x.Visible AndAlso Not before.Contains(x))
                                    If p Is Nothing Then Return
                                    t.Stop()
                                    Find(Of Button)(p, "Button10").PerformClick()

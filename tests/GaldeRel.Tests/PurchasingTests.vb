@@ -143,7 +143,7 @@ Public Class PurchasingTests
                 Dim title As String = Nothing
                 Dim answer As New Timer With {.Interval = 50}
                 AddHandler answer.Tick, Sub()
-                                            Dim m = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm")
+                                            Dim m = OpenForms().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm")
                                             If m Is Nothing Then Return
                                             answer.Stop()
                                             title = m.Text

@@ -65,7 +65,7 @@ Public Class SelfServiceTests
                                 ' Lisensløkken etter salget står ved lag: ingen innlogging, så den spør og avslutter.
                                 Dim answer As New Timer With {.Interval = 50}
                                 AddHandler answer.Tick, Sub()
-                                                            Dim box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm")
+                                                            Dim box = OpenForms().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm")
                                                             If box Is Nothing Then Return
                                                             answer.Stop()
                                                             shown.Add(box.Text)
@@ -101,7 +101,7 @@ Public Class SelfServiceTests
                             Assert.Equal(String.Empty, message.Text)
                             Dim answer As New Timer With {.Interval = 50}
                             AddHandler answer.Tick, Sub()
-                                                        Dim input = Application.OpenForms.OfType(Of Touch.NumInput).FirstOrDefault(Function(x) x.Visible)
+                                                        Dim input = OpenForms().OfType(Of Touch.NumInput).FirstOrDefault(Function(x) x.Visible)
                                                         If input Is Nothing Then Return
                                                         answer.Stop()
                                                         input.Controls("Answer").Text = "0"

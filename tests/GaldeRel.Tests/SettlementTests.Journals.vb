@@ -27,7 +27,7 @@ Public Class SettlementJournalTests
     Private Shared Function ClosePreviews(ByVal texts As List(Of String)) As Timer
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
-                               For Each p In Application.OpenForms.OfType(Of PrintPreviewDialog).Where(Function(x) x.Visible).ToList
+                               For Each p In OpenForms().OfType(Of PrintPreviewDialog).Where(Function(x) x.Visible).ToList
                                    Dim doc As Object = p.Document
                                    texts.Add(doc.ToText())
                                    p.Close()

@@ -13,7 +13,7 @@ Public Class SetupButtonsTests
     Private Shared Function CloseMessageBoxes(ByVal shown As List(Of String)) As Timer
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
-                               For Each m In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm").ToList
+                               For Each m In OpenForms().Where(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm").ToList
                                    shown.Add(m.Text & ": " & CStr(m.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(m)))
                                    m.DialogResult = DialogResult.OK
                                Next
@@ -231,7 +231,7 @@ Public Class SetupButtonsTests
                 Dim opened As Type = Nothing
                 Dim w As New Timer With {.Interval = 50}
                 AddHandler w.Tick, Sub()
-                                       Dim o = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso x.GetType.Name <> "MessageBoxForm")
+                                       Dim o = OpenForms().FirstOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso x.GetType.Name <> "MessageBoxForm")
                                        If o Is Nothing Then Return
                                        ' Lukkes til den er borte: en Close mens vinduet ennå lastes (bak en melding), tar Mono ikke.
                                        opened = o.GetType

@@ -13,7 +13,7 @@ Public Class SetupFormTests
     Private Shared Function CloseMessageBoxes() As Timer
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
-                               For Each m In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso (x.GetType.Name = "MessageBoxForm" OrElse TypeOf x Is GARSATOR.GenericDataGridForm)).ToList
+                               For Each m In OpenForms().Where(Function(x) x.Modal AndAlso (x.GetType.Name = "MessageBoxForm" OrElse TypeOf x Is GARSATOR.GenericDataGridForm)).ToList
                                    Dim yes = m.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.DialogResult = DialogResult.Yes OrElse b.Text.Replace("&", "") = "Yes" OrElse b.Text.Replace("&", "") = "Ja")
                                    If yes IsNot Nothing Then yes.PerformClick() Else m.Close()
                                Next
@@ -130,7 +130,7 @@ Public Class SetupFormTests
                     Assert.Equal("2026-01-01T10:00:00 4242 1#Kasse", CStr(grid3.Rows(0).Cells(0).Value))
                     Dim input As New Timer With {.Interval = 50}
                     AddHandler input.Tick, Sub()
-                                               Dim b = Application.OpenForms.OfType(Of PCKBO.InputBox).FirstOrDefault(Function(x) x.Modal)
+                                               Dim b = OpenForms().OfType(Of PCKBO.InputBox).FirstOrDefault(Function(x) x.Modal)
                                                If b IsNot Nothing Then
                                                    input.Stop()
                                                    b.Controls.OfType(Of TextBox).First.Text = "ola@example.no"
@@ -300,7 +300,7 @@ Public Class SetupFormTests
                     OnTab(Of Button)(f, "Button31").PerformClick()
                 End Using
                 Pump()
-                Assert.Empty(Application.OpenForms.OfType(Of GARSATOR.SelectDatabase))
+                Assert.Empty(OpenForms().OfType(Of GARSATOR.SelectDatabase))
             End Using
         End Using
         Assert.Equal(original, Database.CurrentDatabase)
@@ -328,7 +328,7 @@ Public Class SetupFormTests
                 Dim link = Find(Of LinkLabel)(f, "LinkLabel5")
                 GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
                 Pump()
-                Assert.Contains(Application.OpenForms.Cast(Of Form), Function(x) TypeOf x Is GaldeRel.HqSetup)
+                Assert.Contains(OpenForms(), Function(x) TypeOf x Is GaldeRel.HqSetup)
             End Using
         End Using
     End Sub
@@ -372,7 +372,7 @@ Public Class SetupFormTests
     Private Shared Function MessageTexts(ByVal texts As List(Of String)) As Timer
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
-                               Dim m = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm")
+                               Dim m = OpenForms().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm")
                                If m Is Nothing Then Return
                                texts.Add(CStr(m.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(m)))
                                m.DialogResult = DialogResult.OK
@@ -440,7 +440,7 @@ Public Class SetupFormTests
             End Using
         End Using
         Assert.Equal({"Denne funksjonen er ikke lenger mulig å benytte"}, texts)
-        Assert.Empty(Application.OpenForms.OfType(Of GaldeRel.ResetDataForm))
+        Assert.Empty(OpenForms().OfType(Of GaldeRel.ResetDataForm))
         Assert.Equal(1, CInt(Scalar("select count(*) from MainGroups")))
     End Sub
 End Class

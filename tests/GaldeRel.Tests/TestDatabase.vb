@@ -83,6 +83,21 @@ Friend Module TestDatabase
     End Sub
 
     ''' <summary>
+    ''' De åpne skjemaene. Et statusvindu (GARSATOR.Status) har sin egen tråd og kan åpnes eller lukkes
+    ''' mens listen leses, også etter at testen som åpnet det er over; da kaster Monos liste "Collection
+    ''' was modified", og listen leses på nytt. Ellers går unntaket fra en timer midt i en meldingsboks
+    ''' som et Load-kall viste, til Monos Application.OnThreadException, som lukker alle vinduer.
+    ''' </summary>
+    Friend Function OpenForms() As Form()
+        Do
+            Try
+                Return Application.OpenForms.Cast(Of Form).ToArray
+            Catch ex As InvalidOperationException
+            End Try
+        Loop
+    End Function
+
+    ''' <summary>
     ''' Kjører action på neste synlige skjema av typen (som where godtar) når det vises (modalt). Timeren
     ''' gis tilbake, så den kan stoppes om skjemaet ikke kom.
     ''' </summary>
@@ -91,7 +106,7 @@ Friend Module TestDatabase
         Dim test = Database.CurrentDatabase
         AddHandler t.Tick, Sub()
                                If Ended(t, test) Then Return
-                               Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible AndAlso (where Is Nothing OrElse where(x)))
+                               Dim f = OpenForms().OfType(Of TForm).FirstOrDefault(Function(x) x.Visible AndAlso (where Is Nothing OrElse where(x)))
                                If f Is Nothing Then Return
                                t.Stop()
                                t.Dispose()
@@ -108,7 +123,7 @@ Friend Module TestDatabase
         Dim test = Database.CurrentDatabase
         AddHandler t.Tick, Sub()
                                If Ended(t, test) Then Return
-                               Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm" AndAlso Not answered.Contains(x))
+                               Dim f = OpenForms().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm" AndAlso Not answered.Contains(x))
                                If f Is Nothing Then Return
                                answered.Add(f)
                                shown.Add(f.Text)

@@ -15,7 +15,7 @@ Partial Public Class TillTests
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
                                If Database.CurrentDatabase <> test OrElse answered.Count = texts.Length Then t.Dispose() : Return
-                               Dim f = Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(x) x.Visible AndAlso Not answered.Contains(x))
+                               Dim f = OpenForms().OfType(Of TForm).FirstOrDefault(Function(x) x.Visible AndAlso Not answered.Contains(x))
                                If f Is Nothing Then Return
                                answered.Add(f)
                                f.Controls("Answer").Text = texts(answered.Count - 1)
@@ -142,7 +142,7 @@ Partial Public Class TillTests
             Dim asked = 0
             Dim closer As New Timer With {.Interval = 50}
             AddHandler closer.Tick, Sub()
-                                        For Each n In Application.OpenForms.OfType(Of Touch.NumInput).Where(Function(x) x.Visible).ToList
+                                        For Each n In OpenForms().OfType(Of Touch.NumInput).Where(Function(x) x.Visible).ToList
                                             asked += 1
                                             n.Close()
                                         Next

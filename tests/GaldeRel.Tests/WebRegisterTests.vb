@@ -111,7 +111,7 @@ Public Class WebRegisterTests
                                 Assert.Equal(50D, OrderOf(w).Amount)
                                 Dim answer As New Timer With {.Interval = 50}
                                 AddHandler answer.Tick, Sub()
-                                                            Dim itu = Application.OpenForms.OfType(Of ITUForm).FirstOrDefault(Function(x) x.Visible)
+                                                            Dim itu = OpenForms().OfType(Of ITUForm).FirstOrDefault(Function(x) x.Visible)
                                                             Dim no = itu?.Controls.OfType(Of FlowLayoutPanel).SelectMany(Function(p) p.Controls.OfType(Of Button)).FirstOrDefault(Function(b) b.Text = "Nei")
                                                             If no Is Nothing Then Return
                                                             answer.Stop()
@@ -166,7 +166,7 @@ Public Class WebRegisterTests
                                     Dim w = CType(CType(f.Controls.Find("WebBrowser1", True)(0), WebBrowser).ObjectForScripting, GaldeRel.WebRegister.OrderWrapper)
                                     ' Uten svar fra vekta venter ReadWeightForm på inntasting; da lukkes den.
                                     Dim guard As New Timer With {.Interval = 20000}
-                                    AddHandler guard.Tick, Sub() Application.OpenForms.OfType(Of GaldeRel.ReadWeightForm).FirstOrDefault()?.Close()
+                                    AddHandler guard.Tick, Sub() OpenForms().OfType(Of GaldeRel.ReadWeightForm).FirstOrDefault()?.Close()
                                     guard.Start()
                                     Assert.Equal(1.234D, CDec(w.AddOrderLine2b("100", 1)))
                                     guard.Stop()
