@@ -79,6 +79,9 @@ Public Class CheckBoxButton
                 captionRectangle = New Rectangle(checkRectangle.X, checkRectangle.Y + checkSize.Height, checkRectangle.Width, checkRectangle.Height - checkSize.Height)
 
             Case Else
+                ' Any other alignment falls back to the middle-left layout.
+                checkLocation = New Point(checkRectangle.X + CheckPadding.Left, checkRectangle.Y + ((checkRectangle.Height - checkSize.Height) / 2) + CheckPadding.Top)
+                captionRectangle = New Rectangle(checkRectangle.X + checkSize.Width, checkRectangle.Y, checkRectangle.Width - checkSize.Width, checkRectangle.Height)
 
         End Select
 
