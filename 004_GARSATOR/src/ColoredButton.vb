@@ -26,7 +26,9 @@ Public Class ColoredButton
             ' A 3-pixel inset keeps the themed border visible. A 75 by 23 button gets a 69 by 17
             ' fill at (3, 3).
             HoverRect = New System.Drawing.Rectangle(Me.ClientRectangle.X + 3, Me.ClientRectangle.Y + 3, Me.ClientRectangle.Width - 6, Me.ClientRectangle.Height - 6)
-            pevent.Graphics.FillRectangle(New SolidBrush(HoverColor), HoverRect)
+            Using HoverBrush As New SolidBrush(HoverColor)
+                pevent.Graphics.FillRectangle(HoverBrush, HoverRect)
+            End Using
         Else
             System.Windows.Forms.ButtonRenderer.DrawButton(pevent.Graphics, ClientRectangle, Focused, System.Windows.Forms.VisualStyles.PushButtonState.Normal)
         End If
