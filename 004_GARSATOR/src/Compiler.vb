@@ -3,7 +3,7 @@ Public Class Compiler
     Public Sub New(ParamArray parameters As Object())
         MyBase.New
         InitializeComponent()
-        Parameters = parameters
+        Me.Parameters = parameters
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
