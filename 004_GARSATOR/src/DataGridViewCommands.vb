@@ -127,6 +127,7 @@ Public Class DataGridViewCommands
         mSeparator.FlatStyle = FlatStyle.Standard
         mSeparator.Items.Add("Tab")
         mSeparator.Items.Add("Semikolon")
+        mSeparator.SelectedIndex = 0
         mSeparator.AutoSize = False
         mSeparator.Width = 140
 
@@ -350,11 +351,11 @@ Public Class DataGridViewCommands
                 ' Same encoding, with "#=" after the other property name in place of a percentage.
                 mDataSource.SetFilter(New PELLANOR.FilterExpression() {New PELLANOR.FilterExpression(PELLANOR.FilterOperation.And, CType(mDataSource, ComponentModel.ITypedList).GetItemProperties(Nothing).Find(mDataGridView.Columns(mRightClickColumnIndex).DataPropertyName, True), "¤" & mCompare.SelectedItem.value.DataPropertyName & "#=")})
 
-            Case 2 'større
-                mDataSource.SetFilter(New PELLANOR.FilterExpression() {New PELLANOR.FilterExpression(PELLANOR.FilterOperation.And, CType(mDataSource, ComponentModel.ITypedList).GetItemProperties(Nothing).Find(mDataGridView.Columns(mRightClickColumnIndex).DataPropertyName, True), "¤" & mCompare.SelectedItem.value.DataPropertyName & "#>")})
-
-            Case 3 'mindre
+            Case 2 'mindre
                 mDataSource.SetFilter(New PELLANOR.FilterExpression() {New PELLANOR.FilterExpression(PELLANOR.FilterOperation.And, CType(mDataSource, ComponentModel.ITypedList).GetItemProperties(Nothing).Find(mDataGridView.Columns(mRightClickColumnIndex).DataPropertyName, True), "¤" & mCompare.SelectedItem.value.DataPropertyName & "#<")})
+
+            Case 3 'større
+                mDataSource.SetFilter(New PELLANOR.FilterExpression() {New PELLANOR.FilterExpression(PELLANOR.FilterOperation.And, CType(mDataSource, ComponentModel.ITypedList).GetItemProperties(Nothing).Find(mDataGridView.Columns(mRightClickColumnIndex).DataPropertyName, True), "¤" & mCompare.SelectedItem.value.DataPropertyName & "#>")})
 
         End Select
 
@@ -450,7 +451,7 @@ Public Class DataGridViewCommands
             If TypeOf myNewValue Is NameValuePair Then
                 Dim myStatus As New Status("Endrer rader...")
                 For i As Integer = 0 To mDataGridView.SelectedRows.Count - 1
-                    myStatus.DisplayText("Endrer rad " & i + 1 & " av " & mDataGridView.SelectedRows.Count - 1)
+                    myStatus.DisplayText("Endrer rad " & i + 1 & " av " & mDataGridView.SelectedRows.Count)
                     ' The new-row placeholder has no item in the list behind it, so it is skipped.
                     If Not mDataGridView.SelectedRows(i).IsNewRow Then
                         Try
@@ -471,6 +472,7 @@ Public Class DataGridViewCommands
                             ' list item n.
                             myDescriptor.SetValue(mDataSource(mDataGridView.SelectedRows(i).Index), myObject)
                         Catch ex As Exception
+                            edited = True
                         End Try
                     End If
                 Next
@@ -478,13 +480,13 @@ Public Class DataGridViewCommands
             Else
                 Dim myStatus As New Status("Endrer varer...")
                 For i As Integer = 0 To mDataGridView.SelectedRows.Count - 1
-                    myStatus.DisplayText("Endrer rad " & i + 1 & " av " & mDataGridView.SelectedRows.Count - 1)
+                    myStatus.DisplayText("Endrer rad " & i + 1 & " av " & mDataGridView.SelectedRows.Count)
                     If Not mDataGridView.SelectedRows(i).IsNewRow Then
                         Try
                             myDescriptor.SetValue(mDataSource(mDataGridView.SelectedRows(i).Index), myNewValue)
                         Catch ex As Exception
-                            ' edited is set only by failures in this fixed-value loop. Failures in
-                            ' the per-row copy loop above and in the factor loops below do not set
+                            ' edited is set by failures in this fixed-value loop and in the per-row
+                            ' copy loop above. Failures in the factor loops below do not set
                             ' it.
                             edited = True
                         End Try
@@ -514,12 +516,12 @@ Public Class DataGridViewCommands
                 Select Case mFactor.Text.Chars(0)
                     Case "+"
                         For i As Integer = 0 To mDataGridView.SelectedRows.Count - 1
-                            myStatus.DisplayText("Endrer rad " & i + 1 & " av " & mDataGridView.SelectedRows.Count - 1)
+                            myStatus.DisplayText("Endrer rad " & i + 1 & " av " & mDataGridView.SelectedRows.Count)
                             Try
                                 ' The arithmetic is late-bound between the current property value
                                 ' and a Decimal. The result is converted back to the property
                                 ' type. A row that fails is left unchanged.
-                                myDescriptor.SetValue(mDataSource(mDataGridView.SelectedRows(i).Index), Convert.ChangeType(myDescriptor.GetValue(mDataSource(mDataGridView.SelectedRows(i).Index)) + myFactor, myDescriptor.PropertyType))
+                                myDescriptor.SetValue(mDataSource(mDataGridView.SelectedRows(i).Index), Convert.ChangeType(myDescriptor.GetValue(mDataSource(mDataGridView.SelectedRows(i).Index)) + myFactor, If(Nullable.GetUnderlyingType(myDescriptor.PropertyType), myDescriptor.PropertyType)))
                             Catch ex As Exception
 
                             End Try
@@ -527,9 +529,9 @@ Public Class DataGridViewCommands
                         Next
                     Case "-"
                         For i As Integer = 0 To mDataGridView.SelectedRows.Count - 1
-                            myStatus.DisplayText("Endrer rad " & i + 1 & " av " & mDataGridView.SelectedRows.Count - 1)
+                            myStatus.DisplayText("Endrer rad " & i + 1 & " av " & mDataGridView.SelectedRows.Count)
                             Try
-                                myDescriptor.SetValue(mDataSource(mDataGridView.SelectedRows(i).Index), Convert.ChangeType(myDescriptor.GetValue(mDataSource(mDataGridView.SelectedRows(i).Index)) - myFactor, myDescriptor.PropertyType))
+                                myDescriptor.SetValue(mDataSource(mDataGridView.SelectedRows(i).Index), Convert.ChangeType(myDescriptor.GetValue(mDataSource(mDataGridView.SelectedRows(i).Index)) - myFactor, If(Nullable.GetUnderlyingType(myDescriptor.PropertyType), myDescriptor.PropertyType)))
                             Catch ex As Exception
 
                             End Try
@@ -537,9 +539,9 @@ Public Class DataGridViewCommands
                         Next
                     Case "/"
                         For i As Integer = 0 To mDataGridView.SelectedRows.Count - 1
-                            myStatus.DisplayText("Endrer rad " & i + 1 & " av " & mDataGridView.SelectedRows.Count - 1)
+                            myStatus.DisplayText("Endrer rad " & i + 1 & " av " & mDataGridView.SelectedRows.Count)
                             Try
-                                myDescriptor.SetValue(mDataSource(mDataGridView.SelectedRows(i).Index), Convert.ChangeType(myDescriptor.GetValue(mDataSource(mDataGridView.SelectedRows(i).Index)) / myFactor, myDescriptor.PropertyType))
+                                myDescriptor.SetValue(mDataSource(mDataGridView.SelectedRows(i).Index), Convert.ChangeType(myDescriptor.GetValue(mDataSource(mDataGridView.SelectedRows(i).Index)) / myFactor, If(Nullable.GetUnderlyingType(myDescriptor.PropertyType), myDescriptor.PropertyType)))
                             Catch ex As Exception
 
                             End Try
@@ -547,9 +549,9 @@ Public Class DataGridViewCommands
                         Next
                     Case Else
                         For i As Integer = 0 To mDataGridView.SelectedRows.Count - 1
-                            myStatus.DisplayText("Endrer rad " & i + 1 & " av " & mDataGridView.SelectedRows.Count - 1)
+                            myStatus.DisplayText("Endrer rad " & i + 1 & " av " & mDataGridView.SelectedRows.Count)
                             Try
-                                myDescriptor.SetValue(mDataSource(mDataGridView.SelectedRows(i).Index), Convert.ChangeType(myDescriptor.GetValue(mDataSource(mDataGridView.SelectedRows(i).Index)) * myFactor, myDescriptor.PropertyType))
+                                myDescriptor.SetValue(mDataSource(mDataGridView.SelectedRows(i).Index), Convert.ChangeType(myDescriptor.GetValue(mDataSource(mDataGridView.SelectedRows(i).Index)) * myFactor, If(Nullable.GetUnderlyingType(myDescriptor.PropertyType), myDescriptor.PropertyType)))
                             Catch ex As Exception
 
                             End Try
@@ -711,7 +713,7 @@ Public Class DataGridViewCommands
             ' DataMember is set. Members of this list are called late-bound throughout the class.
             mDataSource = myCurrencyManager.List
         End If
-        mDataSourceType = mDataSource.GetType
+        mDataSourceType = If(mDataSource Is Nothing, GetType(Object), mDataSource.GetType)
         ' HitTest returns -1 for the column when the click is outside the cells or on the row
         ' headers. It returns -1 for the row on the column headers. Later code checks for 0 or
         ' more before using these indexes.
@@ -732,6 +734,9 @@ Public Class DataGridViewCommands
             Items(20).Visible = False
             If mRightClickColumnIndex >= 0 Then
                 Items.Item("Sum").Enabled = True
+                Items.Item("StopInColumn").Enabled = True
+                mColumnStop = mDataGridView.ColumnStops.Find(Function(value As DataGridViewRemap.DataGridViewRemapColumnStop) value.PropertyName = mDataGridView.Columns(mRightClickColumnIndex).DataPropertyName)
+                Items.Item("StopInColumn").Text = If(mColumnStop Is Nothing, "Stopp i ", "Ikke stopp i ") & mDataGridView.Columns(mRightClickColumnIndex).HeaderText
                 If mDataGridView.Columns(mRightClickColumnIndex).Tag = 1 Then
                     Items.Item("Sum").Text = "Ta vekk summering av " & mDataGridView.Columns(mRightClickColumnIndex).HeaderText
                 Else
@@ -739,6 +744,8 @@ Public Class DataGridViewCommands
                 End If
             Else
                 Items.Item("Sum").Enabled = False
+                Items.Item("StopInColumn").Enabled = False
+                Items.Item("StopInColumn").Text = "Stopp i kolonne"
             End If
         Else
             For i As Integer = 0 To 13
