@@ -197,12 +197,12 @@ Public Class DataGridViewFilter
             If String.IsNullOrEmpty(TextBox1.Text) Then
                 Dim l As New List(Of String)
                 For Each v In mCM.List
-                    If Not l.Contains(td.GetValue(v).ToString) Then
+                    If Not l.Contains(Convert.ToString(td.GetValue(v))) Then
                         ' Collection stops once 82 distinct values are held and another new one
                         ' turns up. Because the test below is < 82, exactly 82 distinct values
                         ' also gets the warning, so the picker appears only for up to 81 values.
                         If l.Count = 82 Then Exit For
-                        l.Add(td.GetValue(v).ToString)
+                        l.Add(Convert.ToString(td.GetValue(v)))
                     End If
                 Next
                 If l.Count < 82 Then
