@@ -395,7 +395,7 @@ Public Class DataGridViewMaker
                         Dim sc As PELLANOR.iSmartList = TryCast(System.Windows.Forms.ListBindingHelper.GetList(dgv.DataSource, dgv.DataMember), PELLANOR.iSmartList)
 
                         Dim readonlylist As Integer = -1
-                        If sc.EditableLists IsNot Nothing Then sc.EditableLists.TryGetValue(property1.Name, readonlylist)
+                        If sc.EditableLists IsNot Nothing AndAlso Not sc.EditableLists.TryGetValue(property1.Name, readonlylist) Then readonlylist = -1
                         ' An EditableLists entry overrides the attribute: above 0 allows delete, 0
                         ' forbids it, and a missing entry (-1) falls back to Not attrib.Readonly.
                         ' Adding also needs Editable. Editing depends only on Editable.
