@@ -14,7 +14,8 @@ Public Class DataGridViewPasswordCell
     End Property
 
     Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
-        MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+        ' The editor is loaded with the stored value, not the asterisks shown in the cell.
+        MyBase.InitializeEditingControl(rowIndex, If(GetValue(rowIndex), String.Empty).ToString(), dataGridViewCellStyle)
         ' Mono's text box cell puts in its own text box as the editor (see MonoRuntime).
         CType(DataGridView.EditingControl, TextBox).PasswordChar = "*"c
     End Sub
