@@ -51,7 +51,7 @@ Public Class FlagsEnumForm
 		If chk.Checked Then
 			mValue = mValue Or chk.Tag
 		Else
-			mValue = mValue Xor chk.Tag
+			mValue = mValue And Not chk.Tag
 		End If
 	End Sub
 End Class
