@@ -70,13 +70,16 @@ Public Class GenericDataGridForm
                 If TypeOf col Is DataGridViewImageColumn Then
                     ' Drag and drop is enabled only when an image column maps to a real item
                     ' property; with several image columns, the last one wins.
-                    mImageProperty = ListBindingHelper _
+                    Dim prop As ComponentModel.PropertyDescriptor = ListBindingHelper _
                             .GetListItemProperties(DataGridView1.DataSource, DataGridView1.DataMember, Nothing) _
                             .Find(col.DataPropertyName, True)
-                    If mImageProperty IsNot Nothing Then
+                    If prop IsNot Nothing Then
                         DataGridView1.AllowDrop = True
-                        AddHandler DataGridView1.DragEnter, AddressOf DataGridView1_DragEnter
-                        AddHandler DataGridView1.DragDrop, AddressOf DataGridView1_DragDrop
+                        If mImageProperty Is Nothing Then
+                            AddHandler DataGridView1.DragEnter, AddressOf DataGridView1_DragEnter
+                            AddHandler DataGridView1.DragDrop, AddressOf DataGridView1_DragDrop
+                        End If
+                        mImageProperty = prop
                     End If
                 End If
             Next
@@ -232,7 +235,7 @@ Public Class GenericDataGridForm
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        If DataGridView1.CurrentRow IsNot Nothing Then
+        If DataGridView1.CurrentRow IsNot Nothing AndAlso Not DataGridView1.CurrentRow.IsNewRow Then
             ' Assumes the grid row index matches the item's index in mItems.
             RaiseEvent CommandButtonPressed(mItems(DataGridView1.CurrentRow.Index))
 
