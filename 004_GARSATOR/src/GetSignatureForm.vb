@@ -74,6 +74,8 @@ Public Class GetSignatureForm
                 Button2.Visible = False
             Else
                 If HookUpObsanor() = False Then
+                    mObsanor.dispose()
+                    mObsanor = Nothing
                     MessageBox.Show("Signaturplaten feilet... Prøv å start på nytt eller kontakt systemansvarlig...")
                     ' A pad that is found but cannot be opened ends the dialog after the message.
                     Me.Close()
