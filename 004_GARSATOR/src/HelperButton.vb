@@ -66,6 +66,7 @@ Public Class HelperButton
         MyBase.OnSizeChanged(e)
 
         ' The font size follows the button height. A 40 px button gets a 32-point "i".
+        If mFont IsNot Nothing Then mFont.Dispose()
         mFont = New Font("Times New Roman", Me.Size.Height * 0.8F, FontStyle.Bold Or FontStyle.Italic)
     End Sub
 
@@ -81,6 +82,8 @@ Public Class HelperButton
         pevent.Graphics.DrawString("i", mFont, Brushes.White, Me.ClientRectangle, mStringFormat)
         ' The region clips the button to the circle, so the corners neither paint nor take clicks.
         Me.Region = New Region(mGpCircle)
+        p.Dispose()
+        mGpCircle.Dispose()
     End Sub
 
 #End Region
