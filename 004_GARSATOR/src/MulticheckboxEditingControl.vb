@@ -103,13 +103,13 @@ Public Class MultiCheckboxEditingControl
     End Property
 
     Protected Sub OnCheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
-        ' The value is rebuilt by adding the checked members, for example 1 + 4 = 5. The result
-        ' matches Or only when no two members share bits.
+        ' The value is rebuilt by combining the checked members with Or, for example 1 Or 4 = 5.
+        ' Bits shared by several members are counted once.
         Value = 0
 
         For i = 0 To MyBase.Items.Count - 1
             If CheckBoxItems(i).Checked Then
-                Me.Value = Me.Value + MyBase.Items(i)
+                Me.Value = Me.Value Or MyBase.Items(i)
             End If
         Next
         mValueIsChanged = True
