@@ -75,6 +75,9 @@ Public Class NewItemCombobox
             mItemType = DataSource.GetType().GetGenericArguments(0)
             mDisplayProperty = DataSource.GetItemProperties(Nothing).Find(Me.DisplayMember, True)
         End If
+        mNewItem = Nothing
+        mZeroItem = Nothing
+        RemoveHandler SelectedIndexChanged, AddressOf NewItemCombobox_SelectedIndexChanged
         MakeZeroAndNewItems()
         MyBase.OnDataSourceChanged(e)
     End Sub
@@ -153,7 +156,7 @@ Public Class NewItemCombobox
     End Sub
 
     ''' <summary>
-    ''' Each placeholder object is created and inserted only once. Later calls only update its
+    ''' Each placeholder object is created and inserted only once per data source. Later calls only update its
     ''' text, so repeated calls do not add duplicate entries or attach the handler twice.
     ''' </summary>
     Private Sub MakeZeroAndNewItems()
