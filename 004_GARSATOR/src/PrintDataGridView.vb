@@ -125,13 +125,18 @@ Public Class PrintDataGridView
         ReDim mSums(mDataGridView.Columns.Count)
         ' The preview controller renders pages to images instead of sending them to the printer.
         Dim PreviewController As New PreviewPrintController
+        Dim OldController As PrintController = PrintDocument.PrintController
         PrintDocument.PrintController = PreviewController
         If Not PrintDocument.PrinterSettings.IsValid Then
             ' A Nothing printer name selects the default printer, which is enough to lay out the
             ' preview pages.
             PrintDocument.PrinterSettings.PrinterName = Nothing
         End If
-        PrintDocument.Print()
+        Try
+            PrintDocument.Print()
+        Finally
+            PrintDocument.PrintController = OldController
+        End Try
         ' GetTempFileName creates an empty file. Save overwrites it only when pages were produced.
         Dim TempFileName As String = IO.Path.GetTempFileName
         Dim PreviewInfo() As PreviewPageInfo = PreviewController.GetPreviewPageInfo
@@ -145,7 +150,11 @@ Public Class PrintDataGridView
                 Doc.DrawImage(PreviewInfo(I).Image, Doc.PageRectangle)
             Next
             Doc.Save(TempFileName)
+            Doc.Dispose()
         End If
+        For Each P As PreviewPageInfo In PreviewInfo
+            P.Image.Dispose()
+        Next
         Dim Files(0) As PELLANOR.SimpleMapi.FileInfo
         Files(0).FileName = PrintDocument.DocumentName & ".pdf"
         ' DocumentName may hold characters not allowed in file names. This name is only the
@@ -376,7 +385,7 @@ Public Class PrintDataGridView
                                         ' labelled with its Name.
                                         Dim ThisAttr As PCKAttribute = mSubLevels(mDataGridView.Columns(I))(K).Attributes(GetType(PCKAttribute))
                                         If ThisAttr IsNot Nothing Then
-                                            Values &= ThisAttr.Name & ": " & mSubLevels(mDataGridView.Columns(I))(K).GetValue(Obj).ToString & "   "
+                                            Values &= ThisAttr.Name & ": " & Convert.ToString(mSubLevels(mDataGridView.Columns(I))(K).GetValue(Obj)) & "   "
                                         End If
                                     Next
                                     If mCurrentLine Mod 2 Then
@@ -406,6 +415,7 @@ Public Class PrintDataGridView
             CurrentLeft = 0
             CurrentTop += 5
             For I As Integer = 0 To mDataGridView.ColumnCount - 1
+                If TypeOf mDataGridView.Columns(I) Is DataGridViewButtonColumn Then Continue For
                 Dim currentAlignment As StringFormat
                 Select Case mDataGridView.Columns(I).InheritedStyle.Alignment
                     Case DataGridViewContentAlignment.BottomRight, DataGridViewContentAlignment.MiddleRight, DataGridViewContentAlignment.TopRight
@@ -429,5 +439,10 @@ Public Class PrintDataGridView
                 e.Graphics.DrawLine(Pens.Black, 0, CurrentTop + 20, CurrentLeft, CurrentTop + 20)
             End If
         End If
+        HeaderFont.Dispose()
+        FooterFont.Dispose()
+        LeftAlignment.Dispose()
+        RightAlignment.Dispose()
+        CenterAlignment.Dispose()
     End Sub
 End Class
