@@ -153,7 +153,9 @@ Public Class SmartSearch(Of T)
     Private Sub SmartSearch_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
         If Not (Me.ActiveControl Is Me.DataGridViewFilter1) Then
             Me.DataGridViewFilter1.TextBox1.Select()
-            SendKeys.Send(e.KeyChar)
+            Dim KeyText As String = e.KeyChar
+            If "+^%~(){}".IndexOf(e.KeyChar) >= 0 Then KeyText = "{" & e.KeyChar & "}"
+            SendKeys.Send(KeyText)
         End If
     End Sub
 
@@ -202,6 +204,7 @@ Public Class SmartSearch(Of T)
                 Me.MinimumSize = New System.Drawing.Size(Me.MinimumSize.Width + Me.Button2.Width - 75, Me.MinimumSize.Height)
             End If
         End If
+        g.Dispose()
         If Me.FilterString <> String.Empty Then
             Me.Text = Me.Text & " (" & Me.FilterString & ")"
         End If
