@@ -45,6 +45,10 @@ Public Class TabControl
   <DllImport("user32", EntryPoint:="GetGestureInfo", SetLastError:=True, CharSet:=System.Runtime.InteropServices.CharSet.Auto)>
   Private Shared Function GetGestureInfo(ByVal hGestureInfo As IntPtr, ByRef pGestureInfo As GESTUREINFO) As Boolean
   End Function
+
+  <DllImport("user32", EntryPoint:="CloseGestureInfoHandle", SetLastError:=True)>
+  Private Shared Function CloseGestureInfoHandle(ByVal hGestureInfo As IntPtr) As Boolean
+  End Function
 #End Region
   Private Const WM_Create As Integer = &H1
   Private Const WM_PARENTNOTIFY As Integer = &H210
@@ -96,9 +100,7 @@ Public Class TabControl
               Case &H6
               Case &H1
                 start = gi.ptsLocation
-              Case &H0
-                handled = True
-              Case &H2
+              Case &H0, &H2
                 ' Resetting start.x after raising Pan means one gesture raises at most one Pan.
                 If (start.x = 0) = False Then
                   ' Moving from x 100 to x 450 gives 350, which passes the 300 threshold and
@@ -121,6 +123,7 @@ Public Class TabControl
         ' Handled gestures return without calling the base WndProc; every other message reaches
         ' it.
         If handled Then
+          CloseGestureInfoHandle(m.LParam)
           m.Result = IntPtr.Zero
           Return
         End If
@@ -142,6 +145,7 @@ Public Class TabControl
           If UPDown Is Nothing = False Then UPDown.ReleaseHandle()
           UPDown = New NativeUpDown
           UPDown.AssignHandle(m.LParam)
+          If Not Scroller Is Nothing Then Scroller.Dispose()
           Scroller = New TabScroller
           ' The scroller is reparented natively rather than added to Controls, so it sits over the
           ' tab strip.
@@ -160,6 +164,9 @@ Public Class TabControl
     ' Release the subclassed up-down so it does not outlive this control.
     If disposing AndAlso Not UPDown Is Nothing Then
       UPDown.ReleaseHandle()
+    End If
+    If disposing AndAlso Not Scroller Is Nothing Then
+      Scroller.Dispose()
     End If
     MyBase.Dispose(disposing)
   End Sub
