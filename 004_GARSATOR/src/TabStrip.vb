@@ -33,7 +33,8 @@ Public Class TabStrip
 #End Region
 #Region " Eventhandlers "
   Private Sub TabStrip_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseClick
-    For i As Integer = 0 To mTabs.Count - 1
+    If mRectangels Is Nothing Then Return
+    For i As Integer = 0 To Math.Min(mTabs.Count, mRectangels.Length) - 1
       ' Uses the rectangles stored by the last paint, so hit-testing matches what was drawn.
       If mRectangels(i).Contains(e.Location) Then
         Me.SelectedIndex = i
@@ -67,8 +68,8 @@ Public Class TabStrip
       For i As Integer = mTabs.Count - 1 To mSelectedIndex + 1 Step -1
         DrawTab(e.Graphics, mRectangels(i), 4, SystemColors.ControlDark, SystemColors.Control, SystemColors.ControlDarkDark, mTabs(i))
       Next
-      ' Min keeps the start index inside the list when SelectedIndex is past the end.
-      For i As Integer = Math.Min(mSelectedIndex, mTabs.Count) - 1 To 0 Step -1
+      ' Min keeps the last index inside the list when SelectedIndex is past the end.
+      For i As Integer = 0 To Math.Min(mSelectedIndex, mTabs.Count) - 1
         DrawTab(e.Graphics, mRectangels(i), 4, SystemColors.ControlDark, SystemColors.Control, SystemColors.ControlDarkDark, mTabs(i))
       Next
       If mSelectedIndex >= 0 AndAlso mSelectedIndex < mTabs.Count Then DrawTab(e.Graphics, mRectangels(mSelectedIndex), 4, SystemColors.Control, SystemColors.Window, SystemColors.ControlDarkDark, mTabs(mSelectedIndex))
@@ -86,8 +87,12 @@ Public Class TabStrip
     ' The gradient is anchored at y 0, which lines up because every tab starts at top 0.
     Dim mBrush As New Drawing2D.LinearGradientBrush(New Rectangle(0, 0, CInt(rec.Width), CInt(rec.Height)), LightColor, DarkColor, Drawing2D.LinearGradientMode.Vertical)
     g.FillPath(mBrush, mPath)
-    g.DrawPath(New Pen(BorderColor), mPath)
+    Dim mPen As New Pen(BorderColor)
+    g.DrawPath(mPen, mPath)
     g.DrawString(Text, Me.Font, Brushes.Black, New RectangleF(rec.Left + rec.Height, rec.Top + 2, rec.Width - rec.Height - rad, rec.Height - 4))
+    mPen.Dispose()
+    mBrush.Dispose()
+    mPath.Dispose()
   End Sub
   Private Sub mTabs_ListChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ListChangedEventArgs) Handles mTabs.ListChanged
     Me.Invalidate()
