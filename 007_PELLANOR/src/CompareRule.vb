@@ -27,6 +27,7 @@ Public Class CompareRule(Of T)
         Me.mProp = Prop
         Me.mProp2 = Prop2
         Me.mCompare = Compare
+        Me.mOperation = Operation
         ' Each call overwrites miComparable with the item's Prop2 value before comparing, so
         ' the rule's state changes per item.
         Me.mValidFunction = AddressOf ValidValueComparePropery
@@ -40,12 +41,13 @@ Public Class CompareRule(Of T)
     Public Sub New(operation As FilterOperation, prop As ComponentModel.PropertyDescriptor, list As List(Of T))
         Me.mProp = prop
         Me.mList = list
+        Me.mOperation = operation
         Me.mValidFunction = AddressOf ValidHasDuplicate
     End Sub
 
     ''' <summary>
-    ''' Deviation rule between two properties of the same item. Value types other than Boolean
-    ''' are compared as a percentage difference against Factor. Other comparable types pass when
+    ''' Deviation rule between two properties of the same item. Numeric value types are
+    ''' compared as a percentage difference against Factor. Other comparable types pass when
     ''' the two values differ.
     ''' </summary>
     Public Sub New(Operation As FilterOperation, Prop2 As ComponentModel.PropertyDescriptor, Prop As ComponentModel.PropertyDescriptor, Factor As Decimal)
@@ -54,7 +56,9 @@ Public Class CompareRule(Of T)
         Me.mProp = Prop
         Me.mProp2 = Prop2
         Me.mFactor = Factor
-        If Me.mProp.PropertyType.IsValueType AndAlso Me.mProp.PropertyType IsNot GetType(Boolean) Then
+        Me.mOperation = Operation
+        Dim valueCode As TypeCode = Type.GetTypeCode(If(Nullable.GetUnderlyingType(Prop.PropertyType), Prop.PropertyType))
+        If Me.mProp.PropertyType.IsValueType AndAlso Me.mProp.PropertyType IsNot GetType(Boolean) AndAlso valueCode >= TypeCode.Boolean AndAlso valueCode <= TypeCode.Decimal AndAlso valueCode <> TypeCode.Char Then
             Me.mValidFunction = AddressOf ValidValuePropery
         ElseIf GetType(IComparable).IsAssignableFrom(Prop.PropertyType) Then
             Me.mValidFunction = AddressOf ValidProperty
@@ -128,7 +132,7 @@ Public Class CompareRule(Of T)
                 Try
                     ' Parse failures are rethrown as FormatException naming the property type,
                     ' so callers catch one exception type for any bad input.
-                    Me.miComparable = CType([Enum].Parse(Prop.PropertyType, Value), IComparable)
+                    Me.miComparable = CType([Enum].Parse(nominalType, Value), IComparable)
                 Catch ex As Exception
                     Throw New FormatException("Kunne ikke konvertere '" & Value & "' til en gyldig " & Prop.PropertyType.Name)
                 End Try
@@ -168,7 +172,7 @@ Public Class CompareRule(Of T)
             ' The item itself is skipped by reference, so an entry never counts as its own
             ' duplicate.
             If Not ReferenceEquals(thisItem, item) Then
-                If itemValue.CompareTo(Me.mProp.GetValue(thisItem)) = 0 Then
+                If If(itemValue Is Nothing, Me.mProp.GetValue(thisItem) Is Nothing, itemValue.CompareTo(Me.mProp.GetValue(thisItem)) = 0) Then
                     Return True
                 End If
             End If
@@ -196,7 +200,7 @@ Public Class CompareRule(Of T)
     End Function
 
     Private Function ValidProperty(item As T) As Boolean
-        If CType(mProp.GetValue(item), IComparable).CompareTo(Me.mProp2.GetValue(item)) = 0 Then
+        If If(mProp.GetValue(item) Is Nothing, Me.mProp2.GetValue(item) Is Nothing, CType(mProp.GetValue(item), IComparable).CompareTo(Me.mProp2.GetValue(item)) = 0) Then
             Return False
         End If
         Return True
@@ -270,13 +274,13 @@ Public Class CompareRule(Of T)
                     Return False
                 End If
             Case 6, 8
-                If value.ToString.ToLower.Contains(Me.miComparable.ToString.ToLower) Then
+                If value.ToString.ToLower.Contains(Me.mDateTime.ToString.ToLower) Then
                     Return True
                 Else
                     Return False
                 End If
             Case 7
-                If value.ToString.ToLower.Contains(Me.miComparable.ToString.ToLower) Then
+                If value.ToString.ToLower.Contains(Me.mDateTime.ToString.ToLower) Then
                     Return False
                 Else
                     Return True
@@ -300,13 +304,13 @@ Public Class CompareRule(Of T)
                     Return False
                 End If
             Case 1
-                If value.CompareTo(Me.miComparable) = -1 Then
+                If Math.Sign(value.CompareTo(Me.miComparable)) = -1 Then
                     Return False
                 Else
                     Return True
                 End If
             Case 2
-                If value.CompareTo(Me.miComparable) = 1 Then
+                If Math.Sign(value.CompareTo(Me.miComparable)) = 1 Then
                     Return False
                 Else
                     Return True
@@ -318,13 +322,13 @@ Public Class CompareRule(Of T)
                     Return True
                 End If
             Case 4
-                If value.CompareTo(Me.miComparable) = 1 Then
+                If Math.Sign(value.CompareTo(Me.miComparable)) = 1 Then
                     Return True
                 Else
                     Return False
                 End If
             Case 5
-                If value.CompareTo(Me.miComparable) = -1 Then
+                If Math.Sign(value.CompareTo(Me.miComparable)) = -1 Then
                     Return True
                 Else
                     Return False
