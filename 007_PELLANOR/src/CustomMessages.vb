@@ -74,9 +74,11 @@ Public Class CustomMessages
         mMessages = New Dictionary(Of Integer, Message)
         Dim Connection As New SqlClient.SqlConnection(Database.CurrentDatabase)
         Connection.Open()
+        Dim r As SqlClient.SqlDataReader = Nothing
+        Try
         Dim Command As System.Data.SqlClient.SqlCommand = Connection.CreateCommand
         Command.CommandText = "select CustomMessageNo, Message, Object, Standard from CustomMessages"
-        Dim r As SqlClient.SqlDataReader = Command.ExecuteReader
+        r = Command.ExecuteReader
 
         If r.HasRows Then
             While r.Read
@@ -86,12 +88,15 @@ Public Class CustomMessages
             End While
         End If
 
-        r.Close()
-        Connection.Close()
+        Finally
+            If r IsNot Nothing Then r.Close()
+            Connection.Close()
+        End Try
     End Sub
     Public Shared Sub Save()
         Dim Connection As New SqlClient.SqlConnection(Database.CurrentDatabase)
         Connection.Open()
+        Try
         Dim Command As SqlCommand = Connection.CreateCommand
         ' The parameters are created once and reused for every row; only their values change.
         Command.Parameters.Add("CustomMessageNo", Data.SqlDbType.Int)
@@ -119,7 +124,9 @@ Public Class CustomMessages
                 Command.ExecuteNonQuery()
             End If
         Next
-        Connection.Close()
+        Finally
+            Connection.Close()
+        End Try
     End Sub
     Protected Shared Function IsNull(ByVal Field As Object, ByVal Value As Object) As Object
         If IsDBNull(Field) Then
