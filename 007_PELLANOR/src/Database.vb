@@ -116,7 +116,10 @@ Public Class Database
                           "exec(@sql) end"
         sc.Open()
         Dim OldNumber As Int32 = Cmd.ExecuteScalar
-        If NewNumber < OldNumber Then Return False
+        If NewNumber < OldNumber Then
+            sc.Close()
+            Return False
+        End If
         Cmd.CommandText = "dbcc checkident (@table, reseed, @NewNumber)"
         Try
             Cmd.ExecuteNonQuery()
@@ -253,6 +256,10 @@ Public Class Database
         End Sub
         Public Sub RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs)
             mTransferringBackup = False
+            If BackupEmail = String.Empty AndAlso e.Error Is Nothing AndAlso Not e.Cancelled Then
+                If Result IsNot Nothing Then Result.Invoke(False, e.Result)
+                Exit Sub
+            End If
             If e.Cancelled Then
                 Email.SendEmail(False, LicenceNo, SMTPSender, SMTPSenderName, BackupEmail, String.Empty, String.Empty, "Backup avbrutt (" & LicenceNo & " " & LicenceName & ")", "Sending av backup ble avbrutt av bruker...")
                 If Result IsNot Nothing Then Result.Invoke(False, "Avbrutt")
@@ -297,12 +304,14 @@ Public Class Database
         Dim TempFile As String = Path.GetTempFileName()
         Dim ts As New FileStream(TempFile, FileMode.Append)
         Dim ms As New BinaryWriter(ts)
-        Dim dr As SqlDataReader = cmd.ExecuteReader(CommandBehavior.SequentialAccess)
+        Dim dr As SqlDataReader = Nothing
         Dim BufferLen As Integer = 1000
         Dim Buffer(BufferLen - 1) As Byte
         Dim Fraadress As Long
         Dim MeldLength As Long
         Dim ChunkSize As Long
+        Try
+            dr = cmd.ExecuteReader(CommandBehavior.SequentialAccess)
         Do While dr.Read
             MeldLength = dr.GetBytes(0, 0, Nothing, 0, 0)
             ChunkSize = dr.GetBytes(0, Fraadress, Buffer, 0, BufferLen)
@@ -329,6 +338,14 @@ Public Class Database
             ms.Dispose()
             ts.Dispose()
         Loop
+        Catch
+            ms.Dispose()
+            ts.Dispose()
+            If dr IsNot Nothing Then dr.Close()
+            dbc.Close()
+            File.Delete(TempFile)
+            Throw
+        End Try
         dr.Close()
         dbc.Close()
         If MeldLength = 0 Then
@@ -403,9 +420,11 @@ Public Class Database
             Dim BlockSize As Long = Zip.Read(UploadBuffer, 0, BufferSize)
             Dim TotOver As Long = 0
             Dim Retries As Integer = 0
+            Dim Retrying As Boolean
             Do
                 Worker.ReportProgress(0, "Laster opp backup til FTP... " & (Zip.Length / 1024 / 1024).ToString("0.0") & "Mb")
                 Dim uplf As IO.Stream
+                Retrying = False
                 Try
                     If TotOver > 0 Then
                         Dim ExistingLength As Long = FTP.FileSize(TempFileName)
@@ -471,10 +490,13 @@ Public Class Database
                         System.Threading.Thread.Sleep(1000)
                     Next
                     Retries += 1
+                    Retrying = True
                 Finally
                     FTP.CloseStream()
-                    Zip.Dispose()
-                    File.Delete(TempZip)
+                    If Not Retrying Then
+                        Zip.Dispose()
+                        File.Delete(TempZip)
+                    End If
                 End Try
             Loop
         End If
@@ -573,6 +595,7 @@ Public Class Database
     End Function
     Public Shared Sub CopyDatabase(Source As String, Destination As String, logo As Image)
         Dim sc As New SqlConnection(CurrentDatabase)
+        Try
         sc.Open()
         Dim sql As SqlClient.SqlCommand = sc.CreateCommand
         sql.Parameters.AddWithValue("Source", Source)
@@ -622,7 +645,9 @@ Public Class Database
         End If
         sql.Parameters("Logo").Value = ms.ToArray
         sql.ExecuteNonQuery()
-        sc.Close()
+        Finally
+            sc.Close()
+        End Try
     End Sub
 
     Public Shared Event StatusChanged(ByVal Status As String)
@@ -730,7 +755,10 @@ Public Class Database
         cmd.CommandText = "select dbid from sysdatabases where name=@name"
         dbc.Open()
         If cmd.ExecuteScalar = 0 Then
-            If Regex.IsMatch(DataBase, "[^a-zA-Z0-9_]") Then Throw New ArgumentException("Database navn kan kun inneholde bokstaver, tall og _")
+            If Regex.IsMatch(DataBase, "[^a-zA-Z0-9_]") Then
+                dbc.Close()
+                Throw New ArgumentException("Database navn kan kun inneholde bokstaver, tall og _")
+            End If
             cmd.CommandText = "Create Database " & DataBase & ";ALTER DATABASE " & DataBase & " SET AUTO_CLOSE OFF"
             cmd.ExecuteNonQuery()
         End If
@@ -762,7 +790,7 @@ Public Class Database
         Get
             Dim Parts() As String = Split(ConnectionString, ";")
             For Each Item As String In Parts
-                If UCase(Split(Item, "=")(0)) = "PASSWORD" Then Return Split(Item, "=")(1)
+                If UCase(Split(Item, "=")(0)) = "PASSWORD" Then Return Split(Item, "=", 2)(1)
             Next
             Return String.Empty
         End Get
@@ -1045,6 +1073,7 @@ Public Class Database
     End Sub
     Public Shared Sub UpdateTable(ByVal Table As String, ByVal ColumnDef() As ColumnDef)
         Dim SQL As New SqlConnection(CurrentDatabase)
+        Try
         SQL.Open()
         Dim Cmd As SqlClient.SqlCommand = SQL.CreateCommand
         Cmd.CommandTimeout = 300
@@ -1092,8 +1121,10 @@ Public Class Database
                     If rd.Read Then
                         ActualColumnId = rd.GetInt32(0)
                         Select Case rd.GetString(1)
-                            Case "varchar", "nvarchar", "char", "nchar", "binary", "varbinary"
+                            Case "varchar", "char", "binary", "varbinary"
                                 ActualType = String.Format("{0}({1})", rd.GetString(1), If(rd.GetInt16(4) = -1, "max", rd.GetInt16(4)))
+                            Case "nvarchar", "nchar"
+                                ActualType = String.Format("{0}({1})", rd.GetString(1), If(rd.GetInt16(4) = -1, "max", rd.GetInt16(4) \ 2))
                             Case "decimal"
                                 ActualType = String.Format("{0}({1},{2})", rd.GetString(1), rd.GetByte(2), rd.GetByte(3))
                             Case Else
@@ -1181,7 +1212,9 @@ Public Class Database
                 End If
             Next
         End If
-        SQL.Close()
+        Finally
+            SQL.Close()
+        End Try
     End Sub
     Public Shared Function CompareVersion(ByVal Version1 As Version, ByVal Version2 As Version) As Integer
         If Version1.Major > Version2.Major Then
