@@ -43,16 +43,19 @@ Public Class Ean
             oGraphic.DrawLine(Drawing.Pens.Black, 99, 0, 99, Height - 10)
             oGraphic.DrawLine(Drawing.Pens.Black, 101, 0, 101, Height - 10)
 
-            If scale > 1 Then
-                oGraphic.DrawString(Code(0), New Font("Arial", 10), Drawing.Brushes.Black, -3, Height - 15)
-                oGraphic.DrawString(Code.Substring(1, 6), New Font("Arial", 10), Drawing.Brushes.Black, 7, Height - 15)
-                oGraphic.DrawString(Code.Substring(7, 6), New Font("Arial", 10), Drawing.Brushes.Black, 53, Height - 15)
-            Else
-                oGraphic.DrawString(Code(0), New Font("Arial", 10), Drawing.Brushes.Black, -2, Height - 15)
-                oGraphic.DrawString(Code.Substring(1, 6), New Font("Arial", 10), Drawing.Brushes.Black, 9, Height - 15)
-                oGraphic.DrawString(Code.Substring(7, 6), New Font("Arial", 10), Drawing.Brushes.Black, 55, Height - 15)
-                Barcode.SetResolution(100, 100)
-            End If
+            Using oFont As New Font("Arial", 10)
+                If scale > 1 Then
+                    oGraphic.DrawString(Code(0), oFont, Drawing.Brushes.Black, -3, Height - 15)
+                    oGraphic.DrawString(Code.Substring(1, 6), oFont, Drawing.Brushes.Black, 7, Height - 15)
+                    oGraphic.DrawString(Code.Substring(7, 6), oFont, Drawing.Brushes.Black, 53, Height - 15)
+                Else
+                    oGraphic.DrawString(Code(0), oFont, Drawing.Brushes.Black, -2, Height - 15)
+                    oGraphic.DrawString(Code.Substring(1, 6), oFont, Drawing.Brushes.Black, 9, Height - 15)
+                    oGraphic.DrawString(Code.Substring(7, 6), oFont, Drawing.Brushes.Black, 55, Height - 15)
+                    Barcode.SetResolution(100, 100)
+                End If
+            End Using
+            oGraphic.Dispose()
 
         End If
 
