@@ -30,6 +30,7 @@ Public Class Interleaved2of5
 				oGraphics.DrawLine(Pens.Black, i, 0, i, Height - 10)
 			End If
 		Next i
+		oGraphics.Dispose()
 		oBitmap.SetResolution(100, 100)
 		Return oBitmap
 
