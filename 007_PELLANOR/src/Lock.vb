@@ -36,11 +36,8 @@ Public Class Lock
 		If Me.mTimer IsNot Nothing Then
 			Me.mTimer.Stop()
 			' If a renewal is still running, wait so it finishes before the row is deleted.
-			If Not Monitor.TryEnter(Me.mTimer) Then
-				Thread.Sleep(1000)
-			Else
-				Monitor.Exit(Me.mTimer)
-			End If
+			Monitor.Enter(Me.mTimer)
+			Monitor.Exit(Me.mTimer)
 		End If
 
 		Using oSqlConnection = New SqlConnection(Database.CurrentDatabase)
@@ -87,6 +84,7 @@ Public Class Lock
 						RaiseEvent CouldNotRelock(Me, New EventArgs())
 					End If
 				Catch ex As Exception
+					RaiseEvent CouldNotRelock(Me, New EventArgs())
 				Finally
 					Monitor.Exit(sender)
 				End Try
