@@ -29,6 +29,7 @@ Public Class MyPropertyDescriptor
             If Me.mComponent.PropertyType Is [property].PropertyType Then i += 1
             If TypeOf Me.mComponent Is MyPropertyDescriptor Then
                 i += DirectCast(Me.mComponent, MyPropertyDescriptor).GetLevelsOf([property])
+                If [property].PropertyType Is [property].ComponentType Then i -= 1
             End If
         End If
         If [property].PropertyType Is [property].ComponentType Then i += 1
@@ -123,7 +124,7 @@ Public Class MyPropertyDescriptor
     End Sub
 
     Overrides Function CanResetValue([component] As Object) As Boolean
-        Return Me.mProperty.CanResetValue([component])
+        Return Me.mProperty.CanResetValue(If(Me.mComponent IsNot Nothing, Me.mComponent.GetValue([component]), [component]))
     End Function
 
     ''' <summary>
@@ -147,11 +148,11 @@ Public Class MyPropertyDescriptor
     End Property
 
     Overrides Sub ResetValue([component] As Object)
-        Me.mProperty.ResetValue([component])
+        Me.mProperty.ResetValue(If(Me.mComponent IsNot Nothing, Me.mComponent.GetValue([component]), [component]))
     End Sub
 
     Overrides Function ShouldSerializeValue([component] As Object) As Boolean
-        Return Me.mProperty.ShouldSerializeValue([component])
+        Return Me.mProperty.ShouldSerializeValue(If(Me.mComponent IsNot Nothing, Me.mComponent.GetValue([component]), [component]))
     End Function
 
     Overrides ReadOnly Property Attributes() As AttributeCollection
