@@ -200,6 +200,7 @@ Public Class SmartList(Of T)
             End If
         Catch ex As Exception
             DisposeTimer()
+            RaiseListChangedEvents = lRaiseListChangedEvents
             Throw
         End Try
         DisposeTimer()
@@ -403,7 +404,7 @@ Public Class SmartList(Of T)
             ' Equals and returns the first match.
             Dim ItemCount As Integer = Me.Count - 1
             For LinearIndex As Integer = 0 To ItemCount
-                If prop.GetValue(Me(LinearIndex)).Equals(key) Then
+                If Object.Equals(prop.GetValue(Me(LinearIndex)), key) Then
                     Return LinearIndex
                 End If
             Next
@@ -921,6 +922,7 @@ nextsort:
                 Catch ex As Exception
                     mIsChanged = True
                     DisposeTimer()
+                    Me.RaiseListChangedEvents = lraiselistchangedevents
                     Throw
                 End Try
                 DisposeTimer()

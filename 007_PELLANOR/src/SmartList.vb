@@ -186,6 +186,7 @@ Partial Public Class SmartList(Of T)
         Catch ex As Exception
             'Stop timer, since exception was raised
             DisposeTimer()
+            RaiseListChangedEvents = NewState
 
             'Throw exeption to any catch statement in outer code
             Throw
@@ -241,6 +242,7 @@ Partial Public Class SmartList(Of T)
         Catch ex As Exception
             'Stop timer, since exception was raised
             DisposeTimer()
+            RaiseListChangedEvents = NewState
             Throw
         End Try
         DisposeTimer()
@@ -292,6 +294,7 @@ Partial Public Class SmartList(Of T)
         Catch ex As Exception
             'Stop timer, since exception was raised
             DisposeTimer()
+            RaiseListChangedEvents = NewState
             Throw
         End Try
         DisposeTimer()
@@ -413,7 +416,7 @@ Partial Public Class SmartList(Of T)
             'The list is not sorted on that property, so search through all items
             For i As Integer = 0 To Count - 1
                 Dim rowValue As Object = prop.GetValue(Me(i))
-                If rowValue.Equals(key) Then Return i
+                If Object.Equals(rowValue, key) Then Return i
             Next
         End If
         ' The item was not found.
