@@ -90,7 +90,9 @@ Public Class FilterExpression
             End If
 
             For Each mExp As String In Split(mExpression, ";", vs)
-                If mExp(0) = vbCr Then
+                If mExp.Length = 0 Then
+                    al.Add(GlobalizedName & "=")
+                ElseIf mExp(0) = vbCr Then
                     al.Add(GlobalizedName & "=" & mExp.Substring(1))
                 ElseIf mExp(0) = "!" Then
                     al.Add(GlobalizedName & " ulik " & mExp.Substring(1))
@@ -164,7 +166,9 @@ Public Class FilterRule(Of T)
             'filterverdiene generert fil- eller tilstandsregelverdiene
             For Each val As String In Split(FilterExpression.Expression, ";", vs)
                 'filterverdi b; innhold;, bruk fil- eller tilstandsverdiene
-                If val(0) = vbCr Then
+                If val.Length = 0 Then
+                    mCompareRule.Add(New CompareRule(Of T)(FilterOperation.Or, CompareOperator.Equal, String.Empty, FilterExpression.PublicProperty))
+                ElseIf val(0) = vbCr Then
                     mCompareRule.Add(New CompareRule(Of T)(FilterOperation.Or, CompareOperator.Equal, val.Substring(1), FilterExpression.PublicProperty))
                 ElseIf val(0) = "!" Then
                     ' Filtrering med ulik annen egenskapsverdi.
@@ -187,17 +191,19 @@ Public Class FilterRule(Of T)
                     cmd.CommandText = val.Substring(1)
                     cn.Open()
                     Dim rd As SqlDataReader
+                    Dim startCount As Integer = mCompareRule.Count
                     Try
                         rd = cmd.ExecuteReader()
+                        While rd.Read()
+                            mCompareRule.Add(New CompareRule(Of T)(FilterOperation.Or, CompareOperator.Equal, rd(0).ToString(), FilterExpression.PublicProperty))
+                        End While
+                        rd.Close()
+                        cn.Close()
                     Catch ex As Exception
                         cn.Close()
                         Throw
                     End Try
-                    While rd.Read()
-                        mCompareRule.Add(New CompareRule(Of T)(FilterOperation.Or, CompareOperator.Equal, rd(0).ToString(), FilterExpression.PublicProperty))
-                    End While
-                    cn.Close()
-                    If mCompareRule.Count = 0 Then
+                    If mCompareRule.Count = startCount Then
                         Throw New FormatException("SQLsetning ga ingen resultater")
                     End If
                 ElseIf val(0) = "¤" Then
@@ -209,7 +215,7 @@ Public Class FilterRule(Of T)
                     End If
                     If bgvs.Length > 1 Then
                         'Komparativ verdi (<, >, >=, <= )
-                        Select Case bgvs(1).Substring(0, 1)
+                        Select Case Left(bgvs(1), 1)
                             Case "="
                                 mCompareRule.Add(New CompareRule(Of T)(FilterOperation.Or, CompareOperator.Equal, bgv, FilterExpression.PublicProperty))
                             Case "<"
