@@ -85,6 +85,7 @@ Public Class Tools
                 End If
                 ResizeImageAndReturnByteArray = ms.ToArray
             End Using
+            newBmp.Dispose()
         Else    'just save picture as it is
             Using ms As New System.IO.MemoryStream
                 If alwaysJpeg OrElse targetCodec Is Nothing Then
@@ -322,9 +323,9 @@ Public Class Tools
 
         Public Function ReplaceFieldCodes(ByVal value As String) As String
 
-            ' The greedy pattern spans from the first %% to the last %% on a line, so two codes on
-            ' one line form one match.
-            Return Regex.Replace(value, "%%.*%%", AddressOf ReplaceFieldCode)
+            ' The lazy pattern ends each match at the next %%, so two codes on one line form two
+            ' matches.
+            Return Regex.Replace(value, "%%.*?%%", AddressOf ReplaceFieldCode)
 
         End Function
 
@@ -332,7 +333,7 @@ Public Class Tools
 
             ' Field codes are replaced before date codes, so date codes inside field values are
             ' expanded too.
-            Return Tools.ReplaceDateCodes(Regex.Replace(value, "%%.*%%", AddressOf ReplaceFieldCode), fromDate)
+            Return Tools.ReplaceDateCodes(Regex.Replace(value, "%%.*?%%", AddressOf ReplaceFieldCode), fromDate)
 
         End Function
 
@@ -699,7 +700,7 @@ Public Class Tools
             ' Integer conversion rounds half to even. With width 80 and an 11-character value2,
             ' 34.5 becomes 34.
             Dim i As Int32 = lineLength / 2 - value2.Length / 2
-            Dim j As Int32 = value1.Length
+            Dim j As Int32 = sb.Length
             ' When value1 reaches the centre position, value2 follows it directly with no gap.
             If i < j Then
                 sb.Append(value2)
