@@ -142,13 +142,12 @@ Public Class mCash
         End Sub
 
         Public Sub Authenticate(client As IRestClient, request As IRestRequest) Implements IAuthenticator.Authenticate
-            '' Used for testing 
-            request.AddHeader("X-Testbed-Token", "<testbed-token>")
-
             ' The retry loops re-execute the same request object. Headers are added only on the
             ' first attempt, so retries neither duplicate them nor recompute the timestamp or
             ' signature.
             If request.Attempts = 0 Then
+                '' Used for testing 
+                request.AddHeader("X-Testbed-Token", "<testbed-token>")
                 request.AddHeader("Accept", "application/vnd.mcash.api.merchant.v1+json")
 
                 If mAuthentication = Authentication.Secret Then
