@@ -22,6 +22,11 @@ Public Class ArticleLabelForm
         ' With nothing selected, nothing is printed and the form stays open.
         If DataGridView1.SelectedRows.Count > 0 Then
             Dim printArticleLabels As New PrintArticleLabel()
+            Dim quantity As Integer
+            If Not Integer.TryParse(TextBox1.Text, quantity) Then
+                MsgBox("Ugyldig antall")
+                Exit Sub
+            End If
             ' Each selected row gets one label entry, and all entries share the quantity typed in
             ' TextBox1.
             For i As Integer = 0 To DataGridView1.SelectedRows.Count - 1
@@ -29,7 +34,7 @@ Public Class ArticleLabelForm
                 ' must keep the list's order.
                 printArticleLabels.ArticleLabels.Add(New ArticleLabel( _
                             mArticles(DataGridView1.SelectedRows(i).Index), _
-                            CInt(TextBox1.Text)))
+                            quantity))
 
             Next
             printArticleLabels.PrintLabels(Setup.SharedLabelPrinter, _
