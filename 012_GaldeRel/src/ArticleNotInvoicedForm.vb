@@ -111,14 +111,14 @@ Public Class ArticleNotInvoicedForm
                         If f.InvokeRequired Then
                             Dim pp As System.Reflection.PropertyInfo = f.GetType.GetProperty("WindowState")
                             Dim setMethod As System.Reflection.MethodInfo = pp.GetSetMethod
-                            Me.Invoke([Delegate].CreateDelegate(GetType(WindowStatePropertySetter), f, setMethod), New Object() {FormWindowState.Normal})
+                            f.Invoke([Delegate].CreateDelegate(GetType(WindowStatePropertySetter), f, setMethod), New Object() {FormWindowState.Normal})
                         Else
                             f.WindowState = FormWindowState.Normal
                         End If
                     End If
                 End If
                 If f.InvokeRequired Then
-                    Me.Invoke(New MethodInvoker(AddressOf f.BringMeToFront))
+                    f.Invoke(New MethodInvoker(AddressOf f.BringMeToFront))
                 Else
                     f.BringMeToFront()
                 End If
