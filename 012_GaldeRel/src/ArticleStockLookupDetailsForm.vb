@@ -40,6 +40,7 @@ Public Class ArticleStockLookupDetailsForm
             ' A failed open is only seen here. The shop gets an "Ikke kontakt!" row and the loop
             ' goes on to the next shop.
             If conn.State = ConnectionState.Open Then
+                Try
                 Dim Hittype As ArticleStockLookupDetail.HitTypeEnum = ArticleStockLookupDetail.HitTypeEnum.Ean
                 Dim c As SqlClient.SqlCommand = conn.CreateCommand
                 Dim ArticleId As Integer = 0
@@ -81,7 +82,13 @@ Public Class ArticleStockLookupDetailsForm
                     Else
                         l.Add(New ArticleStockLookupDetail(sl.Name, sl.Phone, "Oppslag feilet!", "", "", "", Nothing, Hittype))
                     End If
+                    dr.Close()
                 End If
+                Catch ex As Exception
+                    l.Add(New ArticleStockLookupDetail(sl.Name, sl.Phone, "Oppslag feilet!", "", "", "", Nothing, Nothing))
+                Finally
+                    conn.Dispose()
+                End Try
             Else
                 l.Add(New ArticleStockLookupDetail(sl.Name, sl.Phone, "Ikke kontakt!", "", "", "", Nothing, Nothing))
             End If
