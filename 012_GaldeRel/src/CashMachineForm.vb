@@ -95,6 +95,12 @@ Public Class CashMachineForm
         End If
     End Sub
 
+    Private Sub CashMachineForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        If mCashmachine IsNot Nothing Then
+            RemoveHandler mCashmachine.PropertyChanged, AddressOf mCashMachine_PropertyChanged
+        End If
+    End Sub
+
     Private Sub SafePayForm_Load(sender As Object, e As EventArgs) Handles Me.Load
         ' The Nothing test comes first so OrElse skips the member calls on a missing machine.
         If (mCashmachine Is Nothing) OrElse Not mCashmachine.Operational OrElse Not mCashmachine.IsOpen Then
