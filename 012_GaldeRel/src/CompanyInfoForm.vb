@@ -460,8 +460,9 @@ Public Class CompanyInfoForm
         If tb IsNot Nothing AndAlso tb.Tag IsNot Nothing Then
             Try
                 ' The Tag is passed on as is and converted to String by LookUp's parameter.
-                LookUp(tb.Tag)
-                TextBox1.Text = tb.Tag
+                Dim companyId As Object = tb.Tag
+                LookUp(companyId)
+                TextBox1.Text = companyId
             Catch ex As Exception
                 MessageBox.Show(ex.Message, "Feil...", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
