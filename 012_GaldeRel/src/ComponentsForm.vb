@@ -144,6 +144,7 @@ Public Class ComponentsForm
     End Sub
 
     Private Sub SearchArticle()
+        If Me.TextBox1.ReadOnly Then Return
         Using dlg As New SmartSearch(Of Article)
             dlg.Controls("DataGridView1").Tag = Me.Name
             dlg.ShowDialog()
