@@ -32,10 +32,10 @@ Public Class CreditNotesForm
         ' cash payment on an order before the cutoff, and vouchers used as a type -2 deposit
         ' payment before the cutoff. Dates are formatted with the invariant culture so the text
         ' does not change with the machine's regional settings.
-        mOrders.Fill("OrderType=1 and RefundNote=1 and InvoiceDate<'" & DateTimePicker1.Value.ToString(Globalization.DateTimeFormatInfo.InvariantInfo) & "' and orderid not in (select ObjectId from ExternalReferences where ReferenceType=2) and OrderID not in (select CreditNoteID from CashPayments inner join Orders on Orders.OrderID=CashPayments.OrderID where CreditNoteID is not null and CashPaymentType=-2 and InvoiceDate<'" & DateTimePicker1.Value.ToString(Globalization.DateTimeFormatInfo.InvariantInfo) & "') and OrderID not in (select IntRef from DepositPayments inner join Deposits on Deposits.DepositId=DepositPayments.DepositId where IntRef>0 and DepositPaymentType=-2 and DepositDate<'" & DateTimePicker1.Value.ToString(Globalization.DateTimeFormatInfo.InvariantInfo) & "')")
+        mOrders.Fill("OrderType=1 and RefundNote=1 and InvoiceDate<'" & DateTimePicker1.Value.ToString("yyyy'-'MM'-'dd'T'HH':'mm':'ss", Globalization.DateTimeFormatInfo.InvariantInfo) & "' and orderid not in (select ObjectId from ExternalReferences where ReferenceType=2) and OrderID not in (select CreditNoteID from CashPayments inner join Orders on Orders.OrderID=CashPayments.OrderID where CreditNoteID is not null and CashPaymentType=-2 and InvoiceDate<'" & DateTimePicker1.Value.ToString("yyyy'-'MM'-'dd'T'HH':'mm':'ss", Globalization.DateTimeFormatInfo.InvariantInfo) & "') and OrderID not in (select IntRef from DepositPayments inner join Deposits on Deposits.DepositId=DepositPayments.DepositId where IntRef>0 and DepositPaymentType=-2 and DepositDate<'" & DateTimePicker1.Value.ToString("yyyy'-'MM'-'dd'T'HH':'mm':'ss", Globalization.DateTimeFormatInfo.InvariantInfo) & "')")
         ' Type -2 cash payments that carry no CreditNoteID, so they cannot be matched to any
         ' voucher above. Their total is shown on its own in Label4.
-        mCashPayments.Fill("(CreditNoteID is null or CreditNoteID=0) and CashPaymentType=-2 and OrderID in (select orderid from orders where InvoiceDate<'" & DateTimePicker1.Value.ToString(Globalization.DateTimeFormatInfo.InvariantInfo) & "')")
+        mCashPayments.Fill("(CreditNoteID is null or CreditNoteID=0) and CashPaymentType=-2 and OrderID in (select orderid from orders where InvoiceDate<'" & DateTimePicker1.Value.ToString("yyyy'-'MM'-'dd'T'HH':'mm':'ss", Globalization.DateTimeFormatInfo.InvariantInfo) & "')")
         Dim amount As Decimal
         For Each o As PCKBO.Order In mOrders
             amount += o.RefundAmount
@@ -182,6 +182,7 @@ Public Class CreditNotesForm
             Dim errors As New List(Of String)
             Dim status As New GARSATOR.Status("Starter nulling")
             Dim i As Integer = 0
+            Try
             For Each row As DataGridViewRow In DataGridView1.SelectedRows
                 i += 1
                 Dim id As Integer = mOrders(row.Index).ID
@@ -219,7 +220,9 @@ Public Class CreditNotesForm
                 End If
                 status.DisplayText(String.Format("Nuller {0} ({1}/{2})", id, i, DataGridView1.SelectedRows.Count))
             Next
-            status.Unload()
+            Finally
+                status.Unload()
+            End Try
             If errors.Count > 0 Then
                 MessageBox.Show("Flytting ferdig, men sjekk disse meldingene:" & vbCrLf & Join(errors.ToArray(), vbCrLf), "Meldinger", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Else
