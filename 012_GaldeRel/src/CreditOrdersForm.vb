@@ -126,6 +126,7 @@ Public Class CreditOrdersForm
             End If
         End If
         mOrders.Fill("OrderType=2 and isnull(InvoiceNo,0)=0")
+        If mOrderTemplateChanged IsNot Nothing Then mOrderTemplateChanged.Clear()
         ' The lists are emptied rather than replaced, so the existing grids keep their DataSource
         ' binding.
         For Each kvp As KeyValuePair(Of Integer, SmartList(Of Order)) In mDict
@@ -196,6 +197,7 @@ Public Class CreditOrdersForm
             mDict.Add(o.OrderTemplate.ID, New SmartList(Of Order))
             AddHandler mDict(o.OrderTemplate.ID).ItemDeleted, AddressOf ItemDeleted
             Dim tp As New TabPage(o.OrderTemplate.Name)
+            tp.Name = o.OrderTemplate.ID
             Dim dgv As New DataGridViewRemap
             dgv.Name = "DataGridView1"
             dgv.Dock = DockStyle.Fill
@@ -375,9 +377,9 @@ Public Class CreditOrdersForm
             If pd.ShowDialog() = DialogResult.OK Then
                 pdgv.PrintDocument.DocumentName = "Kreditordre liste"
                 pdgv.DataGridView = TabControl1.TabPages(TabControl1.SelectedIndex).Controls("DataGridView1")
-                ' Index 0 is the all-orders tab. Other tabs add the template name, taken from the
-                ' first order in their list.
-                If TabControl1.SelectedIndex > 0 Then
+                ' Index 0 is the all-orders tab. Other tabs with orders add the template name, taken
+                ' from the first order in their list.
+                If TabControl1.SelectedIndex > 0 AndAlso pdgv.DataGridView.RowCount > 0 Then
                     pdgv.PrintDocument.DocumentName &= " - " & pdgv.DataGridView.DataSource(0).OrderTemplate.Name
                 End If
                 Try
@@ -523,7 +525,7 @@ Public Class CreditOrdersForm
     ''' parked leaves the "*beregner...*" placeholder in place.
     ''' </summary>
     Private Sub ShowResult(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles mCalculator.RunWorkerCompleted
-        If e.Cancelled Then
+        If e.Cancelled OrElse mOrdersToCalculate IsNot Nothing Then
             If mOrdersToCalculate IsNot Nothing Then
                 mCalculator.RunWorkerAsync(mOrdersToCalculate)
                 mOrdersToCalculate = Nothing
@@ -706,13 +708,13 @@ Public Class CreditOrdersForm
                     End If
                     If ofIsOpen.WindowState = FormWindowState.Minimized Then
                         If ofIsOpen.InvokeRequired Then
-                            Me.Invoke([Delegate].CreateDelegate(GetType(WindowStatePropertySetter), ofIsOpen, ofIsOpen.GetType().GetProperty("WindowState").GetSetMethod()), New Object() {System.Windows.Forms.FormWindowState.Normal})
+                            ofIsOpen.Invoke([Delegate].CreateDelegate(GetType(WindowStatePropertySetter), ofIsOpen, ofIsOpen.GetType().GetProperty("WindowState").GetSetMethod()), New Object() {System.Windows.Forms.FormWindowState.Normal})
                         Else
                             ofIsOpen.WindowState = System.Windows.Forms.FormWindowState.Normal
                         End If
                     End If
                     If ofIsOpen.InvokeRequired Then
-                        Me.Invoke(New MethodInvoker(AddressOf ofIsOpen.BringMeToFront))
+                        ofIsOpen.Invoke(New MethodInvoker(AddressOf ofIsOpen.BringMeToFront))
                     Else
                         ofIsOpen.BringMeToFront()
                     End If
@@ -743,6 +745,7 @@ Public Class CreditOrdersForm
             brReg.AuthenticationHeaderValue = New no.galderel.brreg.AuthenticationHeader
             brReg.AuthenticationHeaderValue.UserName = "YOUR_USERNAME"
             brReg.AuthenticationHeaderValue.Password = "YOUR_PASSWORD"
+            Try
             For Each dgvr As DataGridViewRow In dgv.Rows
                 Dim c As Order = dgvr.DataBoundItem
                 sw.DisplayText("Sjekker ordre " & c.ID)
@@ -775,7 +778,9 @@ Public Class CreditOrdersForm
                     End Select
                 End If
             Next
-            sw.Unload()
+            Finally
+                sw.Unload()
+            End Try
             dgv.ClearSelection()
             MessageBox.Show("Grønn = OK" & vbNewLine &
                             "Rød = Konkurs/ikke funnet/avvikling" & vbNewLine &
@@ -808,13 +813,13 @@ Public Class CreditOrdersForm
                     End If
                     If ofIsOpen.WindowState = FormWindowState.Minimized Then
                         If ofIsOpen.InvokeRequired Then
-                            Me.Invoke([Delegate].CreateDelegate(GetType(WindowStatePropertySetter), ofIsOpen, ofIsOpen.GetType().GetProperty("WindowState").GetSetMethod()), New Object() {System.Windows.Forms.FormWindowState.Normal})
+                            ofIsOpen.Invoke([Delegate].CreateDelegate(GetType(WindowStatePropertySetter), ofIsOpen, ofIsOpen.GetType().GetProperty("WindowState").GetSetMethod()), New Object() {System.Windows.Forms.FormWindowState.Normal})
                         Else
                             ofIsOpen.WindowState = System.Windows.Forms.FormWindowState.Normal
                         End If
                     End If
                     If ofIsOpen.InvokeRequired Then
-                        Me.Invoke(New MethodInvoker(AddressOf ofIsOpen.BringMeToFront))
+                        ofIsOpen.Invoke(New MethodInvoker(AddressOf ofIsOpen.BringMeToFront))
                     Else
                         ofIsOpen.BringMeToFront()
                     End If
