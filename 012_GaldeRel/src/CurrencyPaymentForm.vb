@@ -74,8 +74,6 @@ Public Class CurrencyPaymentForm
     End Sub
 
     Private Sub CurrencyButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim btn As Button = DirectCast(sender, Button)
-
         If String.IsNullOrWhiteSpace(Me.TextBox1.Text) Then
             Touch.MessageBox.ShowBox("Du må angi hvor mye valuta du fikk i tekstboksen ", "Du må angi en verdi", False)
             Me.TextBox1.Focus()
@@ -94,7 +92,7 @@ Public Class CurrencyPaymentForm
 
             ' The currency ID comes from the Tag set when the button was built.
             Me.mOrder.CashPayments.Add(New CashPayment(-5, Me.mOrder, CInt(sender.Tag), dec))
-            btn.DialogResult = System.Windows.Forms.DialogResult.OK
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Close()
         End If
 
