@@ -8,11 +8,6 @@ Partial Public Class CustomerForm
     Implements INewItemForm(Of Customer)
 
     Friend WithEvents Button18 As Windows.Forms.Button
-    Private Sub CustomerForm_ControlAdded(sender As Object, e As ControlEventArgs) Handles Me.ControlAdded
-        If cam IsNot Nothing Then
-            cam.Dispose()
-        End If
-    End Sub
 
     Friend WithEvents Label36 As Windows.Forms.Label
     Friend WithEvents CheckBox15 As Windows.Forms.CheckBox
