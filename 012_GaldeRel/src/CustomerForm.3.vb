@@ -360,7 +360,7 @@ Partial Public Class CustomerForm
             Return mGenerateNewID
         End Get
         Set(ByVal value As Boolean)
-            mGenerateNewID = True
+            mGenerateNewID = value
         End Set
     End Property
 
