@@ -126,7 +126,8 @@ Partial Public Class CustomerForm
     ''' for that field.
     ''' </summary>
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
-        Dim Result As KeyValuePair(Of Integer, Integer) = e.Result
+        Dim Result As KeyValuePair(Of Integer, Integer)
+        If e.Error Is Nothing Then Result = e.Result
         Select Case Result.Value
             Case 1
                 If Result.Key > 0 Then
@@ -228,7 +229,7 @@ Partial Public Class CustomerForm
             If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
                 Dim result As String = WebShop.SendCustomerInfo(Me.Customer, frm.WelcomeMessage)
                 If String.IsNullOrEmpty(result) Then
-                    MessageBox.Show("Kunden er sendt til webshop.", "OK", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show("Kunden er sendt til webshop.", "OK", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Else
                     MessageBox.Show("Kunne ikke sende opp kunden." & vbCrLf & vbCrLf & result, "Feilet...", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End If
