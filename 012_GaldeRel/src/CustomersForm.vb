@@ -164,7 +164,9 @@ Public Class CustomersForm
                     ' One print call per selected customer, in SelectedRows order rather than grid
                     ' order.
                     For i As Integer = 0 To DataGridView1.SelectedRows.Count - 1
-                        PCKBO.PrintCustomerLabel.Print(lLabel, mCustomers(DataGridView1.SelectedRows(i).Index), lDocument.PrinterSettings.PrinterName, lConfigString)
+                        If DataGridView1.SelectedRows(i).IsNewRow = False Then
+                            PCKBO.PrintCustomerLabel.Print(lLabel, mCustomers(DataGridView1.SelectedRows(i).Index), lDocument.PrinterSettings.PrinterName, lConfigString)
+                        End If
                     Next
                 End If
             End Using
@@ -176,11 +178,14 @@ Public Class CustomersForm
 
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         Dim lStatus As New GARSATOR.Status("Fyller liste")
+        Try
         GARSATOR.DataGridViewMaker.RefreshComboboxColumns(DataGridView1)
         ' "status=status" alone would drop rows with a null status, so the filter adds "or status
         ' is null". Together they match every customer.
         mCustomers.Fill("status=status or status is null")
-        lStatus.Unload()
+        Finally
+            lStatus.Unload()
+        End Try
     End Sub
 
     Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Button7.Click
