@@ -70,9 +70,26 @@ Public Class DaystakingsApprovalForm
             MustRerunCalc = True
             mCalculator.CancelAsync()
         Else
-            mCalculator.RunWorkerAsync()
+            mCalculator.RunWorkerAsync(RowsToSum())
         End If
     End Sub
+
+    ''' <summary>
+    ''' Collects, on the UI thread, the selected rows if any are selected, otherwise all rows.
+    ''' </summary>
+    Private Function RowsToSum() As List(Of DaysTaking)
+        Dim lRows As List(Of DaysTaking) = New List(Of DaysTaking)
+        If DataGridViewRemap1.SelectedRows Is Nothing OrElse DataGridViewRemap1.SelectedRows.Count = 0 Then
+            For Each lDt As DaysTaking In mDaystakings
+                lRows.Add(lDt)
+            Next
+        Else
+            For Each lRow As DataGridViewRow In DataGridViewRemap1.SelectedRows
+                lRows.Add(mDaystakings(lRow.Index))
+            Next
+        End If
+        Return lRows
+    End Function
 
     Private Sub mDaystakings_ListChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ListChangedEventArgs) Handles mDaystakings.ListChanged
         RefreshSum()
@@ -229,7 +246,7 @@ Public Class DaystakingsApprovalForm
     End Sub
 
     ''' <summary>
-    ''' Sums the selected rows if any are selected, otherwise all rows. MustRerunCalc is cleared
+    ''' Sums the rows that RowsToSum collected on the UI thread. MustRerunCalc is cleared
     ''' here, so only requests made after this point trigger another pass.
     ''' </summary>
     Private Sub mCalculator_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles mCalculator.DoWork
@@ -239,38 +256,24 @@ Public Class DaystakingsApprovalForm
         DiffCalc = Nothing
         MustRerunCalc = False
 
-        If DataGridViewRemap1.SelectedRows Is Nothing OrElse DataGridViewRemap1.SelectedRows.Count = 0 Then
-            For Each lDt As DaysTaking In mDaystakings
-                If MyWorker.CancellationPending Then
-                    'Cancel the asynchronous operation.
-                    e.Cancel = True
-                    Return
-                Else
-                    CashCalc += lDt.CountedCash
-                    BankCalc += lDt.SumLineAmounts
-                    DiffCalc += lDt.Difference
-                End If
-            Next
-        Else
-            For Each lRow As DataGridViewRow In DataGridViewRemap1.SelectedRows
-                If MyWorker.CancellationPending Then
-                    'Cancel the asynchronous operation.
-                    e.Cancel = True
-                    Return
-                Else
-                    CashCalc += mDaystakings(lRow.Index).CountedCash
-                    BankCalc += mDaystakings(lRow.Index).SumLineAmounts
-                    DiffCalc += mDaystakings(lRow.Index).Difference
-                End If
-            Next
-        End If
+        For Each lDt As DaysTaking In CType(e.Argument, List(Of DaysTaking))
+            If MyWorker.CancellationPending Then
+                'Cancel the asynchronous operation.
+                e.Cancel = True
+                Return
+            Else
+                CashCalc += lDt.CountedCash
+                BankCalc += lDt.SumLineAmounts
+                DiffCalc += lDt.Difference
+            End If
+        Next
     End Sub
 
     Private Sub mCalculator_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles mCalculator.RunWorkerCompleted
         ' A cancelled or outdated pass is restarted, so the labels always end up with sums for the
         ' current selection.
         If e.Cancelled OrElse MustRerunCalc Then
-            mCalculator.RunWorkerAsync()
+            mCalculator.RunWorkerAsync(RowsToSum())
         Else
             If e.Error Is Nothing Then
                 CashAmountLabel.Text = CashCalc.ToString("n")
