@@ -28,7 +28,7 @@ Public Class DepositPaymentFormNew
             End If
         Else
             TextBox1.Select()
-            SendKeys.Send(e.KeyChar)
+            SendKeys.Send(If("+^%~(){}".IndexOf(e.KeyChar) >= 0, "{" & e.KeyChar & "}", e.KeyChar.ToString))
         End If
     End Sub
 
@@ -516,11 +516,13 @@ Public Class DepositPaymentFormNew
         mDeposit.DepositDate = Date.Now
         mDeposit.Save()
 
+        Dim statusWindow As Status = Nothing
         Try
-            Dim s As New Status("Oppdaterer fakturastatus...")
+            statusWindow = New Status("Oppdaterer fakturastatus...")
             PrintRemindersForm.CheckFirstTime()
             PrintRemindersForm.MakeInvoices()
-            s.Unload()
+            statusWindow.Unload()
+            statusWindow = Nothing
 
             Dim i As New InvoicePayment
             i.InvoiceNo = mDeposit.InvoiceNo
@@ -533,7 +535,8 @@ Public Class DepositPaymentFormNew
             End If
 
         Catch ex As Exception
-
+            If statusWindow IsNot Nothing Then statusWindow.Unload()
+            Touch.MessageBox.ShowBox("Kunne ikke oppdatere fakturastatus: " & ex.Message, "Feilmelding", False)
         End Try
 
         Dim printer As New PrintDeposit
