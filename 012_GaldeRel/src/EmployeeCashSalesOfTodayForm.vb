@@ -183,6 +183,9 @@ Public Class EmployeeCashSalesOfTodayForm
         'Decide fonts
         Dim myFont As New Font("Arial", 10)
         Dim myFontBold As New Font("Arial", 10, FontStyle.Bold)
+        Dim myFontHead As New Font("Arial", 13)
+        Dim myFontHeadSpace As New Font("Arial", 15)
+        Try
         'Decide left, top, center
         Dim xpos As Integer = 0
         Dim ypos As Integer = 0
@@ -221,11 +224,11 @@ Public Class EmployeeCashSalesOfTodayForm
         ypos += myFont.Height + 10
         ' The heading height is reserved with a 15 point font though the text is drawn at 13
         ' points.
-        e.Graphics.DrawString(sender.DocumentName & " for " & mEmployee.Name, New Font("Arial", 13), Brushes.Black, New RectangleF(xpos, ypos, myWidth, New Font("Arial", 15).Height), Center)
+        e.Graphics.DrawString(sender.DocumentName & " for " & mEmployee.Name, myFontHead, Brushes.Black, New RectangleF(xpos, ypos, myWidth, myFontHeadSpace.Height), Center)
         If String.IsNullOrWhiteSpace(SubFilter) Then
-            ypos += New Font("Arial", 15).Height + 10
+            ypos += myFontHeadSpace.Height + 10
         Else
-            ypos += New Font("Arial", 15).Height
+            ypos += myFontHeadSpace.Height
             e.Graphics.DrawString("Filter: " & SubFilter, myFont, Brushes.Black, 0, ypos)
             ypos += myFont.GetHeight(e.Graphics) + 10
         End If
@@ -273,6 +276,14 @@ Public Class EmployeeCashSalesOfTodayForm
         ypos += 2
         e.Graphics.DrawString("Totalt salg: " & mTotal.ToString("n"), myFontBold, Brushes.Black, 0, ypos)
         ypos += myFontBold.GetHeight(e.Graphics)
+        Finally
+            myFont.Dispose()
+            myFontBold.Dispose()
+            myFontHead.Dispose()
+            myFontHeadSpace.Dispose()
+            Center.Dispose()
+            Right.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
