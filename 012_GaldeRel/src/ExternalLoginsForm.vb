@@ -38,7 +38,7 @@ Public Class ExternalLoginsForm
           MessageBox.Show("Kunne ikke sende forespørsel til RelayServer", "Feilet", MessageBoxButtons.OK, MessageBoxIcon.Error)
           Exit Sub
         End If
-        MessageBox.Show("E-posten er gitt tilgang", "OK", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        MessageBox.Show("E-posten er gitt tilgang", "OK", MessageBoxButtons.OK, MessageBoxIcon.Information)
         PCKBO.RelayServer.GetAccessList()
       End If
     End Using
@@ -154,7 +154,7 @@ Public Class ExternalLoginsForm
           MessageBox.Show("Kunne ikke sende forespørsel til RelayServer", "Feilet", MessageBoxButtons.OK, MessageBoxIcon.Error)
           Exit Sub
         End If
-        MessageBox.Show(Input.Result & " er gitt tilgang", "OK", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        MessageBox.Show(Input.Result & " er gitt tilgang", "OK", MessageBoxButtons.OK, MessageBoxIcon.Information)
         ' Runs only after the grant succeeded; if it fails the grant is kept and only a warning is
         ' shown.
         If Not PCKBO.CustomerSync.ActivateTracking Then
