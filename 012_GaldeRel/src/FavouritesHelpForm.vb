@@ -36,7 +36,7 @@ Partial Public Class FavouritesHelpForm
 
     Private Sub DataGridViewRemap1_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridViewRemap1.CellContentClick
         ' Column 2 is the "Legg til" button column.
-        If (e.ColumnIndex = 2) Then
+        If ((e.ColumnIndex = 2) AndAlso (e.RowIndex >= 0)) Then
             SelectedCommand = DataGridViewRemap1.Rows(e.RowIndex).Cells(0).Value
             SelectedDescription = DataGridViewRemap1.Rows(e.RowIndex).Cells(1).Value
             DialogResult = System.Windows.Forms.DialogResult.OK
