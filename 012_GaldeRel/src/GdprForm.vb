@@ -39,6 +39,7 @@ Public Class GdprForm
                     fi.FileName = "Data.xml"
                     fi.PathName = tempPath
                     xmlFiles.Add(fi)
+                    Try
                     ' The writer must be disposed before sending so that the file is complete and
                     ' closed.
                     Using infoXml As XmlWriter = XmlWriter.Create(tempPath)
@@ -78,11 +79,11 @@ Public Class GdprForm
                         If c.Image IsNot Nothing Then
                             CreateInfo(info, infoXml, "Image", "Customer.jpeg")
                             Dim img = Path.GetTempFileName
-                            c.Image.Save(img)
                             Dim imgFi As New SimpleMapi.FileInfo
                             imgFi.FileName = "Customer.jpeg"
                             imgFi.PathName = img
                             xmlFiles.Add(imgFi)
+                            c.Image.Save(img)
                         End If
 
                         Dim o As New SmartList(Of Order)("CustomerId=" & c.ID)
@@ -133,8 +134,9 @@ Public Class GdprForm
                     ' The mail goes to Email, or to Email2 when Email is blank or whitespace.
                     SimpleMapi.SendMail(If(String.IsNullOrWhiteSpace(c.Email), c.Email2, c.Email), Nothing, "Info vi har lagret om deg", info.ToString(), xmlFiles.ToArray)
 
-                    ' Temporary files are removed after sending. A failed delete is ignored so the
-                    ' remaining files are still removed.
+                    Finally
+                    ' Temporary files are removed after sending, or when writing or sending fails.
+                    ' A failed delete is ignored so the remaining files are still removed.
                     For Each f In xmlFiles
                         Try
                             File.Delete(f.PathName)
@@ -142,6 +144,7 @@ Public Class GdprForm
 
                         End Try
                     Next
+                    End Try
                 Next
             End If
         End Using
