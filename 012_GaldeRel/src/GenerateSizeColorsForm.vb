@@ -60,9 +60,9 @@ Public Class GenerateSizeColorsForm
                 ' order from Load, which the check lists have already copied.
                 mColors.ApplySort(mColorNameProp, ComponentModel.ListSortDirection.Ascending)
                 Dim lColors = New List(Of PCKBO.PCKColor)
-                ' Pieces keep their surrounding spaces: "red, blue" looks up "red" and " blue".
+                ' Pieces are trimmed of surrounding spaces: "red, blue" looks up "red" and "blue".
                 ' Blank pieces are skipped, and a repeated name is added twice.
-                Dim lColorNameInputs = TextBox1.Text.Split(","c)
+                Dim lColorNameInputs = TextBox1.Text.Split(","c).Select(Function(s) s.Trim()).ToArray()
                 For Each lColorNameInput In lColorNameInputs
                     If Not String.IsNullOrWhiteSpace(lColorNameInput) Then
                         Dim lIndex As Integer
@@ -85,7 +85,7 @@ Public Class GenerateSizeColorsForm
             If TextBox2.TextLength() > 0 Then
                 mSizes.ApplySort(mSizeNameProp, ComponentModel.ListSortDirection.Ascending)
                 Dim lSizes = New List(Of PCKBO.Size)
-                Dim lSizeNameInputs = TextBox2.Text.Split(","c)
+                Dim lSizeNameInputs = TextBox2.Text.Split(","c).Select(Function(s) s.Trim()).ToArray()
                 For Each lSizeNameInput In lSizeNameInputs
                     If Not String.IsNullOrWhiteSpace(lSizeNameInput) Then
                         Dim lIndex As Integer
