@@ -44,12 +44,16 @@ Public Class GiftCardsForm
             ' remainders are still listed.
             lCommand.CommandText = "select isnull(buy.serialnumber, pay.serialnumber) as serialnumber, buy.invoicedate, buy.price, isnull(buy.price,0)-isnull(pay.price,0) as Remainder, pay.Invoicedate as LastUse from (select isnull(serialnumber,0) as serialnumber, min(invoicedate) as invoicedate, sum(grossamount/[count]) as price from orderlines inner join orders on orderlines.orderid=orders.orderid left join serialnumbers on orderlines.orderlineid=serialnumbers.outid and serialnumbers.outtype=1 where orderlines.articleid=(select top 1 giftcardarticleid from setup) and count>0 and (ordertype=1 or ordertype=3 or (ordertype=2 and invoiceno>0)) and invoicedate<@datetime group by isnull(serialnumber,0)) as buy full outer join (select serialnumber, max(invoicedate) as invoicedate, sum(price) as price from (select isnull(serialnumber,0) as serialnumber, invoicedate, grossamount/[count] as price from orderlines inner join orders on orderlines.orderid=orders.orderid left join serialnumbers on orderlines.orderlineid=serialnumbers.inid and serialnumbers.intype=2 where orderlines.articleid=(select top 1 giftcardarticleid from setup) and count<0 and (ordertype=1 or ordertype=3 or (ordertype=2 and invoiceno>0)) and invoicedate<@datetime union all select isnull(serialnumber,0) as serialnumber, invoicedate, amount from cashpayments inner join orders on cashpayments.orderid=orders.orderid left join serialnumbers on cashpayments.refid=serialnumbers.serialnumberid where cashpaymenttype=-3 and ordertype=1 and invoicedate<@datetime union all select isnull(StringRef, 0) as serialnumber, depositdate, depositpayments.amount from depositpayments inner join deposits on depositpayments.depositid=deposits.depositid where depositpaymenttype=-3 and depositdate<@datetime) as b group by serialnumber) as pay on pay.serialnumber=buy.serialnumber where isnull(buy.price,0)-isnull(pay.price,0)<>0"
         End If
-        lConnection.Open()
-        ' The table is cleared in place because this instance is the grid's DataSource. Replacing
-        ' it would leave the grid bound to the old table.
-        mDataTable.Clear()
-        ' CloseConnection closes the connection together with the reader.
-        mDataTable.Load(lCommand.ExecuteReader(CommandBehavior.CloseConnection))
+        Try
+            lConnection.Open()
+            ' The table is cleared in place because this instance is the grid's DataSource. Replacing
+            ' it would leave the grid bound to the old table.
+            mDataTable.Clear()
+            ' CloseConnection closes the connection together with the reader.
+            mDataTable.Load(lCommand.ExecuteReader(CommandBehavior.CloseConnection))
+        Finally
+            lConnection.Dispose()
+        End Try
 
         ' Compute returns DBNull when the table has no rows, so the total then shows 0.
         Dim lValue As Object = mDataTable.Compute("Sum(Remainder)", "")
@@ -153,6 +157,11 @@ Public Class GiftCardsForm
                     lStatus.DisplayText(String.Format("Nuller {0} ({1}/{2})", lSerialNo, lCount, DataGridView1.SelectedRows.Count))
                 Next
 
+                If lOrder.CashPayments.Count = 0 Then
+                    lStatus.Unload()
+                    MessageBox.Show("Ingen gavekort ble nullet:" & vbNewLine & Join(lNotFoundGifts.ToArray, vbNewLine), "Meldinger", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    Exit Sub
+                End If
                 Dim lAmount As Decimal = 0
                 For Each lPayment In lOrder.CashPayments
                     lAmount += lPayment.Amount
