@@ -26,9 +26,9 @@ Public Class LabelLayoutsForm
         Dim ser As New XmlSerializer(GetType(LabelLayout))
         Dim s As String = String.Empty
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then 'Dette fungerer fra utilforsker og skrivebordet
-            Dim sr As New StreamReader(CType(e.Data.GetData(DataFormats.FileDrop), String())(0))
-            mLabelLayouts.Add(CType(ser.Deserialize(sr), LabelLayout))
-            sr.Close()
+            Using sr As New StreamReader(CType(e.Data.GetData(DataFormats.FileDrop), String())(0))
+                mLabelLayouts.Add(CType(ser.Deserialize(sr), LabelLayout))
+            End Using
         ElseIf e.Data.GetDataPresent("FileGroupDescriptor") Then
             ' FileContents holds the data of a virtual file dragged from another application. It
             ' is passed late-bound to Deserialize.
@@ -218,11 +218,11 @@ Public Class LabelLayoutsForm
             ofd.CheckPathExists = True
             If ofd.ShowDialog() = DialogResult.OK Then
                 Dim ser As New XmlSerializer(GetType(LabelLayout))
-                Dim sr As New StreamReader(ofd.FileName)
-                ' The imported layout is only added to the list. It is not saved until OK or
-                ' Apply.
-                mLabelLayouts.Add(CType(ser.Deserialize(sr), LabelLayout))
-                sr.Close()
+                Using sr As New StreamReader(ofd.FileName)
+                    ' The imported layout is only added to the list. It is not saved until OK or
+                    ' Apply.
+                    mLabelLayouts.Add(CType(ser.Deserialize(sr), LabelLayout))
+                End Using
             End If
         End Using
     End Sub
@@ -352,11 +352,12 @@ Public Class LabelLayoutsForm
             End If
         ElseIf fieldPropertyName = "FontName" Then
             ' Only fonts installed on this machine are offered.
-            Dim fontCollection As New InstalledFontCollection
             Dim familyList As New SmartList(Of String)
-            For Each fontfamily As FontFamily In fontCollection.Families
-                familyList.Add(fontfamily.Name)
-            Next
+            Using fontCollection As New InstalledFontCollection
+                For Each fontfamily As FontFamily In fontCollection.Families
+                    familyList.Add(fontfamily.Name)
+                Next
+            End Using
 
             Using f As New ButtonSelectForm(Of String)(familyList, 100)
                 If f.ShowDialog = Windows.Forms.DialogResult.OK Then
