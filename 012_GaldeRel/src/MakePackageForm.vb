@@ -58,6 +58,11 @@ Public Class MakePackageForm
             For Each Line As OrderLine In mOrderLines
                 AmountSum += Line.Amount
             Next
+            If AmountSum = 0 AndAlso mOrderLines.Count > 0 Then
+                MessageBox.ShowBox("Summen av varelinjene kan ikke være 0", "Kan ikke legge til", False)
+                TextBox2.Select()
+                Exit Sub
+            End If
             For Each Line As OrderLine In mOrderLines
                 ' Each line keeps its share of the package price. Example: lines of 60 and 40 with
                 ' package price 80 give a factor of 0.8, so the lines become 48 and 32. No
