@@ -147,6 +147,11 @@ Namespace My
                         Catch
 
                         End Try
+                        Try
+                            MergeSettingsFromFile(Path.ChangeExtension(My.Computer.FileSystem.CombinePath(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "PCKuser.config"), "Local.config"))
+                        Catch
+
+                        End Try
                     End If
                 End If
             Catch ex As Exception
@@ -184,6 +189,7 @@ Namespace My
                         regW.SetValue(System.Diagnostics.Process.GetCurrentProcess().MainModule.FileName, "~ WIN7RTM")
                     End If
                 Next
+                regW.Close()
             End If
 
 
