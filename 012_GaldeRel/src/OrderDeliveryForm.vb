@@ -179,7 +179,7 @@ Public Class OrderDeliveryForm
                     ' gets SortOrder 1.
                     cm.Parameters("SortOrder").Value += 1
                     cm.Parameters("ArticleId").Value = odi.OrderLine.Article.ID
-                    cm.Parameters("SizeColorId").Value = PELLANOR.ObjectBase.IsNullIDDB(odi.OrderLine.SizeColor, odi.OrderLine.SizeColor.ID)
+                    cm.Parameters("SizeColorId").Value = PELLANOR.ObjectBase.IsNullIDDB(odi.OrderLine.SizeColor, If(odi.OrderLine.SizeColor Is Nothing, 0, odi.OrderLine.SizeColor.ID))
                     cm.Parameters("Description").Value = odi.OrderLine.Description
                     cm.Parameters("Count").Value = odi.OrderedCount
                     cm.Parameters("Price").Value = odi.OrderLine.NetPrice
@@ -203,12 +203,12 @@ Public Class OrderDeliveryForm
 
         'Sjekk om vi leverer alt eller mangler
         Dim leveringsOkAlt As Boolean = True
-        ' leveringNeiAlt stays True when no line has a positive rest. leveringsOkAlt stays True
-        ' when no line delivers a positive count. Negative lines never raise either flag.
+        ' leveringNeiAlt stays True when no line has a nonzero rest. leveringsOkAlt stays True
+        ' when no line delivers a nonzero count. Negative lines raise the flags like any other.
         Dim leveringNeiAlt As Boolean = True
         For Each odi As OrderDeliveryInfo In mLines
-            If odi.ToDeliverCount > 0 Then leveringNeiAlt = False
-            If odi.DeliverCount > 0 Then leveringsOkAlt = False
+            If odi.ToDeliverCount <> 0 Then leveringNeiAlt = False
+            If odi.DeliverCount <> 0 Then leveringsOkAlt = False
         Next
         If leveringNeiAlt Then
             ' The four cases are: nothing delivered and no rest, which deletes the order; delivery
@@ -272,7 +272,7 @@ Public Class OrderDeliveryForm
                 lazarus.Info = "Dellevering av ordre " & mOrder.ID & vbCrLf & lazarus.Info
                 For Each odi As OrderDeliveryInfo In mLines
                     If odi.ToDeliverCount = 0 Then
-                        If odi.DeliverCount > 0 Then
+                        If odi.DeliverCount <> 0 Then
                             'Flytter denne ordrelinjen til Lazarus
                             mOrder.OrderLines.DeleteItemWithoutAddingToDeletedItems(mOrder.OrderLines.IndexOf(odi.OrderLine), True)
                             odi.OrderLine.SetParent(lazarus)
