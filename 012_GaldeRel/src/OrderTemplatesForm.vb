@@ -94,13 +94,13 @@ Public Class OrderTemplatesForm
         OrElse lDataPropertyName = "GroupField" Then
       Using lFrm As New GARSATOR.SelectField(GetType(PCKBO.OrderLine), False)
         If lFrm.ShowDialog = Windows.Forms.DialogResult.OK Then
+          lDGVC = DataGridView2.CurrentCell
           If DataGridView2.CurrentRow.IsNewRow Then
             ' A new row is committed first so the value lands on a real item. Committing can move
             ' the current cell, so it is put back afterwards.
             DataGridView2.BindingContext(DataGridView2.DataSource, DataGridView2.DataMember).EndCurrentEdit()
           End If
-          lDGVC = DataGridView2.CurrentCell
-          DataGridView2.CurrentCell.Value = lFrm.SelectedField.Name
+          lDGVC.Value = lFrm.SelectedField.Name
           If Not lDGVC.Equals(DataGridView2.CurrentCell) Then
             DataGridView2.CurrentCell = lDGVC
           End If
@@ -117,7 +117,7 @@ Public Class OrderTemplatesForm
             If DataGridView2.CurrentRow.IsNewRow Then
               DataGridView2.BindingContext(DataGridView2.DataSource, DataGridView2.DataMember).EndCurrentEdit()
             End If
-            DataGridView2.CurrentCell.Value = "Orderlines." & lFrm.SelectedField.Name
+            lDGVC.Value = "Orderlines." & lFrm.SelectedField.Name
             If Not lDGVC.Equals(DataGridView2.CurrentCell) Then
               DataGridView2.CurrentCell = lDGVC
             End If
@@ -129,7 +129,7 @@ Public Class OrderTemplatesForm
             If DataGridView2.CurrentRow.IsNewRow Then
               DataGridView2.BindingContext(DataGridView2.DataSource, DataGridView2.DataMember).EndCurrentEdit()
             End If
-            DataGridView2.CurrentCell.Value = lFrm.SelectedField.Name
+            lDGVC.Value = lFrm.SelectedField.Name
             If Not lDGVC.Equals(DataGridView2.CurrentCell) Then
               DataGridView2.CurrentCell = lDGVC
             End If
