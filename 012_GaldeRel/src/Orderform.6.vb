@@ -420,10 +420,10 @@ WaitForCloseState:
 
     Private Sub OpenLastOrder()
         If mLastOrderSpecId > 0 Then
-            ' Confirmation is asked only when unsaved line changes exist. Any answer except No
+            ' Confirmation is asked only when unsaved line changes exist. Any answer except Cancel
             ' opens the last order.
             If mOrder.OrderLines.Count > 0 AndAlso mOrder.OrderLines.IsChanged Then
-                If ShowBox("Du jobber med en ordre, er du sikkert på du vil åpne forrige ordre og miste det du jobber med nå?", "Forkaste endringer", True) <> DialogResult.No Then
+                If ShowBox("Du jobber med en ordre, er du sikkert på du vil åpne forrige ordre og miste det du jobber med nå?", "Forkaste endringer", True) <> DialogResult.Cancel Then
                     ExecuteCommand("%%d" & mLastOrderSpecId)
                 End If
             Else
