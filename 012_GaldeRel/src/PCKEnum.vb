@@ -50,10 +50,10 @@ Public Class PCKEnum(Of T)
         If SqlReader Is Nothing Then
             Dim SqlCmd As SqlClient.SqlCommand = SqlCon.CreateCommand
             Dim k As Integer
-            ' Filter must not be Nothing here. Only the one character after "=" is parsed, so "=3"
+            ' Filter must not be Nothing here. The text after "=" is parsed as the ID, so "=3"
             ' selects just 3.
             If Filter.StartsWith("=") _
-              AndAlso Integer.TryParse(Filter(1), k) Then
+              AndAlso Integer.TryParse(Filter.Substring(1), k) Then
                 SqlCmd.CommandText = "Select " & k
             Else
                 SqlCmd.CommandText = _
@@ -68,7 +68,7 @@ Public Class PCKEnum(Of T)
         End If
         If SqlReader.Read Then
             mID = SqlReader.GetInt32(0)
-            mValue = CType(CObj(System.Enum.GetValues(GetType(T)))(SqlReader.GetInt32(0)), T)
+            mValue = CType(System.Enum.ToObject(GetType(T), SqlReader.GetInt32(0)), T)
             ' The name is the converter's text for the value, not a stored column.
             mName = TypeDescriptor.GetConverter(GetType(T)).ConvertToString(mValue)
             If CloseReader = True Then
