@@ -19,10 +19,11 @@ Public Class PCKLink
 
 
     ''' <summary>
-    ''' True from the call to ImportVersion2Async until its completed handler runs. Calling
-    ''' ImportVersion2 directly does not set it.
+    ''' True from a call to ImportVersion2Async until the completed handlers of all started
+    ''' workers have run. Calling ImportVersion2 directly does not set it.
     ''' </summary>
     Private Shared mAutoImportRunning As Boolean
+    Private Shared mAutoImportCount As Integer
     ''' <summary>
     ''' Denne returnerer sann hvis importen fører kjøre
     ''' </summary>
@@ -49,7 +50,7 @@ Public Class PCKLink
 
     ''' <summary>
     ''' Starts ImportVersion2 on a BackgroundWorker and returns at once. The running flag is set
-    ''' before the start and cleared in the completed handler, or here if the start itself throws.
+    ''' before the start and cleared in the last completed handler, or here if the start throws.
     ''' The flag is not checked, so a second call starts another worker, which imports only if it
     ''' gets the lock in bw_DoWork.
     ''' </summary>
@@ -58,11 +59,12 @@ Public Class PCKLink
         Dim bw As New BackgroundWorker
         AddHandler bw.DoWork, AddressOf bw_DoWork
         AddHandler bw.RunWorkerCompleted, AddressOf bw_RunWorkerCompleted
+        Threading.Interlocked.Increment(mAutoImportCount)
         mAutoImportRunning = True
         Try
             bw.RunWorkerAsync()
         Catch ex As Exception
-            mAutoImportRunning = False
+            mAutoImportRunning = Threading.Interlocked.Decrement(mAutoImportCount) > 0
             Throw
         End Try
 
@@ -83,7 +85,7 @@ Public Class PCKLink
     ''' context, otherwise on a pool thread. An exception from ImportVersion2, including the
     ''' WarningException raised for FTP failures, arrives here as e.Error and is mailed and
     ''' reported. A warning list is mailed only when it has entries. The Finally clears the running
-    ''' flag even if sending mail throws.
+    ''' flag once no other started worker is pending, even if sending mail throws.
     ''' </summary>
     Private Shared Sub bw_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs)
         Try
@@ -100,7 +102,7 @@ Public Class PCKLink
         Catch ex As Exception
             Throw
         Finally
-            mAutoImportRunning = False
+            mAutoImportRunning = Threading.Interlocked.Decrement(mAutoImportCount) > 0
         End Try
     End Sub
 
@@ -137,7 +139,7 @@ Public Class PCKLink
                 ' the delete after the loop, and it is resumed before any new file is taken. The
                 ' test is a case-insensitive substring search of the raw directory listing, not an
                 ' exact name match.
-                If files.ToLower.Contains(clientSetup.FileName.ToLower & "." & My.Computer.Name) Then
+                If files.ToLower.Contains((clientSetup.FileName & "." & My.Computer.Name).ToLower) Then
                     ' The file is read as code page 1252, and the Base64 text fields further down
                     ' are decoded with the same code page.
                     sr = New System.IO.StreamReader(FTP.DownloadFile(clientSetup.FileName & "." & My.Computer.Name), System.Text.Encoding.GetEncoding(1252))
@@ -1251,6 +1253,7 @@ FoundSizeColor:
 
                             Else
                                 mImportErrors.Add("Prøve å lage et varetillegg på vare " & tegn(1) & ", men fant ikke varen")
+                                ArticleAddition = Nothing
                             End If
                         End With
                     ' A line names either an article in field 1 or, when field 1 is empty, an
@@ -1346,6 +1349,7 @@ FoundSizeColor:
 
                             Else
                                 mImportErrors.Add("Prøve å opprette pluks og miks med vare " & tegn(5) & " som rabattvare, men fant ikke varen")
+                                ComboDiscount = Nothing
                             End If
                         End If
                     ' Adds the article in field 1 to the current combo discount; blank fields are
@@ -1404,7 +1408,7 @@ JumpBNext:
         If Favourites.Count > 0 Then
             mAutoImportLastStatus = "Legger inn favoritter..."
             RaiseEvent StatusChanged(mAutoImportLastStatus)
-            Dim Conn As New System.Data.SqlClient.SqlConnection(Database.CurrentDatabase)
+            Using Conn As New System.Data.SqlClient.SqlConnection(Database.CurrentDatabase)
             Dim Comm As System.Data.SqlClient.SqlCommand = Conn.CreateCommand
             Conn.Open()
             ' Pages 100 and above are where rows without the Groupid flag are written (page + 99,
@@ -1442,9 +1446,9 @@ JumpBNext:
                     End If
                 End If
             End If
-            ' Classic mode replaces the group 0 positions above 30 on page 0.
+            ' Classic mode replaces the group 0 positions from 30 and up on page 0.
             If clientSetup.IncludeFavorites.HasFlag(SetupClient.FavouritesImport._ClassicMode) Then
-                Comm.CommandText = "delete from favourites where isnull(groupid,0)=0 and page=0 and position>30"
+                Comm.CommandText = "delete from favourites where isnull(groupid,0)=0 and page=0 and position>=30"
                 Comm.ExecuteNonQuery()
             End If
 
@@ -1535,6 +1539,7 @@ JumpBNext:
                 End If
             Next
             Conn.Close()
+            End Using
         End If
         mAutoImportLastStatus = "Ferdig med import."
         RaiseEvent StatusChanged(mAutoImportLastStatus)
