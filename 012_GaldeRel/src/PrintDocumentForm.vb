@@ -22,7 +22,9 @@ Public Class PrintDocumentForm
                 ' The list's Field must name a generic collection property of Order; its first
                 ' type argument is the item type whose properties the list columns are picked
                 ' from.
-                mForm.PrintListProperty = System.ComponentModel.TypeDescriptor.GetProperties(GetType(Order)).Find(mForm.PrintList.Field, True).PropertyType.GetGenericArguments()(0)
+                Dim listProperty As System.ComponentModel.PropertyDescriptor = System.ComponentModel.TypeDescriptor.GetProperties(GetType(Order)).Find(mForm.PrintList.Field, True)
+                If listProperty Is Nothing OrElse Not listProperty.PropertyType.IsGenericType Then Return
+                mForm.PrintListProperty = listProperty.PropertyType.GetGenericArguments()(0)
                 mForm.ShowDialog()
             End Using
         End If
