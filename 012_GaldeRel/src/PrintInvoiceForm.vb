@@ -19,9 +19,9 @@ Public Class PrintInvoiceForm
         ' Lists sales orders (ordertype 2) with no invoice number yet, not blocked from invoicing,
         ' not set to zero invoices, and fully delivered where full delivery is required; a null in
         ' any of these columns counts as allowed. The date test keeps orders whose invoicedate is
-        ' on or before the picked date, and the invariant format keeps that date literal
-        ' independent of the user's regional settings.
-        mInvoiceReadyOrders.Fill("orderid in (select orderid from orders left join ordertemplates on orders.ordertemplateid=ordertemplates.ordertemplateid where ordertype=2 and (canbeinvoiced is null or canbeinvoiced=1) and (InvoiceNo is null or InvoiceNo=0) and (invoicedate is null or datediff(d,invoicedate, '" & DateTimePicker1.Value.ToString(Globalization.DateTimeFormatInfo.InvariantInfo) & "')>=0) and (NoOfInvoices is null or NoOfInvoices<>0) and (RequireFullDelivery is null or RequireFullDelivery=0 or AllDelivered=1))")
+        ' on or before the picked date, and the yyyyMMdd literal reads the same whatever the
+        ' user's regional settings or the server's date format.
+        mInvoiceReadyOrders.Fill("orderid in (select orderid from orders left join ordertemplates on orders.ordertemplateid=ordertemplates.ordertemplateid where ordertype=2 and (canbeinvoiced is null or canbeinvoiced=1) and (InvoiceNo is null or InvoiceNo=0) and (invoicedate is null or datediff(d,invoicedate, '" & DateTimePicker1.Value.ToString("yyyyMMdd", Globalization.DateTimeFormatInfo.InvariantInfo) & "')>=0) and (NoOfInvoices is null or NoOfInvoices<>0) and (RequireFullDelivery is null or RequireFullDelivery=0 or AllDelivered=1))")
     End Sub
 
     Private Sub PrintInvoiceForm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
