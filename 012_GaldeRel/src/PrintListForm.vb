@@ -53,7 +53,9 @@ Public Class PrintListForm
             ' The sub-list's Field must name a generic-typed property of this list's element type,
             ' matched ignoring case; its first type argument becomes the element type the nested
             ' form picks fields from.
-            f.mPrintListProperty = TypeDescriptor.GetProperties(mPrintListProperty).Find(f.PrintList.Field, True).PropertyType.GetGenericArguments(0)
+            Dim pd As PropertyDescriptor = TypeDescriptor.GetProperties(mPrintListProperty).Find(f.PrintList.Field, True)
+            If pd Is Nothing OrElse Not pd.PropertyType.IsGenericType Then Exit Sub
+            f.mPrintListProperty = pd.PropertyType.GetGenericArguments(0)
             f.ShowDialog()
         End Using
     End Sub
