@@ -181,10 +181,13 @@ Public Class ProjectForm
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         Dim Status As New GARSATOR.Status("Genererer prosjektrapport til Excel...")
-        Dim fileName As String = PCKBO.Project.GenerateExcelFile(mProject)
-        Status.DisplayText("Starter Excel...")
-        ' Opens the generated file with the application associated with its type.
-        System.Diagnostics.Process.Start(fileName)
-        Status.Unload()
+        Try
+            Dim fileName As String = PCKBO.Project.GenerateExcelFile(mProject)
+            Status.DisplayText("Starter Excel...")
+            ' Opens the generated file with the application associated with its type.
+            System.Diagnostics.Process.Start(fileName)
+        Finally
+            Status.Unload()
+        End Try
     End Sub
 End Class
