@@ -46,14 +46,17 @@ Public Class ProjectsForm
         ' happens.
         If DataGridView1.CurrentRow IsNot Nothing Then
             Dim status As New Status("Genererer prosjektrapport til Excel...")
-            Dim fileName As String
-            ' The grid row index is used as the list index, so grid rows must stay in list order.
-            ' AutoFilter is off in the designer.
-            fileName = PCKBO.Project.GenerateExcelFile(mProjects(DataGridView1.CurrentRow.Index))
-            status.DisplayText("Starter Excel...")
-            ' This opens the generated file with the program associated with its type.
-            Process.Start(fileName)
-            status.Unload()
+            Try
+                Dim fileName As String
+                ' The grid row index is used as the list index, so grid rows must stay in list order.
+                ' AutoFilter is off in the designer.
+                fileName = PCKBO.Project.GenerateExcelFile(mProjects(DataGridView1.CurrentRow.Index))
+                status.DisplayText("Starter Excel...")
+                ' This opens the generated file with the program associated with its type.
+                Process.Start(fileName)
+            Finally
+                status.Unload()
+            End Try
         End If
     End Sub
 
