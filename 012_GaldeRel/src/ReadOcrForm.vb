@@ -36,7 +36,7 @@ Public Class ReadOcrForm
     ' The path is saved even when the file does not exist.
     My.Settings.OcrFileName = Me.TextBox1.Text
     If File.Exists(Me.TextBox1.Text) Then
-      Dim s As New StreamReader(Me.TextBox1.Text)
+      Using s As New StreamReader(Me.TextBox1.Text)
       While Not s.EndOfStream
         txt = s.ReadLine
         ' Fixed-width record type 30 starts a payment: reference at columns 49-73, date as ddMMyy
@@ -54,7 +54,7 @@ Public Class ReadOcrForm
           End If
         End If
       End While
-      s.Close()
+      End Using
     Else
       MessageBox.Show("Finner ikke filen " & Me.TextBox1.Text, "Finner ikke OCR fil", MessageBoxButtons.OK, MessageBoxIcon.Error)
     End If
