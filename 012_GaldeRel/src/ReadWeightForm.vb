@@ -19,6 +19,7 @@ Public Class ReadWeightForm
 	Private Sub GetWeight(ByVal e As PCKBO.Weight.WeightReadEventArgs)
 		' A failed read falls back to manual entry.
 		If e.ValueRead Then
+			RemoveHandler WeightRead, AddressOf GetWeight
 			Me.TextBox1.Text = e.Value
 			Me.DialogResult = Windows.Forms.DialogResult.OK
 			Me.Close()
@@ -55,7 +56,7 @@ Public Class ReadWeightForm
 		If Me.ActiveControl IsNot Me.TextBox1 Then
 			Me.TextBox1.Select()
 			' This moves the focus and resends the key, so the first digit is not lost.
-			SendKeys.Send(e.KeyChar) 'Dirty....
+			SendKeys.Send(If("+^%~(){}".IndexOf(e.KeyChar) >= 0, "{" & e.KeyChar & "}", e.KeyChar.ToString)) 'Dirty....
 		End If
 	End Sub
 
@@ -71,6 +72,7 @@ Public Class ReadWeightForm
 		' A visible OK button means manual entry is already active, so a second press cancels the
 		' dialog with weight 0.
 		If Me.OK_Button.Visible Then
+			RemoveHandler WeightRead, AddressOf GetWeight
 			Me.DialogResult = Windows.Forms.DialogResult.Cancel
 			Me.TextBox1.Text = 0
 			Me.Close()
