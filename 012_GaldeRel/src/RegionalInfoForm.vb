@@ -68,6 +68,14 @@ Public Class RegionalInfoForm
                 MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return
         End If
+        Dim seenValues As New HashSet(Of Decimal)
+        For Each d As Denomination In CType(DataGridViewRemap1.DataSource, BindingList(Of Denomination))
+            If Not seenValues.Add(d.Value) Then
+                MessageBox.Show("Samme valør er oppgitt flere ganger", "Kunne ikke lagre",
+                    MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return
+            End If
+        Next
         RegionalInfo.LocalCurrency = TextBox1.Text
         ' Both values were already checked above, so these parses succeed, and their return values
         ' are ignored.
