@@ -33,6 +33,8 @@ Public Class SQLServerCheckerForm
     ''' </summary>
     Private Sub CheckSettings()
 
+        BlockingRuleNames.Clear()
+
         Dim State As New GARSATOR.Status("Sjekker SQL server oppsett")
 
         Try
@@ -64,8 +66,8 @@ Public Class SQLServerCheckerForm
 
                 'Sjekk at den dynamisk blir satt til ingenting
                 Command.CommandText = "Declare @value varchar(50); exec master.dbo.xp_instance_regread N'HKEY_LOCAL_MACHINE',N'Software\Microsoft\MSSQLServer\MSSQLServer\SuperSocketNetLib\Tcp\IPAll',N'TcpDynamicPorts',@value OUTPUT;Select @value"
-                ' Only a NULL result counts as not dynamic.
-                Dim IsDynamic As Boolean = Not (Command.ExecuteScalar Is DBNull.Value)
+                ' A NULL or empty result counts as not dynamic.
+                Dim IsDynamic As Boolean = Not String.IsNullOrEmpty(Convert.ToString(Command.ExecuteScalar))
 
                 'Sjekk at statisk port se 1433
                 Command.CommandText = "Declare @value varchar(50); exec master.dbo.xp_instance_regread N'HKEY_LOCAL_MACHINE',N'Software\Microsoft\MSSQLServer\MSSQLServer\SuperSocketNetLib\Tcp\IPAll',N'TcpPort',@value OUTPUT;Select @value"
@@ -115,13 +117,13 @@ Public Class SQLServerCheckerForm
                                 ' checks CheckBox6.
                                 Dim RuleDetails = Strings.Split(ActiveRule, "|")
                                 Dim IsSqlServer As Boolean = False
-                                Dim IsSQlBrowser As Boolean
+                                Dim IsSQlBrowser As Boolean = False
 
-                                Dim Allow As Boolean
-                                Dim IsTCP1433 As Boolean
+                                Dim Allow As Boolean = False
+                                Dim IsTCP1433 As Boolean = False
                                 Dim RuleName As String = String.Empty
 
-                                Dim PortToSearch As Integer
+                                Dim PortToSearch As Integer = 0
 
                                 For Each Line In RuleDetails
 
@@ -408,9 +410,9 @@ NextRule:
                     Dim rdr = Command.ExecuteReader
                     While rdr.Read
                         ' xp_cmdshell returns one row per output line, and success needs a line
-                        ' that is exactly "OK.". Anything else offers to run netsh on this machine
-                        ' instead.
-                        If Not rdr.IsDBNull(0) AndAlso rdr.GetString(0) = "OK." Then
+                        ' that is "OK." in any letter case. Anything else offers to run netsh on
+                        ' this machine instead.
+                        If Not rdr.IsDBNull(0) AndAlso String.Equals(rdr.GetString(0), "OK.", StringComparison.OrdinalIgnoreCase) Then
                             Added1433TCPRule = True
                             Exit While
                         End If
@@ -434,7 +436,7 @@ NextRule:
                                 Threading.Thread.Sleep(1000)
                             End While
                             Dim Process1433TCPResult As String = Process1433TCPStart.StandardOutput.ReadToEnd()
-                            If Process1433TCPStart.ExitCode <> 0 OrElse Not Process1433TCPResult.Contains("OK.") Then
+                            If Process1433TCPStart.ExitCode <> 0 OrElse Process1433TCPResult.IndexOf("OK.", StringComparison.OrdinalIgnoreCase) < 0 Then
                                 MessageBox.Show("Kunne ikke åpne firewall port 1433 på lokal maskin." & Environment.NewLine & Environment.NewLine & "(" & Process1433TCPResult & ")", "Kunne ikke åpne firewall", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                             End If
                         Else
@@ -456,10 +458,10 @@ NextRule:
                         ' netsh.
                         Dim QuotedRuleName As String = """" & RuleName.Replace("""", "") & """"
                         Command.CommandText = "declare @result varchar(2000); exec master..xp_cmdshell @result='netsh advfirewall firewall delete rule name = " & QuotedRuleName.Replace("'", "''") & "';select @result"
-                        Dim RuleDeleted As Boolean
+                        Dim RuleDeleted As Boolean = False
                         Dim rdr = Command.ExecuteReader
                         While rdr.Read
-                            If Not rdr.IsDBNull(0) AndAlso rdr.GetString(0) = "OK." Then
+                            If Not rdr.IsDBNull(0) AndAlso String.Equals(rdr.GetString(0), "OK.", StringComparison.OrdinalIgnoreCase) Then
                                 RuleDeleted = True
                                 Exit While
                             End If
@@ -479,7 +481,7 @@ NextRule:
                                     Threading.Thread.Sleep(1000)
                                 End While
                                 Dim ProcessDeleteRuleResult As String = ProcessDeleteRule.StandardOutput.ReadToEnd()
-                                If ProcessDeleteRule.ExitCode <> 0 OrElse Not ProcessDeleteRuleResult.Contains("OK.") Then
+                                If ProcessDeleteRule.ExitCode <> 0 OrElse ProcessDeleteRuleResult.IndexOf("OK.", StringComparison.OrdinalIgnoreCase) < 0 Then
                                     MessageBox.Show("Kunne ikke fjerne firewall regel " & RuleName & Environment.NewLine & Environment.NewLine & "(" & ProcessDeleteRuleResult & ")", "Kunne ikke fjerne regel i firewall", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                                 End If
                             Else
@@ -497,7 +499,7 @@ NextRule:
                     Dim Added1434UDPRule As Boolean
                     Dim rdr = Command.ExecuteReader
                     While rdr.Read
-                        If Not rdr.IsDBNull(0) AndAlso rdr.GetString(0) = "OK." Then
+                        If Not rdr.IsDBNull(0) AndAlso String.Equals(rdr.GetString(0), "OK.", StringComparison.OrdinalIgnoreCase) Then
                             Added1434UDPRule = True
                             Exit While
                         End If
@@ -516,7 +518,7 @@ NextRule:
                                 Threading.Thread.Sleep(1000)
                             End While
                             Dim Process1434UDPResult As String = Process1434UDPStart.StandardOutput.ReadToEnd()
-                            If Process1434UDPStart.ExitCode <> 0 OrElse Not Process1434UDPResult.Contains("OK.") Then
+                            If Process1434UDPStart.ExitCode <> 0 OrElse Process1434UDPResult.IndexOf("OK.", StringComparison.OrdinalIgnoreCase) < 0 Then
                                 MessageBox.Show("Kunne ikke åpne firewall port 1434 på lokal maskin." & Environment.NewLine & Environment.NewLine & "(" & Process1434UDPResult & ")", "Kunne ikke åpne firewall", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                             End If
                         Else
@@ -546,8 +548,11 @@ NextRule:
                         Dim st As New GARSATOR.Status("Stopper SQL server service")
 
                         ' net stop and net start run on this machine against MSSQLSERVER, the
-                        ' service name of the default instance.
-                        Dim processstopsql As Process = Process.Start("Net", "stop MSSQLSERVER")
+                        ' service name of the default instance, or MSSQL$ followed by the
+                        ' instance name for a named instance.
+                        Dim ConnectedServer As String = Split(Database.ServerName(Database.CurrentDatabase), ",")(0)
+                        Dim ServiceName As String = If(ConnectedServer.Contains("\"), "MSSQL$" & ConnectedServer.Substring(ConnectedServer.IndexOf("\") + 1), "MSSQLSERVER")
+                        Dim processstopsql As Process = Process.Start("Net", "stop " & ServiceName)
 
                         While Not processstopsql.HasExited
                             Threading.Thread.Sleep(1000)
@@ -555,7 +560,7 @@ NextRule:
 
                         st.DisplayText("Starter SQL Server service")
 
-                        processstopsql = Process.Start("Net", "start MSSQLSERVER")
+                        processstopsql = Process.Start("Net", "start " & ServiceName)
 
                         While Not processstopsql.HasExited
                             Threading.Thread.Sleep(1000)
