@@ -285,7 +285,7 @@ Public Class SearchCustomerDataResult
     End Function
 
     Public Function ContainsFaxNo(ByVal FaxNo As String) As Boolean
-        For Each pno As PhoneNo In Phone
+        For Each pno As PhoneNo In Fax
             If pno.PhoneType = PhoneTypeEnum.Telefax AndAlso pno.PhoneNo = FaxNo Then
                 Return True
             End If
