@@ -56,7 +56,7 @@ Public Class SelectEmployee
                 Next
             End If
             Dim iIntParse As Integer
-            If Integer.TryParse(CType(sender, TextBox).Text, iIntParse) Then
+            If DialogResult <> DialogResult.OK AndAlso Integer.TryParse(CType(sender, TextBox).Text, iIntParse) Then
                 For Each Employee As Employee In mEmployees
                     If Employee.ID = iIntParse Then
                         If Employee.Password <> String.Empty Then
