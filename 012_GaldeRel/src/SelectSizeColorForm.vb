@@ -143,7 +143,7 @@ Public Class SelectSizeColorForm
                 .Top = y
                 .Left = x
                 x += 134
-                If mSizeColors.Count Mod lColumns = 0 Then
+                If (mSizeColors.Count + 1) Mod lColumns = 0 Then
                     y += 70
                     x = 3
                 End If
