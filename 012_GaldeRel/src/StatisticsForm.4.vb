@@ -10,6 +10,7 @@ Partial Public Class StatisticsForm
 ''' and fills mDiagramData for the chart. The query runs synchronously on the calling thread.
 ''' </summary>
 Public Sub GenerateData()
+    RemoveHandler DataGridView1.SortCompare, AddressOf DataGridView1_SortCompare
     AddHandler DataGridView1.SortCompare, AddressOf DataGridView1_SortCompare
     If CheckedListBox2.CheckedItems.Count > 0 Then
         Dim Holder As New GARSATOR.Status("Klargjør...")
@@ -710,7 +711,7 @@ Public Sub GenerateData()
                         HeadValues.Add("sum(orderlines.cost * orderlines.count) as c")
                     End If
                 Case StatisticsValueItems.UnitCount
-                    HeadValues.Add("sum(orderlines.count*articles.priceunitamount) as o")
+                    HeadValues.Add("sum(orderlines.count*articles.priceunitamount) as uc")
                     AddToUniqueArrayList(SqlJoin, " left join articles on articles.articleid=orderlines.articleid")
                 Case StatisticsValueItems.GrossAmountPerOrder
                     If Not HeadValues.Contains("sum(orderlines.GrossAmount) as i") Then
@@ -784,11 +785,15 @@ Public Sub GenerateData()
             SqlCommand.CommandText &= " and dateadd(hh," & TimeZoneDiff & "," & DateField & ")>=@FromDate and dateadd(hh," & TimeZoneDiff & "," & DateField & ")<=@ToDate and (orderlines.linetype=0 or orderlines.linetype=@linetype)"
         End If
         ' Keeps only rows whose month and day fall within the pickers' month and day, in any year
-        ' of the range. This test uses the unshifted date. A window whose start month/day comes
-        ' after its end month/day matches no rows.
+        ' of the range, using the shifted date. A window whose start month/day comes after its
+        ' end month/day runs over New Year, so either bound is enough.
         If CheckBox5.Checked Then
-            SqlCommand.CommandText &= " and (month(" & DateField & ")>month(@FromDate) or (month(" & DateField & ")=month(@FromDate) and day(" & DateField & ")>=day(@FromDate)))"
-            SqlCommand.CommandText &= " and (month(" & DateField & ")<month(@ToDate) or (month(" & DateField & ")=month(@ToDate) and day(" & DateField & ")<=day(@ToDate)))"
+            Dim WindowDate As String = DateField
+            If TimeZoneDiff <> 0 Then WindowDate = "dateadd(hh," & TimeZoneDiff & "," & DateField & ")"
+            Dim WindowJoin As String = " and "
+            If DateTimePicker1.Value.Month * 100 + DateTimePicker1.Value.Day > DateTimePicker2.Value.Month * 100 + DateTimePicker2.Value.Day Then WindowJoin = " or "
+            SqlCommand.CommandText &= " and ((month(" & WindowDate & ")>month(@FromDate) or (month(" & WindowDate & ")=month(@FromDate) and day(" & WindowDate & ")>=day(@FromDate)))" & WindowJoin
+            SqlCommand.CommandText &= "(month(" & WindowDate & ")<month(@ToDate) or (month(" & WindowDate & ")=month(@ToDate) and day(" & WindowDate & ")<=day(@ToDate))))"
         End If
         If Not CheckBox1.Checked Then
             ' isnull keeps lines whose article, customer or template is absent, so only a non-zero
@@ -831,11 +836,13 @@ Public Sub GenerateData()
         ElseIf GroupBy2.Count > 0 Then
             SqlCommand.CommandText &= " Group by " & Join(GroupBy2.ToArray, ",")
         End If
+        Dim SqlReader As SqlClient.SqlDataReader = Nothing
+        Try
         SqlConnection.Open()
         Holder.DisplayText("Venter på data fra SQL server...")
         ' The connection string allows 300 s to connect, and the command gets 600 s to run.
         SqlCommand.CommandTimeout = 600
-        Dim SqlReader As SqlClient.SqlDataReader = SqlCommand.ExecuteReader
+        SqlReader = SqlCommand.ExecuteReader
         ' With no rows, the grid keeps only its columns and no total row is added.
         If SqlReader.HasRows Then
             Holder.DisplayText("Summerer data fra SQL server...")
@@ -995,7 +1002,7 @@ Public Sub GenerateData()
                                             GDVTC.Style.Format = "p"
                                         End If
                                     Case StatisticsValueItems.UnitCount
-                                        GDVTC.Value = Sums(nm)("o")
+                                        GDVTC.Value = Sums(nm)("uc")
                                     Case StatisticsValueItems.GrossAmountPerOrder
                                         If Sums(nm)("f") = 0 Then
                                             GDVTC.Value = Nothing
@@ -1417,10 +1424,10 @@ Public Sub GenerateData()
                                 GDVTC.Value = Nothing
                             End If
                         Case StatisticsValueItems.UnitCount
-                            If TypeOf SqlReader("o") Is DBNull Then
+                            If TypeOf SqlReader("uc") Is DBNull Then
                                 GDVTC.Value = Nothing
                             Else
-                                GDVTC.Value = SqlReader("o")
+                                GDVTC.Value = SqlReader("uc")
                             End If
                         Case StatisticsValueItems.GrossAmountPerOrder
                             If TypeOf SqlReader("f") Is DBNull OrElse SqlReader("f") = 0 OrElse TypeOf SqlReader("i") Is DBNull Then
@@ -1597,7 +1604,7 @@ Public Sub GenerateData()
                                 GDVTC.Style.Format = "p"
                             End If
                         Case StatisticsValueItems.UnitCount
-                            GDVTC.Value = Sums(nm)("o")
+                            GDVTC.Value = Sums(nm)("uc")
                         Case StatisticsValueItems.GrossAmountPerOrder
                             If Sums(nm)("f") = 0 Then
                                 GDVTC.Value = Nothing
@@ -1641,7 +1648,11 @@ Public Sub GenerateData()
         SqlConnection.Close()
         ' Columns are sized once, after all rows including subtotal rows have been added.
         DataGridView1.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells)
-        Holder.Unload()
+        Finally
+            If SqlReader IsNot Nothing Then SqlReader.Close()
+            SqlConnection.Close()
+            Holder.Unload()
+        End Try
     Else
         ' At least one measure must be chosen; grouping fields are optional.
         MsgBox("Du må velge noen datafelter")
