@@ -13,6 +13,7 @@ Partial Public Class StatisticsForm
     ''' in DataGridView1, with Sum totals when the value can be added.
     ''' </summary>
     Public Sub GeneratePivot()
+        RemoveHandler DataGridView1.SortCompare, AddressOf DataGridView1_PivotSortCompare
         AddHandler DataGridView1.SortCompare, AddressOf DataGridView1_PivotSortCompare
         ' Exactly one value must be checked. Otherwise only a message is shown and the grid is
         ' left as it was.
@@ -517,8 +518,12 @@ Partial Public Class StatisticsForm
                     ' CheckBox5 additionally keeps only the month/day window of each year. A range
                     ' from 1 March of one year to 31 May of a later year then keeps only 1 March
                     ' to 31 May in every year.
-                    SqlCommand1.CommandText &= " and (month(" & sDateColumn & ")>month(@FromDate) or (month(" & sDateColumn & ")=month(@FromDate) and day(" & sDateColumn & ")>=day(@FromDate)))"
-                    SqlCommand1.CommandText &= " and (month(" & sDateColumn & ")<month(@ToDate) or (month(" & sDateColumn & ")=month(@ToDate) and day(" & sDateColumn & ")<=day(@ToDate)))"
+                    Dim sWindowDate As String = sDateColumn
+                    If TimeOffset <> 0 Then sWindowDate = "dateadd(hh," & TimeOffset & "," & sDateColumn & ")"
+                    Dim sWindowJoin As String = " and "
+                    If DateTimePicker1.Value.Month * 100 + DateTimePicker1.Value.Day > DateTimePicker2.Value.Month * 100 + DateTimePicker2.Value.Day Then sWindowJoin = " or "
+                    SqlCommand1.CommandText &= " and ((month(" & sWindowDate & ")>month(@FromDate) or (month(" & sWindowDate & ")=month(@FromDate) and day(" & sWindowDate & ")>=day(@FromDate)))" & sWindowJoin
+                    SqlCommand1.CommandText &= "(month(" & sWindowDate & ")<month(@ToDate) or (month(" & sWindowDate & ")=month(@ToDate) and day(" & sWindowDate & ")<=day(@ToDate))))"
                 End If
 
                 If CheckBox1.Checked = False Then 'If the user has not chosen to include articles, customers and ordertemplates with include turnover est to false, insert the join statments and the where statments to exclude them from the select
@@ -600,21 +605,27 @@ Partial Public Class StatisticsForm
                         PivotMaker.Init(GetType(String))
                 End Select
 
-                SqlConnection1.Open()
-                Dim SqlDataReader1 As SqlClient.SqlDataReader = SqlCommand1.ExecuteReader
-                ' The first row is read before the Do loop, and Loop While reads the rest. The
-                ' Values array is sized once from FieldCount: two levels plus one value.
-                If SqlDataReader1.HasRows Then
-                    Status.DisplayText("Summerer data fra SQL server...")
-                    SqlDataReader1.Read()
-                    Dim Values(SqlDataReader1.FieldCount - 1) As Object
-                    Do
-                        SqlDataReader1.GetValues(Values)
-                        PivotMaker.AddRow(Values)
-                    Loop While SqlDataReader1.Read
-                End If
-                SqlDataReader1.Close()
-                SqlConnection1.Close()
+                Try
+                    SqlConnection1.Open()
+                    Dim SqlDataReader1 As SqlClient.SqlDataReader = SqlCommand1.ExecuteReader
+                    ' The first row is read before the Do loop, and Loop While reads the rest. The
+                    ' Values array is sized once from FieldCount: two levels plus one value.
+                    If SqlDataReader1.HasRows Then
+                        Status.DisplayText("Summerer data fra SQL server...")
+                        SqlDataReader1.Read()
+                        Dim Values(SqlDataReader1.FieldCount - 1) As Object
+                        Do
+                            SqlDataReader1.GetValues(Values)
+                            PivotMaker.AddRow(Values)
+                        Loop While SqlDataReader1.Read
+                    End If
+                    SqlDataReader1.Close()
+                    SqlConnection1.Close()
+                Catch
+                    SqlConnection1.Close()
+                    Status.Unload()
+                    Throw
+                End Try
 
                 Dim Index As Integer
                 ' The loop starts at 1 because column 0 of PivotMaker.Table holds the row keys,
@@ -732,7 +743,7 @@ Partial Public Class StatisticsForm
                 DataGridView1.Columns(0).Frozen = True
                 DataGridView1.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells)
 
-                ' The status window is closed only when the pivot has been built.
+                ' The status window is closed when the pivot has been built, or earlier if the query fails.
                 Status.Unload()
             Else
                 MessageBox.Show("Du kan kun velge to nivåer")
