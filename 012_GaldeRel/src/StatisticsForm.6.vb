@@ -66,7 +66,7 @@ Partial Public Class StatisticsForm
         Dim eDate As Date
 
         'Sets date to previous week
-        sDate = Date.Today.AddDays(1 - (Date.Today.DayOfWeek) - 7)
+        sDate = Date.Today.AddDays(-((Date.Today.DayOfWeek + 6) Mod 7) - 7)
         ' The range ends one minute before the next period starts, here Sunday 23:59, so the last
         ' day is fully included.
         eDate = sDate.AddDays(7).AddMinutes(-1)
@@ -113,7 +113,7 @@ Partial Public Class StatisticsForm
         Dim eDate As Date
 
         ' On a Wednesday (DayOfWeek 3), AddDays(-2) gives this week's Monday.
-        sDate = Date.Today.AddDays(1 - (Date.Today.DayOfWeek))
+        sDate = Date.Today.AddDays(-((Date.Today.DayOfWeek + 6) Mod 7))
         eDate = sDate.AddDays(7).AddMinutes(-1)
 
         DateTimePicker1.Value = sDate
