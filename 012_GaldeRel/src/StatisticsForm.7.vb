@@ -163,6 +163,7 @@ Partial Public Class StatisticsForm
     Private Sub ListBox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ListBox1.KeyDown
         ' AndAlso keeps the confirmation dialog from appearing for keys other than Delete.
         If e.KeyCode = Keys.Delete AndAlso MessageBox.Show("Er du sikker på at du vil slette " & ListBox1.SelectedItem, "Bekreft sletting", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
+            If Settings.Default.StatisticsSetup Is Nothing Then Exit Sub
             For i As Integer = 0 To Settings.Default.StatisticsSetup.Count - 1
                 ' Only the first layout whose name field matches is removed. Exiting right after
                 ' RemoveAt avoids indexing past the shortened collection.
