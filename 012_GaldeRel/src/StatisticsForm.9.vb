@@ -159,6 +159,7 @@ Partial Public Class StatisticsForm
     End Sub
 
     Private Sub SettSideskiftEtterToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SettSideskiftEtterToolStripMenuItem.Click
+        If mRow < 0 Then Exit Sub
         If mPageBreaks.Contains(mRow) Then
             mPageBreaks.Remove(mRow)
             ' Assigning Nothing sets the back colour to Color.Empty, which drops the grey
@@ -178,9 +179,9 @@ Partial Public Class StatisticsForm
                 ' A break goes on the row after each subtotal. A subtotal on the last row has no
                 ' following row, so it is skipped: with 10 rows, a sum on row 9 adds nothing.
                 If SumRow < DataGridView1.Rows.Count - 1 Then
-                    ' Breaks are added without checking mPageBreaks, so a row can be listed more
-                    ' than once.
-                    mPageBreaks.Add(SumRow + 1)
+                    ' A row already in mPageBreaks is not added again, so each row is listed
+                    ' at most once.
+                    If Not mPageBreaks.Contains(SumRow + 1) Then mPageBreaks.Add(SumRow + 1)
                     DataGridView1.Rows.Item(SumRow + 1).DefaultCellStyle.BackColor = Color.LightGray
                 End If
             Next
