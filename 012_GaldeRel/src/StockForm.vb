@@ -20,7 +20,7 @@ Public Class StockForm
         DataGridViewCommands1.Firmname = Setup.SharedName
 
         ' Loads the list with the current state of CheckBox1.
-        Button1.PerformClick()
+        Button1_Click(Button1, EventArgs.Empty)
     End Sub
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
@@ -275,7 +275,7 @@ Public Class StockForm
                                             Dim s As Decimal = mArticles(r.Index).GetStock(ord.Location.ID, 0)
                                             If s <> 0 Then
                                                 'Negative ok
-                                                ord.AddOrderLine(mArticles(r.Index).ArticleNo, s, sel.Employee.ID, Nothing, ord.ID, 0)
+                                                ord.AddOrderLine(mArticles(r.Index).ArticleNo, s, sel.Employee.ID, Nothing, 0, 0)
                                             Else
                                                 zeroCounts += 1
                                             End If
