@@ -11,6 +11,12 @@ Public Class StockTransferForm
     ''' bound to it, and saving, running, loading and clearing all act on this same instance.
     ''' </summary>
     Private WithEvents mStockTransferOrder As New StockTransferOrder
+
+    ''' <summary>
+    ''' Set when the cancel button has already asked about unsaved lines, so closing does not ask
+    ''' again.
+    ''' </summary>
+    Private mCloseConfirmed As Boolean
 #End Region
 
 #Region " Form Stuff "
@@ -67,6 +73,7 @@ Public Class StockTransferForm
             End If
         End If
 
+        mCloseConfirmed = True
         Me.Close()
     End Sub
 
@@ -186,22 +193,25 @@ Public Class StockTransferForm
                 ' Events are off during the bulk add, so the grid and FocusChangedOrderLine do not
                 ' react to every line. ResetBindings then refreshes them once.
                 mStockTransferOrder.OrderLines.RaiseListChangedEvents = False
-                For Each h As HandheldOrder In ss.SelectedItems
-                    For Each hl As HandheldOrderLine In h.OrderLines
-                        Statusform.DisplayText("Legger til " & hl.Description)
-                        mStockTransferOrder.AddOrderLine(hl.Article.ID, hl.SizeColor.ID, mStockTransferOrder.ToLocation.ID, hl.Count)
+                Try
+                    For Each h As HandheldOrder In ss.SelectedItems
+                        For Each hl As HandheldOrderLine In h.OrderLines
+                            Statusform.DisplayText("Legger til " & hl.Description)
+                            mStockTransferOrder.AddOrderLine(hl.Article.ID, hl.SizeColor.ID, mStockTransferOrder.ToLocation.ID, hl.Count)
+                        Next
+                        ' A failed status update only warns. The lines are already added and the order
+                        ' stays pending, so it can be imported again as duplicates.
+                        Try
+                            h.SetStatus(HandHeldStockOrderStatusEnum.Hentet)
+                        Catch ex As Exception
+                            MessageBox.Show(String.Format("NB! Kunne ikke sett status til hentet på håndterminalordre {0}! Husk å ikke hent den på nytt", h.ID), "Advarsel", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                        End Try
                     Next
-                    ' A failed status update only warns. The lines are already added and the order
-                    ' stays pending, so it can be imported again as duplicates.
-                    Try
-                        h.SetStatus(HandHeldStockOrderStatusEnum.Hentet)
-                    Catch ex As Exception
-                        MessageBox.Show(String.Format("NB! Kunne ikke sett status til hentet på håndterminalordre {0}! Husk å ikke hent den på nytt", h.ID), "Advarsel", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                    End Try
-                Next
-                Statusform.Unload()
-                mStockTransferOrder.OrderLines.RaiseListChangedEvents = True
-                mStockTransferOrder.OrderLines.ResetBindings()
+                Finally
+                    Statusform.Unload()
+                    mStockTransferOrder.OrderLines.RaiseListChangedEvents = True
+                    mStockTransferOrder.OrderLines.ResetBindings()
+                End Try
             End If
         End Using
     End Sub
@@ -332,8 +342,8 @@ Public Class StockTransferForm
 
     Private Sub StockTransferForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Closing is only questioned when the order and its lines have unsaved changes and at
-        ' least one line exists.
-        If mStockTransferOrder.IsChanged AndAlso mStockTransferOrder.OrderLines.Count > 0 AndAlso mStockTransferOrder.OrderLines.IsChanged Then
+        ' least one line exists, unless the cancel button has already asked.
+        If Not mCloseConfirmed AndAlso mStockTransferOrder.IsChanged AndAlso mStockTransferOrder.OrderLines.Count > 0 AndAlso mStockTransferOrder.OrderLines.IsChanged Then
             If MessageBox.Show("Overføringen inneholder linjer." & vbNewLine & "Er du sikker på du vil lukke vinduet uten å lagre?", "Avbryte?", MessageBoxButtons.YesNo) = DialogResult.No Then
                 e.Cancel = True
             End If
