@@ -26,7 +26,7 @@ Public Class SuppliersForm
 				Case Else
 					SearchText = mSuppliers(DataGridView1.CurrentRow.Index).Name
 			End Select
-			Dim F As New SearchPhonebookDataForm(New SearchPhonebookData(mSuppliers(DataGridView1.CurrentRow.Index).Name,
+			Using F As New SearchPhonebookDataForm(New SearchPhonebookData(mSuppliers(DataGridView1.CurrentRow.Index).Name,
 																		 mSuppliers(DataGridView1.CurrentRow.Index).MailingAddress,
 																		 mSuppliers(DataGridView1.CurrentRow.Index).MailingZip,
 																		 mSuppliers(DataGridView1.CurrentRow.Index).MailingCity,
@@ -51,6 +51,7 @@ Public Class SuppliersForm
 				mSuppliers(DataGridView1.CurrentRow.Index).Email = F.ReturnData.Email
 				mSuppliers(DataGridView1.CurrentRow.Index).CompanyNo = F.ReturnData.CompanyNo
 			End If
+			End Using
 		End If
 
 	End Sub
@@ -90,13 +91,14 @@ Public Class SuppliersForm
 		DataGridView1.CellDoubleClick
 		' Negative indexes come from header cells and open nothing.
 		If e.ColumnIndex >= 0 AndAlso e.RowIndex >= 0 Then
-			Dim F As New SupplierForm
+			Using F As New SupplierForm
 			F.Supplier.ID = mSuppliers(e.RowIndex).ID
 			' A cancelled editor leaves the grid and this row untouched.
 			If F.ShowDialog = DialogResult.OK Then
 				DataGridViewMaker.RefreshComboboxColumns(DirectCast(sender, DataGridView))
 				mSuppliers(e.RowIndex).Refresh(True)
 			End If
+			End Using
 		End If
 	End Sub
 
