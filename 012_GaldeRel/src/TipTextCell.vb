@@ -49,8 +49,9 @@ Public Class TipTextCell
             rect.Height = CInt(rect.Height - cellStyle.Font.GetHeight(graphics))
             ' The tip font is 80% of the cell font (10pt gives 8pt). GetPreferredSize uses the
             ' same scale to size the row.
-            Dim smallFont = New Font(cellStyle.Font.FontFamily, CSng(cellStyle.Font.Size * 0.8))
-            TextRenderer.DrawText(graphics, String.Format(My.Resources.LocalizedFormStrings.CashOrderPaymentForm_AddedTipText, p.Tip.ToString(My.Resources.LocalizedStrings.DefaultNumberFormat)), smallFont, rect, If(Me.Selected, cellStyle.SelectionForeColor, cellStyle.ForeColor), TextFormatFlags.WordEllipsis)
+            Using smallFont As New Font(cellStyle.Font.FontFamily, CSng(cellStyle.Font.Size * 0.8))
+                TextRenderer.DrawText(graphics, String.Format(My.Resources.LocalizedFormStrings.CashOrderPaymentForm_AddedTipText, p.Tip.ToString(My.Resources.LocalizedStrings.DefaultNumberFormat)), smallFont, rect, If(Me.Selected, cellStyle.SelectionForeColor, cellStyle.ForeColor), TextFormatFlags.WordEllipsis)
+            End Using
         End If
     End Sub
 
@@ -61,8 +62,9 @@ Public Class TipTextCell
             Return New Size(0, Me.DataGridView.RowTemplate.Height)
         ElseIf constraintSize.Width > 0 AndAlso constraintSize.Height = 0 Then
 
-            Dim smallFont = New Font(cellStyle.Font.FontFamily, CSng(cellStyle.Font.Size * 0.8))
-            Return New Size(0, CInt(cellStyle.Font.GetHeight(graphics) + smallFont.GetHeight(graphics) + 5))
+            Using smallFont As New Font(cellStyle.Font.FontFamily, CSng(cellStyle.Font.Size * 0.8))
+                Return New Size(0, CInt(cellStyle.Font.GetHeight(graphics) + smallFont.GetHeight(graphics) + 5))
+            End Using
         Else
             Return MyBase.GetPreferredSize(graphics, cellStyle, rowIndex, constraintSize)
         End If
