@@ -192,22 +192,24 @@ Public Class TouchCustomerForm
         Me.Close()
     End Sub
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
-        Dim Ie As New Process
-        With Ie
-            .StartInfo.FileName = "iexplore.exe"
-            ' The address is percent-escaped and the escaped spaces are turned into "+" for the
-            ' query string.
-            .StartInfo.Arguments = "http://kart.gulesider.no/kart/search.c?q=" & Replace(Uri.EscapeDataString(Customer.VisitingAddress & " " & Customer.VisitingZip & " " & Customer.VisitingCity), "%20", "+")
-            .Start()
-        End With
+        Using Ie As New Process
+            With Ie
+                .StartInfo.FileName = "iexplore.exe"
+                ' The address is percent-escaped and the escaped spaces are turned into "+" for the
+                ' query string.
+                .StartInfo.Arguments = "http://kart.gulesider.no/kart/search.c?q=" & Replace(Uri.EscapeDataString(Customer.VisitingAddress & " " & Customer.VisitingZip & " " & Customer.VisitingCity), "%20", "+")
+                .Start()
+            End With
+        End Using
     End Sub
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
-        Dim Ie As New Process
-        With Ie
-            .StartInfo.FileName = "iexplore.exe"
-            .StartInfo.Arguments = "http://kart.gulesider.no/kart/search.c?q=" & Replace(Uri.EscapeDataString(Customer.MailingAddress & " " & Customer.MailingZip & " " & Customer.MailingCity), "%20", "+")
-            .Start()
-        End With
+        Using Ie As New Process
+            With Ie
+                .StartInfo.FileName = "iexplore.exe"
+                .StartInfo.Arguments = "http://kart.gulesider.no/kart/search.c?q=" & Replace(Uri.EscapeDataString(Customer.MailingAddress & " " & Customer.MailingZip & " " & Customer.MailingCity), "%20", "+")
+                .Start()
+            End With
+        End Using
     End Sub
     ''' <summary>
     ''' Unlike Button2, this always closes after a valid save.
@@ -363,7 +365,7 @@ Public Class TouchCustomerForm
     End Sub
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
-        Dim currentKey As KeyValuePair(Of Integer, Integer) = e.Result
+        Dim currentKey As KeyValuePair(Of Integer, Integer) = If(e.Error Is Nothing, CType(e.Result, KeyValuePair(Of Integer, Integer)), Nothing)
         Select Case currentKey.Value
             Case 1
                 If currentKey.Key > 0 Then
@@ -456,6 +458,13 @@ Public Class TouchCustomerForm
             End If
         Else
             Customer.Image = cam.GetStillImage
+            cam.Dispose()
+            cam = Nothing
+        End If
+    End Sub
+
+    Private Sub TouchCustomerForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        If cam IsNot Nothing Then
             cam.Dispose()
             cam = Nothing
         End If
