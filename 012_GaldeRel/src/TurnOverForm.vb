@@ -263,6 +263,8 @@ Public Class TurnOverForm
                 Label1.Text &= " kredittsalg " & mCreditExcludeTurnover.ToString("n")
             End If
             Label1.Visible = True
+        Else
+            Label1.Visible = False
         End If
         Label2.Text = String.Format("Totalt kontant {0}, bankkort {1}", mCashTotal.ToString("n"), mBankTotal.ToString("n"))
         Label3.Text = String.Format("Totalt kassesalg {0}, kredittsalg {1}", mDebit.ToString("n"), mCredit.ToString("n"))
