@@ -73,6 +73,7 @@ Public Class UpdateArticlesForm
                 unknownArticles = PCKBO.ExternalDatabase.UpdateArticles(extDb, unknownArticles, If(extDb.SyncByArticleNo, PCKBO.ExternalDatabase.GetArticleValueType.ArticleNo, PCKBO.ExternalDatabase.GetArticleValueType.Barcode), uf)
             Catch ex As Exception
                 ' ArticlesChanged keeps whatever the databases before the failure produced.
+                RemoveHandler PCKBO.ExternalDatabase.StatusUpdated, AddressOf sf.DisplayText
                 sf.Unload()
                 MessageBox.Show(ex.Message, "Feilmelding", MessageBoxButtons.OK)
                 Exit Sub
@@ -87,6 +88,7 @@ Public Class UpdateArticlesForm
             End If
 
         Next
+        RemoveHandler PCKBO.ExternalDatabase.StatusUpdated, AddressOf sf.DisplayText
         sf.Unload()
     End Sub
 End Class
