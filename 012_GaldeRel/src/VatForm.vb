@@ -5,6 +5,7 @@ Imports PCKBO
 Public Class VatForm
 
     Private WithEvents Vats As New SmartList(Of Vat)(True)
+    Private PendingArticles As New List(Of Article)
 
     Private Sub VatForm_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         ' Rates loaded at start get the handler here; rates added later get it in Vats_NewAdded.
@@ -22,6 +23,7 @@ Public Class VatForm
         ' With an invalid rate nothing is accepted and the form stays open.
         If Vats.IsValid Then
             Vats.AcceptChanges()
+            SavePendingArticles()
             Me.Close()
         Else
             MsgBox("Noe er galt med en av mvasatsene")
@@ -38,6 +40,7 @@ Public Class VatForm
     Private Sub Button3_Click(sender As System.Object, e As System.EventArgs) Handles Button3.Click
         If Vats.IsValid Then
             Vats.AcceptChanges()
+            SavePendingArticles()
         Else
             MsgBox("Noe er galt med en av mvasatsene")
         End If
@@ -68,9 +71,9 @@ Public Class VatForm
                     ' Keeps the VAT-inclusive price: a sales price of 125 at a new rate of 25%
                     ' gives a net price of 100.
                     Articles(i).NetPrice = Articles(i).SalesPrice / (1 + NewPercentage / 100)
-                    ' Saved one by one here, not through Vats.AcceptChanges, so closing with
-                    ' Cancel does not undo the new prices.
-                    Articles(i).Save()
+                    ' Saved only once the rates are accepted, so closing with Cancel leaves
+                    ' the prices untouched.
+                    PendingArticles.Add(Articles(i))
                 Next
                 ' The same list is filtered again, on Vat2, for the alternative price.
                 Articles.RemoveFilter()
@@ -78,7 +81,7 @@ Public Class VatForm
                 For i As Integer = 0 To Articles.Count - 1
                     s.DisplayText("Oppdaterer alternativ mva pris på vare " & i + 1 & " av " & Articles.Count)
                     Articles(i).AlternativePrice2 = Articles(i).AlternativePrice2WithVat / (1 + NewPercentage / 100)
-                    Articles(i).Save()
+                    PendingArticles.Add(Articles(i))
                 Next
                 s.Unload()
             End If
@@ -97,11 +100,18 @@ Public Class VatForm
                 For i As Integer = 0 To Articles.Count - 1
                     s.DisplayText("Oppdaterer alternativ mva pris på vare " & i + 1 & " av " & Articles.Count)
                     Articles(i).AlternativePrice2 = Articles(i).AlternativePrice2WithVat / (1 + NewPercentage / 100)
-                    Articles(i).Save()
+                    PendingArticles.Add(Articles(i))
                 Next
                 s.Unload()
             End If
         End If
+    End Sub
+
+    Private Sub SavePendingArticles()
+        For Each a As Article In PendingArticles
+            a.Save()
+        Next
+        PendingArticles.Clear()
     End Sub
 
     Private Sub Vats_NewAdded(sender As System.Object, e As Object) Handles Vats.NewAdded
