@@ -55,6 +55,7 @@ Public Class WaiterMessagesForm
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         If mPCKHost IsNot Nothing Then
             Dim TCPClient As New Net.Sockets.TcpClient
+            Try
             TCPClient.Connect(mPCKHost)
             WriteToTCP(New System.IO.MemoryStream, TCPClient.GetStream, 1, 112, 0, 0, 0)
 
@@ -111,7 +112,11 @@ Public Class WaiterMessagesForm
                 End If
                 netStream.Close()
             End Using
-            TCPClient.Close()
+            Catch ex As Exception
+                MessageBox.Show(ex.Message)
+            Finally
+                TCPClient.Close()
+            End Try
         Else
             MessageBox.Show("Ingen PCK Terminal server funnet")
         End If
@@ -128,6 +133,7 @@ Public Class WaiterMessagesForm
             Button2.Enabled = True
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
 
         End Try
     End Sub
@@ -247,6 +253,7 @@ Public Class WaiterMessagesForm
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         If mPCKHost IsNot Nothing Then
             Dim TCPClient As New Net.Sockets.TcpClient
+            Try
             TCPClient.Connect(mPCKHost)
             Dim aNamespaces = New System.Xml.Serialization.XmlSerializerNamespaces(New Xml.XmlQualifiedName() {Xml.XmlQualifiedName.Empty})
 
@@ -322,7 +329,11 @@ Public Class WaiterMessagesForm
                 End If
                 netStream.Close()
             End Using
-            TCPClient.Close()
+            Catch ex As Exception
+                MessageBox.Show(ex.Message)
+            Finally
+                TCPClient.Close()
+            End Try
         Else
             MessageBox.Show("Ingen PCK Terminal server funnet")
         End If
