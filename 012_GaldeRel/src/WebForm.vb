@@ -17,6 +17,8 @@ Public Class WebForm
     End Sub
 
     Private Sub WebBrowser1_DocumentCompleted(sender As Object, e As WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
+        ' Frames raise this event too; attach only once the top-level document has completed.
+        If e.Url <> WebBrowser1.Url Then Return
 
         If String.IsNullOrEmpty(mBtnId) = False Then
             Dim BtnIds() As String = mBtnId.Split(",")
