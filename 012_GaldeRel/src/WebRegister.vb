@@ -212,12 +212,15 @@ Public Class WebRegister
 
                 If mOrder.IsValid Then
                     Dim stat As New Status(String.Format(My.Resources.OrdersLocalizedStrings.SaveOrderTemplateStatus, mOrder.OrderTemplate.Name))
-                    mOrder.Save()
-                    Dim pod As New PrintOrderDocument(mOrder, Nothing, Nothing)
-                    If mOrder.OrderTemplate.PrintPickingList Then
-                        Dim ppl As New PrintPickingList(mOrder, True)
-                    End If
-                    stat.Unload()
+                    Try
+                        mOrder.Save()
+                        Dim pod As New PrintOrderDocument(mOrder, Nothing, Nothing)
+                        If mOrder.OrderTemplate.PrintPickingList Then
+                            Dim ppl As New PrintPickingList(mOrder, True)
+                        End If
+                    Finally
+                        stat.Unload()
+                    End Try
                     mOrder.Clear()
                 Else
                     mLastError = mOrder.Error
