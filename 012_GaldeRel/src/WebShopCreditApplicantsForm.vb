@@ -36,8 +36,9 @@ Public Class WebShopCreditApplicantsForm
                     ' Matching tries the shop ID first, then the organisation number, then name
                     ' and address, and stops at the first hit. This step strips spaces and the
                     ' words "no", "mva" and "foretaksregisteret" from CompanyNo and compares the
-                    ' rest with the digits of orgNo, so "no 912345678 mva" matches "912345678".
-                    If Not CreditApplicant.Customer.Fetch("replace(replace(replace(Replace(CompanyNo,' ',''),'no',''),'mva',''),'foretaksregisteret','')='" & UBL.GetOnlyDigits(CreditApplicant.WebShopCustomer.orgNo) & "'") Then
+                    ' rest with the digits of orgNo, so "no 912345678 mva" matches "912345678". An
+                    ' orgNo without digits skips this step.
+                    If UBL.GetOnlyDigits(CreditApplicant.WebShopCustomer.orgNo) = String.Empty OrElse Not CreditApplicant.Customer.Fetch("replace(replace(replace(Replace(CompanyNo,' ',''),'no',''),'mva',''),'foretaksregisteret','')='" & UBL.GetOnlyDigits(CreditApplicant.WebShopCustomer.orgNo) & "'") Then
                         ' This only looks among customers without a shop ID, and accepts the two
                         ' address lines in either order. Null fields count as empty and quotes are
                         ' doubled.
@@ -82,6 +83,7 @@ Public Class WebShopCreditApplicantsForm
         CreditApplicants.RaiseListChangedEvents = False
         Try
             For Each CreditApplicant As CreditApplicant In CreditApplicants
+                Dim SaveError As String = String.Empty
 
                 If CreditApplicant.Customer.ID = 0 Then
                     'Opprett kunden i kunderegisteret
@@ -104,10 +106,11 @@ Public Class WebShopCreditApplicantsForm
                         ' The handler is detached so that saving here does not start its own shop
                         ' update. The status is sent explicitly below.
                         RemoveHandler Customer.SharedSaved, AddressOf WebShop.UpdateWebShop
-                        ' A failed save is swallowed here. The ID check below then reports it.
+                        ' A failed save is caught here and its message kept. The ID check below then reports it.
                         Try
                             CreditApplicant.Customer.AcceptChanges()
                         Catch ex As Exception
+                            SaveError = ex.Message
                         Finally
                             ' This is in Finally so the handler is always reattached, even if the
                             ' save throws.
@@ -122,7 +125,7 @@ Public Class WebShopCreditApplicantsForm
                         MessageBox.Show("Kunne ikke oppdatere kunde " & CreditApplicant.WebShopCustomer.name & vbCrLf & "(" & Err & ")", "Feilmelding", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End If
                 Else
-                    MessageBox.Show("Kunne ikke oppdatere kunde " & CreditApplicant.WebShopCustomer.name & vbCrLf & "(Kunne ikke lagre kunden i GaldeRel: " & CreditApplicant.Customer.Error & ")", "Feilmelding", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show("Kunne ikke oppdatere kunde " & CreditApplicant.WebShopCustomer.name & vbCrLf & "(Kunne ikke lagre kunden i GaldeRel: " & If(SaveError <> String.Empty, SaveError, CreditApplicant.Customer.Error) & ")", "Feilmelding", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End If
             Next
         Catch ex As Exception
