@@ -194,6 +194,7 @@ Partial Public Class orderform
                                     Case PELLANOR.LockResult.NotLocked
                                         ShowBox(lck.LockingInfo & " har låst endring av beholdning. Gå ut av dagsoppgjør, sett i bank eller bekreft beholdning på den maskinen først...", "Kan ikke låse endring av beholdning", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, False)
                                 End Select
+                                If lr <> PELLANOR.LockResult.Locked Then Exit Select
 
                                 ' Cancel here means the user says the shown balance is wrong.
                                 ' Confirming skips straight to setting the status, so the stored
