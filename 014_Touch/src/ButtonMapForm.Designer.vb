@@ -19,7 +19,8 @@ Partial Class ButtonMapForm
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.ContextMenuStrip1 = New System.Windows.Forms.ContextMenuStrip()
+        Me.components = New System.ComponentModel.Container()
+        Me.ContextMenuStrip1 = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.HentBildeToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.LeggTilKnappToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.SettVindutekstToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -28,7 +29,7 @@ Partial Class ButtonMapForm
         Me.FjernBildeToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator3 = New System.Windows.Forms.ToolStripSeparator()
         Me.LagreToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ContextMenuStrip2 = New System.Windows.Forms.ContextMenuStrip()
+        Me.ContextMenuStrip2 = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.SettTekstToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.SettReturverdiToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.AutoGodtaToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -37,7 +38,7 @@ Partial Class ButtonMapForm
         Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
         Me.SlettKnappToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.TabControl1 = New System.Windows.Forms.TabControl()
-        Me.ContextMenuStrip3 = New System.Windows.Forms.ContextMenuStrip()
+        Me.ContextMenuStrip3 = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.NyttKartToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
         Me.LagreToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
         Me.ContextMenuStrip1.SuspendLayout()
