@@ -164,7 +164,7 @@ Public Class ButtonMapForm
 
     Private Shared Sub Fetch()
         mButtonMaps = New List(Of ButtonMap)
-        Dim con = New SqlClient.SqlConnection(CurrentDatabase)
+        Using con = New SqlClient.SqlConnection(CurrentDatabase)
         con.Open()
         Dim cmd = con.CreateCommand
         cmd.CommandText = "Select ButtonMapID, Text, Width, Height, Picture from ButtonMaps"
@@ -208,6 +208,7 @@ Public Class ButtonMapForm
             rdr.Close()
         Next
         con.Close()
+        End Using
     End Sub
 
     Private Sub Generate()
@@ -301,8 +302,10 @@ Public Class ButtonMapForm
             Else
                 Text = "Kart - (" & parked & " ordre parkert utenfor bordkartet)"
             End If
-        Else
+        ElseIf empty >= 0 Then
             Text = "Kart - " & empty & " ledige bord"
+        Else
+            Text = "Kart"
         End If
         CenterToParent()
         ResumeLayout()
@@ -505,11 +508,14 @@ Public Class ButtonMapForm
     ''' is inserted again, so each map gets a new ButtonMapID on every save.
     ''' </summary>
     Private Sub LagreToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles LagreToolStripMenuItem.Click, LagreToolStripMenuItem1.Click
-        Dim con = New SqlClient.SqlConnection(CurrentDatabase)
+        Using con = New SqlClient.SqlConnection(CurrentDatabase)
         con.Open()
+        Using tran = con.BeginTransaction()
 
         Dim cmd1 As SqlClient.SqlCommand = con.CreateCommand
         Dim cmd2 As SqlClient.SqlCommand = con.CreateCommand
+        cmd1.Transaction = tran
+        cmd2.Transaction = tran
 
         ' Buttons are removed before maps so no button row is left pointing at a deleted map.
         cmd1.CommandText = "Delete from MapButtons"
@@ -567,7 +573,10 @@ Public Class ButtonMapForm
             Next
         Next
 
+        tran.Commit()
+        End Using
         con.Close()
+        End Using
 
     End Sub
 
