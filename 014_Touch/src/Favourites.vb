@@ -40,7 +40,7 @@ Public Class Favourites
             Height = 768
             TabControl1.Multiline = True
         End If
-        TabControl1.TabPages.Clear()
+        ClearTabPages()
         If SqlCon.State = ConnectionState.Closed Then
             SqlCon.Open()
         End If
@@ -189,7 +189,7 @@ Public Class Favourites
             End Using
         End Using
 
-        TabControl1.TabPages.Clear()
+        ClearTabPages()
         ' The previous selection belongs to the discarded buttons, so it must not be saved or
         ' marked later.
         lastbtn = Nothing
@@ -452,8 +452,25 @@ Public Class Favourites
         End If
         Dim btnBounds = btn.Bounds
         btnBounds.Inflate(2, 2)
-        CType(btn.Parent, TabPage).CreateGraphics.DrawRectangle(Pens.Black, btnBounds)
+        Using g As Graphics = CType(btn.Parent, TabPage).CreateGraphics
+            g.DrawRectangle(Pens.Black, btnBounds)
+        End Using
 
+    End Sub
+
+    Private Sub ClearTabPages()
+        Dim oldPages As New List(Of TabPage)
+        For Each oldPage As TabPage In TabControl1.TabPages
+            oldPages.Add(oldPage)
+        Next
+        TabControl1.TabPages.Clear()
+        For Each oldPage In oldPages
+            For Each ctl As Control In oldPage.Controls
+                If ctl.BackgroundImage IsNot Nothing Then ctl.BackgroundImage.Dispose()
+                If ctl.Font IsNot My.Settings.DefaultFont Then ctl.Font.Dispose()
+            Next
+            oldPage.Dispose()
+        Next
     End Sub
 
     Private lastbtn As Button
