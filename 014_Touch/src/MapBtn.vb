@@ -67,7 +67,7 @@ Public Class MapBtn
     Protected Overrides Sub OnPaint(pevent As PaintEventArgs)
         ' Face rectangle inset by Margin, which leaves the 10 pixel band at top and left free
         ' for the badge.
-        Dim rec As New Rectangle(pevent.ClipRectangle.X + Margin.Left, pevent.ClipRectangle.Y + Margin.Top, pevent.ClipRectangle.Width - Margin.Horizontal, pevent.ClipRectangle.Height - Margin.Vertical)
+        Dim rec As New Rectangle(ClientRectangle.X + Margin.Left, ClientRectangle.Y + Margin.Top, ClientRectangle.Width - Margin.Horizontal, ClientRectangle.Height - Margin.Vertical)
         ButtonRenderer.DrawParentBackground(pevent.Graphics, pevent.ClipRectangle, Me)
 
         Select Case state
@@ -94,21 +94,21 @@ Public Class MapBtn
             Dim ellapsed As Integer = (Now.Subtract(time.Value)).TotalMinutes
             Select Case ellapsed
                 Case Is > 60
-                    pevent.Graphics.FillEllipse(Brushes.PaleVioletRed, pevent.ClipRectangle.X, pevent.ClipRectangle.Y, 20, 20)
-                    pevent.Graphics.DrawEllipse(Pens.DarkRed, pevent.ClipRectangle.X, pevent.ClipRectangle.Y, 20, 20)
-                    pevent.Graphics.DrawString(ellapsed, mSmallFont, Brushes.Black, New RectangleF(pevent.ClipRectangle.X, pevent.ClipRectangle.Y, 20, 20), mCenter)
+                    pevent.Graphics.FillEllipse(Brushes.PaleVioletRed, ClientRectangle.X, ClientRectangle.Y, 20, 20)
+                    pevent.Graphics.DrawEllipse(Pens.DarkRed, ClientRectangle.X, ClientRectangle.Y, 20, 20)
+                    pevent.Graphics.DrawString(ellapsed, mSmallFont, Brushes.Black, New RectangleF(ClientRectangle.X, ClientRectangle.Y, 20, 20), mCenter)
                 Case Is > 40
-                    pevent.Graphics.FillEllipse(Brushes.Yellow, pevent.ClipRectangle.X, pevent.ClipRectangle.Y, 20, 20)
-                    pevent.Graphics.DrawEllipse(Pens.GreenYellow, pevent.ClipRectangle.X, pevent.ClipRectangle.Y, 20, 20)
-                    pevent.Graphics.DrawString(ellapsed, mSmallFont, Brushes.Black, New RectangleF(pevent.ClipRectangle.X, pevent.ClipRectangle.Y, 20, 20), mCenter)
+                    pevent.Graphics.FillEllipse(Brushes.Yellow, ClientRectangle.X, ClientRectangle.Y, 20, 20)
+                    pevent.Graphics.DrawEllipse(Pens.GreenYellow, ClientRectangle.X, ClientRectangle.Y, 20, 20)
+                    pevent.Graphics.DrawString(ellapsed, mSmallFont, Brushes.Black, New RectangleF(ClientRectangle.X, ClientRectangle.Y, 20, 20), mCenter)
                 Case Is > 20
-                    pevent.Graphics.FillEllipse(Brushes.LightGreen, pevent.ClipRectangle.X, pevent.ClipRectangle.Y, 20, 20)
-                    pevent.Graphics.DrawEllipse(Pens.Green, pevent.ClipRectangle.X, pevent.ClipRectangle.Y, 20, 20)
-                    pevent.Graphics.DrawString(ellapsed, mSmallFont, Brushes.Black, New RectangleF(pevent.ClipRectangle.X, pevent.ClipRectangle.Y, 20, 20), mCenter)
+                    pevent.Graphics.FillEllipse(Brushes.LightGreen, ClientRectangle.X, ClientRectangle.Y, 20, 20)
+                    pevent.Graphics.DrawEllipse(Pens.Green, ClientRectangle.X, ClientRectangle.Y, 20, 20)
+                    pevent.Graphics.DrawString(ellapsed, mSmallFont, Brushes.Black, New RectangleF(ClientRectangle.X, ClientRectangle.Y, 20, 20), mCenter)
                 Case Else
-                    pevent.Graphics.FillEllipse(Brushes.AliceBlue, pevent.ClipRectangle.X, pevent.ClipRectangle.Y, 20, 20)
-                    pevent.Graphics.DrawEllipse(Pens.Blue, pevent.ClipRectangle.X, pevent.ClipRectangle.Y, 20, 20)
-                    pevent.Graphics.DrawString(ellapsed, mSmallFont, Brushes.Black, New RectangleF(pevent.ClipRectangle.X, pevent.ClipRectangle.Y, 20, 20), mCenter)
+                    pevent.Graphics.FillEllipse(Brushes.AliceBlue, ClientRectangle.X, ClientRectangle.Y, 20, 20)
+                    pevent.Graphics.DrawEllipse(Pens.Blue, ClientRectangle.X, ClientRectangle.Y, 20, 20)
+                    pevent.Graphics.DrawString(ellapsed, mSmallFont, Brushes.Black, New RectangleF(ClientRectangle.X, ClientRectangle.Y, 20, 20), mCenter)
             End Select
 
         End If
