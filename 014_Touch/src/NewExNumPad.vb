@@ -71,7 +71,7 @@ Public Class NewExNumPad
 
     Private Sub NewExNumPad_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' Replaces the designer's "," with the culture's separator, e.g. "." for en-US.
-        NumPadComma.Tag = System.Threading.Thread.CurrentThread.CurrentUICulture.NumberFormat.NumberDecimalSeparator
+        NumPadComma.Tag = System.Threading.Thread.CurrentThread.CurrentCulture.NumberFormat.NumberDecimalSeparator
         NumPadComma.Text = NumPadComma.Tag
     End Sub
 

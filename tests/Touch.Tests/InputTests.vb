@@ -17,7 +17,7 @@ Public Class InputTests
             UI.Activate(f)
             answer.Focus()
             UI.Press(pad, "NumPad1", "NumPad2", "NumPad7", "NumPadBS", "NumPadComma", "NumPad5")
-            Dim sep = Globalization.CultureInfo.CurrentUICulture.NumberFormat.NumberDecimalSeparator
+            Dim sep = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
             Assert.Equal("12" & sep & "5", answer.Text)
         End Using
         Assert.Null(UI.LastError)
