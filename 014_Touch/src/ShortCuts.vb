@@ -320,7 +320,9 @@ Public Class ShortCuts
         rec.Inflate(2, 2)
         ' Drawing through CreateGraphics is not retained, so any repaint of the parent erases this
         ' frame.
-        btn.Parent.CreateGraphics.DrawRectangle(Pens.Black, rec)
+        Using g = btn.Parent.CreateGraphics
+            g.DrawRectangle(Pens.Black, rec)
+        End Using
     End Sub
 
     ''' <summary>
@@ -342,10 +344,10 @@ Public Class ShortCuts
         Dim diff = dtnow.Subtract(Me.lastClick).TotalMilliseconds
         ' Double-click detection is done here from click times. A gap of 0 or less is not treated
         ' as a double click.
-        If (diff < SystemInformation.DoubleClickTime) AndAlso (diff > 0) Then
+        If (diff < SystemInformation.DoubleClickTime) AndAlso (diff > 0) AndAlso (sender Is Me.lastbtn) Then
             ' A double click neither changes the selection nor saves anything. lastClick is only
-            ' set on a single click, so further clicks within the window of that click also count
-            ' as double clicks.
+            ' set on a single click, so further clicks on the same slot within the window of that
+            ' click also count as double clicks.
             RaiseEvent BtnDblClicked(Me, New BtnClickedEventArgs(CType(sender.Tag, FavouriteButton)))
         Else
             ' The previously selected button is saved before the selection moves, which persists
