@@ -183,7 +183,13 @@ Public Class TouchSearch(Of T)
             mFilter = Filter
             mRemoveFilter = removeFilter
             mCurrentFilter = mRemoveFilter
-            If Button8.Visible Then
+            If mCurrentFilter = String.Empty Then
+                If Button8.Visible Then
+                    mItemList.Fill("(status=" & mStatuses(mCurrentStatus) & ")")
+                Else
+                    mItemList.Fill()
+                End If
+            ElseIf Button8.Visible Then
                 mItemList.Fill("(status=" & mStatuses(mCurrentStatus) & ") and (" & mCurrentFilter & ")")
             Else
                 mItemList.Fill(mCurrentFilter)
@@ -292,7 +298,7 @@ Public Class TouchSearch(Of T)
         ' so it is not lost.
         If TextBox1.ContainsFocus = False Then
             TextBox1.Select()
-            SendKeys.Send(e.KeyChar)
+            SendKeys.Send(If("+^%~(){}".IndexOf(e.KeyChar) >= 0, "{" & e.KeyChar & "}", e.KeyChar.ToString))
         End If
     End Sub
 
@@ -888,7 +894,9 @@ Public Class TouchSearch(Of T)
 
             'Samle liste her.
             For Each i As T In mItemList
-                Dim s As String = pd.GetValue(i).ToString
+                Dim v As Object = pd.GetValue(i)
+                If v Is Nothing Then Continue For
+                Dim s As String = v.ToString
                 If Not itemList.Contains(s) Then
                     If itemList.Count = 82 Then Exit For
                     itemList.Add(s)
@@ -962,6 +970,9 @@ Public Class TouchSearch(Of T)
                 End If
             End If
         Else
+            For Each filterButton In FlowLayoutPanel2.Controls.OfType(Of Button).ToList
+                If filterButton IsNot mRemoveFilterButton Then filterButton.Dispose()
+            Next
             FlowLayoutPanel2.Controls.Clear()
         End If
     End Sub
@@ -971,6 +982,7 @@ Public Class TouchSearch(Of T)
             ' Tag is the FilterExpression array this button added, so only that set is removed.
             mItemList.RemoveFilter(sender.Tag)
             FlowLayoutPanel2.Controls.Remove(sender)
+            DirectCast(sender, Button).Dispose()
             CheckFilters()
         End If
     End Sub
@@ -1025,8 +1037,8 @@ Public Class TouchSearch(Of T)
         mCurrentStatus += 1
         ' Cycles through the status values and wraps. With two values: 0, 1, 0.
         If mCurrentStatus >= mStatuses.Length Then mCurrentStatus = 0
-        If mFilter <> String.Empty Then
-            mItemList.Fill("(status=" & mStatuses(mCurrentStatus) & ") and (" & mFilter & ")")
+        If mCurrentFilter <> String.Empty Then
+            mItemList.Fill("(status=" & mStatuses(mCurrentStatus) & ") and (" & mCurrentFilter & ")")
         Else
             mItemList.Fill("status=" & mStatuses(mCurrentStatus))
         End If
