@@ -47,6 +47,24 @@ Public Class EditorTests
     End Sub
 
     <Fact>
+    Public Sub PasswordCell_EditsTheStoredPasswordNotTheStars()
+        UI.Prepare()
+        Dim items As New BindingList(Of Ansatt) From {New Ansatt With {.Passord = "abc"}}
+        Using f As New Form
+            Dim col As New DataGridViewColumn(New DataGridViewPasswordCell) With {.Name = "Passord", .DataPropertyName = "Passord"}
+            Dim dgv = Grid(f, col, items)
+            dgv.CurrentCell = dgv.Rows(0).Cells(0)
+            dgv.BeginEdit(True)
+            ' the user adds a character to the end of the password
+            dgv.EditingControl.Text &= "d"
+            dgv.NotifyCurrentCellDirty(True)
+            dgv.EndEdit()
+            Assert.Equal("abcd", items(0).Passord)
+        End Using
+        Assert.Null(UI.LastError)
+    End Sub
+
+    <Fact>
     Public Sub CalendarColumn_EditsTheDate()
         UI.Prepare()
         Dim items As New BindingList(Of Ansatt) From {New Ansatt With {.Startdato = New Date(2026, 1, 5)}}
