@@ -104,4 +104,26 @@ Public Class PickTests
             Assert.Equal(Dager.Tirsdag Or Dager.Onsdag, CType(f.Value, Dager))
         End Using
     End Sub
+
+    <Flags>
+    Public Enum Vakter
+        Dag = 1
+        Kveld = 2
+        Begge = 3
+    End Enum
+
+    <Fact>
+    Public Sub FlagsEnumForm_AllBoxesClearedGivesNoFlags()
+        UI.Prepare()
+        Using f As New FlagsEnumForm("Vakter", "Velg vakter", CType(0, Vakter))
+            f.Show()
+            UI.Pump()
+            Dim boxes = f.Controls.OfType(Of CheckBox).ToList
+            boxes(1).Checked = True
+            boxes(2).Checked = True
+            boxes(1).Checked = False
+            boxes(2).Checked = False
+            Assert.Equal(CType(0, Vakter), CType(f.Value, Vakter))
+        End Using
+    End Sub
 End Class
