@@ -37,4 +37,24 @@ Public Class GenericDataGridFormTests
         Assert.Equal("1004", stored(2).Varenr)
         Assert.Null(UI.LastError)
     End Sub
+
+    <Fact>
+    Public Sub CommandButton_OnTheNewRowLineGivesNoItem()
+        UI.Prepare()
+        TestVare.ResetStore()
+        Dim list As New SmartList(Of TestVare)(String.Empty)
+        Dim pressed As New List(Of Object)
+        Using f As New GenericDataGridForm With {.Items = list, .CanAdd = True, .CanEdit = True, .CommandButtonText = "Velg"}
+            AddHandler f.CommandButtonPressed, Sub(item) pressed.Add(item)
+            f.Show()
+            UI.Pump()
+            ' the user clicks the grid's new-row line, then the command button
+            Dim dgv = CType(f.Controls.Find("DataGridView1", True)(0), DataGridView)
+            dgv.CurrentCell = dgv.Rows(0).Cells(0)
+            CType(f.Controls.Find("Button2", True)(0), Button).PerformClick()
+            f.Close()
+        End Using
+        Assert.Empty(pressed)
+        Assert.Null(UI.LastError)
+    End Sub
 End Class
