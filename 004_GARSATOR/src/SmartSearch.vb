@@ -322,10 +322,10 @@ Public Class SmartSearch(Of T)
             Me.Label3.Text = String.Empty
         End If
 
-        ' LaynerSize is the form area outside the grid, and ScreenSize is the room left for the
+        ' BorderSize is the form area outside the grid, and ScreenSize is the room left for the
         ' grid on the working area.
-        Dim LaynerSize As Size = Me.Size - Me.DataGridView1.Size
-        Dim ScreenSize As Size = Screen.FromControl(Me).WorkingArea.Size - LaynerSize
+        Dim BorderSize As Size = Me.Size - Me.DataGridView1.Size
+        Dim ScreenSize As Size = Screen.FromControl(Me).WorkingArea.Size - BorderSize
 
         Dim width As Single
         Dim heigth As Single
@@ -348,7 +348,7 @@ Public Class SmartSearch(Of T)
             heigth = ScreenSize.Height
         End If
 
-        Me.Size = New Size(CInt(width), CInt(heigth)) + LaynerSize
+        Me.Size = New Size(CInt(width), CInt(heigth)) + BorderSize
 
         ' The form is centered again because its size changed after the designer's CenterParent
         ' placement.
