@@ -173,4 +173,26 @@ Public Class DbTests
         Assert.Equal("Terrasse", Db.Scalar("select Text from ButtonMaps"))
         Assert.Null(UI.LastError)
     End Sub
+
+    <Fact>
+    Public Sub ButtonMapForm_KeepsTheStoredMapWhenASaveFails()
+        UI.Prepare()
+        Db.Execute("delete from MapButtons")
+        Db.Execute("delete from ButtonMaps")
+        Db.Execute("insert into ButtonMaps (Text, Width, Height) values ('Terrasse', 600, 400)")
+        Dim id = CInt(Db.Scalar("select max(ButtonMapID) from ButtonMaps"))
+        Db.Execute($"insert into MapButtons values ({id}, 10, 10, 64, 64, 'Bord 7', '', 0)")
+        ButtonMapForm.SetButtonMapsToRefresh()
+        Using f As New ButtonMapForm With {.Edit = True}
+            f.Show()
+            UI.Pump()
+            Dim page = UI.Find(Of TabControl)(f, "TabControl1").TabPages(0)
+            ' MapButtons.Text holds 100 characters, so this button's insert fails.
+            CType(page.Tag, ButtonMap).Buttons.Insert(0, New MapButton With {.Text = New String("x"c, 101), .Value = "8", .PositionX = 200, .PositionY = 20, .Width = 64, .Height = 64})
+            Dim picture = page.Controls.OfType(Of PictureBox).Single
+            Assert.ThrowsAny(Of Exception)(Sub() picture.ContextMenuStrip.Items("LagreToolStripMenuItem").PerformClick())
+        End Using
+        Assert.Equal("Terrasse", Db.Scalar("select Text from ButtonMaps"))
+        Assert.Equal("Bord 7", Db.Scalar("select Text from MapButtons"))
+    End Sub
 End Class
