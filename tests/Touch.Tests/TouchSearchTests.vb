@@ -37,4 +37,23 @@ Public Class TouchSearchTests
         End Using
         Assert.Null(UI.LastError)
     End Sub
+
+    <Fact>
+    Public Sub AColumnFilterOffersTheValuesAlsoWhenAnItemHasNone()
+        UI.Prepare()
+        TestVare.ResetStore(New TestVare("1001", "Skjorte", 199D), New TestVare("1002", Nothing, 499D), New TestVare("1003", "Sokker", 49D))
+        Using f As New TouchSearch(Of TestVare)(New SmartList(Of TestVare)(String.Empty)) With {.SortProperty = "Varenr"}
+            f.Show()
+            UI.Pump()
+            Dim offered As String() = Nothing
+            UI.WhenShown(Of GARSATOR.ButtonSelectForm(Of String))(Sub(picker)
+                                                              offered = picker.Items.ToArray
+                                                              picker.Close()
+                                                          End Sub)
+            Dim nameFilter = UI.Find(Of FlowLayoutPanel)(f, "FlowLayoutPanel1").Controls.OfType(Of Button).Single(Function(b) CType(b.Tag, DataGridViewColumn).DataPropertyName = "Navn")
+            nameFilter.PerformClick()
+            Assert.Equal({"Skjorte", "Sokker"}, offered)
+        End Using
+        Assert.Null(UI.LastError)
+    End Sub
 End Class
