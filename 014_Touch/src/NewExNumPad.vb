@@ -65,7 +65,7 @@ Public Class NewExNumPad
         End If
     End Sub
 
-    Private Sub NoFucusButton8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumPadMinimize.Click
+    Private Sub NumPadMinimize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumPadMinimize.Click
         Me.Visible = False
     End Sub
 
