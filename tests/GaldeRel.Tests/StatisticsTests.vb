@@ -138,6 +138,50 @@ Public Class StatisticsTests
     End Sub
 
     <Fact>
+    Public Sub The_same_period_every_year_over_New_Year_keeps_todays_sales()
+        NewDatabaseWithSales()
+        Using f As New GaldeRel.StatisticsForm
+            f.Show()
+            Pump()
+            ' En periode på nesten et år som går over nyttår: fra en uke siden til to uker før samme dag neste år.
+            Find(Of CheckBox)(f, "CheckBox5").Checked = True
+            Run(f, Today.AddDays(-7), Today.AddYears(1).AddDays(-14), {StatisticsGroupItems.Employee}, {StatisticsValueItems.Count})
+            Dim counts = Rows(f, 1)
+            Assert.Equal(2D, counts("Kari"))
+            Assert.Equal(2D, counts("Ola"))
+            ' Det samme som pivot (to nivåer, én verdi).
+            f.SetItemChecked(StatisticsGroupItems.ArticleGroup1)
+            Find(Of CheckBox)(f, "CheckBox4").Checked = True
+            Find(Of Button)(f, "Button1").PerformClick()
+            ' Kari solgte 2 stk i Gruppe 100.
+            Assert.Equal(2D, Rows(f, 1)("Kari"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Unit_count_and_available_side_by_side_each_show_their_own_value()
+        NewDatabaseWithSales()
+        Dim a = New SmartList(Of Article)("ArticleNo='100'").First
+        a.PriceUnitAmount = 2
+        a.Save()
+        Dim available As Decimal
+        Using f As New GaldeRel.StatisticsForm
+            f.Show()
+            Pump()
+            Run(f, Today, Today.AddDays(1).AddMinutes(-1), {StatisticsGroupItems.ArticleNo}, {StatisticsValueItems.Available})
+            available = Rows(f, 1)("100")
+        End Using
+        Using f As New GaldeRel.StatisticsForm
+            f.Show()
+            Pump()
+            Run(f, Today, Today.AddDays(1).AddMinutes(-1), {StatisticsGroupItems.ArticleNo}, {StatisticsValueItems.UnitCount, StatisticsValueItems.Available})
+            ' Vare 100 er solgt 3 stk à 2 enheter.
+            Assert.Equal(6D, Rows(f, 1)("100"))
+            Assert.Equal(available, Rows(f, 2)("100"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub The_number_filter_keeps_only_lines_with_two_or_more_until_Nullstill()
         NewDatabaseWithSales()
         Using f As New GaldeRel.StatisticsForm
