@@ -84,6 +84,22 @@ Public Class BackofficeRulesTests
     End Sub
 
     <Fact>
+    Public Sub A_list_row_without_a_field_opens_nothing_and_the_layout_stays_open()
+        NewDatabase()
+        Using f As New GaldeRel.PrintDocumentForm
+            f.Show()
+            Pump()
+            Dim lists = CType(Find(Of DataGridView)(f, "DataGridView2").DataSource, IList(Of PrintList))
+            lists.Add(New PrintList With {.Left = 20, .Top = 40, .Right = 190, .Bottom = 200})
+            Pump()
+            Dim grid = Find(Of DataGridView)(f, "DataGridView2")
+            grid.CurrentCell = grid.Rows(0).Cells(0)
+            Find(Of Button)(f, "Button1").PerformClick()
+            Assert.False(f.IsDisposed)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub A_purchase_order_keeps_the_purchase_prices_and_receiving_keeps_them()
         NewDatabase()
         Dim a = NewArticle("801", 10D)
