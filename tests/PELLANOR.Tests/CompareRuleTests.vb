@@ -5,6 +5,7 @@ Public Class CompareRuleTests
         Public Property Sold As Date
         Public Property Paid As Boolean
         Public Property Due As Date?
+        Public Property Delivered As Date
     End Class
 
     Private Shared ReadOnly Props As PropertyDescriptorCollection = TypeDescriptor.GetProperties(GetType(Row))
@@ -22,6 +23,17 @@ Public Class CompareRuleTests
         Assert.True(Passes(CompareOperator.GreaterOrEqual, "2024-03-05", "Sold", r))
         Assert.True(Passes(CompareOperator.LessThan, "2024-03-06", "Sold", r))
         Assert.Throws(Of FormatException)(Function() New CompareRule(Of Row)(FilterOperation.Or, CompareOperator.Equal, "ikke dato", Props("Sold")))
+    End Sub
+
+    <Fact>
+    Public Sub DatesFilterByContainsAndAgainstAnotherDateColumn()
+        Dim r As New Row With {.Sold = New Date(2024, 3, 5, 10, 30, 40), .Delivered = New Date(2024, 3, 7)}
+        Assert.True(Passes(CompareOperator.Like, "2024-03-05", "Sold", r))
+        Assert.False(Passes(CompareOperator.NotLike, "2024-03-05", "Sold", r))
+        ' A column comparison without a factor passes the rows where the two dates differ.
+        Assert.True(New CompareRule(Of Row)(FilterOperation.Or, Props("Delivered"), Props("Sold"), 0D).Valid(r))
+        r.Delivered = r.Sold
+        Assert.False(New CompareRule(Of Row)(FilterOperation.Or, Props("Delivered"), Props("Sold"), 0D).Valid(r))
     End Sub
 
     <Fact>

@@ -70,6 +70,13 @@ Public Class SmartListTests
     End Sub
 
     <Fact>
+    Public Sub FilterWithATrailingSemicolonKeepsTheTypedValue()
+        Dim list = Fruits()
+        Assert.Equal("Eple", Filter(list, "Name", "eple;"))
+        Assert.Equal("Eple,Banan", Filter(list, "Name", "eple;;banan"))
+    End Sub
+
+    <Fact>
     Public Sub FindsDuplicates()
         Dim list = Fruits()
         list.Add(New MemArticle("Kiwi", 25))
