@@ -183,6 +183,22 @@ Public Class ArticleFormTests
     End Sub
 
     <Fact>
+    Public Sub ArticleLabelForm_with_the_quantity_left_empty_asks_for_a_number()
+        NewDatabase()
+        NewArticle("704")
+        Dim shown As New List(Of String)
+        Using f As New GaldeRel.ArticleLabelForm
+            f.Show()
+            Pump()
+            Find(Of DataGridView)(f, "DataGridView1").SelectAll()
+            Find(Of TextBox)(f, "TextBox1").Text = ""
+            AnswerMessageBox(shown)
+            Find(Of Button)(f, "Button1").PerformClick()
+        End Using
+        Assert.Equal(1, shown.Count)
+    End Sub
+
+    <Fact>
     Public Sub ArticlesForm_lists_the_articles_and_opens_one_in_ArticleForm2()
         NewDatabase()
         NewArticle("801")
@@ -331,6 +347,29 @@ Public Class ArticleFormTests
             Assert.Equal("1400", Find(Of TextBox)(f, "TextBox1").Text)
             Assert.Equal(20D, Decimal.Parse(Find(Of TextBox)(f, "TextBox6").Text))
             Assert.Equal(1, Find(Of DataGridView)(f, "DataGridView1").Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ComponentsForm_opened_for_a_component_keeps_its_article_on_Search()
+        NewDatabase()
+        Dim other = NewArticle("1400")
+        Dim part = NewArticle("1401")
+        Using f As New GaldeRel.ComponentsForm(New Article("1401"))
+            f.Show()
+            Pump()
+            Dim search = WhenShown(Of GARSATOR.SmartSearch(Of Article))(
+                Sub(ss)
+                    Dim grid = Find(Of DataGridView)(ss, "DataGridView1")
+                    PumpUntil(Function() grid.Rows.Cast(Of DataGridViewRow).Any(Function(r) CType(r.DataBoundItem, Article).ID = other.ID))
+                    Dim row = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CType(r.DataBoundItem, Article).ID = other.ID)
+                    grid.CurrentCell = row.Cells.Cast(Of DataGridViewCell).First(Function(x) x.Visible)
+                    row.Selected = True
+                    Find(Of Button)(ss, "OK_Button").PerformClick()
+                End Sub)
+            Find(Of Button)(f, "Button4").PerformClick()
+            search.Stop()
+            Assert.Equal(part.ID, f.MainArticle.ID)
         End Using
     End Sub
 
