@@ -101,7 +101,7 @@ Public Class CashMachineForm
         End If
     End Sub
 
-    Private Sub SafePayForm_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub CashMachineForm_Load(sender As Object, e As EventArgs) Handles Me.Load
         ' The Nothing test comes first so OrElse skips the member calls on a missing machine.
         If (mCashmachine Is Nothing) OrElse Not mCashmachine.Operational OrElse Not mCashmachine.IsOpen Then
             Touch.MessageBox.ShowBox("Betalingsautomaten er ikke operativ...", "Feilmelding", False)
