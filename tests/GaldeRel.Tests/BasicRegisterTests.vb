@@ -115,6 +115,40 @@ Public Class BasicRegisterTests
     End Sub
 
     ''' <summary>
+    ''' Ny mva-sats med pris inkl. mva beholdt: varens nettopris endres først når satsen lagres, og
+    ''' ikke når vinduet lukkes med Avbryt.
+    ''' </summary>
+    <Fact>
+    Public Sub VatForm_keeps_the_price_with_vat_only_when_the_new_rate_is_saved()
+        NewDatabase()
+        Dim v As New Vat With {.Name = "Høy", .Percentage = 25}
+        v.Save()
+        Dim pg As New PostingGroup With {.Name = "Varer", .VatTax = True}
+        pg.Vat1.ID = v.ID
+        pg.Save()
+        Dim a As New Article With {.ArticleNo = "100", .Name = "Vare 100", .NetPrice = 100}
+        a.PostingGroup.ID = pg.ID
+        a.Save()
+        Dim shown As New List(Of String)
+        For Each button In {"Button1", "Button2"}
+            Using f As New GaldeRel.VatForm
+                f.Show()
+                Pump()
+                AnswerMessageBoxes(shown, DialogResult.Yes)
+                Type(CType(f.Controls("DataGridView1"), DataGridView), 0, "Percentage", "15")
+                CType(f.Controls(button), Button).PerformClick()
+            End Using
+            If button = "Button1" Then
+                Assert.Equal(25D, New Vat(v.ID).Percentage)
+                Assert.Equal(100D, New Article(a.ID).NetPrice)
+            End If
+        Next
+        Assert.Equal({"Mva prosent endring", "Mva prosent endring"}, shown)
+        Assert.Equal(15D, New Vat(v.ID).Percentage)
+        Assert.Equal(125D, Math.Round(New Article(a.ID).SalesPrice, 2))
+    End Sub
+
+    ''' <summary>
     ''' Postens register (tabulatordelt, Windows-1252) gir nye postnummer og nytt poststed på kjente;
     ''' fylket som står, beholdes. "Slett alle" tømmer registeret når det lagres.
     ''' </summary>
