@@ -128,6 +128,24 @@ Public Class WebshopTests
     End Sub
 
     <Fact>
+    Public Sub A_credit_applicant_without_an_organisation_number_gets_a_customer_of_its_own()
+        Using shop = NewShop()
+            ' Nettbutikkens egen kunde (fra NewShop) har tomt org.nr.
+            shop.AddCreditApplicant(New Dictionary(Of String, String) From {{"name", "Ola Nordmann"}, {"invoicePostNo", "0150"}})
+            Dim shown As New List(Of String)
+            Using f As New GaldeRel.WebShopCreditApplicantsForm
+                f.Show()
+                Find(Of Button)(f, "Button1").PerformClick()
+                AnswerMessageBoxes(shown, DialogResult.Yes)
+                Find(Of Button)(f, "Button2").PerformClick()
+            End Using
+            Assert.Equal({"Bekreft oppretting"}, shown)
+            Assert.Equal("Ola Nordmann", shop.Contacts(0)("name"))
+            Assert.True(New Customer().Fetch("WebshopCustomerID=1 and Name='Ola Nordmann'"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub The_queue_shows_and_sends_a_changed_articles_stock()
         Using shop = NewShop()
             For Each a In {New Article With {.ArticleNo = "200", .Name = "På nett", .VisibleOnWeb = True},
