@@ -317,9 +317,9 @@ Public Class WebRegister
                     End Using
                 Case CountWantedEventArgs.CountTypeEnum.Tare
                     Using d As New Touch.NumInput()
-                        CType(d.Controls("Heading"), Control).Text = "Angi tara for varen"
-                        CType(d, Form).Text = "Tara"
-                        If CType(d, Form).ShowDialog = DialogResult.OK Then
+                        d.Controls("Heading").Text = "Angi tara for varen"
+                        d.Text = "Tara"
+                        If d.ShowDialog = DialogResult.OK Then
                             If Decimal.TryParse(d.Controls("Answer").Text, e.Count) Then
                                 e.CountSpecified = True
                             Else
