@@ -36,11 +36,11 @@ Public Class WaiterMessagesForm
     End Class
 
 
-    Private Sub WaiterSetupForm_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub WaiterMessagesForm_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         TcpListener.Stop()
     End Sub
 
-    Private Sub WaiterSetupForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub WaiterMessagesForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         TcpListener = New Net.Sockets.TcpListener(New Net.IPEndPoint(Net.IPAddress.Any, 0))
         TcpListener.Start()
         TcpListener.BeginAcceptTcpClient(New AsyncCallback(AddressOf DoAcceptTcpClientCallback), TcpListener)
