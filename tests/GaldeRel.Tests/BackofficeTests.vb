@@ -250,6 +250,23 @@ Public Class BackofficeTests
     End Sub
 
     <Fact>
+    Public Sub A_delivered_return_line_goes_with_the_delivered_part_of_the_order()
+        NewDatabase()
+        Dim o = NewOrder(OrderType.OrderTemplate, NewCustomer().ID, 3, -1)
+        Using f As New OrderDeliveryForm(New Order(o.ID))
+            f.Show()
+            Pump()
+            Dim rows = Find(Of DataGridView)(f, "DataGridViewRemap1").Rows.Cast(Of DataGridViewRow).Select(Function(r) r.DataBoundItem).ToArray
+            rows(0).DeliverCount = 1
+            rows(1).DeliverCount = -1
+            Find(Of Button)(f, "Button1").PerformClick()
+        End Using
+        Dim delivered = CInt(Scalar("select OrderId from OrderHistoryOrder where OhId=" & o.ID & " and Delivered=1"))
+        Assert.Equal({"100:1", "200:-1"}, New Order(delivered).OrderLines.Select(Function(l) l.ArticleNo & ":" & l.Count.ToString("0")).OrderBy(Function(x) x).ToArray)
+        Assert.Equal({"100:2"}, New Order(o.ID).OrderLines.Select(Function(l) l.ArticleNo & ":" & l.Count.ToString("0")).ToArray)
+    End Sub
+
+    <Fact>
     Public Sub A_fully_delivered_order_cannot_be_delivered_again()
         NewDatabase()
         Dim o = NewOrder(OrderType.OrderTemplate, NewCustomer().ID, 2)

@@ -127,6 +127,21 @@ Public Class StatisticsTests
     End Sub
 
     <Fact>
+    Public Sub The_order_type_filter_keeps_the_sales_of_the_chosen_type()
+        NewDatabaseWithSales()
+        Using f As New GaldeRel.StatisticsForm
+            f.Show()
+            Pump()
+            ' Som når et lagret oppsett lastes: filteret får typens id (1 = Kontant).
+            f.StatisticsFilters.Cast(Of Object).Single(Function(x) x.Name = "Ordretype").From.ID = OrderType.Invoice
+            Run(f, Today, Today.AddDays(1).AddMinutes(-1), {StatisticsGroupItems.Employee}, {StatisticsValueItems.Count})
+            Dim counts = Rows(f, 1)
+            Assert.Equal(2D, counts("Kari"))
+            Assert.Equal(2D, counts("Ola"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub A_period_without_sales_gives_an_empty_result_not_an_error()
         NewDatabaseWithSales()
         Using f As New GaldeRel.StatisticsForm
