@@ -281,6 +281,25 @@ Public Class TillPartsTests
     End Sub
 
     <Fact>
+    Public Sub A_package_of_items_without_price_is_refused()
+        NewDatabase()
+        NewArticle("A1", 0D)
+        Dim order As New Order
+        Using frm As New GaldeRel.MakePackageForm(order, "Pakke", 120D, 0, New Setup)
+            frm.Show()
+            Pump()
+            Dim scan = Find(Of TextBox)(frm, "TextBox2")
+            scan.Text = "A1"
+            KeyDown(scan, Keys.Enter)
+            Dim message = CloseNextMessage()
+            Find(Of Button)(frm, "Button1").PerformClick()
+            Assert.Contains("Summen av varelinjene kan ikke være 0", message())
+            Assert.True(frm.Visible)
+        End Using
+        Assert.Equal(0, order.OrderLines.Count)
+    End Sub
+
+    <Fact>
     Public Sub A_weighed_price_barcode_gives_the_count_from_the_amount()
         NewDatabase()
         NewArticle("123456", 6.17D)
