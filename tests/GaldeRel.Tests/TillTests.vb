@@ -180,6 +180,21 @@ Public Class TillTests
     End Sub
 
     <Fact>
+    Public Sub Cancel_keeps_the_order_in_progress_when_the_last_order_is_asked_for()
+        FillDatabase()
+        Using till = OpenTill()
+            Scan(till, "2*100")
+            Dim id = CInt([Call](till, "SaveCashOrder"))
+            Scan(till, "100")
+            WhenShown(Of Touch.MessageBox)(Sub(m) m.DialogResult = DialogResult.Cancel)
+            [Call](till, "OpenLastOrder")
+            Pump()
+            Assert.NotEqual(id, till.mOrder.ID)
+            Assert.Equal(1D, till.mOrder.OrderLines.Single.Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub A_command_without_prefix_is_an_article_and_unknown_commands_are_refused()
         FillDatabase()
         Using till = OpenTill()
