@@ -785,15 +785,9 @@ Public Sub GenerateData()
             SqlCommand.CommandText &= " and dateadd(hh," & TimeZoneDiff & "," & DateField & ")>=@FromDate and dateadd(hh," & TimeZoneDiff & "," & DateField & ")<=@ToDate and (orderlines.linetype=0 or orderlines.linetype=@linetype)"
         End If
         ' Keeps only rows whose month and day fall within the pickers' month and day, in any year
-        ' of the range, using the shifted date. A window whose start month/day comes after its
-        ' end month/day runs over New Year, so either bound is enough.
+        ' of the range.
         If CheckBox5.Checked Then
-            Dim WindowDate As String = DateField
-            If TimeZoneDiff <> 0 Then WindowDate = "dateadd(hh," & TimeZoneDiff & "," & DateField & ")"
-            Dim WindowJoin As String = " and "
-            If DateTimePicker1.Value.Month * 100 + DateTimePicker1.Value.Day > DateTimePicker2.Value.Month * 100 + DateTimePicker2.Value.Day Then WindowJoin = " or "
-            SqlCommand.CommandText &= " and ((month(" & WindowDate & ")>month(@FromDate) or (month(" & WindowDate & ")=month(@FromDate) and day(" & WindowDate & ")>=day(@FromDate)))" & WindowJoin
-            SqlCommand.CommandText &= "(month(" & WindowDate & ")<month(@ToDate) or (month(" & WindowDate & ")=month(@ToDate) and day(" & WindowDate & ")<=day(@ToDate))))"
+            SqlCommand.CommandText &= SamePeriodEveryYearFilter(DateField, TimeZoneDiff)
         End If
         If Not CheckBox1.Checked Then
             ' isnull keeps lines whose article, customer or template is absent, so only a non-zero
@@ -1644,8 +1638,6 @@ Public Sub GenerateData()
             Next
 
         End If
-        SqlReader.Close()
-        SqlConnection.Close()
         ' Columns are sized once, after all rows including subtotal rows have been added.
         DataGridView1.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells)
         Finally

@@ -518,12 +518,7 @@ Partial Public Class StatisticsForm
                     ' CheckBox5 additionally keeps only the month/day window of each year. A range
                     ' from 1 March of one year to 31 May of a later year then keeps only 1 March
                     ' to 31 May in every year.
-                    Dim sWindowDate As String = sDateColumn
-                    If TimeOffset <> 0 Then sWindowDate = "dateadd(hh," & TimeOffset & "," & sDateColumn & ")"
-                    Dim sWindowJoin As String = " and "
-                    If DateTimePicker1.Value.Month * 100 + DateTimePicker1.Value.Day > DateTimePicker2.Value.Month * 100 + DateTimePicker2.Value.Day Then sWindowJoin = " or "
-                    SqlCommand1.CommandText &= " and ((month(" & sWindowDate & ")>month(@FromDate) or (month(" & sWindowDate & ")=month(@FromDate) and day(" & sWindowDate & ")>=day(@FromDate)))" & sWindowJoin
-                    SqlCommand1.CommandText &= "(month(" & sWindowDate & ")<month(@ToDate) or (month(" & sWindowDate & ")=month(@ToDate) and day(" & sWindowDate & ")<=day(@ToDate))))"
+                    SqlCommand1.CommandText &= SamePeriodEveryYearFilter(sDateColumn, TimeOffset)
                 End If
 
                 If CheckBox1.Checked = False Then 'If the user has not chosen to include articles, customers and ordertemplates with include turnover est to false, insert the join statments and the where statments to exclude them from the select
@@ -752,5 +747,19 @@ Partial Public Class StatisticsForm
             MsgBox("Du kan kun velge ett datafelt")
         End If
     End Sub
+
+    ''' <summary>
+    ''' The "same period every year" condition: the month and day of the date column, shifted by
+    ''' HourOffset hours, fall within the pickers' month and day. A window whose start month/day
+    ''' comes after its end month/day runs over New Year, so either bound is enough.
+    ''' </summary>
+    Private Function SamePeriodEveryYearFilter(ByVal DateColumn As String, ByVal HourOffset As Integer) As String
+        Dim WindowDate As String = DateColumn
+        If HourOffset <> 0 Then WindowDate = "dateadd(hh," & HourOffset & "," & DateColumn & ")"
+        Dim WindowJoin As String = " and "
+        If DateTimePicker1.Value.Month * 100 + DateTimePicker1.Value.Day > DateTimePicker2.Value.Month * 100 + DateTimePicker2.Value.Day Then WindowJoin = " or "
+        Return " and ((month(" & WindowDate & ")>month(@FromDate) or (month(" & WindowDate & ")=month(@FromDate) and day(" & WindowDate & ")>=day(@FromDate)))" & WindowJoin &
+            "(month(" & WindowDate & ")<month(@ToDate) or (month(" & WindowDate & ")=month(@ToDate) and day(" & WindowDate & ")<=day(@ToDate))))"
+    End Function
 
 End Class
