@@ -148,15 +148,20 @@ Public Class DbTests
         Assert.Null(UI.LastError)
     End Sub
 
-    <Fact>
-    Public Sub ButtonMapForm_SavesAnEditedMap()
-        UI.Prepare()
+    ''' <summary>One stored map, "Terrasse", with one button, "Bord 7".</summary>
+    Private Sub StoreTerraceMap()
         Db.Execute("delete from MapButtons")
         Db.Execute("delete from ButtonMaps")
         Db.Execute("insert into ButtonMaps (Text, Width, Height) values ('Terrasse', 600, 400)")
         Dim id = CInt(Db.Scalar("select max(ButtonMapID) from ButtonMaps"))
         Db.Execute($"insert into MapButtons values ({id}, 10, 10, 64, 64, 'Bord 7', '', 0)")
         ButtonMapForm.SetButtonMapsToRefresh()
+    End Sub
+
+    <Fact>
+    Public Sub ButtonMapForm_SavesAnEditedMap()
+        UI.Prepare()
+        StoreTerraceMap()
         Using f As New ButtonMapForm With {.Edit = True}
             f.Show()
             UI.Pump()
@@ -177,12 +182,7 @@ Public Class DbTests
     <Fact>
     Public Sub ButtonMapForm_KeepsTheStoredMapWhenASaveFails()
         UI.Prepare()
-        Db.Execute("delete from MapButtons")
-        Db.Execute("delete from ButtonMaps")
-        Db.Execute("insert into ButtonMaps (Text, Width, Height) values ('Terrasse', 600, 400)")
-        Dim id = CInt(Db.Scalar("select max(ButtonMapID) from ButtonMaps"))
-        Db.Execute($"insert into MapButtons values ({id}, 10, 10, 64, 64, 'Bord 7', '', 0)")
-        ButtonMapForm.SetButtonMapsToRefresh()
+        StoreTerraceMap()
         Using f As New ButtonMapForm With {.Edit = True}
             f.Show()
             UI.Pump()
