@@ -373,7 +373,8 @@ Public Class SmartList(Of T)
             ' Do a binary search.
             Dim i As Integer = CType(Decimal.Add(Decimal.Floor(Size / 2), (Size Mod 2)), Integer)
             Dim Stp As Integer = i
-            Dim c As Integer
+            ' Starts at 1 so the loop makes its first probe also when i starts at 0 (a single item).
+            Dim c As Integer = 1
             While (Stp + c) > 0 AndAlso i <= Size
                 c = Stp And 1
                 Stp >>= 1

@@ -370,7 +370,8 @@ Partial Public Class SmartList(Of T)
 
     ''' <summary>Finds the index of an object based on the value of a property.</summary>
     Protected Overrides Function FindCore(prop As PropertyDescriptor, key As Object) As Integer
-        Dim remainder As Integer
+        ' Starts at 1 so the loop makes its first probe also when index starts at 0 (a single item).
+        Dim remainder As Integer = 1
         If Me.mSortedColumn IsNot Nothing AndAlso prop.Name = Me.mSortedColumn.Name Then
             ' Use a binary search on the sorted column.
             Dim size As Integer = Me.Count - 1
