@@ -41,6 +41,16 @@ Public Class SmartListTests
     End Sub
 
     <Fact>
+    Public Sub FindsTheOnlyItemOnTheSortedColumn()
+        Dim list As New SmartList(Of MemArticle)
+        list.Add(New MemArticle("Eple", 10))
+        Dim props = list.GetItemProperties(Nothing)
+        list.ApplySort(props.Find("Name", True), ListSortDirection.Ascending)
+
+        Assert.Equal(0, CType(list, IBindingList).Find(props.Find("Name", True), "Eple"))
+    End Sub
+
+    <Fact>
     Public Sub FiltersWithTheFilterLanguage()
         Dim list = Fruits()
         Assert.Equal("Pære,Banan", Filter(list, "Price", ">20"))
