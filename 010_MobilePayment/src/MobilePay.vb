@@ -508,7 +508,8 @@ Partial Public Class MobilePay
         Dim myResponse = Client.Execute(Of ReadPoSAssignPoSUnitIdResponse)(myRequest)
 
         If myResponse.StatusCode = HttpStatusCode.OK Then
-            Return myResponse.Data.PoSUnitId
+            ' No unit assigned reads as an empty string, since Nothing means the read failed.
+            Return If(myResponse.Data.PoSUnitId, String.Empty)
         ElseIf myResponse.StatusCode = HttpStatusCode.Unauthorized Then
             Status = "Unauthorized (Correct key?)"
             Return Nothing
