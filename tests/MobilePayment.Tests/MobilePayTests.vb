@@ -28,6 +28,23 @@ Public Class MobilePayTests
     End Sub
 
     <Fact>
+    Public Sub New_GivesARegisteredTillWithoutUnitTheUnit()
+        Assert.True(Pay())
+        Dim settings = StandInFixture.MobilePaymentSettings()
+        Dim firstTill = settings("MobilePay_PosId")
+        settings("MobilePay_PosId") = ""
+        Try
+            ' A second till is registered, but UNIT1 belongs to the first till, so it is left without a unit.
+            Assert.Throws(Of Exception)(Function() New MobilePay("POS123456789", "LOC1", "UNIT1", "mobilepay-key", "Kasse 2"))
+
+            Dim secondTill As New MobilePay("POS123456789", "LOC1", "UNIT2", "mobilepay-key", "Kasse 2")
+            Assert.True(secondTill.StartPayment(5D))
+        Finally
+            settings("MobilePay_PosId") = firstTill
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Refund_OfAPaidOrder()
         Assert.True(Pay())
         Dim mobilePay As New MobilePay("POS123456789", "LOC1", "UNIT1", "mobilepay-key", "Kasse 1")
