@@ -257,8 +257,9 @@ Public Class FilterRule(Of T)
                     ret = ret Or mCompareRule(m).Valid(Value)
                 End If
             Else
+                ' En feilet gruppe kan fortsatt følges av en Or-gruppe som passerer.
                 If Not ret Then
-                    Return False
+                    Continue For
                 Else
                     ret = ret And mCompareRule(m).Valid(Value)
                 End If
