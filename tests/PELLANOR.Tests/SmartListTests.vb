@@ -87,6 +87,13 @@ Public Class SmartListTests
     End Sub
 
     <Fact>
+    Public Sub FilterWithARangeFirstKeepsAValueBelowIt()
+        Dim list = Fruits()
+        Assert.Equal("Pære,Eple,Banan", Filter(list, "Price", "20-30;10"))
+        Assert.Equal("Eple,Appelsin", Filter(list, "Price", "20-22;10-15"))
+    End Sub
+
+    <Fact>
     Public Sub FindsDuplicates()
         Dim list = Fruits()
         list.Add(New MemArticle("Kiwi", 25))
