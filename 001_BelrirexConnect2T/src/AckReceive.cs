@@ -85,7 +85,7 @@ namespace Belrirex.Connect2T
                             // completes that message.
                             MessageDelivered();
                             IncrementOutSeq(_LinkLayerApp.OutputMessage);
-                            _LinkLayerApp.OutputQueue.Remove(_LinkLayerApp.OutputMessage);
+                            lock (_LinkLayerApp.OutputQueue) _LinkLayerApp.OutputQueue.Remove(_LinkLayerApp.OutputMessage);
                             _LinkLayerApp.EnterState(DataElements.State.IDLE);
                         }
                         else if (messageType == 51 && SeqIn(message))
@@ -101,7 +101,7 @@ namespace Belrirex.Connect2T
                             {
                                 MessageNotDelivered();
                                 IncrementOutSeq(_LinkLayerApp.OutputMessage);
-                                _LinkLayerApp.OutputQueue.Remove(_LinkLayerApp.OutputMessage);
+                                lock (_LinkLayerApp.OutputQueue) _LinkLayerApp.OutputQueue.Remove(_LinkLayerApp.OutputMessage);
                                 _LinkLayerApp.EnterState(DataElements.State.IDLE);
                             }
                         }
@@ -132,7 +132,7 @@ namespace Belrirex.Connect2T
                         MessageNotDelivered();
                         ConnectionLost();
 
-                        _LinkLayerApp.OutputQueue.Remove(_LinkLayerApp.OutputMessage);
+                        lock (_LinkLayerApp.OutputQueue) _LinkLayerApp.OutputQueue.Remove(_LinkLayerApp.OutputMessage);
                         _LinkLayerApp.EnterState(DataElements.State.IDLE);
                     }
                 }

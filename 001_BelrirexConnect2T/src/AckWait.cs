@@ -52,7 +52,7 @@ namespace Belrirex.Connect2T
                         ConnectionLost();
 
 
-                        _LinkLayerApp.OutputQueue.Remove(_LinkLayerApp.OutputMessage);
+                        lock (_LinkLayerApp.OutputQueue) _LinkLayerApp.OutputQueue.Remove(_LinkLayerApp.OutputMessage);
 
                         MessageNotDelivered();
                         _LinkLayerApp.EnterState(DataElements.State.IDLE);

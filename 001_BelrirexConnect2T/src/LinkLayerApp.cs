@@ -227,9 +227,9 @@ namespace Belrirex.Connect2T
                 Msg.Set(DataElements.Field.ProtocolVersion, ProtocolVersion);
                 Msg.Set(DataElements.Field.TargetEndPoint, DataElements.TargetEndpoints.EndpointLocal);
 
-                // OutputQueue is a plain List with no lock; it is filled here and read by the link
-                // thread.
-                OutputQueue.Add(Msg);
+                // OutputQueue is a plain List, filled here and read by the link thread; every
+                // access that changes it or reads its head locks the list.
+                lock (OutputQueue) OutputQueue.Add(Msg);
             }
             catch(Exception e)
             {
@@ -247,7 +247,7 @@ namespace Belrirex.Connect2T
                 Msg.Set(DataElements.Field.ProtocolVersion, ProtocolVersion);
                 Msg.Set(DataElements.Field.TargetEndPoint, Endpoint);
 
-                OutputQueue.Add(Msg);
+                lock (OutputQueue) OutputQueue.Add(Msg);
             }
             catch(Exception e)
             {
@@ -299,7 +299,7 @@ namespace Belrirex.Connect2T
         {
             try
             {
-                OutputMessage = OutputQueue[0];
+                lock (OutputQueue) OutputMessage = OutputQueue[0];
                 OutputMessage.Set(DataElements.Field.SequenceNumber, TargetEndP[(int)OutputMessage.Get(DataElements.Field.TargetEndPoint)].OutputSeqNr);
                 Conn.SendMessage(OutputMessage.Build());
             }
