@@ -363,7 +363,7 @@ namespace Talnedor.Connect2T
                 Outgoing.Set( DataElements.Field.TargetEndPoint, DataElements.TargetEndpoints.EndpointLocal );
                 // The ping is queued and sent from the state machine; the sequence number is set
                 // later, when SendMessage sends it.
-                OutputQueue.Add( Outgoing );
+                lock ( OutputQueue ) OutputQueue.Add( Outgoing );
             }
             catch ( Exception ex )
             {
@@ -381,7 +381,7 @@ namespace Talnedor.Connect2T
                 Outgoing.Set( DataElements.Field.ECRData, ECRData );
                 Outgoing.Set( DataElements.Field.ProtocolVersion, this.ProtocolVersion );
                 Outgoing.Set( DataElements.Field.TargetEndPoint, Endpoint );
-                OutputQueue.Add( Outgoing );
+                lock ( OutputQueue ) OutputQueue.Add( Outgoing );
             }
             catch ( Exception ex )
             {
@@ -450,7 +450,7 @@ namespace Talnedor.Connect2T
         {
             try
             {
-                OutputMessage = OutputQueue[0];
+                lock ( OutputQueue ) OutputMessage = OutputQueue[0];
                 // The current outbound sequence number of the target endpoint is stamped at send
                 // time, so a resend carries the same number until OutputSeqNr changes.
                 OutputMessage.Set( DataElements.Field.SequenceNumber, TargetEndP[( int )OutputMessage.Get( DataElements.Field.TargetEndPoint )].OutputSeqNr );

@@ -286,7 +286,7 @@ namespace Talnedor.Connect2T
                         IncrementOutSeq(_LinkLayerApp.OutputMessage);
                         MessageNotDelivered();
                         ConnectionLost();
-                        _LinkLayerApp.OutputQueue.Remove(_LinkLayerApp.OutputMessage);
+                        lock (_LinkLayerApp.OutputQueue) _LinkLayerApp.OutputQueue.Remove(_LinkLayerApp.OutputMessage);
                         MessageNotDelivered();
                         _LinkLayerApp.EnterState(DataElements.State.IDLE);
                     }
@@ -366,7 +366,7 @@ namespace Talnedor.Connect2T
                             // does not send it again.
                             MessageDelivered();
                             IncrementOutSeq(_LinkLayerApp.OutputMessage);
-                            _LinkLayerApp.OutputQueue.Remove(_LinkLayerApp.OutputMessage);
+                            lock (_LinkLayerApp.OutputQueue) _LinkLayerApp.OutputQueue.Remove(_LinkLayerApp.OutputMessage);
                             _LinkLayerApp.EnterState(DataElements.State.IDLE);
                         }
                         else if (MessageType == 51 && SeqIn(Msg)) // NAK
@@ -382,7 +382,7 @@ namespace Talnedor.Connect2T
                             {
                                 MessageNotDelivered();
                                 IncrementOutSeq(_LinkLayerApp.OutputMessage);
-                                _LinkLayerApp.OutputQueue.Remove(_LinkLayerApp.OutputMessage);
+                                lock (_LinkLayerApp.OutputQueue) _LinkLayerApp.OutputQueue.Remove(_LinkLayerApp.OutputMessage);
                                 _LinkLayerApp.EnterState(DataElements.State.IDLE);
                             }
                         }
@@ -415,7 +415,7 @@ namespace Talnedor.Connect2T
                         IncrementOutSeq(_LinkLayerApp.OutputMessage);
                         MessageNotDelivered();
                         ConnectionLost();
-                        _LinkLayerApp.OutputQueue.Remove(_LinkLayerApp.OutputMessage);
+                        lock (_LinkLayerApp.OutputQueue) _LinkLayerApp.OutputQueue.Remove(_LinkLayerApp.OutputMessage);
                         _LinkLayerApp.EnterState(DataElements.State.IDLE);
                     }
                 }
