@@ -194,7 +194,7 @@ namespace MessageToolkit.Log
 
         /// <summary>
         /// Single consumer that blocks until messages arrive and ends only after CompleteAdding; a
-        /// failure to create the log directory returns and stops all further writing.
+        /// failure to create the log directory drops that message, as a failed write does.
         /// </summary>
         private void WriteToLog()
         {
@@ -270,13 +270,13 @@ namespace MessageToolkit.Log
                         Path.GetDirectoryName(filename)))
                     {
                         Console.WriteLine("Failed to create log directory.");
-                        return;
+                        continue;
                     }
 	            }
 	            catch (Exception e)
 	            {
                     Console.WriteLine("Failed to extract log directory.\n" + e.Message);
-                    return;
+                    continue;
 	            }
                 try
                 {
