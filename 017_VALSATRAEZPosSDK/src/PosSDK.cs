@@ -207,10 +207,14 @@ namespace VALSATRA.EZPosSDK
 
             var surchargeRate = 0.0m;
             var settings = apiClient.MerchantInfo.Settings;
-            // Percentage surcharge applies only when no fixed markup amount is set; if
-            // MarkupAmount is positive, the surcharge stays zero here. Example: 1.75 percent of
-            // 20.00 gives 0.35, rounded to two decimals.
-            if (!(settings.MarkupAmount > 0) && settings.MarkupPercent > 0)
+            // A positive fixed markup amount is the surcharge; the percentage surcharge applies
+            // only when no fixed markup amount is set. Example: 1.75 percent of 20.00 gives 0.35,
+            // rounded to two decimals.
+            if (settings.MarkupAmount > 0)
+            {
+                surchargeRate = settings.MarkupAmount;
+            }
+            else if (settings.MarkupPercent > 0)
             {
                 // Math.Round on decimal uses banker's rounding by default, so 0.125 rounds to
                 // 0.12, not 0.13.
