@@ -17,7 +17,7 @@ namespace Talnedor.Connect2T
         /// The version is six ASCII digits, which matches LProtocolVersion = 6, so this header
         /// field needs no padding.
         /// </summary>
-        readonly internal byte[] HOST2T_PROTOCOL_VERSION = new byte[] { (byte)'0', (byte)'2', (byte)'0', (byte)'0', (byte)'0', (byte)'0' }; // the actual version of the protocol
+        readonly internal byte[] HOST2T_PROTOCOL_VERSION = new byte[] { (byte)'0', (byte)'2', (byte)'0', (byte)'2', (byte)'0', (byte)'0' }; // the actual version of the protocol
         /// <summary>
         /// Endpoint codes are three ASCII digits, matching LTargetEndPoint = 3. TargetEndpoints
         /// uses the same numbering: local is 0 and internet is 1.
