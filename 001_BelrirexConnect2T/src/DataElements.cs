@@ -67,7 +67,7 @@ namespace Belrirex.Connect2T
 		/// Six bytes, matching LProtocolVersion. readonly fixes only the array reference, so the
 		/// contents must be treated as constant by every user.
 		/// </summary>
-		internal readonly byte[] HOST2T_PROTOCOL_VERSION = new byte[] { 0x30, 0x32, 0x30, 0x30, 0x30, 0x30 };
+		internal readonly byte[] HOST2T_PROTOCOL_VERSION = new byte[] { 0x30, 0x32, 0x31, 0x30, 0x30, 0x30 };
 
 		/// <summary>
 		/// Three bytes each, matching LTargetEndPoint.
