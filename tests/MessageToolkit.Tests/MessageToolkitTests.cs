@@ -36,6 +36,32 @@ namespace MessageToolkit.Tests
         }
 
         [Fact]
+        public void Logger_KeepsWritingAfterLogDirectoryCannotBeCreated()
+        {
+            string blocker = Path.Combine(Path.GetTempPath(), "mtk-file-" + Guid.NewGuid().ToString("N"));
+            File.WriteAllText(blocker, "");
+            Logger.DirectoryDelimiter = Misc.GetDirectoryDelimiter();
+            Logger.LogName = "testlog";
+            Logger.Loglevel = Logger.LogLevel.MESSAGE;
+            Logger.LogDir = Path.Combine(blocker, "logs");
+            Logger.Msg("Test.Lost", "ingen mappe");
+            Thread.Sleep(500);
+
+            string dir = Path.Combine(Path.GetTempPath(), "mtk-log-" + Guid.NewGuid().ToString("N"));
+            Logger.LogDir = dir;
+            Logger.Msg("Test.After", "skrevet etterpå");
+
+            string file = Path.Combine(dir, "testlog_" + Misc.DateYYYY_MM_DD() + ".log");
+            string text = "";
+            for (int i = 0; i < 100 && !text.Contains("Test.After"); i++)
+            {
+                Thread.Sleep(50);
+                if (File.Exists(file)) text = File.ReadAllText(file);
+            }
+            Assert.Contains("Test.After: skrevet etterpå", text);
+        }
+
+        [Fact]
         public void XmlTemplate_IsFilledAndReadBack()
         {
             var xml = XmlUtils.XmlFromString(XmlTemplate.TransferAmount);
