@@ -45,6 +45,7 @@ namespace VALSATRAEZPosSDK.Tests
         {
             this.hosts = hosts;
             hosts.Api.MarkupPercent = 0;
+            hosts.Api.MarkupAmount = 0;
             hosts.Api.CardPaymentsTipsAllowed = false;
             hosts.PayServer.Readers.Clear();
             hosts.PayServer.Readers.Add(reader);
@@ -99,6 +100,18 @@ namespace VALSATRAEZPosSDK.Tests
             var sent = api.GetTransactionDetails(trn.Identifier).ReturnValueOrThrowIfError();
             Assert.Equal(TransactionPaymentType.CardPresentPayment, sent.PaymentType);
             Assert.Equal(3.50m, sent.SurchargeAmount);
+        }
+
+        [Fact]
+        public void ChargeCard_FixedMarkupAmountIsTheSurcharge()
+        {
+            hosts.Api.MarkupAmount = 5m;
+            hosts.Api.MarkupPercent = 1.75m;
+            Initialize();
+
+            var trn = Charge(200m).ReturnValueOrThrowIfError();
+            Assert.Equal(5m, trn.SurchargeAmount);
+            Assert.Equal("NOK 205.00", trn.CustomerReceipt.Lines.Single(l => l.Type == TransactionReceiptLineType.AmountAndCurrency).Value);
         }
 
         [Fact]
