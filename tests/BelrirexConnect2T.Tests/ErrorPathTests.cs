@@ -1,4 +1,7 @@
+using System;
 using System.Collections.Generic;
+using System.Globalization;
+using System.IO;
 using System.Linq;
 using System.Net;
 using System.Net.Sockets;
@@ -70,6 +73,25 @@ namespace BelrirexConnect2T.Tests
                 Thread.Sleep(1000);
                 Assert.Equal(6, rig.SeqsOf(0).Length);
             }
+        }
+
+        [Fact]
+        public void Log_line_that_cannot_be_written_does_not_stop_the_log_thread()
+        {
+            // A folder where the day's log file should be: every append to it fails.
+            string prefix = "Log_Blocked_" + Guid.NewGuid().ToString("N") + "_";
+            string blocked = prefix + DateTime.Now.ToString("d", new CultureInfo("sv-SE")) + ".txt";
+            Directory.CreateDirectory(blocked);
+            try
+            {
+                var rig = new Rig();
+                rig.Connection.LogPrefix = prefix;
+                Assert.Equal(0, rig.Send(new SaleRequest { BaseAmount = 100, CurrencyCode = "0578" }).Result);
+                // Dispose waits until the log thread has emptied its queue.
+                Assert.True(System.Threading.Tasks.Task.Run(() => rig.Dispose()).Wait(10000), "Dispose waits for ever");
+                Assert.NotEqual("", rig.Connection.LogError);
+            }
+            finally { Directory.Delete(blocked); }
         }
 
         [Fact]
