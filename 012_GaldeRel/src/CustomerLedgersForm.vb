@@ -299,7 +299,7 @@ Public Class CustomerLedgersForm
     ''' Shared by both grids, and the sender decides which one. A negative index means a header was
     ''' clicked, which is ignored.
     ''' </summary>
-    Private Sub DataGridViewRemap_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridViewRemap1.CellContentDoubleClick, DataGridViewRemap1.CellDoubleClick, DataGridViewRemap2.CellContentDoubleClick, DataGridViewRemap2.CellDoubleClick
+    Private Sub DataGridViewRemap_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridViewRemap1.CellDoubleClick, DataGridViewRemap2.CellDoubleClick
 
         Dim DataGridViewRemap = CType(sender, DataGridViewRemap)
 
