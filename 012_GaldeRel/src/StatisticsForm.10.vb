@@ -202,7 +202,7 @@ Partial Public Class StatisticsForm
     ' Only cells whose value has a numeric TypeCode are added. Every other cell is counted as not
     ' summed.
     For Each C As DataGridViewCell In DataGridView1.SelectedCells
-      Select Case Type.GetTypeCode(C.Value.GetType)
+      Select Case Type.GetTypeCode(C.Value?.GetType)
         Case TypeCode.Byte, TypeCode.SByte, TypeCode.UInt16, TypeCode.UInt32, TypeCode.UInt64, TypeCode.Int16, TypeCode.Int32, TypeCode.Int64, TypeCode.Decimal, TypeCode.Double, TypeCode.Single
           Sum += C.Value
           iC += 1
@@ -214,10 +214,10 @@ Partial Public Class StatisticsForm
   End Sub
 
   ''' <summary>
-  ''' Handles both double-click events. The cell Tag holds an article ID, and cells without a Tag do
-  ''' nothing.
+  ''' Handles a double-click anywhere in a cell, its text included. The cell Tag holds an article ID,
+  ''' and cells without a Tag do nothing.
   ''' </summary>
-  Private Sub DataGridView1_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellContentDoubleClick, DataGridView1.CellDoubleClick
+  Private Sub DataGridView1_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
     If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 AndAlso DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex).Tag IsNot Nothing Then
       Using ArticleForm2 As New ArticleForm2
         ArticleForm2.EditArticle.ID = DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex).Tag
