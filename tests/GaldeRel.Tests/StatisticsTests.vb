@@ -288,6 +288,59 @@ Public Class StatisticsTests
     End Sub
 
     <Fact>
+    Public Sub The_total_row_with_its_empty_cell_is_summed_from_the_menu()
+        NewDatabaseWithSales()
+        Using f As New GaldeRel.StatisticsForm
+            f.Show()
+            Pump()
+            Run(f, Today, Today.AddDays(1).AddMinutes(-1), {StatisticsGroupItems.ArticleGroup1, StatisticsGroupItems.Employee}, {StatisticsValueItems.Count})
+            Dim g = Find(Of DataGridView)(f, "DataGridView1")
+            ' Totalt-linjen: "Totalt", en tom celle og antallet (4).
+            Dim row = g.Rows.Cast(Of DataGridViewRow).Single(Function(r) "Totalt".Equals(r.Cells(0).Value))
+            g.ClearSelection()
+            For Each c As DataGridViewCell In row.Cells
+                c.Selected = True
+            Next
+            Dim text As String = Nothing
+            WhenShown(Of Form)(Sub(m)
+                                   text = CStr(m.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(m))
+                                   m.DialogResult = DialogResult.OK
+                               End Sub, Function(m) m.GetType.Name = "MessageBoxForm")
+            CType(f.GetType.GetProperty("SummerValgteCellerToolStripMenuItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ToolStripMenuItem).PerformClick()
+            Assert.Equal("Sum " & 4D.ToString("n") & vbNewLine & vbNewLine & "Summerte celler: 1" & vbNewLine & "Ikke summerte celler: 2", text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_double_click_on_an_article_opens_the_article_card_once()
+        NewDatabaseWithSales()
+        Using f As New GaldeRel.StatisticsForm
+            f.Show()
+            Pump()
+            Run(f, Today, Today.AddDays(1).AddMinutes(-1), {StatisticsGroupItems.ArticleNo}, {StatisticsValueItems.Count})
+            Dim g = Find(Of DataGridView)(f, "DataGridView1")
+            Dim cell = g.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0)).First(Function(c) "100".Equals(c.Value))
+            Dim shown As New List(Of GaldeRel.ArticleForm2)
+            Dim opened As New List(Of String)
+            Using t As New Timer With {.Interval = 50}
+                AddHandler t.Tick, Sub()
+                                       For Each a In OpenForms().OfType(Of GaldeRel.ArticleForm2).Where(Function(x) x.Visible AndAlso Not shown.Contains(x)).ToArray
+                                           shown.Add(a)
+                                           opened.Add(a.EditArticle.ArticleNo)
+                                           a.Close()
+                                       Next
+                                   End Sub
+                t.Start()
+                ' Windows melder et dobbeltklikk på teksten som CellContentDoubleClick og så CellDoubleClick.
+                For Each raise In {"OnCellContentDoubleClick", "OnCellDoubleClick"}
+                    GetType(DataGridView).GetMethod(raise, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New DataGridViewCellEventArgs(cell.ColumnIndex, cell.RowIndex)})
+                Next
+            End Using
+            Assert.Equal({"100"}, opened)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ExtraAmountReportForm_shows_the_tips_of_the_day()
         NewDatabaseWithSales()
         Using f As New GaldeRel.ExtraAmountReportForm(Now)
