@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 
 Public Class QueryForm
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        If TextBox1.Text.ToLower.Contains("delete") OrElse TextBox1.Text.ToLower.Contains("update") OrElse TextBox1.Text.ToLower.Contains("insert") Then
+        If TextBox1.Text.ToLower.Contains("delete") OrElse TextBox1.Text.ToLower.Contains("update") OrElse TextBox1.Text.ToLower.Contains("insert") OrElse TextBox1.Text.ToLower.Contains("commit") Then
             MessageBox.Show("Nye skatteloven tillater ikke at det endres i basen", "kan ikke kjøre update, delete eller insert",
                             MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
