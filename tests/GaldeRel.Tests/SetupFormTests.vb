@@ -277,6 +277,26 @@ Public Class SetupFormTests
     End Sub
 
     ''' <summary>
+    ''' Fri spørring: en satsvis kjøring som tømmer lagerstedene og avslutter med commit, endrer ikke
+    ''' basen.
+    ''' </summary>
+    <Fact>
+    Public Sub QueryFormKeepsTheDataWhenTheBatchCommits()
+        NewDatabase()
+        Dim l As New PCKBO.Location With {.Name = "Lager"}
+        l.Save()
+        Dim before = CInt(Scalar("select count(*) from Locations"))
+        Using f As New GaldeRel.QueryForm
+            f.Show()
+            Dim shown As New List(Of String)
+            AnswerMessageBox(shown)
+            Find(Of TextBox)(f, "TextBox1").Text = "truncate table Locations; commit"
+            Find(Of Button)(f, "Button1").PerformClick()
+        End Using
+        Assert.Equal(before, CInt(Scalar("select count(*) from Locations")))
+    End Sub
+
+    ''' <summary>
     ''' Ny demodatabase (Button31 under databaseverktøyene): databasen lages på serveren, tabellene
     ''' settes opp med Convert.CheckDatabase, registrene kopieres uten historikk
     ''' (CopyDatabaseWithNoHistory), og demofirmaet står i Setup. Programmet fortsetter på databasen
