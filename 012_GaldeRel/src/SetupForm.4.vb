@@ -200,7 +200,7 @@ Partial Public Class SetupForm
                     Dim Stream As System.IO.StreamReader = New System.IO.StreamReader(F.FileName, System.Text.Encoding.Default)
                     ' The .ERR and .LOG files sit next to the input file and are overwritten on
                     ' every import.
-                    Dim EStream As System.IO.StreamWriter = New System.IO.StreamWriter(F.FileName & ".ERR")
+                    Dim EStream As System.IO.StreamWriter = New System.IO.StreamWriter(F.FileName & ".ERR", False, System.Text.Encoding.Default)
                     Dim LStream As System.IO.StreamWriter = New System.IO.StreamWriter(F.FileName & ".LOG")
                     Dim line As String
                     Dim SplitLine() As String
