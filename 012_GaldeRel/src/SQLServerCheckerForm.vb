@@ -10,6 +10,13 @@ Public Class SQLServerCheckerForm
     ''' </summary>
     Private BlockingRuleNames As New List(Of String)
 
+    ''' <summary>
+    ''' CheckSettings sets these when it turns 'show advanced options' or xp_cmdshell on, and
+    ''' FormClosed turns them off again, so the server is left as the form found it.
+    ''' </summary>
+    Private TurnedOnAdvancedOptions As Boolean
+    Private TurnedOnXpCmdShell As Boolean
+
     Private Sub SQLServerCheckerForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         Me.Label1.Text &= Database.ServerName(Database.CurrentDatabase)
@@ -29,7 +36,7 @@ Public Class SQLServerCheckerForm
     ''' All reads go through the server, so registry values come from the SQL Server machine, with
     ''' xp_instance_regread mapping the MSSQLServer key to the connected instance. This method also
     ''' turns on 'show advanced options' and xp_cmdshell, because the browser check runs net start
-    ''' through xp_cmdshell.
+    ''' through xp_cmdshell. What it turns on is turned off again when the form closes.
     ''' </summary>
     Private Sub CheckSettings()
 
@@ -293,6 +300,7 @@ NextRule:
                             TmpReader.Close()
                             Command.CommandText = "sp_configure 'show advanced options', 1;reconfigure;"
                             Command.ExecuteNonQuery()
+                            TurnedOnAdvancedOptions = True
                             Exit While
                         End If
                     End If
@@ -318,6 +326,7 @@ NextRule:
                             TmpReader.Close()
                             Command.CommandText = "sp_configure 'xp_cmdshell', 1;reconfigure;"
                             Command.ExecuteNonQuery()
+                            TurnedOnXpCmdShell = True
                             Exit While
                         End If
                     End If
@@ -349,6 +358,32 @@ NextRule:
 
         State.Unload()
 
+    End Sub
+
+    ''' <summary>
+    ''' Turns xp_cmdshell and 'show advanced options' off again if CheckSettings turned them on. The
+    ''' repairs under Button1 need xp_cmdshell while the form is open.
+    ''' </summary>
+    Private Sub SQLServerCheckerForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        If Not TurnedOnXpCmdShell AndAlso Not TurnedOnAdvancedOptions Then Exit Sub
+        Try
+            Using cn As New SqlConnection(Database.CurrentDatabase)
+                Dim Command As SqlCommand = cn.CreateCommand
+                cn.Open()
+                ' xp_cmdshell can only be changed while advanced options are shown, so it goes
+                ' first.
+                If TurnedOnXpCmdShell Then
+                    Command.CommandText = "sp_configure 'xp_cmdshell', 0;reconfigure;"
+                    Command.ExecuteNonQuery()
+                End If
+                If TurnedOnAdvancedOptions Then
+                    Command.CommandText = "sp_configure 'show advanced options', 0;reconfigure;"
+                    Command.ExecuteNonQuery()
+                End If
+            End Using
+        Catch ex As Exception
+            MessageBox.Show("Noe gikk galt når GaldeRel prøvde å slå av xp_cmdshell igjen" & Environment.NewLine + Environment.NewLine + ex.ToString(), "Noe gikk galt", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Sub
 
     ''' <summary>
