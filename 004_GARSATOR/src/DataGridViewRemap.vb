@@ -473,10 +473,10 @@ Public Class DataGridViewRemap
     ''' stays on the last one) and covers its visible columns from the first up to and including the
     ''' current column. Example: columns A, B, C, D with B current and a stop only on A; the first
     ''' pass checks C and D, then the second lands on A in the next row. Returns False when no stop
-    ''' matches, so the caller falls back to Tab.
+    ''' matches, or when there is no current cell, so the caller falls back to Tab.
     ''' </summary>
     Private Function ProcessCustomEnterKey(Keydata As Keys) As Boolean
-        If mColumnStops IsNot Nothing AndAlso mColumnStops.Count > 0 Then
+        If mColumnStops IsNot Nothing AndAlso mColumnStops.Count > 0 AndAlso CurrentCell IsNot Nothing Then
             Dim mRowIndex As Integer = CurrentCellAddress.Y
             Dim mFirstColumnStep As DataGridViewColumn = Nothing
             Dim mNextColumnStep As DataGridViewColumn = Columns.NextColumn(Columns(CurrentCellAddress.X), DataGridViewElementStates.Visible, DataGridViewElementStates.None)
@@ -568,20 +568,23 @@ Public Class DataGridViewRemap
     Protected Overrides Sub OnColumnHeaderMouseClick(e As DataGridViewCellMouseEventArgs)
         MyBase.OnColumnHeaderMouseClick(e)
 
-        ' Programmatic-sort combo box columns sort by the displayed text, not the stored key.
-        ' Ascending flips to descending, and any other state sorts ascending. The property lookup
-        ' ignores case.
+        ' Programmatic-sort combo box columns sort by the displayed text, not the stored key. A
+        ' column not bound to a nested path, or without a DisplayMember, has no such property in
+        ' the list and sorts by its own DataPropertyName, the same match OnSorted uses. Ascending
+        ' flips to descending, and any other state sorts ascending. The property lookup ignores
+        ' case.
         If Columns(e.ColumnIndex).SortMode = DataGridViewColumnSortMode.Programmatic Then
             Dim dCol As DataGridViewComboBoxColumn = TryCast(Columns(e.ColumnIndex), DataGridViewComboBoxColumn)
             If dCol IsNot Nothing Then
                 Dim dBindingList As IBindingList = TryCast(ListBindingHelper.GetList(DataSource, DataMember), IBindingList)
                 If dBindingList IsNot Nothing Then
+                    Dim mSortName As String = If(Not String.IsNullOrEmpty(dCol.DisplayMember) AndAlso dCol.DataPropertyName.Contains("."), dCol.DataPropertyName.Substring(0, dCol.DataPropertyName.LastIndexOf(".")) & "." & dCol.DisplayMember, dCol.DataPropertyName)
                     Select Case Columns(e.ColumnIndex).HeaderCell.SortGlyphDirection
                         Case SortOrder.Ascending
-                            dBindingList.ApplySort(ListBindingHelper.GetListItemProperties(dBindingList).Find(dCol.DataPropertyName.Substring(0, dCol.DataPropertyName.LastIndexOf(".")) & "." & dCol.DisplayMember, True), ListSortDirection.Descending)
+                            dBindingList.ApplySort(ListBindingHelper.GetListItemProperties(dBindingList).Find(mSortName, True), ListSortDirection.Descending)
                             Columns(e.ColumnIndex).HeaderCell.SortGlyphDirection = SortOrder.Descending
                         Case SortOrder.Descending, SortOrder.None
-                            dBindingList.ApplySort(ListBindingHelper.GetListItemProperties(dBindingList).Find(dCol.DataPropertyName.Substring(0, dCol.DataPropertyName.LastIndexOf(".")) & "." & dCol.DisplayMember, True), ListSortDirection.Ascending)
+                            dBindingList.ApplySort(ListBindingHelper.GetListItemProperties(dBindingList).Find(mSortName, True), ListSortDirection.Ascending)
                             Columns(e.ColumnIndex).HeaderCell.SortGlyphDirection = SortOrder.Ascending
                     End Select
                     ' Raised here so the secondary sort glyphs are rebuilt after a sort applied
@@ -598,13 +601,14 @@ Public Class DataGridViewRemap
     ''' the grid's own header sort glyph.
     ''' </summary>
     Protected Overrides Sub OnSorted(e As EventArgs)
+        ' Every sort drops the earlier glyphs, so a sort on one column leaves none behind.
+        mSortedColumns.Clear()
         If mAdvancedSort IsNot Nothing AndAlso mAdvancedSort.IsSorted AndAlso mAdvancedSort.SortDescriptions.Count > 1 Then
             ' The handler is removed before it is added so that repeated sorts never attach it
             ' twice.
             RemoveHandler Me.CellPainting, AddressOf DataGridViewRemap_CellPainting
             AddHandler Me.CellPainting, AddressOf DataGridViewRemap_CellPainting
 
-            mSortedColumns.Clear()
             For Each mColumn As DataGridViewColumn In Columns
                 Dim dCol As DataGridViewComboBoxColumn = TryCast(mColumn, DataGridViewComboBoxColumn)
 
