@@ -108,12 +108,15 @@ Public Class webcam
     Public Function GetStillImage() As Bitmap
         ' Read the current buffer so that the bitmap will be correctly sized
         Dim bufferSize As Integer
-        ' A zero pointer only asks for the buffer size. The second call copies the frame.
+        ' A zero pointer only asks for the buffer size. The second call copies the frame. With no
+        ' frame buffered yet there is no size, so the error is shown and passed on to the caller
+        ' instead of building a picture from an empty buffer.
         Dim hr As Integer = SampleGrabber.GetCurrentBuffer(bufferSize, 0)
         Try
             DsError.ThrowExceptionForHR(hr)
         Catch ex As Exception
             MessageBox.Show(ex.Message)
+            Throw
         End Try
 
         ' Read the pixels from buffer
