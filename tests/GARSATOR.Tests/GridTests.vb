@@ -160,4 +160,67 @@ Public Class GridTests
         End Using
         Assert.Null(UI.LastError)
     End Sub
+
+    ''' <summary>Whether the column's header is painted with a gray sort triangle at its right edge.</summary>
+    Private Shared Function HasSortTriangle(dgv As DataGridView, column As String) As Boolean
+        Dim header = dgv.GetCellDisplayRectangle(dgv.Columns(column).Index, -1, False)
+        Using bmp As New Bitmap(dgv.Width, dgv.Height)
+            dgv.DrawToBitmap(bmp, New Rectangle(0, 0, dgv.Width, dgv.Height))
+            Return bmp.GetPixel(header.Right - 5, header.Top + header.Height \ 2 + 2).ToArgb = Color.Gray.ToArgb
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub Sort_OnOneColumnOfANewList_LeavesNoSecondarySortTriangle()
+        UI.Prepare()
+        Dim list = ThreeArticles()
+        Dim dgv As DataGridViewRemap = Nothing
+        Using f = GridForm(list, dgv)
+            dgv.Sort(dgv.Columns("Navn"), ComponentModel.ListSortDirection.Ascending)
+            dgv.Sort(dgv.Columns("Pris"), ComponentModel.ListSortDirection.Ascending)
+            UI.Pump()
+            Assert.True(HasSortTriangle(dgv, "Navn"))
+            ' the articles loaded anew and sorted on the number alone
+            dgv.DataSource = New SmartList(Of TestVare)(String.Empty)
+            dgv.Sort(dgv.Columns("Varenr"), ComponentModel.ListSortDirection.Ascending)
+            UI.Pump()
+            Assert.False(HasSortTriangle(dgv, "Navn"))
+        End Using
+        Assert.Null(UI.LastError)
+    End Sub
+
+    <Fact>
+    Public Sub HeaderClick_OnAComboColumnBoundToAPlainProperty_SortsTheList()
+        UI.Prepare()
+        Dim list = ThreeArticles()
+        Dim dgv As DataGridViewRemap = Nothing
+        Using f = GridForm(list, dgv)
+            Dim combo As New DataGridViewComboBoxColumn With {.Name = "NavnValg", .DataPropertyName = "Navn", .DataSource = {"Bukse", "Skjerf", "Skjorte"}, .SortMode = DataGridViewColumnSortMode.Programmatic}
+            dgv.Columns.Add(combo)
+            UI.Pump()
+            Dim click = GetType(DataGridView).GetMethod("OnColumnHeaderMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            click.Invoke(dgv, New Object() {New DataGridViewCellMouseEventArgs(combo.Index, -1, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))})
+            Assert.Equal({"Bukse", "Bukse", "Skjerf", "Skjorte"}, list.Select(Function(v) v.Navn).ToArray)
+            Assert.Equal(SortOrder.Ascending, combo.HeaderCell.SortGlyphDirection)
+        End Using
+        Assert.Null(UI.LastError)
+    End Sub
+
+    <Fact>
+    Public Sub Enter_WithColumnStopsOnAnEmptyGrid_RaisesNoError()
+        UI.Prepare()
+        TestVare.ResetStore()
+        Dim list As New SmartList(Of TestVare)(String.Empty)
+        Dim dgv As DataGridViewRemap = Nothing
+        Using f = GridForm(list, dgv)
+            dgv.AllowUserToAddRows = False
+            dgv.ColumnStops.Add(New DataGridViewRemap.DataGridViewRemapColumnStop("Pris"))
+            dgv.Focus()
+            UI.Pump()
+            Assert.Null(dgv.CurrentCell)
+            GetType(DataGridView).GetMethod("ProcessDialogKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dgv, New Object() {Keys.Enter})
+            UI.Pump()
+        End Using
+        Assert.Null(UI.LastError)
+    End Sub
 End Class
