@@ -667,6 +667,10 @@ Public Class DataGridViewRemap
             e.SuppressKeyPress = True
             e.Handled = True
 
+            ' Pasting writes through the bound list's currency manager, so a grid filled row by
+            ' row (no DataSource) takes no paste.
+            If mCurrencyManager Is Nothing Then Return
+
             If CurrentCell Is Nothing Then
                 MessageBox.Show("Du må stå i en celle for å lime inn", "Kan ikke lime inn", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return
