@@ -223,4 +223,21 @@ Public Class GridTests
         End Using
         Assert.Null(UI.LastError)
     End Sub
+    <Fact>
+    Public Sub Paste_IntoAnUnboundList_RaisesNoError()
+        UI.Prepare()
+        Using f As New Form With {.Size = New Size(600, 400)}
+            Dim dgv As New DataGridViewRemap With {.Dock = DockStyle.Fill, .AllowUserToAddRows = False, .ReadOnly = True}
+            f.Controls.Add(dgv)
+            dgv.Columns.Add("Navn", "Navn")
+            dgv.Rows.Add("Skjorte")
+            f.Show()
+            UI.Pump()
+            dgv.CurrentCell = dgv.Rows(0).Cells(0)
+            Clipboard.SetText("Bukse")
+            GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dgv, New Object() {New KeyEventArgs(Keys.Control Or Keys.V)})
+            Assert.Equal("Skjorte", dgv.Rows(0).Cells(0).Value)
+        End Using
+        Assert.Null(UI.LastError)
+    End Sub
 End Class
