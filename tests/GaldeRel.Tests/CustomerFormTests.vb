@@ -358,24 +358,10 @@ Public Class CustomerFormTests
             Assert.Equal(1001, open.InvoiceNo)
             Assert.Equal(100D, open.PaidAmount)
             Assert.Equal(150D, open.UnpaidAmount)
-            ' Et dobbeltklikk på teksten i innbetalt beløp viser innbetalingene én gang. Windows melder
-            ' det som CellContentDoubleClick og så CellDoubleClick.
+            ' Et dobbeltklikk på teksten i innbetalt beløp viser innbetalingene én gang.
             Dim g = Find(Of DataGridView)(f, "DataGridViewRemap1")
             Dim paid = g.Columns.Cast(Of DataGridViewColumn).First(Function(col) col.DataPropertyName = "PaidAmount").Index
-            Dim shown As New List(Of Form)
-            Using t As New Timer With {.Interval = 50}
-                AddHandler t.Tick, Sub()
-                                       For Each d In OpenForms().OfType(Of GARSATOR.GenericDataGridForm).Where(Function(x) x.Visible AndAlso Not shown.Contains(x)).ToArray
-                                           shown.Add(d)
-                                           d.Close()
-                                       Next
-                                   End Sub
-                t.Start()
-                For Each raise In {"OnCellContentDoubleClick", "OnCellDoubleClick"}
-                    GetType(DataGridView).GetMethod(raise, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New DataGridViewCellEventArgs(paid, 0)})
-                Next
-            End Using
-            Assert.Single(shown)
+            Assert.Single(DoubleClickCellText(Of GARSATOR.GenericDataGridForm)(g, paid, 0))
         End Using
     End Sub
 

@@ -320,22 +320,8 @@ Public Class StatisticsTests
             Run(f, Today, Today.AddDays(1).AddMinutes(-1), {StatisticsGroupItems.ArticleNo}, {StatisticsValueItems.Count})
             Dim g = Find(Of DataGridView)(f, "DataGridView1")
             Dim cell = g.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0)).First(Function(c) "100".Equals(c.Value))
-            Dim shown As New List(Of GaldeRel.ArticleForm2)
             Dim opened As New List(Of String)
-            Using t As New Timer With {.Interval = 50}
-                AddHandler t.Tick, Sub()
-                                       For Each a In OpenForms().OfType(Of GaldeRel.ArticleForm2).Where(Function(x) x.Visible AndAlso Not shown.Contains(x)).ToArray
-                                           shown.Add(a)
-                                           opened.Add(a.EditArticle.ArticleNo)
-                                           a.Close()
-                                       Next
-                                   End Sub
-                t.Start()
-                ' Windows melder et dobbeltklikk på teksten som CellContentDoubleClick og så CellDoubleClick.
-                For Each raise In {"OnCellContentDoubleClick", "OnCellDoubleClick"}
-                    GetType(DataGridView).GetMethod(raise, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New DataGridViewCellEventArgs(cell.ColumnIndex, cell.RowIndex)})
-                Next
-            End Using
+            DoubleClickCellText(Of GaldeRel.ArticleForm2)(g, cell.ColumnIndex, cell.RowIndex, Sub(a) opened.Add(a.EditArticle.ArticleNo))
             Assert.Equal({"100"}, opened)
         End Using
     End Sub

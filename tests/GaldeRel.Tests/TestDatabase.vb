@@ -147,6 +147,29 @@ Friend Module TestDatabase
         Return True
     End Function
 
+    ''' <summary>
+    ''' Dobbeltklikker teksten i cellen slik Windows melder det: CellContentDoubleClick og så
+    ''' CellDoubleClick (Mono melder bare det siste). Hvert skjema av typen som vises imens, gis til
+    ''' seen (om den er satt) mens det er åpent, lukkes og gis tilbake.
+    ''' </summary>
+    Friend Function DoubleClickCellText(Of TForm As Form)(ByVal g As DataGridView, ByVal column As Integer, ByVal row As Integer, Optional ByVal seen As Action(Of TForm) = Nothing) As List(Of TForm)
+        Dim shown As New List(Of TForm)
+        Using t As New Timer With {.Interval = 50}
+            AddHandler t.Tick, Sub()
+                                   For Each f In OpenForms().OfType(Of TForm).Where(Function(x) x.Visible AndAlso Not shown.Contains(x)).ToArray
+                                       shown.Add(f)
+                                       If seen IsNot Nothing Then seen(f)
+                                       f.Close()
+                                   Next
+                               End Sub
+            t.Start()
+            For Each raise In {"OnCellContentDoubleClick", "OnCellDoubleClick"}
+                GetType(DataGridView).GetMethod(raise, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New DataGridViewCellEventArgs(column, row)})
+            Next
+        End Using
+        Return shown
+    End Function
+
     ''' <summary>Svarer answer (OK) på neste MessageBox og legger tittelen i shown.</summary>
     Friend Sub AnswerMessageBox(ByVal shown As List(Of String), Optional ByVal answer As DialogResult = DialogResult.OK)
         AnswerMessageBoxes(shown, answer)
