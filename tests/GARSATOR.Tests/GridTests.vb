@@ -223,6 +223,7 @@ Public Class GridTests
         End Using
         Assert.Null(UI.LastError)
     End Sub
+
     <Fact>
     Public Sub Paste_IntoAnUnboundList_RaisesNoError()
         UI.Prepare()

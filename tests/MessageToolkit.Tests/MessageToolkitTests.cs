@@ -23,13 +23,7 @@ namespace MessageToolkit.Tests
             Logger.Debug("Test.Debug", "skal ikke med");
             Logger.Msg("Test.Msg", "betaling <PAN>4925000000000004</PAN> godkjent");
 
-            string file = Path.Combine(dir, "testlog_" + Misc.DateYYYY_MM_DD() + ".log");
-            string text = "";
-            for (int i = 0; i < 400 && !text.Contains("Test.Msg"); i++)
-            {
-                Thread.Sleep(50);
-                if (File.Exists(file)) text = File.ReadAllText(file);
-            }
+            string text = ReadLogOnceWritten(dir, "Test.Msg");
             Assert.Contains("Test.Msg: betaling", text);
             Assert.DoesNotContain("4925000000000004", text);
             Assert.DoesNotContain("skal ikke med", text);
@@ -51,14 +45,20 @@ namespace MessageToolkit.Tests
             Logger.LogDir = dir;
             Logger.Msg("Test.After", "skrevet etterpå");
 
+            Assert.Contains("Test.After: skrevet etterpå", ReadLogOnceWritten(dir, "Test.After"));
+        }
+
+        /// <summary>The day's "testlog" file in dir, read once it holds the given text or after 20 seconds.</summary>
+        private static string ReadLogOnceWritten(string dir, string expected)
+        {
             string file = Path.Combine(dir, "testlog_" + Misc.DateYYYY_MM_DD() + ".log");
             string text = "";
-            for (int i = 0; i < 100 && !text.Contains("Test.After"); i++)
+            for (int i = 0; i < 400 && !text.Contains(expected); i++)
             {
                 Thread.Sleep(50);
                 if (File.Exists(file)) text = File.ReadAllText(file);
             }
-            Assert.Contains("Test.After: skrevet etterpå", text);
+            return text;
         }
 
         [Fact]
