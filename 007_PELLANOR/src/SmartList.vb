@@ -472,19 +472,19 @@ Partial Public Class SmartList(Of T)
         Dim mid As Integer = CInt((hi - lo) / 2)
 
         ' Whole-key matching compares the full text, ignoring case. The other branch compares only
-        ' the first key.Length characters, so "ab" matches "Abcd".
+        ' the first key.Length characters, so "ab" matches "Abcd". A row with no value compares as "".
         If MatchWholeKey Then
             Do While mid > 0
                 index = lo + mid
 
                 ' Obtain the sorted column from the item at the current
                 ' index in the list, and compare it to key.
-                Dim compareResult As Integer = String.Compare(key, Me.mSortedColumn.GetValue(Me(index)).ToString, True)
+                Dim compareResult As Integer = String.Compare(key, Convert.ToString(Me.mSortedColumn.GetValue(Me(index))), True)
                 If compareResult = 0 Then
 
                     ' The first match is not necessarily the first item, so
                     ' keep searching backwards until the first match is found.
-                    If index > 0 AndAlso String.Compare(key, Me.mSortedColumn.GetValue(Me(index - 1)).ToString, True) = 0 Then
+                    If index > 0 AndAlso String.Compare(key, Convert.ToString(Me.mSortedColumn.GetValue(Me(index - 1))), True) = 0 Then
                         ' When the previous row also matches, hi moves onto the match so the
                         ' search continues to the left until the first matching row is found.
                         hi = index
@@ -507,12 +507,12 @@ Partial Public Class SmartList(Of T)
 
                 ' Obtain the sorted column from the item at the current
                 ' index in the list, and compare it to key.
-                Dim compareResult As Integer = String.Compare(key, 0, Me.mSortedColumn.GetValue(Me(index)).ToString, 0, key.Length, True)
+                Dim compareResult As Integer = String.Compare(key, 0, Convert.ToString(Me.mSortedColumn.GetValue(Me(index))), 0, key.Length, True)
                 If compareResult = 0 Then
 
                     ' The first match is not necessarily the first item, so
                     ' keep searching backwards until the first match is found.
-                    If index > 0 AndAlso String.Compare(key, 0, Me.mSortedColumn.GetValue(Me(index - 1)).ToString, 0, key.Length, True) = 0 Then
+                    If index > 0 AndAlso String.Compare(key, 0, Convert.ToString(Me.mSortedColumn.GetValue(Me(index - 1))), 0, key.Length, True) = 0 Then
                         hi = index
                     Else
                         ' Return the index into the list.

@@ -51,6 +51,21 @@ Public Class SmartListTests
     End Sub
 
     <Fact>
+    Public Sub FindsPastARowWithNoValueOnTheSortedColumn()
+        Dim list As New SmartList(Of MemArticle)
+        list.Add(New MemArticle("Eple", 10))
+        list.Add(New MemArticle(Nothing, 5))
+        list.Add(New MemArticle("Banan", 25))
+        list.ApplySort(list.GetItemProperties(Nothing).Find("Name", True), ListSortDirection.Ascending)
+
+        Dim i As Integer
+        Assert.True(list.FindSortedProperty("ba", i))
+        Assert.Equal(1, i)
+        Assert.True(list.FindSortedProperty("BANAN", i, True))
+        Assert.Equal(1, i)
+    End Sub
+
+    <Fact>
     Public Sub FiltersWithTheFilterLanguage()
         Dim list = Fruits()
         Assert.Equal("Pære,Banan", Filter(list, "Price", ">20"))
