@@ -265,7 +265,7 @@ Partial Public Class MobilePay
             Status = "Unauthorized (Correct key?)"
             Return False
         Else
-            Status = myResponse.Data.StatusText
+            Status = If(myResponse.Data?.StatusText, myResponse.ErrorMessage)
             Return False
         End If
 
@@ -320,8 +320,8 @@ Partial Public Class MobilePay
             Status = "Unauthorized (Correct key?)"
             Return False
         Else
-            Status = myResponse.Data.StatusText
-            Return 0 = myResponse.Data.StatusCode
+            Status = If(myResponse.Data?.StatusText, myResponse.ErrorMessage)
+            Return myResponse.Data IsNot Nothing AndAlso 0 = myResponse.Data.StatusCode
         End If
     End Function
 
@@ -356,8 +356,8 @@ Partial Public Class MobilePay
             Status = "Unauthorized (Correct key?)"
             Return -1
         Else
-            Status = myResponse.Data.StatusText
-            Return myResponse.Data.StatusCode * -1
+            Status = If(myResponse.Data?.StatusText, myResponse.ErrorMessage)
+            Return If(myResponse.Data?.StatusCode, 1) * -1
         End If
     End Function
 
@@ -372,7 +372,7 @@ Partial Public Class MobilePay
             My.Settings.MobilePay_PosId = myResponse.Data.PoSId
             Return True
         Else
-            Status = myResponse.Data.StatusText
+            Status = If(myResponse.Data?.StatusText, myResponse.ErrorMessage)
             Return False
         End If
     End Function
@@ -395,7 +395,7 @@ Partial Public Class MobilePay
             Status = "Unauthorized (Correct key?)"
             Return False
         Else
-            Status = myResponse.Data.StatusText
+            Status = If(myResponse.Data?.StatusText, myResponse.ErrorMessage)
             Return False
         End If
     End Function
@@ -417,7 +417,7 @@ Partial Public Class MobilePay
             Status = "Unauthorized (Correct key?)"
             Return False
         Else
-            Status = myResponse.Data.StatusText
+            Status = If(myResponse.Data?.StatusText, myResponse.ErrorMessage)
             Return False
         End If
     End Function
@@ -443,7 +443,7 @@ Partial Public Class MobilePay
             Status = "Unauthorized (Correct key?)"
             Return False
         Else
-            Status = myResponse.Data.StatusText
+            Status = If(myResponse.Data?.StatusText, myResponse.ErrorMessage)
             Return False
         End If
     End Function
@@ -465,7 +465,7 @@ Partial Public Class MobilePay
             Status = "Unauthorized (Correct key?)"
             Return False
         Else
-            Status = myResponse.Data.StatusText
+            Status = If(myResponse.Data?.StatusText, myResponse.ErrorMessage)
             Return False
         End If
     End Function
@@ -490,7 +490,7 @@ Partial Public Class MobilePay
             Status = "Unauthorized (Correct key?)"
             Return False
         Else
-            Status = myResponse.Data.StatusText
+            Status = If(myResponse.Data?.StatusText, myResponse.ErrorMessage)
             Return False
         End If
     End Function
@@ -514,7 +514,7 @@ Partial Public Class MobilePay
             Status = "Unauthorized (Correct key?)"
             Return Nothing
         Else
-            Status = myResponse.Data.StatusText
+            Status = If(myResponse.Data?.StatusText, myResponse.ErrorMessage)
             Return Nothing
         End If
     End Function

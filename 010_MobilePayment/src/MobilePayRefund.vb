@@ -37,7 +37,7 @@ Partial Public Class MobilePay
             Status = "Unauthorized (Correct key?)"
             Return False
         Else
-            Status = myResponse.Data?.StatusText
+            Status = If(myResponse.Data?.StatusText, myResponse.ErrorMessage)
             Return False
         End If
     End Function

@@ -45,6 +45,28 @@ Public Class MobilePayTests
     End Sub
 
     <Fact>
+    Public Sub AbortAndStart_WithoutAnAnswer_GiveFalseAndAStatus()
+        Dim settings = StandInFixture.MobilePaymentSettings()
+        Dim firstTill = settings("MobilePay_PosId")
+        Dim gone As New MobilePaymentApi.MobilePaymentApiServer()
+        gone.Start()
+        settings("MobilePayUrl") = gone.Url & "mobilepay"
+        settings("MobilePay_PosId") = ""
+        Try
+            Dim mobilePay As New MobilePay("POS123456789", "LOC1", "UNIT1", "mobilepay-key", "Kasse 1")
+            gone.Dispose()
+
+            Assert.False(mobilePay.AbortPayment())
+            Assert.False(String.IsNullOrEmpty(mobilePay.Status))
+            Assert.False(mobilePay.StartPayment(10.5D))
+        Finally
+            gone.Dispose()
+            settings("MobilePayUrl") = fx.Server.Url & "mobilepay"
+            settings("MobilePay_PosId") = firstTill
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Refund_OfAPaidOrder()
         Assert.True(Pay())
         Dim mobilePay As New MobilePay("POS123456789", "LOC1", "UNIT1", "mobilepay-key", "Kasse 1")
