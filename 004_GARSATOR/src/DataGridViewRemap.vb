@@ -487,11 +487,11 @@ Public Class DataGridViewRemap
                     Dim mStop As DataGridViewRemapColumnStop = mColumnStops.Find(Function(value) value.PropertyName = mNextColumnStep.DataPropertyName)
                     If mStop IsNot Nothing Then
                         ' An OnlyOnEmpty stop is skipped once the cell holds a value. A value type
-                        ' counts as empty when it equals 0, a String when Nothing or "", and any
-                        ' other type only when Nothing.
+                        ' counts as empty when Nothing or equal to its type's default (0, False, an
+                        ' empty date), a String when Nothing or "", and any other type only when Nothing.
                         If mStop.OnlyOnEmpty Then
                             If Rows(mRowIndex).Cells(mNextColumnStep.Index).ValueType.IsValueType Then
-                                If Rows(mRowIndex).Cells(mNextColumnStep.Index).Value = 0 Then
+                                If Rows(mRowIndex).Cells(mNextColumnStep.Index).Value Is Nothing OrElse Rows(mRowIndex).Cells(mNextColumnStep.Index).Value.Equals(Activator.CreateInstance(Rows(mRowIndex).Cells(mNextColumnStep.Index).Value.GetType)) Then
                                     ' The current cell moves only if the pending edit commits.
                                     ' Enter is consumed either way, so a failed commit leaves the
                                     ' user on the cell with the bad value.

@@ -225,6 +225,31 @@ Public Class GridTests
     End Sub
 
     <Fact>
+    Public Sub Enter_PassesAnOnlyOnEmptyStopOnADateWithAValue()
+        UI.Prepare()
+        Dim table As New System.Data.DataTable
+        table.Columns.Add("Navn", GetType(String))
+        table.Columns.Add("Dato", GetType(Date))
+        table.Columns.Add("Pris", GetType(Decimal))
+        table.Rows.Add("Skjorte", #12/1/2026#, 0D)
+        Using f As New Form With {.Size = New Size(600, 400)}
+            Dim dgv As New DataGridViewRemap With {.Dock = DockStyle.Fill, .AllowUserToAddRows = False, .DataSource = table}
+            f.Controls.Add(dgv)
+            dgv.ColumnStops.Add(New DataGridViewRemap.DataGridViewRemapColumnStop("Dato", True))
+            dgv.ColumnStops.Add(New DataGridViewRemap.DataGridViewRemapColumnStop("Pris", True))
+            f.Show()
+            UI.Pump()
+            dgv.CurrentCell = dgv.Rows(0).Cells(0)
+            ' Mono gives each cell the type Object; Windows takes it from the bound column.
+            dgv.Rows(0).Cells(1).ValueType = GetType(Date)
+            dgv.Rows(0).Cells(2).ValueType = GetType(Decimal)
+            GetType(DataGridView).GetMethod("ProcessDialogKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dgv, New Object() {Keys.Enter})
+            Assert.Equal("Pris", dgv.CurrentCell.OwningColumn.Name)
+        End Using
+        Assert.Null(UI.LastError)
+    End Sub
+
+    <Fact>
     Public Sub Paste_IntoAnUnboundList_RaisesNoError()
         UI.Prepare()
         Using f As New Form With {.Size = New Size(600, 400)}
